@@ -1,0 +1,90 @@
+using System.IO;
+
+namespace VALRIVIA.Framework.Net.Mail
+{
+	/// <summary>
+	/// Reports itself as neither readable, seekable nor writable. Length and Position are always 0,
+	/// and Read always returns 0, which callers see as end of stream.
+	/// </summary>
+	public class CodingStream : Stream
+	{
+		public override bool CanRead
+		{
+			get { return false; }
+		}
+
+		public override bool CanSeek
+		{
+			get { return false; }
+		}
+
+		public override bool CanWrite
+		{
+			get { return false; }
+		}
+
+		public override void Flush()
+		{
+		}
+
+		public override long Length
+		{
+			get { return 0; }
+		}
+
+		public override long Position
+		{
+			get
+			{
+				return 0;
+			}
+			set
+			{
+			}
+		}
+
+		/// <summary>
+		/// Always reads back SevenBit, whatever was assigned.
+		/// </summary>
+		public ContentEncoding ContentEncoding
+		{
+			get { return ContentEncoding.SevenBit; }
+			set { }
+		}
+
+		public ContentEncoding MimeEncoding
+		{
+			get { return ContentEncoding.SevenBit; }
+			set { }
+		}
+
+		/// <summary>
+		/// The passed stream and encoding are not kept.
+		/// </summary>
+		public CodingStream(Stream decodedStream)
+		{
+		}
+
+		public CodingStream(Stream decodedStream, ContentEncoding encoding)
+		{
+		}	
+
+		public override int Read(byte[] buffer, int offset, int count)
+		{
+			return 0;
+		}
+
+		public override long Seek(long offset, SeekOrigin origin)
+		{
+			return 0;
+		}
+
+		public override void SetLength(long value)
+		{
+		}
+
+		public override void Write(byte[] buffer, int offset, int count)
+		{
+		}
+	}
+}

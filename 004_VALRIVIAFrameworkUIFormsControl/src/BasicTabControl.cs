@@ -1,0 +1,11 @@
+using VALRIVIA.Framework.Configuration;
+
+namespace VALRIVIA.Framework.UI.Forms.Control
+{
+	/// <summary>
+	/// Non-abstract, so it can be instantiated; it adds no members.
+	/// </summary>
+	public class BasicTabControl : AbstractTabControl
+	{
+	}
+}

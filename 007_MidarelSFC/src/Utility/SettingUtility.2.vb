@@ -1,0 +1,160 @@
+Imports Midarel.Entity
+
+Namespace Utility
+
+    ''' <summary>
+    ''' 設定関連処理ユーティリティークラス
+    ''' </summary>
+    Partial Public Class SettingUtility
+
+#Region " Digital IO Relay Setting関連 "
+
+        ''' <summary>すべてのDigitalInputのI/F一覧を返します。</summary>
+        Public Shared Iterator Function TakeAllDIInterfaces(ByVal setting As SystemBasicSetting) As IEnumerable(Of RelayInterface())
+
+            ' Because this is an Iterator function, nothing below runs until the result is
+            ' enumerated, so an unsupported system type throws on the first MoveNext, not at the
+            ' call.
+            Select Case setting.SystemType
+
+                ' All four compliant relay variants share one setting and yield a single group.
+                Case SystemTypes.CompliantRelay, SystemTypes.CompliantRelaySingle, SystemTypes.CompliantRelayDual, SystemTypes.CompliantRelayQuad
+                    'CR単独システムの場合
+                    Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.DigitalIOInterface, setting.CompliantSetting.DigitalIOCount)
+
+                ' With the integration server enabled, one group is yielded per gateway; otherwise
+                ' the web server supplies the only group.
+                Case SystemTypes.IntegratedSystem
+                    '統合システムの場合
+                    If setting.SystemSetting.IntegrationServer = Permissions.Enabled Then
+
+                        'GW
+                        For Each gw In setting.GatawayServerSettings
+                            Yield ArrayTake(Of RelayInterface)(gw.DigitalIOInterface, gw.DigitalIOCount)
+                        Next
+
+                    Else
+
+                        Yield ArrayTake(Of RelayInterface)(setting.WebServerSetting.DigitalIOInterface, setting.WebServerSetting.DigitalIOCount)
+
+                    End If
+
+                ' USA systems use built-in I/O and IO kits; other countries yield one group per
+                ' intelligent server.
+                Case SystemTypes.IntelligentServer
+
+                    If setting.CountryType = CountryTypes.USA Then
+
+                        If setting.SystemSetting.ControllerBuiltInIO = Permissions.Enabled Then
+                            Yield New RelayInterface() {MergeBuildInDigitalIO(setting)}
+                        End If
+
+                        'IO Kit
+                        Yield setting.IOKitSettings.GetRange(0, setting.SystemSetting.IOKitCount).ConvertAll(Of RelayInterface)(Function(io) CType(io, RelayInterface)).ToArray()
+
+                    Else
+
+                        'iServer
+                        For Each iServer In setting.IntelligentServerSettings
+                            Yield ArrayTake(Of RelayInterface)(iServer.DigitalIOInterface, iServer.DigitalIOCount)
+                        Next
+
+                    End If
+
+                Case SystemTypes.Controller
+
+                    ' When enabled, built-in I/O is merged into one interface and yielded as its
+                    ' own one-element group, ahead of the IO kit group and the controller group.
+                    If setting.SystemSetting.ControllerBuiltInIO = Permissions.Enabled Then
+                        Yield New RelayInterface() {MergeBuildInDigitalIO(setting)}
+                    End If
+
+                    'IO Kit
+                    Yield setting.IOKitSettings.GetRange(0, setting.SystemSetting.IOKitCount).ConvertAll(Of RelayInterface)(Function(io) CType(io, RelayInterface)).ToArray()
+
+                    Yield ArrayTake(Of RelayInterface)(setting.ControllerSetting.DigitalIOInterface, setting.ControllerSetting.DigitalIOCount)
+
+                ' ServerSettings(0) is skipped, and entries 1 through GatewayCount are read.
+                ' GetRange throws ArgumentException if the list has fewer than GatewayCount + 1
+                ' entries, e.g. GatewayCount 3 needs at least 4.
+                Case SystemTypes.GatewayStandalone
+                    'GW単独システムの場合
+                    For Each gw In setting.ServerSettings.GetRange(1, setting.SystemSetting.GatewayCount)
+                        Yield ArrayTake(Of RelayInterface)(gw.DigitalIOInterface, gw.DigitalIOCount)
+                    Next
+
+                Case Else
+                    Throw New InvalidOperationException("対応しないシステム種別が指定されました。")
+
+            End Select
+
+        End Function
+
+#End Region
+
+#Region " Pulse Relay Setting関連 "
+
+        ''' <summary>
+        ''' すべてのパルス出力リレーI/F一覧を返します。
+        ''' </summary>
+        ''' <param name="setting">システム基本設定</param>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Public Shared Iterator Function TakeAllPulseInterfaces(ByVal setting As SystemBasicSetting) As IEnumerable(Of RelayInterface())
+
+            Select Case setting.SystemType
+
+                Case SystemTypes.IntegratedSystem
+
+                    If setting.SystemSetting.IntegrationServer = Permissions.Enabled Then
+
+                        For Each relay In setting.GatawayServerSettings
+                            Yield ArrayTake(Of RelayInterface)(relay.PulseInterface, relay.PulseCount)
+                        Next
+
+                    Else
+
+                        Yield ArrayTake(Of RelayInterface)(setting.WebServerSetting.PulseInterface, setting.WebServerSetting.PulseCount)
+
+                    End If
+
+                Case SystemTypes.IntelligentServer, SystemTypes.Controller
+
+                    For Each svr As ServerSetting In setting.ServerSettings
+
+                        If setting.CountryType = CountryTypes.USA Then
+                            ' Under USA, every server yields interfaces from the built-in
+                            ' controller setting; only the count comes from each server.
+                            Yield ArrayTake(Of RelayInterface)(setting.ControllerBuildInSetting.PulseInterface, svr.PulseCount)
+                        Else
+                            Yield ArrayTake(Of RelayInterface)(svr.PulseInterface, svr.PulseCount)
+                        End If
+
+                    Next
+
+                Case SystemTypes.CompliantRelay, SystemTypes.CompliantRelaySingle, SystemTypes.CompliantRelayDual, SystemTypes.CompliantRelayQuad
+
+                    Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.PulseInterface, setting.CompliantSetting.PulseCount)
+
+                ' Same range rule as the digital I/O case: index 0 is skipped, so the list needs
+                ' GatewayCount + 1 entries.
+                Case SystemTypes.GatewayStandalone
+
+                    'ServerSettings(1)以降をループ処理
+                    For Each svr In setting.ServerSettings.GetRange(1, setting.SystemSetting.GatewayCount)
+                        Yield ArrayTake(Of RelayInterface)(svr.PulseInterface, svr.PulseCount)
+                    Next
+
+                Case Else
+
+                    Throw New InvalidOperationException("対応しないシステム種別が指定されました。")
+
+            End Select
+
+        End Function
+
+#End Region
+
+    End Class
+
+End Namespace
