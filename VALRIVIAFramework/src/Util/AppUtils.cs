@@ -35,7 +35,7 @@ namespace VALRIVIA.Framework.Util
 		/// <summary>
 		/// エントリアセンブリを取得します。
 		/// </summary>
-		/// <returns>エントリアセンブリ。アンマネージコードから起動された場合は呼び出し元のアセンブリ。</returns>
+		/// <returns>エントリアセンブリ。エントリアセンブリが無い場合（テスト ランナーのドメインなど）は呼び出し元のアセンブリ。</returns>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static Assembly GetEntryAssembly()
 		{
@@ -56,9 +56,10 @@ namespace VALRIVIA.Framework.Util
 		/// エントリアセンブリのタイトル属性を取得します。
 		/// </summary>
 		/// <returns>タイトル属性。属性が無い場合はアセンブリ名を持つ属性。</returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AssemblyTitleAttribute GetAssemblyTitleAttribute()
 		{
-			Assembly assembly = GetEntryAssembly();
+			Assembly assembly = Assembly.GetEntryAssembly() ?? Assembly.GetCallingAssembly();
 			var attribute = (AssemblyTitleAttribute)System.Attribute.GetCustomAttribute(assembly, typeof(AssemblyTitleAttribute));
 			return attribute ?? new AssemblyTitleAttribute(assembly.GetName().Name);
 		}
@@ -67,9 +68,11 @@ namespace VALRIVIA.Framework.Util
 		/// エントリアセンブリの著作権属性を取得します。
 		/// </summary>
 		/// <returns>著作権属性。属性が無い場合は空の著作権を持つ属性。</returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static AssemblyCopyrightAttribute GetAssemblyCopyrightAttribute()
 		{
-			var attribute = (AssemblyCopyrightAttribute)System.Attribute.GetCustomAttribute(GetEntryAssembly(), typeof(AssemblyCopyrightAttribute));
+			Assembly assembly = Assembly.GetEntryAssembly() ?? Assembly.GetCallingAssembly();
+			var attribute = (AssemblyCopyrightAttribute)System.Attribute.GetCustomAttribute(assembly, typeof(AssemblyCopyrightAttribute));
 			return attribute ?? new AssemblyCopyrightAttribute(string.Empty);
 		}
 
@@ -77,9 +80,10 @@ namespace VALRIVIA.Framework.Util
 		/// 全ユーザー共通のアプリケーション データ フォルダを取得します。
 		/// </summary>
 		/// <returns>共通アプリケーション データ フォルダの下の、エントリアセンブリの製品名のフォルダ</returns>
+		[MethodImpl(MethodImplOptions.NoInlining)]
 		public static string GetAllUsersAppDataPath()
 		{
-			Assembly assembly = GetEntryAssembly();
+			Assembly assembly = Assembly.GetEntryAssembly() ?? Assembly.GetCallingAssembly();
 			var product = (AssemblyProductAttribute)System.Attribute.GetCustomAttribute(assembly, typeof(AssemblyProductAttribute));
 			string name = product != null && StringUtils.HasText(product.Product) ? product.Product : assembly.GetName().Name;
 			return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), name);
