@@ -48,6 +48,10 @@ Public Enum TruncateGroup
     <ValueAttribute("truncate_restore")>
     Restore = 256
 
+    '系统数据
+    <ValueAttribute("truncate_system")>
+    SystemData = 512
+
     '其它
     <ValueAttribute("truncate_other")>
     Other = 1024

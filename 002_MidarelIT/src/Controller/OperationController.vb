@@ -2,8 +2,8 @@ Imports Midarel.Common
 Imports Midarel.Common.Util
 Imports Midarel.Controller
 Imports Midarel.Entity
-Imports Midarel.IT.Connects
-Imports Midarel.IT.Entity
+Imports Midarel.SFC.Connects
+Imports Midarel.SFC.Entity
 Imports Midarel.Net.Scripts
 Imports System.IO
 
@@ -88,7 +88,7 @@ Namespace Controller
                         ' same applies to every job except Setting.
                         manager.Execute(server.Operation, server)
                     Case Else
-                        Dim manager As New Manager.CommandManager(invoker)
+                        Dim manager As New SFC.Manager.CommandManager(invoker)
                         AddHandler manager.ProcessStateChanged, Me._processStateChanged
                         AddHandler manager.ProgressChanged, Me._progressChanged
                         AddHandler manager.ActionExecution, Me._actionExecution
@@ -112,7 +112,7 @@ Namespace Controller
         ''' <summary>
         ''' Unlike the other jobs, this method is Public and can also be run synchronously. It
         ''' always uses CommandManager regardless of system type, and it passes
-        ''' OperationType.Setting instead of server.Operation.
+        ''' Operation.Setting instead of server.Operation.
         ''' </summary>
         Public Sub Setting(ByVal server As Midarel.Entity.ServerEntity)
             Try
@@ -126,7 +126,7 @@ Namespace Controller
                 invoker.SynchronizingObject = Me.SynchronizingObject
                 invoker.WorkDirectory = workDirectory
 
-                Dim manager As New Manager.CommandManager(invoker)
+                Dim manager As New SFC.Manager.CommandManager(invoker)
                 AddHandler manager.ProcessStateChanged, Me._processStateChanged
                 AddHandler manager.ProgressChanged, Me._progressChanged
                 AddHandler manager.ActionExecution, Me._actionExecution
@@ -134,7 +134,7 @@ Namespace Controller
                 manager.WorkDirectory = invoker.WorkDirectory
                 manager.Messages = Me.Messages
                 manager.Load()
-                manager.Execute(OperationType.Setting, server)
+                manager.Execute(Operation.Setting, server)
 
                 Me.OnStatusChanged(OperationState.SettingSucceed, server, Nothing)
             Catch ex As Exception
@@ -173,7 +173,7 @@ Namespace Controller
                         manager.Load()
                         manager.Execute(server.Operation, server)
                     Case Else
-                        Dim manager As New Manager.CommandManager(invoker)
+                        Dim manager As New SFC.Manager.CommandManager(invoker)
                         AddHandler manager.ProcessStateChanged, Me._processStateChanged
                         AddHandler manager.ProgressChanged, Me._progressChanged
                         AddHandler manager.ActionExecution, Me._actionExecution
@@ -218,7 +218,7 @@ Namespace Controller
                         manager.Load()
                         manager.Execute(server.Operation, server)
                     Case Else
-                        Dim manager As New Manager.CommandManager(invoker)
+                        Dim manager As New SFC.Manager.CommandManager(invoker)
                         AddHandler manager.ProcessStateChanged, Me._processStateChanged
                         AddHandler manager.ProgressChanged, Me._progressChanged
                         AddHandler manager.ActionExecution, Me._actionExecution
@@ -253,7 +253,7 @@ Namespace Controller
                 invoker.WorkDirectory = workDirectory
 
                 ' Backup always uses CommandManager, including for the Niagara AX types.
-                Dim manager As New Manager.CommandManager(invoker)
+                Dim manager As New SFC.Manager.CommandManager(invoker)
                 AddHandler manager.ProcessStateChanged, Me._processStateChanged
                 AddHandler manager.ProgressChanged, Me._progressChanged
                 AddHandler manager.ActionExecution, Me._actionExecution
@@ -290,7 +290,7 @@ Namespace Controller
                 invoker.WorkDirectory = workDirectory
 
                 ' Restore always uses CommandManager, including for the Niagara AX types.
-                Dim manager As New Manager.CommandManager(invoker)
+                Dim manager As New SFC.Manager.CommandManager(invoker)
                 AddHandler manager.ProcessStateChanged, Me._processStateChanged
                 AddHandler manager.ProgressChanged, Me._progressChanged
                 AddHandler manager.ActionExecution, Me._actionExecution
@@ -337,7 +337,7 @@ Namespace Controller
                         manager.Load()
                         manager.Execute(server.Operation, server)
                     Case Else
-                        Dim manager As New Manager.CommandManager(invoker)
+                        Dim manager As New SFC.Manager.CommandManager(invoker)
                         AddHandler manager.ProcessStateChanged, Me._processStateChanged
                         AddHandler manager.ProgressChanged, Me._progressChanged
                         AddHandler manager.ActionExecution, Me._actionExecution
@@ -364,7 +364,7 @@ Namespace Controller
             If Not String.IsNullOrEmpty(path) Then
                 segments.Add(path)
             Else
-                segments.Add(System.IO.Path.Combine(AppUtils.GetAllUsersAppDataPath(), "backup"))
+                segments.Add(System.IO.Path.Combine(VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath(), "backup"))
             End If
             segments.Add(name)
             ' Local time to the second, which gives 14 digits: four for the year and two each for

@@ -14,8 +14,8 @@ Imports Midarel.Common
 Imports Midarel.Controller
 Imports Midarel.Entity
 Imports Midarel.File
-Imports Midarel.IT.Connects
-Imports Midarel.IT.Entity
+Imports Midarel.SFC.Connects
+Imports Midarel.SFC.Entity
 Imports Midarel.IT.Manager
 Imports Midarel.Manager
 Imports Midarel.Net.Scripts
@@ -234,7 +234,7 @@ Namespace Controller
             server.SetRomInformation(content)
             ' The ROM version just parsed must appear in the patch list exactly. The exception
             ' carries no message, so only its type shows in logs.
-            Dim manager As New PatchManager()
+            Dim manager As New SFC.Manager.PatchManager()
             manager.Load()
             If Not manager.Contains(server.Version) Then
                 Throw New ApplicationException()
@@ -484,7 +484,7 @@ Namespace Controller
                         Dim mapping As FileMappingEntity = mappings.GetFileMapping(file.RemoteFileName)
                         ' Only files whose mapping has the Download flag add to the traffic total
                         ' and raise an action, but every collected file is passed to Backup.
-                        If mapping IsNot Nothing AndAlso ((mapping.FileOperation And FileOperations.Download) = FileOperations.Download) Then
+                        If mapping IsNot Nothing AndAlso ((mapping.FileOperation And FileOperation.Download) = FileOperation.Download) Then
                             total += file.Count
                             MyBase.OnActionExecution(server, New ActionEntity With {.Request = file.RemoteFileName}, Nothing)
                         End If
@@ -504,7 +504,7 @@ Namespace Controller
             ' previous backup. Any other value keeps _workDirectory.
             If String.Equals(zipDirectory, "?AVOIDANCE", StringComparison.InvariantCultureIgnoreCase) Then
                 Dim targetDir As New Text.StringBuilder()
-                targetDir.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath())
+                targetDir.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath())
                 targetDir.Append(server.Name)
                 targetDir.Append("\")
                 targetDir.Append(DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -623,9 +623,9 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                ' The Nothing member is excluded explicitly because (x And 0) = 0 is always true.
+                ' The None member is excluded explicitly because (x And 0) = 0 is always true.
                 ' Combined enum members also match when all their bits are set.
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     RestoreManufacture(New Object() {args(0), args(1), args(2), args(3), identifier})
                 End If
@@ -645,7 +645,7 @@ Namespace Controller
             Dim deviceEntity As DeviceEntity = _command.GetDevice(server.SystemType, server.ServerType)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -686,7 +686,7 @@ Namespace Controller
                         ' The mapping key is built from the path as the server reports it, so
                         ' mapping entries must use the same form.
                         Dim mapping As FileMappingEntity = GetMappingCollection(identifier).GetFileMapping(String.Format("{0}/{1}", (entry.Path), (entry.Name)))
-                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperations.Delete) <> FileOperations.Delete) Then
+                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperation.Delete) <> FileOperation.Delete) Then
                             Continue For
                         End If
 
@@ -727,7 +727,7 @@ Namespace Controller
                                 client.Invoke(FtpCommand.RemoveDir, contents & entry.Name)
                         End Select
                         Dim action As New ActionEntity
-                        action.Service = Service.Delete
+                        action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                         action.Request = entry.Name
                         MyBase.OnActionExecution(server, action, Nothing)
                     Next entry
@@ -828,7 +828,7 @@ Namespace Controller
 
             BackupManufacture(list.ToArray)
             ' サーバ毎の圧縮には, バックアップ対象にしたディレクトリ情報をスキップログに記録
-            Dim manager As New ManufactureManager With {.WorkDirectory = _workDirectory, .ZipFileName = String.Format("{0}.zip", Date.Now.ToString(contents(3).Split("/"c)(0))), .Password = contents(3).Split("/"c)(1), .Server = server}
+            Dim manager As New ManufactureManager With {.WorkDirectory = IO.Path.GetDirectoryName(_recentFileName), .ZipFileName = IO.Path.GetFileName(_recentFileName), .Password = contents(3).Split("/"c)(1), .Server = server}
             manager.AddSkipTxt(log)
             manager.AddEmptyDirectory(noFileDirectories)
         End Sub
@@ -957,7 +957,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     RestoreManufactureFix(New Object() {args(0), args(1), args(2), args(3), identifier, args(4)})
                 End If
@@ -1034,7 +1034,7 @@ Namespace Controller
             Dim deviceEntity As DeviceEntity = _command.GetDevice(server.SystemType, server.ServerType)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -1082,7 +1082,7 @@ Namespace Controller
                     Dim total As Decimal = 0
                     For Each entry As ListEntry In deleteEntries
                         Dim mapping As FileMappingEntity = GetMappingCollection(identifier).GetFileMapping(String.Format("{0}/{1}", entry.Path, entry.Name))
-                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperations.Delete) <> FileOperations.Delete) Then
+                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperation.Delete) <> FileOperation.Delete) Then
                             Continue For
                         End If
 
@@ -1103,7 +1103,7 @@ Namespace Controller
                             Case EntryType.Directory
                                 total = total + RemoveAllSubDirectory(server, client, String.Format("{0}{1}", contents, entry.Name))
                         End Select
-                        Dim action As New ActionEntity With {.Service = Service.Delete, .Request = entry.Name}
+                        Dim action As New ActionEntity With {.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete, .Request = entry.Name}
                         MyBase.OnActionExecution(server, action, Nothing)
                     Next entry
                     server.SetParameter("traffic", total)
@@ -1140,13 +1140,13 @@ Namespace Controller
                             Dim deleteFile As FtpFile = ftp.Delete(targetPathWithSeparator, entry.Name)
                             total = total + deleteFile.Count
                             Dim action As New ActionEntity
-                            action.Service = Service.Delete
+                            action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                             action.Request = entry.Name
                             MyBase.OnActionExecution(server, action, Nothing)
                         Case EntryType.Directory
                             total = total + RemoveAllSubDirectory(server, ftp, String.Format("{0}{1}", targetPathWithSeparator, entry.Name))
                             Dim action As New ActionEntity
-                            action.Service = Service.Delete
+                            action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                             action.Request = entry.Name
                             MyBase.OnActionExecution(server, action, Nothing)
                     End Select
@@ -1280,7 +1280,7 @@ Namespace Controller
         End Sub
 
         ''' <summary>
-        ''' Runs only when the TrendData flag is set and RestoreDirectory\trend.txt exists. Each
+        ''' Runs only when the Trend flag is set and RestoreDirectory\trend.txt exists. Each
         ''' logged file is uploaded to "/" plus its logged path.
         ''' </summary>
         <Invoke("restore_trend_data")>
@@ -1288,7 +1288,7 @@ Namespace Controller
             Dim server As ServerEntity = CType(args(0), ServerEntity)
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
-            If (server.TruncateGroup And TruncateGroup.TrendData) <> TruncateGroup.TrendData Then
+            If (server.TruncateGroup And TruncateGroup.Trend) <> TruncateGroup.Trend Then
                 Return
             End If
 
@@ -1359,7 +1359,7 @@ Namespace Controller
                         ' listing.
                         Dim relativeFilePath As String = String.Format("{0}/{1}", (sourceDirectory), (entry.Name))
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(relativeFilePath)
-                        If fileMapping Is Nothing OrElse ((fileMapping.FileOperation And FileOperations.Download) <> FileOperations.Download) Then
+                        If fileMapping Is Nothing OrElse ((fileMapping.FileOperation And FileOperation.Download) <> FileOperation.Download) Then
                             Continue For
                         End If
                         size += entry.Size
@@ -1385,7 +1385,7 @@ Namespace Controller
             Dim deleteEntries As New List(Of ListEntry)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -1457,7 +1457,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     ' zipファイルの場所を解決する
                     GetRestoreSize(New Object() {args(0), args(1), args(2), args(3), identifier})
@@ -1537,7 +1537,7 @@ Namespace Controller
                 ConfirmCancel(server, Nothing)
                 If entry.Type = EntryType.File Then
                     Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(String.Format("{0}/{1}", (listFilter), (entry.Name)))
-                    If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.BackupTraceData) = FileOperations.BackupTraceData) Then
+                    If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.BackupTraceData) = FileOperation.BackupTraceData) Then
                         total = total + entry.Size
                     End If
                 ElseIf entry.Type = EntryType.Directory AndAlso Not String.IsNullOrEmpty(entry.Name.Replace(".", String.Empty)) Then
@@ -1552,7 +1552,7 @@ Namespace Controller
                         MyBase.OnActionExecution(server, action, Nothing)
                         ConfirmCancel(server, Nothing)
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(String.Format("{0}/{1}", (remotePath), (file.Name)))
-                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.BackupTraceData) = FileOperations.BackupTraceData) Then
+                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.BackupTraceData) = FileOperation.BackupTraceData) Then
                             total = total + file.Size
                         End If
                     Next file
@@ -1644,7 +1644,7 @@ Namespace Controller
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(relativeFilePath)
                         ' Only files that have a mapping lacking the Download flag are excluded;
                         ' files with no mapping entry are counted.
-                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.Download) <> FileOperations.Download) Then
+                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.Download) <> FileOperation.Download) Then
                             Continue For
                         End If
                         size += entry.Size
@@ -1689,7 +1689,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     GetRestoreSizeFix(New Object() {args(0), args(1), args(2), args(3), identifier})
                 End If
@@ -2271,7 +2271,7 @@ Namespace Controller
                     With actions(index)
                         ''次のcommandまですべてのaction information項目を消去する
                         .Identifier = String.Empty
-                        .Service = Service.Nothing
+                        .Service = VALRIVIA.Framework.Net.Scripts.Service.Nothing
                     End With
                 End If
             Next index
@@ -2304,7 +2304,7 @@ Namespace Controller
                     With actions(index)
                         ''次のcommandまですべてのaction information項目を消去する
                         .Identifier = String.Empty
-                        .Service = Service.Nothing
+                        .Service = VALRIVIA.Framework.Net.Scripts.Service.Nothing
                     End With
                 End If
             Next index

@@ -233,8 +233,8 @@ Namespace Manager
             ' ignored raises Canceled and rethrows.
             Dim ping As New VALRIVIA.Framework.Net.Sockets.Ping()
 
-            Dim sss As Midarel.IT.Connects.IFtpClient = Nothing
-            Dim ts As Midarel.IT.Connects.IRemoteLoginClient = Nothing
+            Dim sss As Midarel.SFC.Connects.IFtpClient = Nothing
+            Dim ts As Midarel.SFC.Connects.IRemoteLoginClient = Nothing
 
             Try
 
@@ -265,7 +265,7 @@ Namespace Manager
                     Dim arguments As New List(Of Object)
                     arguments.Add(server)
                     Select Case entity.Service
-                        Case Service.Ping
+                        Case VALRIVIA.Framework.Net.Scripts.Service.Ping
 
                             ' An empty Response defaults to "true" and is written back to the
                             ' entity.
@@ -292,7 +292,7 @@ Namespace Manager
 
                             OnActionExecution(server, entity, Nothing)
 
-                        Case Service.Ftp
+                        Case VALRIVIA.Framework.Net.Scripts.Service.Ftp
 
                             Dim values() As String = Midarel.Common.Util.StringUtils.SplitData(entity.Request)
                             Do
@@ -300,7 +300,7 @@ Namespace Manager
 
                                     If values(0).ToLowerInvariant() = "login" Then
 
-                                        sss = Midarel.IT.Connects.FtpClientFactory.Create(server)
+                                        sss = Midarel.SFC.Connects.FtpClientFactory.Create(server)
 
                                         ' 60-second default timeout, replaced by an optional
                                         ' fourth value in milliseconds.
@@ -382,7 +382,7 @@ Namespace Manager
                                         Else
                                             file = (Me._workDirectory & ("\" & values(1)))
                                         End If
-                                        Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = sss.Put((Me._workDirectory & ("\" & values(1))), values(2))
+                                        Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = sss.Put(file, values(2))
                                         arguments.Add(files)
 
                                     ElseIf values(0).ToLowerInvariant() = "mkdir" Then
@@ -434,7 +434,7 @@ Namespace Manager
 
                             OnActionExecution(server, entity, Nothing)
 
-                        Case Service.Telnet
+                        Case VALRIVIA.Framework.Net.Scripts.Service.Telnet
 
                             Dim values() As String = Midarel.Common.Util.StringUtils.SplitData(entity.Request)
                             Dim buffer As String = String.Empty
@@ -454,7 +454,7 @@ Namespace Manager
 
                                     If values(0).ToLowerInvariant() = "login" Then
 
-                                        ts = Midarel.IT.Connects.RemoteLoginFactory.Create(server)
+                                        ts = Midarel.SFC.Connects.RemoteLoginFactory.Create(server)
 
                                         ' 30-second connect timeout and 3-minute receive timeout.
                                         ts.ConnectTimeout = 30000
@@ -512,7 +512,7 @@ Namespace Manager
 
                             OnActionExecution(server, entity, Nothing)
 
-                        Case Service.Script
+                        Case VALRIVIA.Framework.Net.Scripts.Service.Script
                             Dim values() As String = Midarel.Common.Util.StringUtils.SplitData(entity.Request)
                             ' Script steps run once with no retry, and their exceptions are
                             ' reported even when IgnoreException is set.

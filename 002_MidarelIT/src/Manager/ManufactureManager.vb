@@ -3,7 +3,7 @@ Imports VALRIVIA.Framework.Util
 Imports Midarel.Entity
 Imports Midarel.File
 Imports Midarel.Manager
-Imports Midarel.IT.Entity
+Imports Midarel.SFC.Entity
 Imports VALRIVIA.Framework.Collections
 
 Namespace Manager

@@ -11,7 +11,7 @@ Namespace SFC.Connects
             ' In either case the code falls back to plain FTP.
             Dim defaultModel = TryCast(server.GetParameter("SystemDefault"), SystemModelDefault)
 
-            If (defaultModel IsNot Nothing) AndAlso defaultModel.IsConnectionSSL(ConnectionMethodType.FTP_SFTP) Then
+            If (defaultModel IsNot Nothing) AndAlso defaultModel.IsConnectionSSL(ConnectionMethodType.FTP) Then
                 Return New DartSftpClient()
             End If
 

@@ -40,17 +40,17 @@ Namespace SFC.Controller
                 ' Handlers and SynchronizingObject are attached before Load and Execute, so events
                 ' raised while loading and executing reach this controller's listeners through the
                 ' same synchronizing object.
-                AddHandler invoker.StatusChanged, AddressOf Me._statusChanged
-                AddHandler invoker.ActionExecution, AddressOf Me._actionExecution
-                AddHandler invoker.ProcessStateChanged, AddressOf Me._processStateChanged
+                AddHandler invoker.StatusChanged, Me._statusChanged
+                AddHandler invoker.ActionExecution, Me._actionExecution
+                AddHandler invoker.ProcessStateChanged, Me._processStateChanged
                 invoker.SynchronizingObject = SynchronizingObject
 
                 invoker.WorkDirectory = workDirectory
                 Dim commandMgr As New CommandManager(invoker)
-                AddHandler commandMgr.StatusChanged, AddressOf Me._statusChanged
-                AddHandler commandMgr.ActionExecution, AddressOf Me._actionExecution
-                AddHandler commandMgr.ProcessStateChanged, AddressOf Me._processStateChanged
-                AddHandler commandMgr.ProgressChanged, AddressOf Me._progressChanged
+                AddHandler commandMgr.StatusChanged, Me._statusChanged
+                AddHandler commandMgr.ActionExecution, Me._actionExecution
+                AddHandler commandMgr.ProcessStateChanged, Me._processStateChanged
+                AddHandler commandMgr.ProgressChanged, Me._progressChanged
                 commandMgr.SynchronizingObject = SynchronizingObject
 
                 commandMgr.WorkDirectory = workDirectory
@@ -92,19 +92,19 @@ Namespace SFC.Controller
                 Call Me.OnStatusChanged(StatusValue.BeginUpload, server)
 
                 Dim invoker As New ProxyInvoker()
-                AddHandler invoker.StatusChanged, AddressOf Me._statusChanged
-                AddHandler invoker.ActionExecution, AddressOf Me._actionExecution
-                AddHandler invoker.ProcessStateChanged, AddressOf Me._processStateChanged
+                AddHandler invoker.StatusChanged, Me._statusChanged
+                AddHandler invoker.ActionExecution, Me._actionExecution
+                AddHandler invoker.ProcessStateChanged, Me._processStateChanged
                 invoker.SynchronizingObject = SynchronizingObject
 
                 invoker.WorkDirectory = workDirectory
                 ' BACnetCommandManager takes the place of CommandManager; the rest of the set-up
                 ' matches Upload.
                 Dim commandMgr As New BACnetCommandManager(invoker)
-                AddHandler commandMgr.StatusChanged, AddressOf Me._statusChanged
-                AddHandler commandMgr.ActionExecution, AddressOf Me._actionExecution
-                AddHandler commandMgr.ProcessStateChanged, AddressOf Me._processStateChanged
-                AddHandler commandMgr.ProgressChanged, AddressOf Me._progressChanged
+                AddHandler commandMgr.StatusChanged, Me._statusChanged
+                AddHandler commandMgr.ActionExecution, Me._actionExecution
+                AddHandler commandMgr.ProcessStateChanged, Me._processStateChanged
+                AddHandler commandMgr.ProgressChanged, Me._progressChanged
                 commandMgr.SynchronizingObject = SynchronizingObject
 
                 commandMgr.WorkDirectory = workDirectory
@@ -155,17 +155,17 @@ Namespace SFC.Controller
                 Call Me.OnStatusChanged(StatusValue.BeginPulseDownload, server)
 
                 Dim invoker As New ProxyInvoker()
-                AddHandler invoker.StatusChanged, AddressOf Me._statusChanged
-                AddHandler invoker.ActionExecution, AddressOf Me._actionExecution
-                AddHandler invoker.ProcessStateChanged, AddressOf Me._processStateChanged
+                AddHandler invoker.StatusChanged, Me._statusChanged
+                AddHandler invoker.ActionExecution, Me._actionExecution
+                AddHandler invoker.ProcessStateChanged, Me._processStateChanged
                 invoker.SynchronizingObject = SynchronizingObject
 
                 invoker.WorkDirectory = workDirectory
                 Dim commandMgr As New CommandManager(invoker)
-                AddHandler commandMgr.StatusChanged, AddressOf Me._statusChanged
-                AddHandler commandMgr.ActionExecution, AddressOf Me._actionExecution
-                AddHandler commandMgr.ProcessStateChanged, AddressOf Me._processStateChanged
-                AddHandler commandMgr.ProgressChanged, AddressOf Me._progressChanged
+                AddHandler commandMgr.StatusChanged, Me._statusChanged
+                AddHandler commandMgr.ActionExecution, Me._actionExecution
+                AddHandler commandMgr.ProcessStateChanged, Me._processStateChanged
+                AddHandler commandMgr.ProgressChanged, Me._progressChanged
                 commandMgr.SynchronizingObject = SynchronizingObject
                 commandMgr.WorkDirectory = workDirectory
                 commandMgr.Messages = Messages
@@ -195,19 +195,19 @@ Namespace SFC.Controller
                 Call Me.OnStatusChanged(StatusValue.BeginSettingDownload, server)
 
                 Dim invoker As New ProxyInvoker()
-                AddHandler invoker.StatusChanged, AddressOf Me._statusChanged
-                AddHandler invoker.ActionExecution, AddressOf Me._actionExecution
-                AddHandler invoker.ProcessStateChanged, AddressOf Me._processStateChanged
+                AddHandler invoker.StatusChanged, Me._statusChanged
+                AddHandler invoker.ActionExecution, Me._actionExecution
+                AddHandler invoker.ProcessStateChanged, Me._processStateChanged
                 invoker.SynchronizingObject = SynchronizingObject
 
                 ' downloadDirectory serves as the work directory for both the invoker and the
                 ' manager.
                 invoker.WorkDirectory = downloadDirectory
                 Dim commandMgr As New CommandManager(invoker)
-                AddHandler commandMgr.StatusChanged, AddressOf Me._statusChanged
-                AddHandler commandMgr.ActionExecution, AddressOf Me._actionExecution
-                AddHandler commandMgr.ProcessStateChanged, AddressOf Me._processStateChanged
-                AddHandler commandMgr.ProgressChanged, AddressOf Me._progressChanged
+                AddHandler commandMgr.StatusChanged, Me._statusChanged
+                AddHandler commandMgr.ActionExecution, Me._actionExecution
+                AddHandler commandMgr.ProcessStateChanged, Me._processStateChanged
+                AddHandler commandMgr.ProgressChanged, Me._progressChanged
                 commandMgr.SynchronizingObject = SynchronizingObject
                 commandMgr.WorkDirectory = downloadDirectory
                 commandMgr.Messages = Messages

@@ -8,6 +8,7 @@ Imports Midarel.Entity
 Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Library
 Imports Midarel.SFC.Manager
+Imports Midarel.Manager
 Imports System.IO
 Imports VALRIVIA.Framework.Security.Cryptography
 Imports System.Text
@@ -113,7 +114,7 @@ Namespace SFC.Controller
                 ' OrElse skips CBool for "?AVOIDANCE", which it could not convert. The zip then
                 ' goes to <all-users app data>\backup\<server name>\<yyyyMMddHHmmss>.
                 Dim builder As New StringBuilder()
-                builder.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath)
+                builder.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath)
                 builder.Append(server.Name)
                 builder.Append("\")
                 builder.Append(System.DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -152,7 +153,7 @@ Namespace SFC.Controller
             ' Request fields: 1 is the ';'-separated directory specs, 3 to 5 become
             ' BackupManufacture's format/password, identifier and folder flag, and 6 is the SKIP
             ' switch.
-            Dim ActionSplited = StringUtils.SplitData(sourceAction.Request)
+            Dim ActionSplited = Midarel.Common.Util.StringUtils.SplitData(sourceAction.Request)
             Dim splitedValue As String() = ActionSplited
 
             ' Reconstract args.
@@ -241,9 +242,8 @@ Namespace SFC.Controller
 
             Dim manager As New ManufactureManager()
             manager.WorkDirectory = Path.GetDirectoryName(_recentFileName)
-            ' Name and password come from field 3, as in BackupManufacture. The name is built from
-            ' DateTime.Now again at this point.
-            manager.ZipFileName = String.Format("{0}.zip", DateTime.Now.ToString(splitedValue(3).Split("/"c)(0)))
+            ' Password comes from field 3, as in BackupManufacture; the zip is the one it wrote.
+            manager.ZipFileName = Path.GetFileName(_recentFileName)
             manager.Password = splitedValue(3).Split("/"c)(1)
             manager.Server = server
             manager.AddSkipTxt(skipTxt)
@@ -1089,7 +1089,7 @@ Namespace SFC.Controller
                 Dim dirList As Listing = ftp.List(identifier, String.Format("/{0}/{1}", parts(1), parts(2)), False)
                 For Each entry As ListEntry In dirList
                     ' Names without a parseable number count as 0 and never raise the maximum.
-                    Dim numberPart As String = StringUtils.GetSerialString(entry.Name)
+                    Dim numberPart As String = Midarel.Common.Util.StringUtils.GetSerialString(entry.Name)
                     Dim number As Integer = 0
                     Integer.TryParse(numberPart, number)
                     If preMaxSerialNo < number Then
@@ -1729,7 +1729,7 @@ Namespace SFC.Controller
             If CBool(args(3)) Then
                 ' Unlike BackupManufacture, only a CBool-convertible args(3) is accepted here.
                 Dim builder As New System.Text.StringBuilder()
-                builder.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath)
+                builder.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath)
                 builder.Append(server.Name)
                 builder.Append("\")
                 builder.Append(System.DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -1918,7 +1918,7 @@ Namespace SFC.Controller
             Dim ftp As IFtpClient = CType(args(1), IFtpClient)
             Dim currentAction As ActionEntity = CType(args(2), ActionEntity)
 
-            Dim matches() As String = StringUtils.SplitData(currentAction.Request)
+            Dim matches() As String = Midarel.Common.Util.StringUtils.SplitData(currentAction.Request)
             Dim source As String = String.Empty
             ' "?TEMPORARY" creates a new empty file, so an empty file is sent to matches(2).
             If String.Equals(matches(1), "?TEMPORARY", StringComparison.InvariantCultureIgnoreCase) Then

@@ -149,7 +149,7 @@ Namespace SFC.Manager
                             OnActionExecution(server, action, Nothing)
 
                         Case Service.Ftp
-                            Dim requestParams As String() = StringUtils.SplitData(action.Request)
+                            Dim requestParams As String() = Midarel.Common.Util.StringUtils.SplitData(action.Request)
                             Dim newFtpFile As VALRIVIA.Framework.Net.Ftp.FtpFile()
                             Dim newListing As VALRIVIA.Framework.Net.Ftp.Listing
 
@@ -246,9 +246,9 @@ Namespace SFC.Manager
                                             filePath = _workDirectory + "\" + requestParams(1)
                                         End If
 
-                                        ' Uploads the work-directory file named in the second
-                                        ' field to the remote path in the third field.
-                                        Dim newFtpLocalFile As VALRIVIA.Framework.Net.Ftp.FtpFile = ftpClient.Put(_workDirectory + "\" + requestParams(1), requestParams(2))
+                                        ' Uploads the file chosen above to the remote path in
+                                        ' the third field.
+                                        Dim newFtpLocalFile As VALRIVIA.Framework.Net.Ftp.FtpFile = ftpClient.Put(filePath, requestParams(2))
                                         parameters.Add(newFtpLocalFile)
 
                                     ElseIf requestParams(0).ToLowerInvariant = "mkdir" Then
@@ -296,7 +296,7 @@ Namespace SFC.Manager
                             OnActionExecution(server, action, Nothing)
 
                         Case Service.Telnet
-                            Dim requestParams As String() = StringUtils.SplitData(action.Request)
+                            Dim requestParams As String() = Midarel.Common.Util.StringUtils.SplitData(action.Request)
 
                             Dim newCommandLine As String = String.Empty
 
@@ -380,7 +380,7 @@ Namespace SFC.Manager
                         ' Services here run once, with no retry loop. Their exceptions are always
                         ' reported, even when the action ignores exceptions.
                         Case Service.NoService
-                            Dim requestParams As String() = StringUtils.SplitData(action.Request)
+                            Dim requestParams As String() = Midarel.Common.Util.StringUtils.SplitData(action.Request)
                             Try
                                 If requestParams(0).ToLowerInvariant = "ftp" Then
                                     actionSuccessed = True

@@ -26,7 +26,7 @@ Namespace SFC.Manager
 
 		Public Sub New(ByVal invoker As AbstractInvoker)
 			' The script path is the "Script" app setting relative to the application folder.
-			_path = Path.Combine(GetAppPath(), GetAppSetting("Script"))
+			_path = Path.Combine(AppUtils.GetAppPath(), AppUtils.GetAppSetting("Script"))
 			_trace = New LogWriter()
 			_trace.Name = "debug"
 			_invoker = invoker
@@ -173,7 +173,7 @@ Namespace SFC.Manager
 							If String.IsNullOrEmpty(ae.Response) Then ae.Response = "true"
 							Do
 								Try
-									Dim reply As PingReply = pinger.Send(server.Address)
+									Dim reply As EchoResult = pinger.Send(server.Address)
 									If reply.Status = System.Net.NetworkInformation.IPStatus.Success Then
 										If ae.Response.ToLower = "true" Then
 											isSuccess = True
@@ -196,7 +196,7 @@ Namespace SFC.Manager
 						Case Service.NetworkObject
 							' Fields the request lacks cause an index error, which is caught here
 							' and counted as a failed attempt.
-							Dim param As String() = SplitData(ae.Request)
+							Dim param As String() = Midarel.Common.Util.StringUtils.SplitData(ae.Request)
 							Do
 								Try
 									If param(0).ToLower = "login" Then
@@ -327,7 +327,7 @@ Namespace SFC.Manager
 							Loop Until isSuccess OrElse retry < 0
 							OnActionExecution(server, ae, Nothing)
 						Case Service.Login
-							Dim param As String() = SplitData(ae.Request)
+							Dim param As String() = Midarel.Common.Util.StringUtils.SplitData(ae.Request)
 							Dim buf As String = String.Empty
 							Do
 								buf = String.Empty
@@ -379,7 +379,7 @@ Namespace SFC.Manager
 							End Try
 							OnActionExecution(server, ae, Nothing)
 						Case Service.Custom
-							Dim param As String() = SplitData(ae.Request)
+							Dim param As String() = Midarel.Common.Util.StringUtils.SplitData(ae.Request)
 							Try
 								If param(0).ToLower = "ftp" Then
 									'workaround 次アクションに登録

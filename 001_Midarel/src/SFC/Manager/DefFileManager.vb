@@ -54,7 +54,7 @@ Public Class DefFileManager
         Dim fileName As String = String.Format("{0}\{1}{2}", _workDirectory, IO.Path.GetFileNameWithoutExtension(path), filetemplate.Extension)
 
         ' A non-empty subfolder for this report type moves the file into that subfolder.
-        If filetemplate.Directory.Count >= reportType AndAlso Not String.IsNullOrEmpty(filetemplate.Directory(reportType)) Then
+        If filetemplate.Directory.Count > reportType AndAlso Not String.IsNullOrEmpty(filetemplate.Directory(reportType)) Then
             fileName = String.Format("{0}\{1}\{2}", _workDirectory, filetemplate.Directory(reportType), IO.Path.GetFileName(fileName))
         End If
 
