@@ -282,7 +282,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
         //リソースの読み込み
         LoadResource();
       } catch (Exception ex) {
-        Trace.TraceError(ex.ToString());
+        System.Diagnostics.Trace.TraceError(ex.ToString());
       }
     }
 
@@ -299,7 +299,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
         //座標の保存
         if (SavePosition) PositionManager.Save();
       } catch (Exception ex) {
-        Trace.TraceError(ex.ToString());
+        System.Diagnostics.Trace.TraceError(ex.ToString());
       }
       //フォームを閉じる
       base.OnClosed(e);

@@ -1,5 +1,3 @@
-using VALRIVIA.Framework.Common.Attribute;
-using VALRIVIA.Framework.Configuration;
 using VALRIVIA.Framework.Globalization;
 using System;
 using System.ComponentModel;

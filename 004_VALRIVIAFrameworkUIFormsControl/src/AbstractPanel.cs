@@ -1,5 +1,3 @@
-using VALRIVIA.Framework.Common.Attribute;
-using VALRIVIA.Framework.Configuration;
 using System.Drawing;
 using System.Drawing.Design;
 using System.Windows.Forms;

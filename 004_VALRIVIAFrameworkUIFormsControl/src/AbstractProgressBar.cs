@@ -1,4 +1,3 @@
-using VALRIVIA.Framework.Configuration;
 using System.Windows.Forms;
 using System;
 

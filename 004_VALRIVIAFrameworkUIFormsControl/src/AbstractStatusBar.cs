@@ -1,4 +1,3 @@
-using VALRIVIA.Framework.Configuration;
 using System.Drawing;
 using System.Windows.Forms;
 

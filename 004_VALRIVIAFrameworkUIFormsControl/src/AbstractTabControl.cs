@@ -1,4 +1,3 @@
-using VALRIVIA.Framework.Configuration;
 using System.Windows.Forms;
 
 namespace VALRIVIA.Framework.UI.Forms.Control

@@ -1,7 +1,5 @@
-using VALRIVIA.Framework.Configuration;
 using System.ComponentModel;
 using System;
-using VALRIVIA.Framework.Common.Attribute;
 using System.Drawing;
 
 namespace VALRIVIA.Framework.UI.Forms.Control

@@ -1,4 +1,3 @@
-using VALRIVIA.Framework.Configuration;
 
 namespace VALRIVIA.Framework.UI.Forms.Control
 {

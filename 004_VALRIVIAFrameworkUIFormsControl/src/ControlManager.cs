@@ -290,14 +290,13 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					{
 						var menu = (MenuStrip)ctrl;
 						GetMenuEntity(ctrl.FindForm(), menu.Items);
-						// Unlike Load, the name list is filled from menu strips, so a context menu
-						// is skipped only when its control shares a menu strip's name.
-						nameList.Add(ctrl.Name);
 					}
 					else if (ctrl.ContextMenuStrip != null && !nameList.Contains(ctrl.Name))
 					{
 						var menu = ctrl.ContextMenuStrip;
 						GetMenuEntity(ctrl.FindForm(), menu.Items);
+						// As in Load, a context menu is stored once per control name.
+						nameList.Add(ctrl.Name);
 					}
 					else if (ctrl is ToolStrip)
 					{

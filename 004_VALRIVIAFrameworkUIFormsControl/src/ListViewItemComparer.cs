@@ -104,9 +104,9 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		{
 			int result = 0;
 
-			// Items must have an entry for ColumnIndex, otherwise this throws; a None entry makes
-			// every pair compare as equal.
-			if(_items[_columnIndex] == CompareTypes.None)
+			// A None entry for the column makes every pair compare as equal; a column without an
+			// entry is sorted.
+			if(_columnIndex < _items.Count && _items[_columnIndex] == CompareTypes.None)
 			{
 				return result;
 			}
@@ -127,13 +127,11 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			  case CompareTypes.Integer:
                   if (NumberUtils.IsHexString(x.SubItems[_columnIndex].Text) && NumberUtils.IsHexString(y.SubItems[_columnIndex].Text))
                   {
-                      // Subtraction gives the difference as the result; values far apart can
-                      // overflow and reverse the sign.
-                      result = NumberUtils.HexStringToInteger(x.SubItems[_columnIndex].Text) - NumberUtils.HexStringToInteger(y.SubItems[_columnIndex].Text);
+                      result = NumberUtils.HexStringToInteger(x.SubItems[_columnIndex].Text).CompareTo(NumberUtils.HexStringToInteger(y.SubItems[_columnIndex].Text));
                   }
                   else
                   {
-                      result = int.Parse(x.SubItems[_columnIndex].Text) - int.Parse(y.SubItems[_columnIndex].Text);
+                      result = int.Parse(x.SubItems[_columnIndex].Text).CompareTo(int.Parse(y.SubItems[_columnIndex].Text));
                   }
 				  break;
               case CompareTypes.String:

@@ -5,7 +5,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
     /// <summary>
     /// 検証コントロールによって検証されるプロパティを示すクラスを定義します。
     /// </summary>
-    public class ValidationPropertyAttribute : Attribute
+    public class ValidationPropertyAttribute : System.Attribute
     {
         /// <summary>
         /// The name is matched against TypeDescriptor properties, so it must be spelled exactly as
