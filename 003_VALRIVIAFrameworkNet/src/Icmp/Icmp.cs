@@ -808,18 +808,18 @@ namespace VALRIVIA.Framework.Net.Icmp
 
 		public InformationRequestMessage()
 		{
-			MessageType = (byte)16;
+			MessageType = (byte)15;
 		}
 
 		public InformationRequestMessage( byte[] bytes, ref int index, ref int count ) : base( bytes, ref index, ref count )
 		{
 			// check message type
-			if( MessageType != 16 )
-				throw new IcmpException( "The message is not an information reply message." );
+			if( MessageType != 15 )
+				throw new IcmpException( "The message is not an information request message." );
 
 			// is the size of the message OK?
 			if( count < 4 )
-				throw new IcmpException( "The information reply message is too small." );
+				throw new IcmpException( "The information request message is too small." );
 
 			using( MemoryStream stream = new MemoryStream( bytes, index, count ) )
 			{
@@ -837,7 +837,7 @@ namespace VALRIVIA.Framework.Net.Icmp
 
 			// ICMP checksum must be OK
 			if( CalculateChecksum() != 0 )
-				throw new IcmpException( "The information reply message checksum is invalid." );
+				throw new IcmpException( "The information request message checksum is invalid." );
 		}
 
 		/// <summary>
@@ -852,6 +852,19 @@ namespace VALRIVIA.Framework.Net.Icmp
 				_sequenceNumber;
 
 			return IcmpMessage.CalculateChecksum( sum );
+		}
+
+		public override bool IsReply( InformationReplyMessage response )
+		{
+			// match identifier
+			if( _identifier != response.Identifier )
+				return false;
+
+			// match sequence number
+			if( _sequenceNumber != response.SequenceNumber )
+				return false;
+
+			return true;
 		}
 
 		public override byte[] ToByteArray()
@@ -900,18 +913,18 @@ namespace VALRIVIA.Framework.Net.Icmp
 
 		public InformationReplyMessage()
 		{
-			MessageType = 15;
+			MessageType = 16;
 		}
 
 		public InformationReplyMessage( byte[] bytes, ref int index, ref int count ) : base( bytes, ref index, ref count )
 		{
 			// check message type
-			if( MessageType != 15 )
-				throw new IcmpException( "The message is not an information request message." );
+			if( MessageType != 16 )
+				throw new IcmpException( "The message is not an information reply message." );
 
 			// is the size of the message OK?
 			if( count < 4 )
-				throw new IcmpException( "The information request message is too small." );
+				throw new IcmpException( "The information reply message is too small." );
 
 			using( MemoryStream stream = new MemoryStream( bytes, index, count ) )
 			{
@@ -929,7 +942,7 @@ namespace VALRIVIA.Framework.Net.Icmp
 
 			// ICMP checksum must be OK
 			if( CalculateChecksum() != 0 )
-				throw new IcmpException( "The information request message checksum is invalid." );
+				throw new IcmpException( "The information reply message checksum is invalid." );
 		}
 
 		private int CalculateChecksum()
@@ -941,19 +954,6 @@ namespace VALRIVIA.Framework.Net.Icmp
 				_sequenceNumber;
 
 			return IcmpMessage.CalculateChecksum( sum );
-		}
-
-		public override bool IsReply( InformationReplyMessage response )
-		{
-			// match identifier
-			if( _identifier != response.Identifier )
-				return false;
-
-			// match sequence number
-			if( _sequenceNumber != response.SequenceNumber )
-				return false;
-
-			return true;
 		}
 
 		public override byte[] ToByteArray()

@@ -134,9 +134,7 @@ namespace VALRIVIA.Framework.Net.Scripts
 
         if(_debuggingObject!=null)
         {
-          // Sends _actionExecuting with args holding no response or exception; if ActionExecuting
-          // has no subscribers the delegate is null.
-          _debuggingObject.BeginInvoke(_actionExecuting,new object[]{ this, new ActionExecutionEventArgs(device,action) });
+          _debuggingObject.BeginInvoke(_actionExecuted,new object[]{ this, new ActionExecutionEventArgs(device,action,directResponse,exception) });
         }
       }
     }

@@ -135,7 +135,7 @@ namespace VALRIVIA.Framework.Net.Sockets
       icmp.CheckSum=0;
       icmp.ID=0x2D;
       icmp.SequenceNumber=0;
-      icmp.EchoData=Text.Encoding.ASCII.GetBytes(String.Empty.PadLeft(32,'#'));
+      icmp.EchoData=System.Text.Encoding.ASCII.GetBytes(String.Empty.PadLeft(32,'#'));
 
       // 8 header bytes plus 32 data bytes.
       int packetSize=8+32;
