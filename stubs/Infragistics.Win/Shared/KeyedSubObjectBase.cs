@@ -11,11 +11,6 @@ namespace Infragistics.Shared
 		/// </summary>
 		public string Key { get; set; }
 
-		/// <summary>
-		/// Free data that the owner hangs on the object.
-		/// </summary>
-		public object Tag { get; set; }
-
 		protected KeyedSubObjectBase(string key)
 		{
 			this.Key = key;

@@ -245,18 +245,6 @@ namespace Infragistics.Win.UltraWinDataSource
 			}
 		}
 
-		public object this[int columnIndex]
-		{
-			get { return this[this.Rows.Band.Columns[columnIndex]]; }
-			set { this[this.Rows.Band.Columns[columnIndex]] = value; }
-		}
-
-		public object this[string columnKey]
-		{
-			get { return this[this.Rows.Band.Columns[columnKey]]; }
-			set { this[this.Rows.Band.Columns[columnKey]] = value; }
-		}
-
 		internal void SetInitialValue(UltraDataColumn column, object value)
 		{
 			this.values[column] = value;
@@ -298,11 +286,6 @@ namespace Infragistics.Win.UltraWinDataSource
 			this.rows.Add(row);
 			this.owner.OnListChanged(new ListChangedEventArgs(ListChangedType.ItemAdded, this.rows.Count - 1));
 			return row;
-		}
-
-		public UltraDataRow Add()
-		{
-			return this.Add(new object[0]);
 		}
 
 		public void Clear()

@@ -32,12 +32,9 @@ namespace Infragistics.Win.UltraWinEditors
 			{
 				if (this.updating) return;
 				this.value = this.IsDecimalMask ? (object)(double)this.spin.Value : (object)(int)this.spin.Value;
-				this.OnValueChanged(EventArgs.Empty);
 			};
 			this.Controls.Add(this.spin);
 		}
-
-		public event EventHandler ValueChanged;
 
 		/// <summary>
 		/// The number, or null when <see cref="Nullable"/> allows none.
@@ -49,7 +46,6 @@ namespace Infragistics.Win.UltraWinEditors
 			{
 				this.value = value;
 				this.ShowValue();
-				this.OnValueChanged(EventArgs.Empty);
 			}
 		}
 
@@ -105,11 +101,6 @@ namespace Infragistics.Win.UltraWinEditors
 		public void EndInit()
 		{
 			this.ApplyRange();
-		}
-
-		protected virtual void OnValueChanged(EventArgs e)
-		{
-			this.ValueChanged?.Invoke(this, e);
 		}
 
 		private void ApplyRange()

@@ -467,14 +467,6 @@ namespace Infragistics.Win.UltraWinGrid
 		public UltraGridColumn this[string key] => this.Find(key) ?? throw new ArgumentException($"No column has the key '{key}'.", nameof(key));
 
 		/// <summary>
-		/// Whether a column has the key.
-		/// </summary>
-		public bool Exists(string key)
-		{
-			return this.Find(key) != null;
-		}
-
-		/// <summary>
 		/// Adds the designer's columns.
 		/// </summary>
 		public void AddRange(object[] columns)
@@ -483,14 +475,6 @@ namespace Infragistics.Win.UltraWinGrid
 			{
 				this.Add(column);
 			}
-		}
-
-		/// <summary>
-		/// Adds a column of the key.
-		/// </summary>
-		public UltraGridColumn Add(string key)
-		{
-			return this.Add(new UltraGridColumn(key));
 		}
 
 		internal UltraGridColumn Add(UltraGridColumn column)

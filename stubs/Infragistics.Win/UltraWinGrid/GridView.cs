@@ -25,6 +25,18 @@ namespace Infragistics.Win.UltraWinGrid
 
 		private bool updatingEditor;
 
+		/// <summary>
+		/// True while the view validates the edited cell (it ends the edit itself then).
+		/// </summary>
+		private bool validating;
+
+		/// <summary>
+		/// Depth of user-input handlers running; the view does not rebuild itself inside them.
+		/// </summary>
+		private int busy;
+
+		private readonly List<Action> deferred = new List<Action>();
+
 		internal GridView(UltraGridBase grid)
 		{
 			this.grid = grid;
@@ -63,6 +75,7 @@ namespace Infragistics.Win.UltraWinGrid
 		/// </summary>
 		internal void SyncAll()
 		{
+			if (this.Defer(this.SyncAll)) return;
 			this.syncing = true;
 			try
 			{
@@ -108,6 +121,47 @@ namespace Infragistics.Win.UltraWinGrid
 			}
 		}
 
+		/// <summary>
+		/// Inside a user-input handler, queues <paramref name="action"/> to run after it and returns true.
+		/// </summary>
+		private bool Defer(Action action)
+		{
+			if (this.busy == 0 || !this.IsHandleCreated) return false;
+			if (!this.deferred.Contains(action))
+			{
+				this.deferred.Add(action);
+				if (this.deferred.Count == 1) this.BeginInvoke((Action)this.RunDeferred);
+			}
+
+			return true;
+		}
+
+		private void RunDeferred()
+		{
+			var actions = this.deferred.ToArray();
+			this.deferred.Clear();
+			foreach (var action in actions)
+			{
+				action();
+			}
+		}
+
+		/// <summary>
+		/// Runs a handler of user input with the view's rebuilding held back.
+		/// </summary>
+		private void Busy(Action action)
+		{
+			this.busy++;
+			try
+			{
+				action();
+			}
+			finally
+			{
+				this.busy--;
+			}
+		}
+
 		private DataGridViewColumn MakeColumn(UltraGridColumn column)
 		{
 			DataGridViewColumn result = column.StyleResolved == ColumnStyle.CheckBox
@@ -117,7 +171,8 @@ namespace Infragistics.Win.UltraWinGrid
 			result.HeaderText = HeaderText(column);
 			result.SortMode = DataGridViewColumnSortMode.NotSortable;
 			result.MinimumWidth = Math.Max(2, column.MinWidth);
-			result.Width = Math.Max(result.MinimumWidth, column.Width > 0 ? column.Width : 100);
+			var width = column.Width > 0 ? column.Width : column.RowLayoutColumnInfo.PreferredCellSize.Width;
+			result.Width = Math.Max(result.MinimumWidth, width > 0 ? width : 100);
 			result.Frozen = column.Header.Fixed;
 			result.Resizable = this.Band.ResolveOverride(o => o.AllowColSizing, AllowColSizing.Free) == AllowColSizing.None ? DataGridViewTriState.False : DataGridViewTriState.True;
 			if (column.HasCellAppearance) column.CellAppearance.ApplyTo(result.DefaultCellStyle, false);
@@ -185,7 +240,7 @@ namespace Infragistics.Win.UltraWinGrid
 
 		internal void SyncSelection()
 		{
-			if (!this.IsHandleCreated || this.syncing) return;
+			if (!this.IsHandleCreated || this.syncing || this.Defer(this.SyncSelection)) return;
 			this.syncing = true;
 			try
 			{
@@ -215,7 +270,7 @@ namespace Infragistics.Win.UltraWinGrid
 
 		internal void SyncCurrentCell()
 		{
-			if (!this.IsHandleCreated || this.syncing) return;
+			if (!this.IsHandleCreated || this.syncing || this.Defer(this.SyncCurrentCell)) return;
 			this.syncing = true;
 			try
 			{
@@ -288,7 +343,8 @@ namespace Infragistics.Win.UltraWinGrid
 				this.syncing = false;
 			}
 
-			if (cell.ValueListResolved != null && cell.StyleResolved != ColumnStyle.CheckBox)
+			if (cell.StyleResolved == ColumnStyle.CheckBox) return;
+			if (cell.ValueListResolved != null)
 			{
 				this.ShowListEditor(cell, column, row);
 				return;
@@ -336,7 +392,7 @@ namespace Infragistics.Win.UltraWinGrid
 		internal void OnEditEnded(UltraGridCell cell)
 		{
 			this.HideListEditor();
-			if (this.IsHandleCreated && this.IsCurrentCellInEditMode)
+			if (this.IsHandleCreated && this.IsCurrentCellInEditMode && !this.validating)
 			{
 				this.endingFromModel = true;
 				try
@@ -391,13 +447,6 @@ namespace Infragistics.Win.UltraWinGrid
 			this.grid.SetEditValue(((Control)sender).Text, true);
 		}
 
-		protected override void OnCurrentCellDirtyStateChanged(EventArgs e)
-		{
-			base.OnCurrentCellDirtyStateChanged(e);
-			if (this.updatingEditor || this.grid.EditCell == null || !(this.CurrentCell is DataGridViewCheckBoxCell check)) return;
-			this.grid.SetEditValue(check.EditedFormattedValue is bool b && b, true);
-		}
-
 		protected override void OnCellValidating(DataGridViewCellValidatingEventArgs e)
 		{
 			base.OnCellValidating(e);
@@ -408,7 +457,18 @@ namespace Infragistics.Win.UltraWinGrid
 				this.grid.SetEditValue(e.FormattedValue?.ToString(), true);
 			}
 
-			if (!this.grid.ExitEditModeCore(false)) e.Cancel = true;
+			this.validating = true;
+			try
+			{
+				this.Busy(() =>
+				{
+					if (!this.grid.ExitEditModeCore(false)) e.Cancel = true;
+				});
+			}
+			finally
+			{
+				this.validating = false;
+			}
 		}
 
 		protected override void OnCellEndEdit(DataGridViewCellEventArgs e)
@@ -416,7 +476,7 @@ namespace Infragistics.Win.UltraWinGrid
 			base.OnCellEndEdit(e);
 			var cell = this.CellAt(e.ColumnIndex, e.RowIndex);
 			if (cell == null) return;
-			if (!this.endingFromModel && this.grid.EditCell == cell) this.grid.ExitEditModeCore(true);
+			if (!this.endingFromModel && this.grid.EditCell == cell) this.Busy(() => this.grid.ExitEditModeCore(true));
 			if (e.RowIndex < this.Rows.Count && !this.syncing) this.FillRow(e.RowIndex);
 		}
 
@@ -592,11 +652,20 @@ namespace Infragistics.Win.UltraWinGrid
 			base.OnCellClick(e);
 			var cell = this.CellAt(e.ColumnIndex, e.RowIndex);
 			if (cell == null || this.syncing) return;
+			this.Busy(() => this.Clicked(cell));
+		}
+
+		private void Clicked(UltraGridCell cell)
+		{
 			this.grid.ActiveCell = cell;
 			if (this.grid.ActiveCell != cell) return;
 			var action = cell.Column.CellClickAction != CellClickAction.Default ? cell.Column.CellClickAction
 				: this.Band.ResolveOverride(o => o.CellClickAction, CellClickAction.Edit);
-			if ((action == CellClickAction.Edit || action == CellClickAction.EditAndSelectText) && cell.ActivationResolved == Activation.AllowEdit)
+			if (cell.StyleResolved == ColumnStyle.CheckBox)
+			{
+				this.Toggle(cell);
+			}
+			else if ((action == CellClickAction.Edit || action == CellClickAction.EditAndSelectText) && cell.ActivationResolved == Activation.AllowEdit)
 			{
 				this.grid.PerformAction(UltraGridAction.EnterEditMode);
 			}
@@ -604,11 +673,21 @@ namespace Infragistics.Win.UltraWinGrid
 			this.grid.RaiseClickCell(cell);
 		}
 
+		/// <summary>
+		/// Ticks or clears a check-box cell: it enters edit mode with the other value (which raises CellChange).
+		/// </summary>
+		private void Toggle(UltraGridCell cell)
+		{
+			if (cell.ActivationResolved != Activation.AllowEdit || !this.grid.PerformAction(UltraGridAction.EnterEditMode)) return;
+			this.grid.SetEditValue(!(this.grid.EditValue is bool b && b), true);
+			this.InvalidateRow(cell.Row);
+		}
+
 		protected override void OnCellDoubleClick(DataGridViewCellEventArgs e)
 		{
 			base.OnCellDoubleClick(e);
 			var cell = this.CellAt(e.ColumnIndex, e.RowIndex);
-			if (cell != null && !this.syncing) this.grid.RaiseDoubleClickCell(cell);
+			if (cell != null && !this.syncing) this.Busy(() => this.grid.RaiseDoubleClickCell(cell));
 		}
 
 		protected override void OnCurrentCellChanged(EventArgs e)
@@ -618,7 +697,7 @@ namespace Infragistics.Win.UltraWinGrid
 			var cell = this.CellAt(this.CurrentCell.ColumnIndex, this.CurrentCell.RowIndex);
 			if (cell != null && cell != this.grid.ActiveCell)
 			{
-				this.grid.ActiveCell = cell;
+				this.Busy(() => this.grid.ActiveCell = cell);
 				if (this.grid.ActiveCell != cell) this.SyncCurrentCell();
 			}
 		}
@@ -643,7 +722,9 @@ namespace Infragistics.Win.UltraWinGrid
 					.Select(c => this.CellAt(c.ColumnIndex, c.RowIndex)).Where(c => c != null).ToList();
 			}
 
-			if (!this.grid.SelectFromUser(rows, cells)) this.SyncSelection();
+			var accepted = true;
+			this.Busy(() => accepted = this.grid.SelectFromUser(rows, cells));
+			if (!accepted) this.SyncSelection();
 		}
 
 		protected override void OnKeyDown(KeyEventArgs e)
@@ -671,7 +752,15 @@ namespace Infragistics.Win.UltraWinGrid
 		protected override void OnKeyPress(KeyPressEventArgs e)
 		{
 			base.OnKeyPress(e);
-			if (e.Handled || char.IsControl(e.KeyChar) || this.grid.EditCell != null) return;
+			if (e.Handled || char.IsControl(e.KeyChar)) return;
+			if (e.KeyChar == ' ' && this.grid.ActiveCell?.StyleResolved == ColumnStyle.CheckBox)
+			{
+				this.Busy(() => this.Toggle(this.grid.ActiveCell));
+				e.Handled = true;
+				return;
+			}
+
+			if (this.grid.EditCell != null) return;
 			if (this.Band.ResolveOverride(o => o.AutoEditMode, DefaultableBoolean.True) == DefaultableBoolean.False) return;
 			if (!this.grid.PerformAction(UltraGridAction.EnterEditMode) || !(this.EditingControl is TextBox box)) return;
 			box.Text = e.KeyChar.ToString();

@@ -430,7 +430,7 @@ namespace Infragistics.Win.UltraWinGrid
 
 		public IEnumerator<UltraGridRow> GetEnumerator()
 		{
-			return this.List.GetEnumerator();
+			return this.List.ToList().GetEnumerator();
 		}
 
 		IEnumerator IEnumerable.GetEnumerator()

@@ -22,8 +22,6 @@ namespace Infragistics.Win.UltraWinGrid
 	{
 		private object dataSource;
 
-		private string dataMember = string.Empty;
-
 		private IBindingList bindingList;
 
 		private UltraDataSource boundDataSource;
@@ -125,19 +123,6 @@ namespace Infragistics.Win.UltraWinGrid
 			set
 			{
 				this.dataSource = value;
-				this.Rebind();
-			}
-		}
-
-		/// <summary>
-		/// The list inside the data source to bind; empty binds the data source itself.
-		/// </summary>
-		public string DataMember
-		{
-			get { return this.dataMember; }
-			set
-			{
-				this.dataMember = value ?? string.Empty;
 				this.Rebind();
 			}
 		}
@@ -295,10 +280,7 @@ namespace Infragistics.Win.UltraWinGrid
 			this.DropEdit();
 			this.Unsubscribe();
 
-			var properties = this.dataSource == null
-				? new PropertyDescriptorCollection(new PropertyDescriptor[0])
-				: ListBindingHelper.GetListItemProperties(this.dataSource, this.dataMember, null);
-			var list = this.dataSource == null ? new object[0] : ToList(ListBindingHelper.GetList(this.dataSource, this.dataMember));
+			var list = ResolveList(this.dataSource, null, out var properties, out var notifier);
 
 			this.internalLock++;
 			try
@@ -318,7 +300,7 @@ namespace Infragistics.Win.UltraWinGrid
 				}
 
 				this.SortRows();
-				this.Subscribe();
+				this.Subscribe(notifier);
 
 				foreach (var row in this.Rows.List.ToArray())
 				{
@@ -334,11 +316,87 @@ namespace Infragistics.Win.UltraWinGrid
 			this.RequestViewSync();
 		}
 
-		private static IList ToList(object list)
+		/// <summary>
+		/// The items of a data source (array, list, IListSource, BindingSource, single object), their
+		/// properties, and the list that reports changes.
+		/// </summary>
+		private static IList ResolveList(object source, string member, out PropertyDescriptorCollection properties, out IBindingList notifier)
 		{
-			if (list is IList result) return result;
-			if (list is IEnumerable items && !(list is string)) return items.Cast<object>().ToList();
-			return list == null ? new object[0] : new[] { list };
+			properties = new PropertyDescriptorCollection(new PropertyDescriptor[0]);
+			notifier = null;
+			if (source == null) return new object[0];
+			if (source is BindingSource bindingSource)
+			{
+				notifier = bindingSource;
+				if (bindingSource.DataSource is Type itemType)
+				{
+					properties = TypeDescriptor.GetProperties(itemType);
+					return bindingSource;
+				}
+
+				ResolveList(bindingSource.DataSource, bindingSource.DataMember, out properties, out _);
+				return bindingSource;
+			}
+
+			if (source is IListSource listSource) source = listSource.GetList();
+			if (!string.IsNullOrEmpty(member) && source != null)
+			{
+				var owner = source is IList members && members.Count > 0 ? members[0] : source;
+				source = TypeDescriptor.GetProperties(owner).Find(member, true)?.GetValue(owner);
+			}
+
+			if (source is Type type)
+			{
+				properties = TypeDescriptor.GetProperties(type);
+				return new object[0];
+			}
+
+			IList list;
+			if (source is IList sourceList)
+			{
+				list = sourceList;
+			}
+			else if (source is IEnumerable items && !(source is string))
+			{
+				list = items.Cast<object>().ToList();
+			}
+			else
+			{
+				list = source == null ? new object[0] : new[] { source };
+			}
+
+			notifier = source as IBindingList;
+			if (source is ITypedList typed)
+			{
+				properties = typed.GetItemProperties(null);
+				return list;
+			}
+
+			var elementType = ItemType(source);
+			if (elementType != null && elementType != typeof(object))
+			{
+				properties = TypeDescriptor.GetProperties(elementType);
+			}
+			else if (list.Count > 0 && list[0] != null)
+			{
+				properties = TypeDescriptor.GetProperties(list[0]);
+			}
+
+			return list;
+		}
+
+		/// <summary>
+		/// The item type a list declares: an array's element type, the T of IEnumerable&lt;T&gt;, or its indexer's type.
+		/// </summary>
+		private static Type ItemType(object list)
+		{
+			var type = list?.GetType();
+			if (type == null) return null;
+			if (type.IsArray) return type.GetElementType();
+			var enumerable = type.GetInterfaces().FirstOrDefault(i => i.IsGenericType && i.GetGenericTypeDefinition() == typeof(IEnumerable<>));
+			if (enumerable != null) return enumerable.GetGenericArguments()[0];
+			if (!(list is IList)) return type;
+			return type.GetProperties().FirstOrDefault(p => p.Name == "Item" && p.GetIndexParameters().Length == 1 && p.GetIndexParameters()[0].ParameterType == typeof(int))?.PropertyType;
 		}
 
 		/// <summary>
@@ -376,7 +434,7 @@ namespace Infragistics.Win.UltraWinGrid
 			}
 		}
 
-		private void Subscribe()
+		private void Subscribe(IBindingList notifier)
 		{
 			this.boundDataSource = this.dataSource as UltraDataSource;
 			if (this.boundDataSource != null)
@@ -385,7 +443,7 @@ namespace Infragistics.Win.UltraWinGrid
 				return;
 			}
 
-			this.bindingList = ListBindingHelper.GetList(this.dataSource, this.dataMember) as IBindingList;
+			this.bindingList = notifier;
 			if (this.bindingList != null) this.bindingList.ListChanged += this.OnListChanged;
 		}
 
@@ -1056,6 +1114,12 @@ namespace Infragistics.Win.UltraWinGrid
 			if (!this.viewDirty || this.updateLock > 0 || this.internalLock > 0 || this.initCount > 0 || !this.View.IsHandleCreated) return;
 			this.viewDirty = false;
 			this.View.SyncAll();
+		}
+
+		protected override void OnContextMenuStripChanged(EventArgs e)
+		{
+			base.OnContextMenuStripChanged(e);
+			this.View.ContextMenuStrip = this.ContextMenuStrip;
 		}
 
 		protected override void OnLeave(EventArgs e)

@@ -115,11 +115,6 @@ namespace Infragistics.Win
 			return item;
 		}
 
-		public ValueListItem Add(object dataValue, string displayText)
-		{
-			return this.Add(new ValueListItem(dataValue, displayText));
-		}
-
 		public void AddRange(IEnumerable<ValueListItem> items)
 		{
 			foreach (var item in items)
