@@ -19,6 +19,7 @@ Imports Midarel.SFC.Entity
 Imports Midarel.IT.Manager
 Imports Midarel.Manager
 Imports Midarel.Net.Scripts
+Imports Midarel.SELRINIA.Manager
 
 Namespace Controller
     ''' <summary>
@@ -203,17 +204,17 @@ Namespace Controller
             If entry IsNot Nothing Then
                 Dim timeStamp As Date = Date.Now
                 Select Case server.SystemType
-                    Case SystemTypes.TSC128
+                    Case SystemTypes.TouchScreen128
                         ' TSC128 listings are Unix ls style: recent entries read like "Mar 5
                         ' 14:20" with no year, older ones like "Mar 5 yyyy". With no year in the
                         ' text, ParseExact fills in the current year.
                         Dim format As String = If(entry(0).TimeStamp.Contains(":"), "MMM d HH:mm", "MMM d yyyy")
-                        DateTime.TryParseExact(entry(0).TimeStamp, format, System.Globalization.DateTimeFormatInfo.InvariantInfo, Globalization.DateTimeStyles.None, timeStamp)
+                        DateTime.TryParseExact(entry(0).TimeStamp, format, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None, timeStamp)
                     Case Else
                         ' Other systems use DOS-style stamps such as "03-05-19 02:20PM". A failed
                         ' parse stores DateTime.MinValue, not the current time, because
                         ' TryParseExact overwrites the Date.Now default.
-                        DateTime.TryParseExact(entry(0).TimeStamp, "MM-dd-yy hh:mmtt", System.Globalization.DateTimeFormatInfo.InvariantInfo, Globalization.DateTimeStyles.None, timeStamp)
+                        DateTime.TryParseExact(entry(0).TimeStamp, "MM-dd-yy hh:mmtt", System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None, timeStamp)
                 End Select
                 ' The key "<args(4)>_Release" is the same name tcs_ct_version reads back as a
                 ' release date.
@@ -478,7 +479,7 @@ Namespace Controller
             ConfirmCancel(server, Nothing)
             For Each arg In args
                 If TypeOf arg Is FtpFile() Then
-                    For Each file In CType(arg, FtpFile())
+                    For Each file As FtpFile In CType(arg, FtpFile())
                         ConfirmCancel(server, Nothing)
                         files.Add(file)
                         Dim mapping As FileMappingEntity = mappings.GetFileMapping(file.RemoteFileName)
@@ -592,7 +593,7 @@ Namespace Controller
                 Select Case server.SystemType
                     ' For these types an empty entry is not uploaded. A blank FtpFile is used so
                     ' the traffic sum still has a Count to add.
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     ' These types upload to an absolute path. All others pass archive.FullName
@@ -664,7 +665,7 @@ Namespace Controller
                         ' TCS and TSC list with the "*" filter. TSC128_AFC and TSC128_RTI change
                         ' into the folder first and list with an empty filter.
                         Select Case server.SystemType
-                            Case SystemTypes.TCS, SystemTypes.TSC
+                            Case SystemTypes.TCS, SystemTypes.TouchScreen
                                 filter = "*"
                             Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI
                                 client.SetDirectory(target)
@@ -814,7 +815,7 @@ Namespace Controller
                     ' error occurs.
                     If useExceptionSkip AndAlso String.Equals("SKIP", contents(6), StringComparison.OrdinalIgnoreCase) Then
                         log.Add(New LogEntity() With {.FileName = remotes(index)})
-                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", remotes(index), exp.Message)})
+                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", remotes(index), exp.Message)}, Nothing)
                         Continue For
                     Else
                         Throw
@@ -823,7 +824,7 @@ Namespace Controller
 
                 Dim action As ActionEntity = currentOwner.Clone
                 action.Request = String.Format("{0} {1}", remotes(index), patterns(index))
-                OnActionExecution(server, action)
+                OnActionExecution(server, action, Nothing)
             Next index
 
             BackupManufacture(list.ToArray)
@@ -876,7 +877,7 @@ Namespace Controller
                 Dim file As FtpFile = Nothing
                 Select Case server.SystemType
                     ' TSC128 is included here, so its empty entries are not uploaded either.
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI, SystemTypes.BACnet, SystemTypes.Chiller, SystemTypes.TEW
@@ -931,7 +932,7 @@ Namespace Controller
                 End If
                 Dim file As FtpFile = Nothing
                 Select Case server.SystemType
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI, SystemTypes.BACnet, SystemTypes.Chiller, SystemTypes.TEW
@@ -1004,7 +1005,7 @@ Namespace Controller
                     makeDirectoryHistory = archive.DirectoryName
                 End If
                 Select Case server.SystemType
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         If archive.Length > 0 Then
                             client.Put(archive.Stream, archive.FullName)
                         Else
@@ -1049,7 +1050,7 @@ Namespace Controller
                         End If
                         Dim filter As String = String.Empty
                         Select Case server.SystemType
-                            Case SystemTypes.TCS, SystemTypes.TSC
+                            Case SystemTypes.TCS, SystemTypes.TouchScreen
                                 Select Case server.ServerType
                                     Case ServerTypes.CTServer
                                         filter = "*"
@@ -1123,7 +1124,7 @@ Namespace Controller
             Dim total As Decimal = 0
             Dim filter As String = String.Empty
             Select Case server.SystemType
-                Case SystemTypes.TCS, SystemTypes.TSC
+                Case SystemTypes.TCS, SystemTypes.TouchScreen
                     Select Case server.ServerType
                         Case ServerTypes.CTServer
                             filter = "*"
@@ -1347,7 +1348,7 @@ Namespace Controller
                 ConfirmCancel(server, Nothing)
                 Dim filter As String = String.Empty
                 Select Case server.SystemType
-                    Case SystemTypes.TCS, SystemTypes.TSC
+                    Case SystemTypes.TCS, SystemTypes.TouchScreen
                         filter = "*"
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI
                         client.SetDirectory(sourceDirectory)
@@ -1572,7 +1573,7 @@ Namespace Controller
             End If
             Dim filter As String = String.Empty
             Select Case server.SystemType
-                Case SystemTypes.TCS, SystemTypes.TSC
+                Case SystemTypes.TCS, SystemTypes.TouchScreen
                     Select Case server.ServerType
                         Case ServerTypes.CTServer
                             filter = "*"
@@ -1631,7 +1632,7 @@ Namespace Controller
                     listing = client.List(filter, sourceDirectory, True)
                 Catch exp As ProtocolException
                     If useExceptionSkip AndAlso String.Equals("SKIP", option2, StringComparison.OrdinalIgnoreCase) Then
-                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", sourceDirectory, exp.Message)})
+                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", sourceDirectory, exp.Message)}, Nothing)
                         Continue For
                     Else
                         Throw
@@ -2129,7 +2130,7 @@ Namespace Controller
             Using file As New ZipStream(Path.Combine(directory, String.Concat(fileName, ".zip")), password)
                 If file.Read("upgrade.txt") > 0 Then
                     Select Case server.SystemType
-                        Case SystemTypes.TSC, SystemTypes.TSC128
+                        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                             manager = New UpgradeManager().GetTscCtVersion(file.BaseStream)
                         Case SystemTypes.BACnet
                             manager = New UpgradeManager().GetBacVersion(server.ServerType, file.BaseStream)
@@ -2165,12 +2166,12 @@ Namespace Controller
                                                     End If
                                                 End Sub
             Select Case server.SystemType
-                Case SystemTypes.TSC
+                Case SystemTypes.TouchScreen
                     register(upgradeManager.GetAmtcServiceKey)
                     register(upgradeManager.GetAmtcUiKey)
                     register(upgradeManager.GetAmtcWebBaseKey)
                     register(upgradeManager.GetAmtcEnergyMonitorKey)
-                Case SystemTypes.TSC128
+                Case SystemTypes.TouchScreen128
                     register(upgradeManager.GetAmtcServiceKey)
                     register(upgradeManager.GetAmtcUiKey)
                 Case SystemTypes.Chiller, SystemTypes.TEW
@@ -2515,7 +2516,7 @@ Namespace Controller
             End If
             ' The resolved name, flags and folder are logged before the existence check, so a
             ' missing archive still shows where it was looked for.
-            OnActionExecution(server, New ActionEntity() With {.Request = String.Format("[Use ZipFile] {0} / [Truncate] {1} / [Path] {2}", fileName, CType(server.TruncateGroup, TruncateGroup), directory)})
+            OnActionExecution(server, New ActionEntity() With {.Request = String.Format("[Use ZipFile] {0} / [Truncate] {1} / [Path] {2}", fileName, CType(server.TruncateGroup, TruncateGroup), directory)}, Nothing)
             Return IO.File.Exists(IO.Path.Combine(directory, fileName))
         End Function
 
@@ -2571,7 +2572,7 @@ Namespace Controller
                 ' Convert.ToInt32 rounds half to even, so 29.5 s elapsed gives 30. The loop ends
                 ' once remain drops below 0, so Retry 30 allows attempts for just over 30 seconds.
                 remain = actionRetry - Convert.ToInt32(watch.ElapsedMilliseconds / 1000)
-                OnActionExecution(server, New ActionEntity With {.Service = actionEntity.Service, .Request = String.Format("Echo OK:{0} / PingCheck OK:{1} TimeRemain:{2}sec", echoCheck, pingCheck, remain)})
+                OnActionExecution(server, New ActionEntity With {.Service = actionEntity.Service, .Request = String.Format("Echo OK:{0} / PingCheck OK:{1} TimeRemain:{2}sec", echoCheck, pingCheck, remain)}, Nothing)
                 If Not pingCheck AndAlso remain >= 0 Then
                     Threading.Thread.Sleep(interval)
                 End If

@@ -4,6 +4,7 @@ Imports Midarel.Entity
 Imports Midarel.File
 Imports Midarel.Manager
 Imports Midarel.SFC.Entity
+Imports Midarel.SELRINIA.Manager
 Imports VALRIVIA.Framework.Collections
 
 Namespace Manager
@@ -144,7 +145,7 @@ Namespace Manager
 
                     Dim fileMapping As FileMappingEntity = _fileMappingCollection.GetFileMapping(entry.FullName)
 
-                    If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.Backup) = FileOperation.Backup Then
+                    If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.Zip) = FileOperation.Zip Then
 
                         ' log entry
                         Dim logEntity As New LogEntity
@@ -157,7 +158,7 @@ Namespace Manager
                         logEntity.IsSuccess = True
                         ' Restore and RestoreWithChildren read back only entries flagged
                         ' IsRestore.
-                        If (fileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                        If (fileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                             logEntity.IsRestore = True
                         End If
                         logCollection.Add(logEntity)
@@ -281,7 +282,7 @@ Namespace Manager
                     logEntity.Size = entry.Length
                     logEntity.LastWriteDate = entry.LastWriteTime
                     logEntity.IsSuccess = True
-                    If (fileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                    If (fileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                         logEntity.IsRestore = True
                     End If
                     logCollection.Add(logEntity)
@@ -411,7 +412,7 @@ Namespace Manager
                         If zip.Exists(logEntity.FileName) Then
                             Dim fileMapping As FileMappingEntity = _fileMappingCollection.GetFileMapping(logEntity.FileName.Replace("/", IO.Path.DirectorySeparatorChar))
 
-                            If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                            If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
 
                                 zip.Read(logEntity.FileName)
 
@@ -496,7 +497,7 @@ Namespace Manager
                             Next
 
                             ' 一致したFileMappingのオペレイションが「リストア」と一致しているか確認する
-                            If directoryFileMapping IsNot Nothing AndAlso (directoryFileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                            If directoryFileMapping IsNot Nothing AndAlso (directoryFileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                                 zip.Read(logEntity.FileName)
                                 Dim memoryStream As New IO.MemoryStream(zip.BaseStream.ToArray)
                                 resultCollection.Add(New ArchiveFileEntry(AddVolumeSeparatorChar(logEntity.FileName), memoryStream))
@@ -645,7 +646,7 @@ Namespace Manager
 
                         Dim fileMapping As FileMappingEntity = _fileMappingCollection.GetFileMapping(logEntity.FileName.Replace("/", IO.Path.DirectorySeparatorChar))
 
-                        If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                        If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
 
                             ' Only the part after the last "/" is kept, so "C/data/a.csv" gives
                             ' "a.csv".
@@ -815,7 +816,7 @@ Namespace Manager
 
                         ' Both Restore and UploadExists must be set. The log's IsRestore flag is
                         ' not consulted here.
-                        If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.Restore) = FileOperation.Restore AndAlso (fileMapping.FileOperation And FileOperation.UploadExists) = FileOperation.UploadExists Then
+                        If fileMapping IsNot Nothing AndAlso (fileMapping.FileOperation And FileOperation.UnZip) = FileOperation.UnZip AndAlso (fileMapping.FileOperation And FileOperation.UploadExists) = FileOperation.UploadExists Then
 
                             zip.Read(logEntity.FileName)
 

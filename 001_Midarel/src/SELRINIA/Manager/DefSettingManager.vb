@@ -2,7 +2,7 @@ Imports VALRIVIA.Framework.Util
 Imports Midarel.Common.Trace
 Imports Midarel.Entity
 Imports Midarel.Manager
-Imports Midarel.SELRINIA.Entity
+Imports Midarel.SFC.Entity
 Imports System.Globalization
 Imports System.IO
 Imports System.Text

@@ -1,5 +1,5 @@
 Imports Midarel.Entity
-Imports Midarel.SELRINIA.Entity
+Imports Midarel.SFC.Entity
 Imports VALRIVIA.Framework.Util
 
 Namespace SELRINIA.Manager

@@ -507,7 +507,7 @@ Public Class DartSftpClient
                 ' Synchronize skips a file only when a local file of the same size exists;
                 ' contents and times are not compared.
                 If synchronize Then
-                    If File.Exists(localFileName) Then
+                    If IO.File.Exists(localFileName) Then
                         If New FileInfo(localFileName).Length = listEntry.Size Then
                             '既に同じサイズのファイルが存在する場合は何もしない。
                             Continue For
@@ -552,7 +552,7 @@ Public Class DartSftpClient
         End Using
 
         ' The temp file is deleted only after the copy completes.
-        File.Delete(localTempFileName)
+        IO.File.Delete(localTempFileName)
 
         ' The result refers to the caller's stream, which the caller still owns.
         Dim result As New FtpFile(localStream, remoteFileName)

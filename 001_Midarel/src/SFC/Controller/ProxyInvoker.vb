@@ -9,6 +9,7 @@ Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Library
 Imports Midarel.SFC.Manager
 Imports Midarel.Manager
+Imports Midarel.SELRINIA.Manager
 Imports System.IO
 Imports VALRIVIA.Framework.Security.Cryptography
 Imports System.Text
@@ -416,7 +417,7 @@ Namespace SFC.Controller
                     Throw New ScriptException(CType(args(2), ActionEntity), ex)
                 End If
             Finally
-                File.Delete(romFileTemporary)
+                IO.File.Delete(romFileTemporary)
             End Try
         End Sub
         ''' <summary>
@@ -840,12 +841,12 @@ Namespace SFC.Controller
             Try
                 ' The whole remote file is the version, trimmed, and is stored under args(4).
                 ftp.Get(remotePath, controlFile)
-                Dim ControllerVersion As String = File.ReadAllText(controlFile)
+                Dim ControllerVersion As String = IO.File.ReadAllText(controlFile)
 
                 server.Version = ControllerVersion.Trim
                 server.SetParameter(versionKey, server.Version)
             Finally
-                File.Delete(controlFile)
+                IO.File.Delete(controlFile)
             End Try
         End Sub
 
@@ -906,7 +907,7 @@ Namespace SFC.Controller
 
                     server.ProhibitedTime(1) = String.Format("{0:D2}:{1:D2}", times(0), times(1))
                     server.MonthlyReport = String.Format("{0:D2}", times(2))
-                    File.Delete(timeFile.LocalFileName)
+                    IO.File.Delete(timeFile.LocalFileName)
                 Case SystemTypes.SOLVIMEX_TSC_ACTUS13
 
                     Dim lines() As String = CStr(args(1)).Split(Chr(10))
@@ -951,7 +952,7 @@ Namespace SFC.Controller
                     server.Gateway = parts(parts.Length - 1).Trim
                 End If
             Next
-            File.Delete(configFile.LocalFileName)
+            IO.File.Delete(configFile.LocalFileName)
         End Sub
 
 #Region " 抑止時間の解析します "
@@ -1036,7 +1037,7 @@ Namespace SFC.Controller
                 Next
             End If
 
-            File.Delete(settingFile.LocalFileName)
+            IO.File.Delete(settingFile.LocalFileName)
 
 
         End Sub
@@ -1218,7 +1219,7 @@ Namespace SFC.Controller
 
                 ' The previous local file is copied aside before Write replaces it, and the copy
                 ' is overwritten on each run.
-                File.Copy(sourceFilePath, workFilePath, True)
+                IO.File.Copy(sourceFilePath, workFilePath, True)
 
                 manager.Write(sourceFilePath, defNos)
 
@@ -1229,7 +1230,7 @@ Namespace SFC.Controller
 
                 Dim settingFilePath As String = Convert.ToString(values(1))
                 ' Without a settings file, only the DefNo file is updated.
-                If File.Exists(settingFilePath) Then
+                If IO.File.Exists(settingFilePath) Then
                     Dim settingWriter As New SettingManager()
                     Dim settingEntity As Settings = settingWriter.Read(settingFilePath)
                     settingEntity.Outline = description
@@ -1655,7 +1656,7 @@ Namespace SFC.Controller
             Dim remotePath As String = args(3).ToString
             Dim settingFilePath As String = server.GetParameter("SettingFilePath").ToString
 
-            If File.Exists(settingFilePath) Then
+            If IO.File.Exists(settingFilePath) Then
                 ' The remote name is a 14-digit invariant-culture timestamp plus the local
                 ' extension. It is the form ExtractDateTime parses when settings files are
                 ' downloaded later.
@@ -1928,7 +1929,7 @@ Namespace SFC.Controller
             End If
 
             ' A missing local file sends nothing, but the progress text is still cleared.
-            If File.Exists(source) Then
+            If IO.File.Exists(source) Then
                 OnProcessStateChange(VALRIVIA.Framework.UI.Forms.Control.ProcessState.Running, Path.GetFileName(source))
                 ftp.Put(source, CStr(matches(2)))
             End If
@@ -2582,14 +2583,14 @@ Namespace SFC.Controller
             Dim description As String = args(3).ToString
 
             '一度削除する()
-            File.Delete(targetFilePath)
+            IO.File.Delete(targetFilePath)
 
             ' The target was already deleted, so if validation throws, no target file remains. The
             ' returned name is relative to WorkDirectory.
             Dim copyRource As String = UploadFileValidator.ValidateCopyFile(server, description)
 
             '全ての不備が解消した場合
-            File.Copy(Path.Combine(WorkDirectory, copyRource), targetFilePath, True)
+            IO.File.Copy(Path.Combine(WorkDirectory, copyRource), targetFilePath, True)
             OnActionExecution(server, New ActionEntity With _
                         {.Request = String.Format("Created! [CopyBase] {0} / [Destination] {1}", copyRource, targetFilePath)}, Nothing)
         End Sub

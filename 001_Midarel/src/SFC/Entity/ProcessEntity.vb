@@ -1,4 +1,5 @@
 Imports Midarel.SFC.Manager
+Imports Midarel.SELRINIA.Manager
 Imports Midarel.Entity
 
 Namespace SFC.Entity

@@ -20,7 +20,7 @@ Namespace SFC.Manager
         Private _path As String = String.Format("{0}\{1}", AppUtils.GetAppPath, AppUtils.GetAppSetting("Script"))
         Private _workDirectory As String
         Private _command As Command
-		Private _invoker As Controller.AbstractInvoker
+		Private _invoker As Midarel.Controller.AbstractInvoker
 		Private _trace As LogWriter = New LogWriter()
 
         Public Event ProcessStateChanged As ProcessStateChangedEventHandler
@@ -28,7 +28,7 @@ Namespace SFC.Manager
         Public Event ProgressChanged As VALRIVIA.Framework.UI.Forms.Control.ProgressChangedEventHandler
         Public Event ActionExecution As ActionExecutionEventHandler
 #Region " Constructors "
-        Public Sub New(ByVal invoker As Controller.AbstractInvoker)
+        Public Sub New(ByVal invoker As Midarel.Controller.AbstractInvoker)
             _trace.Name = "debug"
             _invoker = invoker
             ' The invoker is loaded here, so handlers named by an action's Identifier are ready

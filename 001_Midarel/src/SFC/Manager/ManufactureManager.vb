@@ -129,7 +129,7 @@ Namespace SFC.Manager
             If isConvert = True Then Convert(archiveFiles)
             Compress(archiveFiles)
             ' The streams are closed only after Convert and Compress have read from them.
-            For Each file In files
+            For Each file As FtpFile In files
                 If file.LocalStream IsNot Nothing Then file.LocalStream.Close()
             Next
         End Sub
@@ -149,7 +149,7 @@ Namespace SFC.Manager
                 For Each item As ArchiveFileEntry In collection
                     Dim entity As FileMappingEntity = _fileMappingCollection.GetFileMapping(item.FullName)
 
-                    If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Backup) = FileOperation.Backup Then
+                    If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Zip) = FileOperation.Zip Then
                         Dim log As New LogEntity
                         ' The log name uses "/" and drops the colon, so "C:\data\a.csv" becomes
                         ' "C/data/a.csv". Restore and Extract look entries up by this name.
@@ -160,7 +160,7 @@ Namespace SFC.Manager
                         log.IsSuccess = True
                         ' IsRestore records the mapping's Restore flag at backup time. Restore
                         ' also requires the flag on the current mapping.
-                        If (entity.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                        If (entity.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                             log.IsRestore = True
                         End If
                         logCollection.Add(log)
@@ -206,7 +206,7 @@ Namespace SFC.Manager
             For Each item As ArchiveFileEntry In entryCollection
                 Dim entity As FileMappingEntity = _fileMappingCollection.GetFileMapping(item.FullName)
 
-                If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Report) = FileOperation.Report Then
+                If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Convert) = FileOperation.Convert Then
                     ' Entries that have a stream are converted from it; other entries are passed
                     ' by name only.
                     If item.Stream IsNot Nothing Then
@@ -228,7 +228,7 @@ Namespace SFC.Manager
             Dim archiveFiles As New ArchiveFileCollection
             archiveFiles.AddFtpFiles(files)
             Download(archiveFiles)
-            For Each file In files
+            For Each file As FtpFile In files
                 If file.LocalStream IsNot Nothing Then file.LocalStream.Close()
             Next
         End Sub
@@ -247,7 +247,7 @@ Namespace SFC.Manager
                     log.Size = item.Length
                     log.LastWriteDate = item.LastWriteTime
                     log.IsSuccess = True
-                    If (entity.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                    If (entity.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                         log.IsRestore = True
                     End If
                     logCollection.Add(log)
@@ -285,7 +285,7 @@ Namespace SFC.Manager
                     If log.IsRestore = True AndAlso zipStream.Exists(log.FileName) = True Then
                         Dim entity As FileMappingEntity = _fileMappingCollection.GetFileMapping(log.FileName.Replace("/", Path.DirectorySeparatorChar))
 
-                        If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                        If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                             zipStream.Read(log.FileName)
                             ' The entry is copied into its own MemoryStream so the returned
                             ' entries keep their bytes after the zip is disposed.
@@ -339,10 +339,10 @@ Namespace SFC.Manager
                             End If
                             Dim relative As String = String.Empty
                             Select Case entity.ReportType
-                                Case ReportType.Day
+                                Case ReportType.Daily
                                     ' For example, year 2023, month 4, day 5 gives "20230405".
                                     relative = String.Format("{0:D4}{1:D2}{2:D2}", actualEntry.Year, actualEntry.Month, actualEntry.Day)
-                                Case ReportType.Month
+                                Case ReportType.Monthly
                                     ' With Count 0, the first entry for a month is named
                                     ' "M_202304", and later entries for the same month get a
                                     ' letter suffix from ToAlphabet(1), ToAlphabet(2) and so on. A
@@ -394,7 +394,7 @@ Namespace SFC.Manager
                     If zipStream.Exists(logEntity.FileName) Then
                         Dim entity As FileMappingEntity = _fileMappingCollection.GetFileMapping(logEntity.FileName.Replace("/", Path.DirectorySeparatorChar))
 
-                        If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.Restore) = FileOperation.Restore Then
+                        If entity IsNot Nothing AndAlso (entity.FileOperation And FileOperation.UnZip) = FileOperation.UnZip Then
                             ' By default the file goes flat into the work directory under its last
                             ' path segment.
                             Dim fullName As String = logEntity.FileName.Substring(logEntity.FileName.LastIndexOf("/"c) + 1)
@@ -505,7 +505,7 @@ Namespace SFC.Manager
 
             If rootCollection.Count = 0 Then Return
 
-            Dim addPath As String = Path.Combine(Path.GetTempPath, Path.Combine(My.Application.Info.CompanyName, "AddPath"))
+            Dim addPath As String = Path.Combine(Path.GetTempPath, Path.Combine(Global.Midarel.My.Application.Info.CompanyName, "AddPath"))
             ' The temp folder is cleared first so folders left from an earlier run are not added.
             If Directory.Exists(addPath) Then
                 Directory.Delete(addPath, True)
