@@ -10,6 +10,7 @@ using GrapeCity.Win.ElTabelleSheet;
 using GrapeCity.Win.ElTabelleSheet.Editors;
 using System.Windows.Forms;
 using System.Diagnostics;
+using SortOrder = GrapeCity.Win.ElTabelleSheet.SortOrder;
 
 
 namespace VALRIVIA.Framework.UI.Forms.Control
@@ -194,7 +195,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			{
 				// Sort errors are only traced, not rethrown, so a failing comparer leaves the grid
 				// usable with its old order.
-				Trace.TraceError(ex.ToString());
+				System.Diagnostics.Trace.TraceError(ex.ToString());
 			}
 			finally
 			{
@@ -366,9 +367,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		/// </param>
 		public void Clear(DataTransferMode dataTransMode)
 		{
-			// A zero-sized cell range is passed instead of the selection.
-			GrapeCity.Win.ElTabelleSheet.Range range = new GrapeCity.Win.ElTabelleSheet.Range(0, 0, 0, 0, RangeStyle.Cells);
-			base.Clear(range, dataTransMode);
+			foreach (GrapeCity.Win.ElTabelleSheet.Range range in GetSelection())
+				base.Clear(range, dataTransMode);
 		}
 
 		/// <summary>

@@ -40,8 +40,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			if (x == null)
 			{
 				// Null is treated as greater, so nulls go to the end of an ascending sort; two
-				// nulls still return 1, not 0.
-				return 1;
+				// nulls compare equal.
+				return y == null ? 0 : 1;
 			}
 			// オブジェクトyがnull場合はyの方が値が大きいと判断する
 			if (y == null)
