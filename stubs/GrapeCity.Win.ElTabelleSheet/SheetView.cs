@@ -484,7 +484,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 					else
 						x += width;
 					string caption = _columnHeaders[column, headerRow].Caption;
-					if (caption.Length == 0 && headerRow == _columnHeaders.Sizes.Count - 1 && merge.IsEmpty)
+					if (caption.Length == 0 && _columnHeaders.Sizes.Count == 1)
 						caption = ColumnLetters(column);
 					bool selected = _blocks.Any(b => column >= b.LeftColumn && column <= b.RightColumn);
 					PaintHeaderCell(g, bounds, caption, _columnHeaders.Font, selected);
@@ -521,7 +521,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 							HeaderOffset(_rowHeaders.Sizes, merge.RightColumn + 1), RowY(merge.BottomRow) + RowHeightOf(merge.BottomRow));
 					}
 					string caption = _rowHeaders[hc, merge.IsEmpty ? r : merge.TopRow].Caption;
-					if (caption.Length == 0 && hc == _rowHeaders.Sizes.Count - 1 && merge.IsEmpty)
+					if (caption.Length == 0 && _rowHeaders.Sizes.Count == 1)
 						caption = (r + 1).ToString(System.Globalization.CultureInfo.InvariantCulture);
 					bool selected = _blocks.Any(b => r >= b.TopRow && r <= b.BottomRow);
 					PaintHeaderCell(g, bounds, caption, _rowHeaders.Font, selected);

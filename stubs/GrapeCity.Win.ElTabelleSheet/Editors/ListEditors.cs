@@ -429,6 +429,14 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 	/// </summary>
 	public class ComboItemCollection : Collection<ComboItem>
 	{
+		/// <summary>
+		/// Enumerates a snapshot of the items, so items may be removed while they are enumerated.
+		/// </summary>
+		public new IEnumerator<ComboItem> GetEnumerator()
+		{
+			return new List<ComboItem>(Items).GetEnumerator();
+		}
+
 		/// <summary>Adds every item of <paramref name="items"/>.</summary>
 		public void AddRange(IEnumerable<ComboItem> items)
 		{
