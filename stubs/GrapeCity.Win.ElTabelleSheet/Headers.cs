@@ -232,8 +232,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 			while (Sizes.Count < count)
 				Sizes.Add(size);
 			Trim();
-			if (_kind == Kind.Column)
-				_sheet.CornerHeaders.Trim();
+			_sheet.CornerHeaders.Trim();
 			_sheet.LayoutChanged();
 		}
 

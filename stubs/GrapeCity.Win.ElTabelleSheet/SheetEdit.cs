@@ -154,8 +154,14 @@ namespace GrapeCity.Win.ElTabelleSheet
 			control.KeyUp -= EditControlKeyUp;
 			if (hadFocus)
 				Focus();
+			control.Visible = false;
 			Controls.Remove(control);
-			control.Dispose();
+			// The editor may close from inside one of its own key events; it is disposed once
+			// that event is over.
+			if (IsHandleCreated)
+				BeginInvoke(new MethodInvoker(control.Dispose));
+			else
+				control.Dispose();
 			Repaint();
 		}
 

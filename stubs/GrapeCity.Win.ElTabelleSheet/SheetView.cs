@@ -500,6 +500,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 		private void PaintRowHeaders(Graphics g, Rectangle area)
 		{
 			g.SetClip(Rectangle.FromLTRB(0, area.Top, area.Left, area.Bottom));
+			HashSet<Range> painted = new HashSet<Range>();
 			int y = area.Top;
 			for (int r = _firstRow; r < MaxRows && y < area.Bottom; r++)
 			{
@@ -515,7 +516,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 					x += width;
 					if (!merge.IsEmpty)
 					{
-						if (merge.LeftColumn != hc || (merge.TopRow != r && merge.TopRow >= _firstRow))
+						if (!painted.Add(merge))
 							continue;
 						bounds = Rectangle.FromLTRB(HeaderOffset(_rowHeaders.Sizes, merge.LeftColumn), RowY(merge.TopRow),
 							HeaderOffset(_rowHeaders.Sizes, merge.RightColumn + 1), RowY(merge.BottomRow) + RowHeightOf(merge.BottomRow));
