@@ -1,0 +1,49 @@
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using VALRIVIA.Framework.Globalization.Localizer;
+using VALRIVIA.Framework.UI.Forms.Control;
+using Xunit;
+
+namespace VALRIVIA.Tests.Controls
+{
+	[Collection("WinForms")]
+	public class MessageManagerTests
+	{
+		[Fact]
+		public void ShowsTheNumberedMessageOverItsOwnerAndReturnsTheAnswer()
+		{
+			using (var owner = new Form { Text = "Mail settings", ShowInTaskbar = false })
+			using (var timer = new Timer { Interval = 50 })
+			{
+				owner.Show();
+				var resource = new ResourceCollection();
+				resource.Add(new ResourceEntity(703) { Text = "Overwrite the file?" });
+				var manager = new MessageManager(owner, resource);
+
+				Form box = null;
+				timer.Tick += (sender, e) =>
+				{
+					box = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f != owner);
+					if (box != null)
+					{
+						timer.Stop();
+						// Answers the box as a user pressing No would.
+						box.DialogResult = DialogResult.No;
+					}
+				};
+				timer.Start();
+
+				DialogResult result = manager.Show(703, MessageBoxButtons.YesNo, MessageBoxIcon.Question);
+
+				Assert.Equal(DialogResult.No, result);
+				Assert.NotNull(box);
+				Assert.Equal("Mail settings", box.Text);
+				Assert.Contains("Overwrite the file?", box.GetType()
+					.GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+					.Where(f => f.FieldType == typeof(string))
+					.Select(f => (string)f.GetValue(box)));
+			}
+		}
+	}
+}

@@ -1,0 +1,44 @@
+using System.Windows.Forms;
+using VALRIVIA.Framework.UI.Forms.Control;
+using Xunit;
+
+namespace VALRIVIA.Tests.Controls
+{
+	[Collection("WinForms")]
+	public class ValidatorTests
+	{
+		[Fact]
+		public void FormValidationRejectsAndAcceptsTheInput()
+		{
+			using (var form = new BasicForm { ShowInTaskbar = false })
+			{
+				var name = new BasicTextBox { Name = "NameTextBox" };
+				var port = new BasicTextBox { Name = "PortTextBox" };
+				var required = new RequiredFieldValidator { ControlToValidate = "NameTextBox" };
+				var range = new RangeValidator
+				{
+					ControlToValidate = "PortTextBox",
+					Type = ValidationDataType.Integer,
+					MinimumValue = "1",
+					MaximumValue = "65535"
+				};
+				form.Controls.AddRange(new Control[] { name, port, required, range });
+				// The validators join the form's list when their handles are created.
+				form.Show();
+				Assert.Equal(2, form.Validators.Count);
+
+				name.Text = "  ";
+				port.Text = "70000";
+				form.Validate();
+				Assert.False(form.IsValid);
+				Assert.False(required.IsValid);
+				Assert.False(range.IsValid);
+
+				name.Text = "pop";
+				port.Text = "110";
+				form.Validate();
+				Assert.True(form.IsValid);
+			}
+		}
+	}
+}
