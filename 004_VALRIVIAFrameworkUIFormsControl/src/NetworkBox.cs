@@ -21,7 +21,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		private const int FieldLength = 3;
 		private const int FieldMaximum = 255;
 
-		private readonly TextBox[] _fields = new TextBox[FieldCount];
+		// Created before the base constructor runs, since it may already lay out or recolour.
+		private readonly TextBox[] _fields = CreateFields();
 		private bool _allowInternalTab;
 		private bool _autoHeight = true;
 		private bool _readOnly;
@@ -170,8 +171,24 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		public NetworkBox()
 		{
 			SetStyle(ControlStyles.ResizeRedraw, true);
-			base.BackColor = SystemColors.Window;
-			base.BorderStyle = BorderStyle.Fixed3D;
+			foreach (TextBox box in _fields)
+			{
+				box.KeyPress += OnFieldKeyPress;
+				box.KeyDown += OnFieldKeyDown;
+				box.TextChanged += OnFieldTextChanged;
+			}
+			Controls.AddRange(_fields);
+			BackColor = SystemColors.Window;
+			BorderStyle = BorderStyle.Fixed3D;
+			Size = new Size(128, PreferredFieldHeight);
+		}
+
+		/// <summary>
+		/// 4 つのフィールドを作成します。
+		/// </summary>
+		private static TextBox[] CreateFields()
+		{
+			TextBox[] fields = new TextBox[FieldCount];
 			for (int i = 0; i < FieldCount; i++)
 			{
 				TextBox box = new TextBox();
@@ -179,15 +196,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				box.TextAlign = HorizontalAlignment.Center;
 				box.MaxLength = FieldLength;
 				box.TabStop = false;
-				box.BackColor = BackColor;
 				box.Tag = i;
-				box.KeyPress += OnFieldKeyPress;
-				box.KeyDown += OnFieldKeyDown;
-				box.TextChanged += OnFieldTextChanged;
-				_fields[i] = box;
+				fields[i] = box;
 			}
-			Controls.AddRange(_fields);
-			Size = new Size(128, PreferredFieldHeight);
+			return fields;
 		}
 
 		#endregion
@@ -254,7 +266,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		/// </summary>
 		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
 		{
-			if (_autoHeight && _fields[0] != null)
+			if (_autoHeight)
 			{
 				height = PreferredFieldHeight;
 			}

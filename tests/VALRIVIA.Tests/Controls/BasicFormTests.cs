@@ -21,12 +21,16 @@ namespace VALRIVIA.Tests.Controls
 			public readonly BasicLabel TitleLabel = new BasicLabel { Name = "TitleLabel", TabIndex = 0 };
 			public readonly BasicButton OkButton = new BasicButton { Name = "OkButton", TabIndex = 1 };
 			public readonly BasicComboBox KindComboBox = new BasicComboBox { Name = "KindComboBox", TabIndex = 2 };
+			public readonly BasicTextBox NameTextBox = new BasicTextBox { Name = "NameTextBox", TabIndex = 3 };
+			public readonly ToolStripStatusLabel HintLabel = new ToolStripStatusLabel { Name = "HintLabel" };
 
 			public CultureForm()
 			{
 				Name = "CultureForm";
 				ShowInTaskbar = false;
-				Controls.AddRange(new System.Windows.Forms.Control[] { TitleLabel, OkButton, KindComboBox });
+				var status = new BasicStatusBar { Name = "StatusBar", TabIndex = 4 };
+				status.Items.Add(HintLabel);
+				Controls.AddRange(new System.Windows.Forms.Control[] { TitleLabel, OkButton, KindComboBox, NameTextBox, status });
 			}
 
 			public string Message(int no, params object[] args)
@@ -56,6 +60,8 @@ namespace VALRIVIA.Tests.Controls
 			kinds.Items.Add(new ResourceItem("FTP", string.Empty, 1));
 			kinds.Items.Add(new ResourceItem("SFTP", string.Empty, 2));
 			culture.ControlResource.Add(kinds);
+			culture.StatusBarResource.Add(new ResourceEntity("CultureForm", "NameTextBox") { Text = "Enter the user name." });
+			culture.StatusBarResource.Add(new ResourceEntity("CultureForm", "*") { Text = "Ready" });
 			culture.MessageResource.Add(new ResourceEntity(702) { Text = "{0} is not a valid address." });
 			culture.MessageResource.Add(new ResourceEntity(701) { Text = "Saved." });
 			new XmlFileSerializer<CultureEntity>().Serialize(Path.Combine(_configFolder, "culture.xml"), culture);
@@ -77,6 +83,14 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Equal(2, form.KindComboBox.Items.Count);
 				Assert.Equal("FTP", form.KindComboBox.Text);
 				Assert.Equal(1, form.KindComboBox.SelectedValue);
+
+				// The status bar shows the hint of the focused control, and the form's default after.
+				form.NameTextBox.Focus();
+				Application.DoEvents();
+				Assert.Equal("Enter the user name.", form.HintLabel.Text);
+				form.KindComboBox.Focus();
+				Application.DoEvents();
+				Assert.Equal("Ready", form.HintLabel.Text);
 
 				Assert.Equal("Saved.", form.Message(701));
 				Assert.Equal("1.2.3 is not a valid address.", form.Message(702, "1.2.3"));
