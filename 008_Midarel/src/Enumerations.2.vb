@@ -105,6 +105,12 @@ Public Enum ModelTypes
     Rooftop = 34
 End Enum
 
+''' <summary>マルチテナントのユニット課金計算対象を表します。</summary>
+Public Enum MultiTenantUnitChargeType
+    ''' <summary>既定の計算対象を表します。</summary>
+    None = 0
+End Enum
+
 Public Enum ObjectTypes
     File = 0
     Table = 1
@@ -126,6 +132,14 @@ Public Enum OutputLineTypes
     All = 3
 End Enum
 
+''' <summary>ピークカットの条件を表します。</summary>
+Public Enum PeakcutConditionType
+    ''' <summary>カレンダーによるピークカットを表します。</summary>
+    Calendar = 0
+    ''' <summary>デマンドによるピークカットを表します。</summary>
+    Demand = 1
+End Enum
+
 Public Enum Permissions
     NotAllowed = 0
     Allowed = 1
@@ -143,6 +157,12 @@ End Enum
 Public Enum PopAuthenticationMethod
     None = 0
     Apop = 1
+End Enum
+
+''' <summary>TR配線時ピーク値測定方法を表します。</summary>
+Public Enum PowerMeasurementType
+    ''' <summary>既定の測定方法を表します。</summary>
+    None = 0
 End Enum
 
 Public Enum PowerUnits
@@ -164,10 +184,22 @@ Public Enum Prohibited
     CopyLogFile = 4
 End Enum
 
+''' <summary>プロヒビットリクエストを使用するかどうかを表します。</summary>
+Public Enum ProhibitRequestTypes
+    ''' <summary>使用しないを表します。</summary>
+    NotAllowed = 0
+    ''' <summary>使用するを表します。</summary>
+    Allowed = 1
+End Enum
+
 Public Enum ReportType
     None = 0
     Daily = 1
     Monthly = 2
+    ''' <summary>必須ファイルを表します。</summary>
+    Required = 3
+    ''' <summary>月別（搬送）帳票を表します。</summary>
+    MonthlyConveyor = 4
 End Enum
 
 Public Enum ReturnMethod
@@ -225,6 +257,15 @@ Public Enum ServerTypes
     Lsv10bn11 = 14
     Lsv10rm12 = 15
     TouchScreenTypeCT128 = 16
+    BACnet = 17
+    CT = 18
+    CTServer = 19
+    CTDatabase = 20
+    Chiller = 21
+    CommonController = 22
+    MonitorServer = 23
+    TE5000 = 24
+    BacnetWebview = 25
 End Enum
 
 Public Enum SettingMethodType
@@ -330,6 +371,50 @@ Public Enum SystemTypes
     IVuInterface = 60
     <VALRIVIA.Framework.Attribute.Value("WiFi Control Interface")>
     WifiControl = 70
+    <VALRIVIA.Framework.Attribute.Value("SOLVIMEX_BEMS")>
+    SOLVIMEX_BEMS = 100
+    <VALRIVIA.Framework.Attribute.Value("SOLVIMEX_BEMSCORE")>
+    SOLVIMEX_BEMSCORE = 101
+    <VALRIVIA.Framework.Attribute.Value("SOLVIMEX_TCSACTUS13")>
+    SOLVIMEX_TCSACTUS13 = 102
+    <VALRIVIA.Framework.Attribute.Value("SOLVIMEX_TSC_ACTUS10")>
+    SOLVIMEX_TSC_ACTUS10 = 103
+    <VALRIVIA.Framework.Attribute.Value("SOLVIMEX_TSC_ACTUS13")>
+    SOLVIMEX_TSC_ACTUS13 = 104
+    <VALRIVIA.Framework.Attribute.Value("Workstation")>
+    Workstation = 105
+    <VALRIVIA.Framework.Attribute.Value("Callcenter")>
+    Callcenter = 106
+    <VALRIVIA.Framework.Attribute.Value("ROM")>
+    ROM = 107
+    <VALRIVIA.Framework.Attribute.Value("TCS")>
+    TCS = 108
+    <VALRIVIA.Framework.Attribute.Value("TSC128_AFC")>
+    TSC128_AFC = 109
+    <VALRIVIA.Framework.Attribute.Value("TSC128_FACP")>
+    TSC128_FACP = 110
+    <VALRIVIA.Framework.Attribute.Value("TSC128_RTI")>
+    TSC128_RTI = 111
+    <VALRIVIA.Framework.Attribute.Value("TCC")>
+    TCC = 112
+    <VALRIVIA.Framework.Attribute.Value("TEW")>
+    TEW = 113
+    <VALRIVIA.Framework.Attribute.Value("Chiller")>
+    Chiller = 114
+    <VALRIVIA.Framework.Attribute.Value("Common")>
+    Common = 115
+    <VALRIVIA.Framework.Attribute.Value("Series")>
+    Series = 116
+    <VALRIVIA.Framework.Attribute.Value("BACReader")>
+    BACReader = 117
+    <VALRIVIA.Framework.Attribute.Value("BACResource")>
+    BACResource = 118
+    <VALRIVIA.Framework.Attribute.Value("TridiumNiagaraAXV311")>
+    TridiumNiagaraAXV311 = 119
+    <VALRIVIA.Framework.Attribute.Value("TridiumNiagaraAXV36")>
+    TridiumNiagaraAXV36 = 120
+    <VALRIVIA.Framework.Attribute.Value("TridiumNiagaraAXV37")>
+    TridiumNiagaraAXV37 = 121
 End Enum
 
 Public Enum TallyClassifications
@@ -403,6 +488,30 @@ End Enum
 Public Enum UsageCloudType
     ExistCloud = 0
     OnlyLocal = 1
+End Enum
+
+''' <summary>エネルギー使用料金表示などの表示の有無を表します。</summary>
+Public Enum ViewSetting
+    ''' <summary>表示しないを表します。</summary>
+    NotDisplay = 0
+    ''' <summary>表示するを表します。</summary>
+    Display = 1
+End Enum
+
+''' <summary>設定画面の表示の有無を表します。</summary>
+Public Enum Visibility
+    ''' <summary>表示しないを表します。</summary>
+    NotDisplay = 0
+    ''' <summary>表示するを表します。</summary>
+    Display = 1
+End Enum
+
+''' <summary>Who-Has サービスを使用するかどうかを表します。</summary>
+Public Enum WhohasService
+    ''' <summary>使用しないを表します。</summary>
+    NotAllowed = 0
+    ''' <summary>使用するを表します。</summary>
+    Allowed = 1
 End Enum
 
 Public Enum WholeBuildingDisplayModes

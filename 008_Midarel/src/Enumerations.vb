@@ -50,6 +50,21 @@ Public Enum CentralAddressTypes
     Central = 1
 End Enum
 
+''' <summary>
+''' コントローラー識別番号（セントラルID）の方式を表します。The settings grid narrows the choices to
+''' All, UniqueId and Sequence where prohibit requests are allowed.
+''' </summary>
+Public Enum CentralIDType
+    ''' <summary>なし（全コントローラー共通）を表します。</summary>
+    All = 0
+    ''' <summary>SDCI の識別番号を表します。</summary>
+    SDCI = 1
+    ''' <summary>ユニークIDを表します。</summary>
+    UniqueId = 2
+    ''' <summary>シーケンス番号を表します。</summary>
+    Sequence = 3
+End Enum
+
 ''' <summary>集中制御（個別コントローラーからの機器制御）を行うかどうかを表します。</summary>
 Public Enum CentralizedControlTypes
     ''' <summary>ブロック操作を禁止します。</summary>
@@ -319,6 +334,14 @@ Public Enum DeviceInstanceNumberTypes
     UserSetting = 2
 End Enum
 
+''' <summary>推定期間EER/推定期間COPの表示の有無を表します。</summary>
+Public Enum DisplayScope
+    ''' <summary>表示しないを表します。</summary>
+    NotDisplay = 0
+    ''' <summary>表示するを表します。</summary>
+    Display = 1
+End Enum
+
 ''' <summary>口径の単位を表します。</summary>
 Public Enum DiameterUnits
     ''' <summary>ミリメートル単位を表します。</summary>
@@ -416,6 +439,22 @@ End Enum
     Move = 32
     ''' <summary>名前変更処理を行います。</summary>
     Rename = 64
+    ''' <summary>設定ファイルとして扱います。</summary>
+    Settings = 128
+    ''' <summary>フィルタ処理を行います。</summary>
+    Filter = 256
+    ''' <summary>シリアル番号を付与します。</summary>
+    SerialNumber = 512
+    ''' <summary>出力フォルダへ出力します。</summary>
+    OutputFolder = 1024
+    ''' <summary>出力フォルダを作成して出力します。</summary>
+    OutputCreateFolder = 2048
+    ''' <summary>アップロード先に存在する場合のみ処理します。</summary>
+    UploadExists = 4096
+    ''' <summary>ダウンロード処理を行います。</summary>
+    Download = 8192
+    ''' <summary>トレースデータをバックアップします。</summary>
+    BackupTraceData = 16384
 End Enum
 
 ''' <summary>アイスドロントレンドデータの週集計開始曜日を表します。</summary>
@@ -441,6 +480,14 @@ Public Enum FormatAreas
     Source = 5
     ''' <summary>帳票フッダー領域でです。</summary>
     Footer = 6
+    ''' <summary>定義ファイルの項目領域を表します。</summary>
+    Item = 7
+    ''' <summary>定義ファイルの行書式領域を表します。</summary>
+    Line = 8
+    ''' <summary>定義ファイルの行項目領域を表します。</summary>
+    LineItem = 9
+    ''' <summary>定義ファイルの値領域を表します。</summary>
+    Value = 10
 End Enum
 
 ''' <summary>質量の単位を表します。</summary>

@@ -170,7 +170,10 @@ Namespace Controller
         End Sub
 
         Protected Overloads Overridable Sub OnActionExecuting(ByVal device As INetDevice, ByVal action As ActionEntity, ByRef cancel As Boolean)
-            Call OnActionExecuting(New Midarel.Net.Scripts.ActionCancelEventArgs(device, action, cancel))
+            Dim e As New Midarel.Net.Scripts.ActionCancelEventArgs(device, action, cancel)
+            Call OnActionExecuting(e)
+            ' Hands the handlers' decision back to the caller.
+            cancel = e.Cancel
         End Sub
 
         Protected Overloads Overridable Sub OnActionExecuting(ByVal e As Midarel.Net.Scripts.ActionCancelEventArgs)

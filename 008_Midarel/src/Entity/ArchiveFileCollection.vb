@@ -6,6 +6,14 @@ Namespace Entity
         Inherits GenericCollection(Of ArchiveFileEntry)
 
         ''' <summary>
+        ''' ディレクトリ以下の全てのファイルを取得する。Files of the folder itself are named without a
+        ''' parent folder (level 0).
+        ''' </summary>
+        Public Sub AddAllFiles(ByVal path As String)
+            Call AddAllFiles(path, 0)
+        End Sub
+
+        ''' <summary>
         ''' ディレクトリ以下の全てのファイルを取得する。
         ''' </summary>
         Public Sub AddAllFiles(ByVal path As String, ByVal level As Integer)

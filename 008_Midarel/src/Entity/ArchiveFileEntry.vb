@@ -124,6 +124,13 @@ Namespace Entity
             End Get
         End Property
 
+        ''' <summary>
+        ''' An entry named by the file or folder name alone (level 0).
+        ''' </summary>
+        Public Sub New(ByVal path As String)
+            Me.New(path, 0)
+        End Sub
+
         Public Sub New(ByVal path As String, ByVal level As Integer)
             ' _level and _fullName must be set before GetEntryName, which reads both.
             _level = level
@@ -141,7 +148,7 @@ Namespace Entity
                 _lastAccessTime = directory.LastAccessTime
                 _lastWriteTime = directory.LastWriteTime
                 _name = GetEntryName(path)
-            ElseIf (File.Exists(path) = True) Then
+            ElseIf (IO.File.Exists(path) = True) Then
                 Dim file As FileInfo = New FileInfo(path)
 
                 _attributes = file.Attributes

@@ -193,7 +193,7 @@ Namespace Entity
 			For Each collection As ControllerSettingCollection In collections
 				For Each setting As ControllerSettingEntity In collection
 					' If signal line is connected to the original, copy to the destination.
-					If (setting.Item(source)) Then
+					If (setting(source)) Then
 						setting.CopyConnectSetting(source, destination, type)
 					End If
 				Next setting
@@ -227,7 +227,7 @@ Namespace Entity
 		' IClone members
 
 		Public Shadows Function Clone() As CentralControllerEntity
-			Return DirectCast(Me.CloneableClone(), CentralControllerEntity)
+			Return DirectCast(Me.IClone_Clone(), CentralControllerEntity)
 		End Function
 
 		Private Function IClone_Clone() As Object Implements ICloneable.Clone

@@ -47,6 +47,8 @@ Namespace Entity
 		Public Property General() As ControlInputCollection = New ControlInputCollection()
 		''' <summary>コントロールモード</summary>
 		Public Property Mode() As ControlModeEntity = New ControlModeEntity()
+		''' <summary>ATWコントロールモード</summary>
+		Public Property AtwMode() As AtwControlModeEntity = New AtwControlModeEntity()
 
 #End Region
 
@@ -74,7 +76,8 @@ Namespace Entity
 																							.Security = Me.Security.Clone, _
 																							.PrivatePowerGeneration = Me.PrivatePowerGeneration.Clone, _
 																							.General = Me.General.Clone, _
-																							.Mode = Me.Mode.Clone}
+																							.Mode = Me.Mode.Clone, _
+																							.AtwMode = Me.AtwMode.Clone}
 		End Function
 
 		''' <summary>

@@ -15,7 +15,7 @@ Namespace Entity
         ''' <returns>番号を表すInteger。</returns>
         ''' <remarks></remarks>
         <XmlAttribute()> _
-        Public Property No As Integer Implements IProduct.No
+        Public Property No As Integer
 
         ''' <summary>
         ''' 室内機のモデル名を取得または設定します。

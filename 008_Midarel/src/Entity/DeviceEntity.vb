@@ -16,7 +16,7 @@ Namespace Entity
         ''' <value>システムの種類を表す <see cref="SystemTypes">SystemTypes</see> 列挙定数。</value>
         ''' <returns>システムの種類を表す <see cref="SystemTypes">SystemTypes</see> 列挙定数。</returns>
         ''' <remarks></remarks>
-        Public Property SystemType As SystemTypes = Entity.SystemTypes.None
+        Public Property SystemType As SystemTypes = SystemTypes.None
 
         ''' <summary>
         ''' サーバーの種類を取得または設定します。
@@ -24,7 +24,7 @@ Namespace Entity
         ''' <value>サーバーの種類を表す <see cref="ServerTypes">ServerTypes</see> 列挙定数。</value>
         ''' <returns>サーバーの種類を表す <see cref="ServerTypes">ServerTypes</see> 列挙定数。</returns>
         ''' <remarks></remarks>
-        Public Property ServerType As ServerTypes = Entity.ServerTypes.None
+        Public Property ServerType As ServerTypes = ServerTypes.None
 
         ''' <summary>
         ''' シェルのコレクションを保持します。
@@ -117,7 +117,7 @@ Namespace Entity
             ' Equality uses SystemType and ScriptCollection but not ServerType or
             ' TruncateCollection. "And" evaluates both sides.
             Return Me.SystemType.Equals(other.SystemType) And
-                        Me.ScriptCollection.Equals(other.ScriptCollection)
+                        Me.ScriptCollection.SequenceEqual(other.ScriptCollection)
         End Function
 
         ''' <summary>
@@ -129,7 +129,7 @@ Namespace Entity
 
             ' Uses the same two members as Equals, so keep the two in step when either one
             ' changes.
-            Return Me.SystemType.GetHashCode Xor Me.ScriptCollection.GetHashCode
+            Return Me.SystemType.GetHashCode Xor Me.ScriptCollection.Count.GetHashCode
         End Function
 
         ''' <summary>

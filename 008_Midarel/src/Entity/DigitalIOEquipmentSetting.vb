@@ -258,27 +258,27 @@ Namespace Entity
         ''' </summary>
         Public Function GetChannelValue(ioFunction As IOFunctions) As Integer
             Select Case ioFunction
-                Case Entity.IOFunctions.DeviceOperationMonitoring
+                Case IOFunctions.DeviceOperationMonitoring
                     Return Me.DeviceOperationMonitoringChannel
-                Case Entity.IOFunctions.DeviceAlarmMonitoring
+                Case IOFunctions.DeviceAlarmMonitoring
                     Return Me.DeviceAlarmMonitoringChannel
-                Case Entity.IOFunctions.DeviceOperationOutput
+                Case IOFunctions.DeviceOperationOutput
                     Return Me.DeviceOperationOutputChannel
-                Case Entity.IOFunctions.DeviceProhibitedHandOutput
+                Case IOFunctions.DeviceProhibitedHandOutput
                     Return Me.DeviceProhibitedHandOutputChannel
-                Case Entity.IOFunctions.FireAlarm
+                Case IOFunctions.FireAlarm
                     Return Me.FireAlarmChannel
-                Case Entity.IOFunctions.DoorLock
+                Case IOFunctions.DoorLock
                     Return Me.DoorLockChannel
-                Case Entity.IOFunctions.PowerMeter
+                Case IOFunctions.PowerMeter
                     Return Me.PowerMeterChannel
-                Case Entity.IOFunctions.Stoppage
+                Case IOFunctions.Stoppage
                     Return Me.InputStopChannel
-                Case Entity.IOFunctions.Operation
+                Case IOFunctions.Operation
                     Return Me.InputOperationChannel
-                Case Entity.IOFunctions.UnitAlarmOutput
+                Case IOFunctions.UnitAlarmOutput
                     Return Me.OutputAlarmChannel
-                Case Entity.IOFunctions.OperationOutput
+                Case IOFunctions.OperationOutput
                     Return Me.OutputOperationChannel
                 Case Else
                     Return 0

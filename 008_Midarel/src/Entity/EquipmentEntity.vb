@@ -162,7 +162,7 @@ Namespace Entity
         ''' </summary>
         Public Shadows Function Clone() As EquipmentEntity
             ' CType raises InvalidCastException if the object returned is not an EquipmentEntity.
-            Return CType(Me.CloneableClone(), EquipmentEntity)
+            Return CType(Me.ICloneable_Clone(), EquipmentEntity)
         End Function
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
             ' The scalar values are copied, then each collection is cloned and appended to the
@@ -301,7 +301,7 @@ Namespace Entity
                         ' Both branches need the mode and the flag to agree, so the two sets never
                         ' overlap.
                         If (simpleSettingMode = Permissions.Allowed AndAlso c.IsGeneralModel = True) OrElse _
-                            (simpleSettingMode = Permissions.Denied AndAlso c.IsGeneralModel = False) Then
+                            (simpleSettingMode = Permissions.NotAllowed AndAlso c.IsGeneralModel = False) Then
                             result.Add(c)
                         End If
                     End If
@@ -670,7 +670,11 @@ Namespace Entity
 #Region "IEquatable(Of EquipmentEntity) メンバー"
 
         Public Overloads Function Equals(ByVal other As EquipmentEntity) As Boolean Implements IEquatable(Of EquipmentEntity).Equals
-
+            ' Equal on the same keys CompareTo orders by: Frequency and Customer.
+            If other Is Nothing Then
+                Return False
+            End If
+            Return Me.Frequency = other.Frequency AndAlso String.Equals(Me.Customer, other.Customer)
         End Function
 
 #End Region

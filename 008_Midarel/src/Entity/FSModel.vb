@@ -147,7 +147,7 @@ Namespace Entity
         End Property
 
         <System.ComponentModel.DefaultValue("")>
-        Public Property Metafile() As String Implements IProduct.Metafile
+        Public Property Metafile() As String
             Get
                 Return _metafile
             End Get
@@ -174,7 +174,7 @@ Namespace Entity
         ''' オブジェクトを複製します.
         ''' </summary>
         Public Shadows Function Clone() As FSModel
-            Return DirectCast(Me.CloneableClone(), FSModel)
+            Return DirectCast(Me.ICloneable_Clone(), FSModel)
         End Function
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
             ' Every field that Equals compares is copied, so a fresh clone equals its source.

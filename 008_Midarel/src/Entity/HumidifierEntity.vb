@@ -69,7 +69,7 @@ Namespace Entity
                 Me._image = value
             End Set
         End Property
-        Public Property Metafile() As String Implements IProduct.Metafile
+        Public Property Metafile() As String
             Get
                 Return _metafile
             End Get
@@ -91,7 +91,7 @@ Namespace Entity
 
 
         Public Shadows Function Clone() As HumidifierEntity
-            Return DirectCast(Me.CloneableClone(), HumidifierEntity)
+            Return DirectCast(Me.Clone1(), HumidifierEntity)
         End Function
         ''' <summary>
         ''' The strings are copied into the new object's own list, so later changes to either list
@@ -147,14 +147,14 @@ Namespace Entity
                    Me.Name.Equals(other.Name) And _
                    Me.Image.Equals(other.Image) And _
                    Me.Metafile.Equals(other.Metafile) And _
-                   Me.CapacityRank.Equals(other.CapacityRank)
+                   Me.CapacityRank.SequenceEqual(other.CapacityRank)
         End Function
         Public Overrides Function GetHashCode() As Integer
             Return Me.No.GetHashCode() And _
                    Me.Name.GetHashCode() And _
                    Me.Image.GetHashCode() And _
                    Me.Metafile.GetHashCode() And _
-                   Me.CapacityRank.GetHashCode()
+                   Me.CapacityRank.Count.GetHashCode
         End Function
         Public Shared Operator =(ByVal x As HumidifierEntity, ByVal y As HumidifierEntity) As Boolean
             ' Two Nothing operands are equal, and Nothing against an instance is unequal.

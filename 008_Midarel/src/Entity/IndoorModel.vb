@@ -277,9 +277,9 @@ Namespace Entity
         Me.Options.Equals(other.Options) And _
         Me.Image.Equals(other.Image) And _
         Me.Metafile.Equals(other.Metafile) And _
-        Me.Capacity.Equals(other.Capacity) And _
-        Me.Remote.Equals(other.Remote) And _
-        Me.Humidifiers.Equals(other.Humidifiers) _
+        Me.Capacity.SequenceEqual(other.Capacity) And _
+        Me.Remote.SequenceEqual(other.Remote) And _
+        Me.Humidifiers.SequenceEqual(other.Humidifiers) _
       )
     End Function
 
@@ -293,9 +293,9 @@ Namespace Entity
         Me.Options.GetHashCode Xor _
         Me.Image.GetHashCode Xor _
         Me.Metafile.GetHashCode Xor _
-        Me.Capacity.GetHashCode Xor _
-        Me.Remote.GetHashCode Xor _
-        Me.Humidifiers.GetHashCode _
+        Me.Capacity.Count.GetHashCode Xor _
+        Me.Remote.Count.GetHashCode Xor _
+        Me.Humidifiers.Count.GetHashCode _
       )
     End Function
 

@@ -547,6 +547,8 @@ Namespace Entity
                 .CrankcaseHeaterNo = Me.CrankcaseHeaterNo
                 .RefrigerantCompensation = Me.RefrigerantCompensation
                 .RefrigerantCoefficient = Me.RefrigerantCoefficient
+                .ShippedRefrigerant = Me.ShippedRefrigerant
+                .ApplicableRefrigerant = Me.ApplicableRefrigerant
                 .EquationType = Me.EquationType
                 .HeatingEquationType = Me.HeatingEquationType
                 .Image = Me.Image
@@ -599,7 +601,7 @@ Namespace Entity
                     And Me.CoolingCapacity.Equals(other.CoolingCapacity) _
                     And Me.HeatingCapacity.Equals(other.HeatingCapacity) _
                     And Me.MaxConnection.Equals(other.MaxConnection) _
-                    And Me.CombinedModel.Equals(other.CombinedModel) _
+                    And Me.CombinedModel.SequenceEqual(other.CombinedModel) _
                     And Me.Heater1.Equals(other.Heater1) _
                     And Me.Heater2.Equals(other.Heater2) _
                     And Me.Heater3.Equals(other.Heater3) _
@@ -617,7 +619,7 @@ Namespace Entity
                     And Me.PhaseSystem.Equals(other.PhaseSystem) _
                     And Me.IsDiscontinued.Equals(other.IsDiscontinued) _
                     And Me.Priority.Equals(other.Priority) _
-                    And Me.NotConnectableIndoorModel.Equals(other.NotConnectableIndoorModel) _
+                    And Me.NotConnectableIndoorModel.SequenceEqual(other.NotConnectableIndoorModel) _
                    )
         End Function
 
@@ -633,7 +635,7 @@ Namespace Entity
                 Xor Me.CoolingCapacity.GetHashCode _
                 Xor Me.HeatingCapacity.GetHashCode _
                 Xor Me.MaxConnection.GetHashCode _
-                Xor Me.CombinedModel.GetHashCode _
+                Xor Me.CombinedModel.Count.GetHashCode _
                 Xor Me.Heater1.GetHashCode _
                 Xor Me.Heater2.GetHashCode _
                 Xor Me.Heater3.GetHashCode _
@@ -651,7 +653,7 @@ Namespace Entity
                 Xor Me.PhaseSystem.GetHashCode _
                 Xor Me.IsDiscontinued.GetHashCode _
                 Xor Me.Priority.GetHashCode _
-                Xor Me.NotConnectableIndoorModel.GetHashCode
+                Xor Me.NotConnectableIndoorModel.Count.GetHashCode
         End Function
 
         ''' <summary>等価比較演算子をオーバーロードします。</summary>
@@ -881,7 +883,7 @@ Namespace Entity
                     And Me.Name.Equals(other.Name) _
                     And Me.Image.Equals(other.Image) _
                     And Me.Metafile.Equals(other.Metafile) _
-                    And Me.Capacity.Equals(other.Capacity) _
+                    And Me.Capacity.SequenceEqual(other.Capacity) _
                    )
         End Function
 
@@ -892,7 +894,7 @@ Namespace Entity
                 Xor Me.Name.GetHashCode _
                 Xor Me.Image.GetHashCode _
                 Xor Me.Metafile.GetHashCode _
-                Xor Me.Capacity.GetHashCode
+                Xor Me.Capacity.Count.GetHashCode
         End Function
 
         ''' <summary>等価比較演算子をオーバーロードします。</summary>

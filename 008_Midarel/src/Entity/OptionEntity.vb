@@ -307,6 +307,11 @@ Public Class OptionEntity
         End Set
     End Property
 
+    ''' <summary>
+    ''' 最後に採番した室内機ユニークID
+    ''' </summary>
+    Public Property LastIndoorUniqueID() As Integer
+
 #End Region
 #Region "コンストラクタ"
     ''' <summary>
@@ -352,7 +357,8 @@ Public Class OptionEntity
             .LastMonthlyReportTenantNameNo = Me._lastMonthlyReportTenantNameNo,
             .LastTenantNameNo = Me._lastTenantNameNo,
             .LastEquipmentNo = Me._lastEquipmentNo,
-            .LastObjectSerialNo = Me.LastObjectSerialNo
+            .LastObjectSerialNo = Me.LastObjectSerialNo,
+            .LastIndoorUniqueID = Me.LastIndoorUniqueID
         }
     End Function
 #End Region

@@ -119,14 +119,14 @@ Namespace Entity
       End If
 
       Return Me.Identifier.Equals(other.Identifier) _
-             And Me.Items.Equals(other.Items) _
+             And Me.Items.SequenceEqual(other.Items) _
              And Me.Memo.Equals(other.Memo)
 
 
     End Function
 
     Public Overrides Function GetHashCode() As Integer
-      Return MyBase.GetHashCode()
+      Return Me.Identifier.GetHashCode() Xor Me.Items.Count.GetHashCode() Xor Me.Memo.GetHashCode()
     End Function
 
     Public Shared Operator =(ByVal x As OrganizeEntity, ByVal y As OrganizeEntity) As Boolean

@@ -105,7 +105,7 @@ Namespace Entity
                         Continue For
                     End If
                     ' Settings without file-write permission are never returned.
-                    If setting.FileWrite = Permissions.None Then
+                    If setting.FileWrite = Permissions.NotAllowed Then
                         Continue For
                     End If
 
@@ -164,7 +164,7 @@ Namespace Entity
                     Continue For
                 End If
 
-                If setting.FileWrite = Permissions.None Then
+                If setting.FileWrite = Permissions.NotAllowed Then
                     Continue For
                 End If
 

@@ -247,8 +247,8 @@ Public Class RemoteController
         Return Me.No.Equals(other.No) And _
                Me.Name.Equals(other.Name) And _
                Me.Wireless.Equals(other.Wireless) And _
-               Me.Images.Equals(other.Images) And _
-               Me.Metafiles.Equals(other.Metafiles) And _
+               Me.Images.SequenceEqual(other.Images) And _
+               Me.Metafiles.SequenceEqual(other.Metafiles) And _
                Me.Priority.Equals(other.Priority) And _
                Me.MaxConnection.Equals(other.MaxConnection) And _
                String.Equals(Me.SeriesFilter, other.SeriesFilter) And _
@@ -261,8 +261,8 @@ Public Class RemoteController
         Return Me.No.GetHashCode() Xor _
                Me.Name.GetHashCode() Xor _
                Me.Wireless.GetHashCode() Xor _
-               Me.Images.GetHashCode() Xor _
-               Me.Metafiles.GetHashCode() Xor _
+               Me.Images.Count.GetHashCode Xor _
+               Me.Metafiles.Count.GetHashCode Xor _
                Me.Priority.GetHashCode() Xor _
                Me.MaxConnection.GetHashCode() Xor _
                If(Me.SeriesFilter Is Nothing, 0, Me.SeriesFilter.GetHashCode()) Xor _

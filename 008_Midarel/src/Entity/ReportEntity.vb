@@ -88,6 +88,8 @@ Namespace Entity
 			Select Case type.ToLower()
 				Case "lastpulse"
 					result = New LastPulseEntity(reportType)
+				Case "meaterreader"
+					result = New MeaterReaderEntity() With {.ReportType = reportType}
 				Case "operation"
 					result = New OperationEntity(reportType)
 				Case "outdoorheater"

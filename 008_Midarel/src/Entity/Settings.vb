@@ -55,6 +55,8 @@ Public Class Settings
         'BACnet対応(20120301)
         Me.BACnetSetting = New BACnetSetting()
 
+        Me.PeakCutSetting = New PeakCutSetting()
+
 
         ' Starts empty so Clone can append the source's log lines.
         Me.Logs = New List(Of String)
@@ -413,6 +415,9 @@ Public Property Customer() As String
 
     Public Property BACnetSetting() As BACnetSetting
 
+    'ピークカット設定
+    Public Property PeakCutSetting() As PeakCutSetting
+
     <XmlArray("Options"), XmlArrayItem("Option", GetType(KeyValueEntity))>
     Public ReadOnly Property Options() As KeyValueCollection
         Get
@@ -502,7 +507,7 @@ Public Property Customer() As String
                 Dim interfaceSetting As RelayInterface = interfaceSettings(jIndex)
                 For kIndex As Integer = 0 To interfaceSetting.Channels.Length - 1
 
-                    If interfaceSetting.Channels(kIndex).IOFunction = IOFunctions.Unused Then
+                    If interfaceSetting.Channels(kIndex).IOFunction = IOFunctions.None Then
                         Continue For
                     End If
 
@@ -947,6 +952,27 @@ Public Property Customer() As String
         newSettings._DigitalIOEquipmentSettings = Me.DigitalIOEquipmentSettings.Clone
         newSettings.DemandControlSetting = Me.DemandControlSetting.Clone
         newSettings.BACnetSetting = Me.BACnetSetting.Clone
+        newSettings.PeakCutSetting = Me.PeakCutSetting.Clone
+
+        newSettings.CountryType = Me._countryType
+        ' ZoneNameSetting has no Clone of its own, so each name list is copied entry by entry.
+        For Each item As ZoneNameEntity In Me._zoneNameSetting.FloorNames
+            newSettings.ZoneNameSetting.FloorNames.Add(item.Clone)
+        Next
+        For Each item As ZoneNameEntity In Me._zoneNameSetting.TenantNames
+            newSettings.ZoneNameSetting.TenantNames.Add(item.Clone)
+        Next
+        For Each item As ZoneNameEntity In Me._zoneNameSetting.AreaNames
+            newSettings.ZoneNameSetting.AreaNames.Add(item.Clone)
+        Next
+        For Each item As ZoneNameEntity In Me._zoneNameSetting.MonthlyReportTenants
+            newSettings.ZoneNameSetting.MonthlyReportTenants.Add(item.Clone)
+        Next
+        For Each ioKit As IOKitInterface In Me._ioKitSettings
+            newSettings.IOKitSettings.Add(DirectCast(ioKit.Clone, IOKitInterface))
+        Next
+        ' Replaces the WebBased layout the parameterless constructor built.
+        newSettings.ControllerBuildInSetting = Me._controllerBuildInSetting.Clone
 
         ' ToArray copies the entries, so the clone gets its own Logs list.
         newSettings.Logs.AddRange(Me.Logs.ToArray)

@@ -1087,6 +1087,43 @@ Namespace Entity
         <DefaultValue(0)>
         Public Property AllowedRefrigerantLeakage As Permissions = Permissions.NotAllowed
 
+        ''' <summary>コントローラー識別番号</summary>
+        Public Property CentralID As CentralIDType = CentralIDType.All
+
+        ''' <summary>デバイスオブジェクト名設定</summary>
+        <DefaultValue("")>
+        Public Property DeviceObjectNameSetting As String = String.Empty
+
+        ''' <summary>ピークカット条件</summary>
+        Public Property PowerPeakcutCondition As PeakcutConditionType = PeakcutConditionType.Calendar
+
+        ''' <summary>TR配線時ピーク値測定方法</summary>
+        Public Property PowerPeakcutMeasurement As PowerMeasurementType = PowerMeasurementType.None
+
+        ''' <summary>マルチテナントのユニット課金計算対象</summary>
+        Public Property CalcTargetMultiTenantSetting As MultiTenantUnitChargeType = MultiTenantUnitChargeType.None
+
+        ''' <summary>プロヒビットリクエスト</summary>
+        Public Property ProhibitRequest As ProhibitRequestTypes = ProhibitRequestTypes.NotAllowed
+
+        ''' <summary>Who-Has サービス</summary>
+        Public Property WhohasService As WhohasService = WhohasService.NotAllowed
+
+        ''' <summary>設定画面の系統連動デフロスト表示</summary>
+        Public Property DisplayOfSettingGridConnectedDefrost As Visibility = Visibility.NotDisplay
+
+        ''' <summary>デュアルセットポイント設定</summary>
+        Public Property AllowedDualSetPointSetting As Permissions = Permissions.NotAllowed
+
+        ''' <summary>Reliability プロパティ</summary>
+        Public Property AllowedReliabilityProperty As Permissions = Permissions.NotAllowed
+
+        ''' <summary>エネルギー使用料金表示</summary>
+        Public Property EnergymonitorUnitgraphExtendDisplaySetting As ViewSetting = ViewSetting.NotDisplay
+
+        ''' <summary>推定期間EER/推定期間COPの表示の有無</summary>
+        Public Property EstimatedEerCopDisplayScopeSetting As DisplayScope = DisplayScope.NotDisplay
+
         ''' <summary>
         ''' Typed wrapper over the ICloneable implementation, so callers get a SystemSetting without
         ''' casting. The DirectCast cannot fail, because CloneableClone only ever returns a
@@ -1098,9 +1135,8 @@ Namespace Entity
 
         ''' <summary>
         ''' Protected, but it implements ICloneable.Clone, so it can still be reached through an
-        ''' ICloneable reference. It builds a fresh instance and copies values into it through the
-        ''' public setters. Because the object starts from its factory defaults, any property that
-        ''' is not assigned below keeps its default in the copy rather than the source's value.
+        ''' ICloneable reference. It builds a fresh instance and copies every property into it
+        ''' through the public setters.
         ''' </summary>
         Protected Function CloneableClone() As Object Implements ICloneable.Clone
             ' The new instance already runs every field initializer. That means DateTime.Now for
@@ -1219,6 +1255,31 @@ Namespace Entity
                 ' readings on the copy does not alter the source's collection object.
                 .MonthlyMeterReadings = Me.MonthlyMeterReadings.Clone()
                 .AllowedRefrigerantLeakage = Me.AllowedRefrigerantLeakage
+                .ControllerNo = Me.ControllerNo
+                .ControllerBuiltInIO = Me.ControllerBuiltInIO
+                .IOKitCount = Me.IOKitCount
+                .ScheduleOperationCentralizedControl = Me.ScheduleOperationCentralizedControl
+                .ScheduleSettingUnit = Me.ScheduleSettingUnit
+                .PulseConstants = Me.PulseConstants
+                .WholeBuildingDisplayMode = Me.WholeBuildingDisplayMode
+                .NumberOfBlockDisplayButtons = Me.NumberOfBlockDisplayButtons
+                .NumberOfTenantDisplayButtons = Me.NumberOfTenantDisplayButtons
+                .NumberOfAreaDisplayButtons = Me.NumberOfAreaDisplayButtons
+                .NumberOfRCGroupIndoorDisplayButtons = Me.NumberOfRCGroupIndoorDisplayButtons
+                .BackLightSaveCount = Me.BackLightSaveCount
+                .SignalLogic = Me.SignalLogic
+                .CentralID = Me.CentralID
+                .DeviceObjectNameSetting = Me.DeviceObjectNameSetting
+                .PowerPeakcutCondition = Me.PowerPeakcutCondition
+                .PowerPeakcutMeasurement = Me.PowerPeakcutMeasurement
+                .CalcTargetMultiTenantSetting = Me.CalcTargetMultiTenantSetting
+                .ProhibitRequest = Me.ProhibitRequest
+                .WhohasService = Me.WhohasService
+                .DisplayOfSettingGridConnectedDefrost = Me.DisplayOfSettingGridConnectedDefrost
+                .AllowedDualSetPointSetting = Me.AllowedDualSetPointSetting
+                .AllowedReliabilityProperty = Me.AllowedReliabilityProperty
+                .EnergymonitorUnitgraphExtendDisplaySetting = Me.EnergymonitorUnitgraphExtendDisplaySetting
+                .EstimatedEerCopDisplayScopeSetting = Me.EstimatedEerCopDisplayScopeSetting
             End With
             Return newSetting
         End Function

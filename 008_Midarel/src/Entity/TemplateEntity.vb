@@ -199,7 +199,7 @@ Namespace Entity
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <DefaultValue("")>
+    <DefaultValue(vbCrLf)>
     Public Property LineSeparator() As String
       Get
         Return _lineSeparator
@@ -317,6 +317,7 @@ Namespace Entity
       entity.Separator = _separator
       entity.LineSeparator = _lineSeparator
       entity.SourceType = _sourceType
+      entity.Directory.AddRange(Me.Directory)
 
       For Each format As FormatEntity In _items
         entity.Items.Add(format.Clone)

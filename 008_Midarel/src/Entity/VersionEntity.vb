@@ -84,6 +84,7 @@ Namespace Entity
     ''' <returns>Reference to the new cloned object.</returns>
     Private Function CloneableClone() As Object Implements System.ICloneable.Clone
       Dim entity As New VersionEntity
+      entity.SystemType = _systemType
       entity.Pattern = _pattern
       entity.Path = _path
       Return entity

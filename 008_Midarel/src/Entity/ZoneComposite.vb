@@ -18,6 +18,10 @@ Namespace Entity
         ''' Remove drops only the first occurrence.
         ''' </summary>
         Private _children As List(Of ZoneComponent) = New List(Of ZoneComponent)()
+        ''' <summary>
+        ''' The element type is abstract, so the two kinds of child are named for XmlSerializer.
+        ''' </summary>
+        <System.Xml.Serialization.XmlArrayItem(GetType(ZoneComposite)), System.Xml.Serialization.XmlArrayItem(GetType(IndoorSetting))>
         Public ReadOnly Property Children() As List(Of ZoneComponent)
             Get
                 Return _children
@@ -347,7 +351,7 @@ Namespace Entity
                     If item.Server = indoor.Server AndAlso _
                         item.InterfaceNo = indoor.InterfaceNo AndAlso _
                         item.LineAddress = indoor.LineAddress AndAlso _
-                        Not item.FileWrite = Permissions.Denied Then
+                        Not item.FileWrite = Permissions.NotAllowed Then
                         If isParentOnly Then
                             '代表機削除時
                             If indoor.IsParent Then

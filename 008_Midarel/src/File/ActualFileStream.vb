@@ -138,6 +138,7 @@ Namespace File
 							End If
 						Next
 						collection.Add(actualFile)
+						result += 1
 					End If
 				Loop
 			End Using

@@ -131,6 +131,7 @@ Namespace File
 						End If
 					Next
 					collection.Add(log)
+					result += 1
 				Loop
 			End Using
 

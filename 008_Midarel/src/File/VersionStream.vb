@@ -79,7 +79,9 @@ Namespace File
             ' Disposing the reader also closes _baseStream, so only one Read or Write works per
             ' instance.
             Using reader As New IO.StreamReader(_baseStream, currentEncoding)
-                server.SetRomInformation(reader.ReadToEnd())
+                Dim text As String = reader.ReadToEnd()
+                length = text.Length
+                server.SetRomInformation(text)
             End Using
             Return length
         End Function

@@ -94,7 +94,7 @@ Namespace Manager
                             ' respected, and only the first part names the property. Because the
                             ' test is IndexOf > 0, a value that starts with a comma is used whole.
                             If (funcName.IndexOf(",") > 0) Then
-                                funcName = StringUtils.SplitData(funcName, ",", """")(0)
+                                funcName = Common.Util.StringUtils.SplitData(funcName, ",", """")(0)
                             End If
 
                             ReflectionUtils.SetPropertyValue(funcName, collection, _
@@ -133,7 +133,7 @@ Namespace Manager
                                 Dim funcName As String = formatItem.Value
 
                                 If (funcName.IndexOf(",") > 0) Then
-                                    funcName = StringUtils.SplitData(funcName, ",", """")(0)
+                                    funcName = Common.Util.StringUtils.SplitData(funcName, ",", """")(0)
                                 End If
 
                                 ReflectionUtils.SetPropertyValue(funcName, report, _
@@ -263,7 +263,7 @@ Namespace Manager
                             Dim funcs() As String = Nothing
 
                             If (funcName.IndexOf(",") > 0) Then
-                                funcs = StringUtils.SplitData(funcName, ",", """")
+                                funcs = Common.Util.StringUtils.SplitData(funcName, ",", """")
                                 funcName = funcs(0)
                             End If
 
@@ -297,7 +297,7 @@ Namespace Manager
                             Dim funcs() As String = Nothing
 
                             If (funcName.IndexOf(",") > 0) Then
-                                funcs = StringUtils.SplitData(funcName, ",", """")
+                                funcs = Common.Util.StringUtils.SplitData(funcName, ",", """")
                                 funcName = funcs(0)
                             End If
 
