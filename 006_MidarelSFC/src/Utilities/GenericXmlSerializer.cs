@@ -3,6 +3,7 @@ using System.IO;
 using System.Xml.Serialization;
 
 namespace Midarel.SFC.Utilities {
+    using File = System.IO.File;
 
     /// <summary>
     /// Reads and writes one object of type T as XML. Writes from every closed type share one lock.
