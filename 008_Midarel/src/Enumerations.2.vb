@@ -192,6 +192,14 @@ Public Enum ProhibitRequestTypes
     Allowed = 1
 End Enum
 
+''' <summary>室内機に接続するリモコンの種類を表します。</summary>
+Public Enum RemoteControlType
+    ''' <summary>指定なし（旧形式の設定ファイル）を表します。</summary>
+    None = 0
+    ''' <summary>リモコンを接続しないことを表します。</summary>
+    NotConnected = 1
+End Enum
+
 Public Enum ReportType
     None = 0
     Daily = 1

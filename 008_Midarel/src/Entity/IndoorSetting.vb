@@ -514,6 +514,12 @@ Namespace Entity
         End Property
 
         ''' <summary>
+        ''' リモコン種類
+        ''' </summary>
+        <DefaultValue(RemoteControlType.None)>
+        Public Property ConnectRemoteControl() As RemoteControlType = RemoteControlType.None
+
+        ''' <summary>
         ''' 9.CMB編集モデル
         ''' </summary>
         Public Property CombinedModel() As String
@@ -1593,6 +1599,7 @@ Namespace Entity
             ' hold non-Nothing objects.
             Me.ControlLink = source.ControlLink.Clone
             Me.DemandControlIndoor = source.DemandControlIndoor.Clone
+            Me.ConnectRemoteControl = source.ConnectRemoteControl
             Me._horsepower = source.Horsepower
             Me._groupType = source.GroupType
             Me._returnSetting = source.ReturnSetting
@@ -1746,7 +1753,8 @@ Namespace Entity
                 ._HeaterVolume = Me.HeaterVolume,
                 ._isHumidifier = Me._isHumidifier,
                 ._humidifierNo = Me._humidifierNo,
-                ._fanSpeed = Me._fanSpeed
+                ._fanSpeed = Me._fanSpeed,
+                .ConnectRemoteControl = Me.ConnectRemoteControl
                 }
             ' The new unit's collection starts empty from its field initializer, so afterwards it
             ' holds only the cloned entries.
