@@ -118,8 +118,15 @@ Namespace Entity
             End Get
         End Property
 
+        ''' <summary>
+        ''' An entry made from a file path has no stream of its own; the file's content is read into
+        ''' memory when first asked for, so it can be written to a zip like a downloaded file.
+        ''' </summary>
         Public ReadOnly Property Stream() As Stream
             Get
+                If _stream Is Nothing AndAlso Not Me.IsDirectory AndAlso IO.File.Exists(_fullName) Then
+                    _stream = New MemoryStream(IO.File.ReadAllBytes(_fullName))
+                End If
                 Return _stream
             End Get
         End Property

@@ -3,8 +3,8 @@ Imports Midarel.Manager
 Imports VALRIVIA.Framework.Serialization
 
 ''' <summary>
-''' The data-model jobs of 008: the settings file, the equipment catalogue, the BMS definitions,
-''' the script file and the site-server schedule rules.
+''' The data-model jobs of 008: the settings file, the equipment catalogue, the BMS definitions and
+''' the site-server schedule rules.
 ''' </summary>
 Public Class MidarelEntityTests
     Implements IDisposable
@@ -118,6 +118,35 @@ Public Class MidarelEntityTests
 
         ' The template path of the BMS entry leads to the templates.
         Assert.NotNull(New TemplateManager().Load(SystemTypes.TouchScreen).GetTemplate("Log"))
+    End Sub
+
+    <Fact>
+    Public Sub ServerScheduleRulesBlockProhibitedTimesAndRunBackupAndDownloadOnTheirSchedule()
+        Dim server As New ServerEntity("ts")
+        server.ProhibitedTime(1) = "03:00"
+        ' Slot 0 ("00:00") blocks 23:50 to 00:10 and slot 1 blocks 02:30 to 03:30.
+        Const margins As String = "10-10,30-30"
+        Assert.True(server.IsProhibitedTime(margins, "23:55"))
+        Assert.True(server.IsProhibitedTime(margins, "03:30"))
+        Assert.False(server.IsProhibitedTime(margins, "03:31"))
+
+        ' The default 00:00 schedules move out of the first window to 00:11; as that is before
+        ' the daily report, the monthly day moves on (31 wraps to 1).
+        server.SetDefaultSchedule(margins)
+        Assert.Equal("00:11", server.BackupSchedule(0).ToString())
+        Assert.Equal(1, server.DownloadSchedule(2).No)
+        Assert.True(server.IsBackupRunnable(New Date(2016, 1, 5, 0, 11, 0)))
+        Assert.False(server.IsBackupRunnable(New Date(2016, 1, 5, 0, 12, 0)))
+
+        ' Weekly runs on the schedule's day of week; monthly day 31 runs on the 30th of April.
+        server.DownloadScheduling = Scheduling.Weekly
+        server.DownloadSchedule(1).No = DayOfWeek.Tuesday
+        Assert.True(server.IsDownloadRunnable(New Date(2016, 1, 5, 0, 11, 0)))
+        Assert.False(server.IsDownloadRunnable(New Date(2016, 1, 6, 0, 11, 0)))
+        server.DownloadScheduling = Scheduling.Monthly
+        server.DownloadSchedule(2).No = 31
+        Assert.True(server.IsDownloadRunnable(New Date(2016, 4, 30, 0, 11, 0)))
+        Assert.False(server.IsDownloadRunnable(New Date(2016, 4, 29, 0, 11, 0)))
     End Sub
 
 End Class

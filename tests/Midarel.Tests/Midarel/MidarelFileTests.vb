@@ -3,8 +3,9 @@ Imports Midarel.File
 Imports Midarel.Manager
 
 ''' <summary>
-''' The file jobs of 008: templates, binary report conversion, file mapping, the log, version and
-''' actual-file streams, the version lookup and the SQL text of the table definitions.
+''' The file jobs of 008: templates, binary report conversion, file mapping, the password zip, the
+''' log, version and actual-file streams, the version lookup and the SQL text of the table
+''' definitions.
 ''' </summary>
 Public Class MidarelFileTests
     Implements IDisposable
@@ -109,6 +110,37 @@ Public Class MidarelFileTests
     End Sub
 
     <Fact>
+    Public Sub PasswordZipIsWrittenAndExtractedThroughZipStream()
+        Dim source As String = _data.WorkPath("src")
+        Directory.CreateDirectory(source)
+        IO.File.WriteAllText(Path.Combine(source, "a.txt"), "alpha")
+        Dim files As New ArchiveFileCollection()
+        files.AddAllFiles(source)
+        Dim zipPath As String = _data.WorkPath("backup.zip")
+
+        Using zip As New ZipStream(zipPath, "secret")
+            zip.Write(files)
+            Using log As New MemoryStream(Text.Encoding.UTF8.GetBytes("log"))
+                zip.Write(New ArchiveFileEntry("backup.txt", log))
+            End Using
+        End Using
+
+        Using zip As New ZipStream(zipPath, "secret")
+            Assert.True(zip.Exists("src/"))
+            Assert.Equal(5, zip.Read("a.txt"))
+            Assert.Equal("alpha", New StreamReader(zip.BaseStream).ReadToEnd())
+            Assert.Equal(-1, zip.Read("missing.txt"))
+            zip.Extract("backup.txt", _data.WorkPath("backup.txt"))
+        End Using
+        Assert.Equal("log", IO.File.ReadAllText(_data.WorkPath("backup.txt")))
+
+        ' Without the password the entries cannot be read.
+        Using zip As New ZipStream(zipPath, "wrong")
+            Assert.ThrowsAny(Of Exception)(Function() zip.Read("a.txt"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LogStreamWritesEntriesThatReadBack()
         Dim path As String = _data.WorkPath("backup.txt")
         Dim written As New LogCollection()
@@ -126,6 +158,28 @@ Public Class MidarelFileTests
         Assert.Equal(New Date(2016, 1, 2, 3, 4, 5), read(0).LastWriteDate)
         Assert.True(read(0).IsRestore)
         Assert.False(read(1).IsSuccess)
+    End Sub
+
+    <Fact>
+    Public Sub VersionStreamReadsTheRomTagsAndWritesOnlyVersionsThatAreSet()
+        Dim server As New ServerEntity("ts")
+        Using stream As New FileStream(MidarelTestData.DataPath("version.txt"), FileMode.Open, FileAccess.Read)
+            Using reader As New VersionStream(stream, MidarelTestData.DataPath("Templates.xml"))
+                reader.Read(server)
+            End Using
+        End Using
+        Assert.Equal("2.10", server.Version)
+        Assert.Equal(New Date(2016, 1, 2), server.Release)
+        Assert.Equal("1.5", server.UIVersion)
+        Assert.Equal("ja", server.Language)
+
+        ' An empty UI version leaves both UI lines out of the written file.
+        server.UIVersion = String.Empty
+        Dim path As String = _data.WorkPath("version.txt")
+        Using writer As New VersionStream(path, MidarelTestData.DataPath("Templates.xml"))
+            writer.Write(server)
+        End Using
+        Assert.Equal("[VERSION] 2.10" & vbCrLf & "[RELEASE] 2016/01/02" & vbCrLf & "[LANGUAGE] ja" & vbCrLf, IO.File.ReadAllText(path))
     End Sub
 
     <Fact>
