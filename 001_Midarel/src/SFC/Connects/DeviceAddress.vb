@@ -32,7 +32,7 @@ Public Class DeviceAddress
         End Get
     End Property
 
-    Public ReadOnly Property PrimaryAddress As Net.IPAddress
+    Public ReadOnly Property PrimaryAddress As System.Net.IPAddress
         Get
             Dim tmp() As Byte = Ethernet.Address.GetAddressBytes()
 
