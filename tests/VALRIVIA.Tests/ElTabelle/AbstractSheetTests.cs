@@ -13,6 +13,7 @@ namespace VALRIVIA.Tests.ElTabelle
 	/// <summary>
 	/// What the 005 sheet classes (AbstractSheet, BasicSheet, ColumnCompare) do on the ElTabelle stand-in.
 	/// </summary>
+	[Collection("WinForms")]
 	public class AbstractSheetTests
 	{
 		private enum Mode

@@ -1,3 +1,4 @@
+using System.Drawing;
 using System.Globalization;
 using System.Threading;
 using System.Windows.Forms;
@@ -5,65 +6,64 @@ using GrapeCity.Win.ElTabelleSheet;
 using GrapeCity.Win.ElTabelleSheet.Editors;
 using VALRIVIA.Framework.Globalization.Localizer;
 using VALRIVIA.Framework.UI.Forms.Control;
-using VALRIVIA.Framework.Util;
 using Xunit;
 
 namespace VALRIVIA.Tests.ElTabelle
 {
 	/// <summary>
-	/// The 005 managers, created by reflection as the 004 host creates them, applying culture
-	/// texts to a sheet.
+	/// The 004 form managers handing a sheet to the 005 add-on (loaded by its assembly name), which
+	/// puts the culture texts and styles on the sheet.
 	/// </summary>
+	[Collection("WinForms")]
 	public class ManagerTests
 	{
-		private const string AddOn = "sybeVel.UI.Forms.ElTabelle";
-
-		private static ResourceCollection Resource(params ResourceEntity[] entities)
+		private class SheetForm : BasicForm
 		{
-			var resource = new ResourceCollection();
-			resource.AddRange(entities);
-			resource.Sort();
-			return resource;
+			public readonly BasicSheet Sheet = new BasicSheet { Name = "Sheet", TabIndex = 0, MaxColumns = 2, MaxRows = 3 };
+			public readonly ToolStripStatusLabel Hint = new ToolStripStatusLabel();
+
+			public SheetForm()
+			{
+				Name = "SheetForm";
+				Sheet.ColumnHeaders.MaxRows = 2;
+				var strip = new StatusStrip { Name = "Strip", TabIndex = 1 };
+				strip.Items.Add(Hint);
+				Controls.Add(Sheet);
+				Controls.Add(strip);
+			}
 		}
 
 		private static ResourceEntity Text(string column, string row, string text)
 		{
-			return new ResourceEntity("TestForm", "sheet", column, row) { Text = text };
-		}
-
-		private static BasicSheet SheetOnForm(Form form)
-		{
-			var sheet = new BasicSheet { Name = "sheet", MaxColumns = 2, MaxRows = 3 };
-			sheet.ColumnHeaders.MaxRows = 2;
-			form.Name = "TestForm";
-			form.Controls.Add(sheet);
-			return sheet;
+			return new ResourceEntity("SheetForm", "Sheet", column, row) { Text = text };
 		}
 
 		[Fact]
 		public void ControlManagerPutsTheCultureTextsOnHeadersColumnsAndNumberCells()
 		{
 			CultureInfo culture = Thread.CurrentThread.CurrentCulture;
-			using (var form = new Form())
+			try
 			{
-				try
+				Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+				using (var form = new SheetForm())
 				{
-					Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
-					BasicSheet sheet = SheetOnForm(form);
+					BasicSheet sheet = form.Sheet;
 					sheet.Columns[0].Editor = new NumberEditor();
 					sheet.Columns[1].Editor = new ComboBoxEditor();
-					var comboEntry = new ResourceEntity("TestForm", "sheet", "1", "*") { Enabled = false };
+					var comboEntry = new ResourceEntity("SheetForm", "Sheet", "1", "*") { Enabled = false };
 					comboEntry.Items.Add(new ResourceItem("Kühlen"));
 					comboEntry.Items.Add(new ResourceItem("Heizen"));
-					ResourceCollection resource = Resource(
+					var german = new CultureEntity { Name = "de" };
+					german.ControlResource.AddRange(new[]
+					{
 						Text("H0", "H0", "Nr."),
 						Text("H0", "1", "Gerät"),
 						Text("H1", "0", "Betrieb"),
 						Text("0", "H2", "Summe"),
-						comboEntry);
+						comboEntry,
+					});
 
-					object manager = ReflectionUtils.CreateInstance(AddOn, "VALRIVIA.Framework.UI.Forms.Control.ControlManager", new object[] { resource });
-					manager.GetType().GetMethod("Load").Invoke(manager, new object[] { sheet });
+					new ControlManager(form.ChildControls) { Resource = german.ControlResource }.Load();
 
 					Assert.Equal("Nr.", sheet.CornerHeaders[0, 0].Caption);
 					Assert.Equal("Gerät", sheet.ColumnHeaders[0, 1].Caption);
@@ -73,37 +73,53 @@ namespace VALRIVIA.Tests.ElTabelle
 					Assert.False(sheet.Columns[1].Enabled);
 					Assert.Equal(new[] { "Kühlen", "Heizen" }, ((ComboBoxEditor)sheet.Columns[1].Editor).Items);
 					// Number cells take the culture's separators.
-					var number = (NumberEditor)sheet[0, 2].Editor;
-					Assert.Equal(',', number.DecimalPoint);
-					Assert.Equal('.', number.Separator);
 					sheet.SetValue(0, 2, 1234.5m);
 					Assert.Equal("1234,5", sheet.GetText(0, 2));
+					Assert.Equal('.', ((NumberEditor)sheet[0, 2].Editor).Separator);
 				}
-				finally
-				{
-					Thread.CurrentThread.CurrentCulture = culture;
-				}
+			}
+			finally
+			{
+				Thread.CurrentThread.CurrentCulture = culture;
 			}
 		}
 
 		[Fact]
-		public void StatusStripManagerShowsTheCellTextOfTheActiveCell()
+		public void StatusStripManagerShowsTheHintOfTheActiveCell()
 		{
-			using (var form = new Form())
+			using (var form = new SheetForm())
 			{
-				BasicSheet sheet = SheetOnForm(form);
-				var label = new ToolStripStatusLabel();
-				ResourceCollection resource = Resource(
+				var resource = new ResourceCollection
+				{
 					Text("1", "1", "Betriebsart wählen"),
-					new ResourceEntity("TestForm", "*") { Text = "Bereit" });
+					new ResourceEntity("SheetForm", "*") { Text = "Bereit" },
+				};
+				resource.Sort();
 
-				object manager = ReflectionUtils.CreateInstance(AddOn, "VALRIVIA.Framework.UI.Forms.Control.StatusStripManager", new object[] { label, resource });
-				manager.GetType().GetMethod("Load").Invoke(manager, new object[] { sheet });
+				new StatusStripManager(form.ChildControls, resource).Load();
 
-				sheet.ActivePosition = new Position(1, 1);
-				Assert.Equal("Betriebsart wählen", label.Text);
-				sheet.ActivePosition = new Position(0, 2);
-				Assert.Equal("Bereit", label.Text);
+				form.Sheet.ActivePosition = new Position(1, 1);
+				Assert.Equal("Betriebsart wählen", form.Hint.Text);
+				// A cell without a hint shows the form-wide text.
+				form.Sheet.ActivePosition = new Position(0, 2);
+				Assert.Equal("Bereit", form.Hint.Text);
+			}
+		}
+
+		[Fact]
+		public void StyleManagerGivesTheSheetAndItsHeadersTheStyledFace()
+		{
+			using (var form = new SheetForm())
+			{
+				var styles = new StyleCollection { new StyleEntity { Window = "SheetForm", Control = "Sheet", FontName = FontFamily.GenericMonospace.Name } };
+				float size = form.Sheet.Font.Size;
+
+				new StyleManager(form.ChildControls, styles).Load();
+
+				Assert.Equal(FontFamily.GenericMonospace.Name, form.Sheet.Font.Name);
+				Assert.Equal(size, form.Sheet.Font.Size);
+				Assert.Same(form.Sheet.Font, form.Sheet.ColumnHeaders.Font);
+				Assert.Same(form.Sheet.Font, form.Sheet.RowHeaders.Font);
 			}
 		}
 	}
