@@ -118,11 +118,25 @@ Namespace Entity
             End Get
         End Property
 
+        ''' <summary>
+        ''' An entry made from a file path has no stream of its own; the file's content is read into
+        ''' memory when first asked for, so it can be written to a zip like a downloaded file.
+        ''' </summary>
         Public ReadOnly Property Stream() As Stream
             Get
+                If _stream Is Nothing AndAlso Not Me.IsDirectory AndAlso IO.File.Exists(_fullName) Then
+                    _stream = New MemoryStream(IO.File.ReadAllBytes(_fullName))
+                End If
                 Return _stream
             End Get
         End Property
+
+        ''' <summary>
+        ''' An entry named by the file or folder name alone (level 0).
+        ''' </summary>
+        Public Sub New(ByVal path As String)
+            Me.New(path, 0)
+        End Sub
 
         Public Sub New(ByVal path As String, ByVal level As Integer)
             ' _level and _fullName must be set before GetEntryName, which reads both.
@@ -141,7 +155,7 @@ Namespace Entity
                 _lastAccessTime = directory.LastAccessTime
                 _lastWriteTime = directory.LastWriteTime
                 _name = GetEntryName(path)
-            ElseIf (File.Exists(path) = True) Then
+            ElseIf (IO.File.Exists(path) = True) Then
                 Dim file As FileInfo = New FileInfo(path)
 
                 _attributes = file.Attributes
