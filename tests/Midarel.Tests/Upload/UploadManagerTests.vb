@@ -1,0 +1,38 @@
+Imports Midarel.Entity
+Imports Midarel.SFC
+Imports Midarel.SFC.Manager
+
+''' <summary>
+''' The jobs of 001 that need no device: the uploader definitions file and the report output of
+''' DefFileManager.
+''' </summary>
+Public Class UploadManagerTests
+    Implements IDisposable
+
+    Private ReadOnly _data As New MidarelTestData()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _data.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DefFileIsWrittenFromTheTemplateIntoTheFolderOfItsReportType()
+        Dim table As New System.Data.DataTable()
+        table.Columns.Add("Name")
+        table.Columns.Add("Rate")
+        table.Rows.Add("A", "1.5")
+        table.Rows.Add("B", "3")
+        Dim manager As New DefFileManager() With {.WorkDirectory = _data.WorkDirectory}
+        manager.Load(SystemTypes.BACnet)
+
+        ' The template names a folder for Daily only; Monthly, past the end of the list, stays in
+        ' the work folder.
+        manager.Output("C:\pulse.csv", ReportType.Monthly, "PulseSetting", table)
+        manager.Output("C:\pulse.csv", ReportType.Daily, "PulseSetting", table)
+
+        Dim expected As String = "No,Name,Rate" & vbCrLf & "1,A,3" & vbCrLf & "2,B,6" & vbCrLf
+        Assert.Equal(expected, IO.File.ReadAllText(_data.WorkPath("pulse.def")))
+        Assert.Equal(expected, IO.File.ReadAllText(_data.WorkPath("day", "pulse.def")))
+    End Sub
+
+End Class
