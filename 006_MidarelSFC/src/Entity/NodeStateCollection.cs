@@ -3,7 +3,6 @@ using Midarel.SFC.Extensions;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using SFC.Library;
 
 namespace Midarel.SFC.Entity
 {

@@ -7,8 +7,7 @@ namespace Midarel.SFC.Extensions {
 			return self == CountryTypes.Other;
 		}
 		public static bool IsNorthAmerica(this CountryTypes self) {
-			// Canada is the only country treated as North America.
-			return self == CountryTypes.Canada;
+			return self == CountryTypes.NorthAmerica;
 		}
 	}
 }

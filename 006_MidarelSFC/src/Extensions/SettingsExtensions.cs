@@ -3,15 +3,15 @@ using Midarel.Entity;
 namespace Midarel.SFC.Extensions {
 	public static class SettingsExtensions {
 		public static bool ValidEngineerFile(this Settings source) {
-			// Only Multi systems qualify; Japan needs an internal server, every other country an
-			// external one.
-			if (source == null || source.SystemType != SystemTypes.Multi) {
+			// Only BACnet systems qualify; Japan needs the built-in BACnet server, every other
+			// country an external gateway (008 names: BACnet, ServerTypes.BACnet, Gateway).
+			if (source == null || source.SystemType != SystemTypes.BACnet) {
 				return false;
 			}
 			if (source.CountryType == CountryTypes.Japan) {
-				return source.ServerType == ServerTypes.Internal;
+				return source.ServerType == ServerTypes.BACnet;
 			}
-			return source.ServerType == ServerTypes.External;
+			return source.ServerType == ServerTypes.Gateway;
 		}
 		public static bool HasIoFunction(this Settings source, IOFunctions ioFunction) {
 			// Looks at every server DIO channel and every control link.
