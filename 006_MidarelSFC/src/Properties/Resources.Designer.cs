@@ -213,6 +213,16 @@ namespace Midarel.SFC.Properties {
         /// <summary>
         ///   System.Drawing.Bitmap に類似した型のローカライズされたリソースを検索します。
         /// </summary>
+        internal static System.Drawing.Bitmap RowSelectorBlankImage {
+            get {
+                object obj = ResourceManager.GetObject("RowSelectorBlankImage", resourceCulture);
+                return ((System.Drawing.Bitmap)(obj));
+            }
+        }
+        
+        /// <summary>
+        ///   System.Drawing.Bitmap に類似した型のローカライズされたリソースを検索します。
+        /// </summary>
         internal static System.Drawing.Bitmap Save16 {
             get {
                 object obj = ResourceManager.GetObject("Save16", resourceCulture);
@@ -237,6 +247,16 @@ namespace Midarel.SFC.Properties {
             get {
                 object obj = ResourceManager.GetObject("sfc", resourceCulture);
                 return ((System.Drawing.Icon)(obj));
+            }
+        }
+        
+        /// <summary>
+        ///   System.Drawing.Bitmap に類似した型のローカライズされたリソースを検索します。
+        /// </summary>
+        internal static System.Drawing.Bitmap Transparent_SplashLogo {
+            get {
+                object obj = ResourceManager.GetObject("Transparent_SplashLogo", resourceCulture);
+                return ((System.Drawing.Bitmap)(obj));
             }
         }
     }
