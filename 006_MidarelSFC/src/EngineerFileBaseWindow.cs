@@ -1,9 +1,6 @@
-using VALRIVIA.Framework.Common.Utility;
-using VALRIVIA.Framework.UI;
 using System;
 using System.ComponentModel;
 using System.Windows.Forms;
-using Midarel.Components;
 
 namespace Midarel.SFC
 {

@@ -5,24 +5,10 @@ using System.Resources;
 using System.Windows.Forms;
 using System.Xml.Serialization;
 using GrapeCity.Win.ElTabelleSheet;
-using Midarel.Components.WidgetsEx;
 using Midarel.Entity;
-using Midarel.SFC.EntityExtensions;
-using Midarel.SFC.IO;
-using Midarel.SFC.IO.IoExtensions;
-using Midarel.SFC.Resources;
 using Midarel.SFC.UI;
-using Midarel.SFC.Windows;
-using Midarel.Windows.Helpers;
 using Workspace = Midarel.Entity.Workspace;
 
-using Sheet = valriviaFramework.UI.Forms.ElTabelle.Sheet;
-using Range = valriviaFramework.UI.Forms.ElTabelle.Range;
-using Point = GrapeCity.Win.ElTabelleSheet.Point;
-using SheetExtension = valriviaFramework.UI.Forms.ElTabelle.SheetExtension;
-using RangeExtension = valriviaFramework.UI.Forms.ElTabelle.RangeExtension;
-using Table = valriviaFramework.UI.Forms.ElTabelle.Table;
-using SheetViewState = valriviaFramework.UI.Forms.ElTabelle.SheetViewState;
 
 namespace Midarel.SFC
 {

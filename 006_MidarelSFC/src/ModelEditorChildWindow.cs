@@ -3,7 +3,6 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using GrapeCity.Win.ElTabelleSheet;
-using Midarel.Components;
 using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Manager;
@@ -147,13 +146,15 @@ namespace Midarel.SFC
         }
         
         /// <summary> 減らし</summary>
-        protected internal void Remove()
+        /// <returns>false when the user cancelled the confirmation</returns>
+        protected internal bool Remove()
         {
             // Only OK continues. Cancelling leaves the sheet and the parent's command state
             // unchanged.
-            if (ShowConfirmMessage(MessageID.DeteteRow, MessageBoxIcon.Question) != DialogResult.OK) return;
+            if (ShowConfirmMessage(MessageID.DeteteRow, MessageBoxIcon.Question) != DialogResult.OK) return false;
             Sheets.Remove();
             ChangeParentControl();
+            return true;
         }
         
         /// <summary> 行コピー</summary>
@@ -207,7 +208,7 @@ namespace Midarel.SFC
             NodeStates.Node.TreeView.SelectedNode = NodeStates.Node;
             
             // 編集操作
-            ParentWindow.EnabledOperation = canOperationRow ? EnabledOperationType.EditRow : canRowCopy ? EnabledOperationType.CopyableRow : isLockCell ? EnabledOperationType.Normal : hasActiveCell ? EnabledOperationType.EditArea : EnabledOperationType.Normal;
+            ParentWindow.EnabledOperation = canOperationRow ? EnabledOperationType.SheetSelectionMultiRow : canRowCopy ? EnabledOperationType.SheetSelectionSingleRow : isLockCell ? EnabledOperationType.Normal : hasActiveCell ? EnabledOperationType.SheetSelectionCell : EnabledOperationType.Normal;
         }
     }
 }

@@ -159,7 +159,9 @@ namespace Midarel.SFC
         {
             this.WaitingAction(() =>
             {
-                this.ActiveChild?.Add();
+                // Nothing changes without an active sheet.
+                if (this.ActiveChild == null) return;
+                this.ActiveChild.Add();
                 // This is reached only if Add returns. An exception from Add leaves the saved
                 // state unchanged.
                 this.IsSaved = false;
@@ -206,7 +208,8 @@ namespace Midarel.SFC
         {
             this.WaitingAction(() =>
             {
-                this.ActiveChild?.Paste();
+                if (this.ActiveChild == null) return;
+                this.ActiveChild.Paste();
                 this.IsSaved = false;
             }, false, false);
         }
@@ -219,7 +222,8 @@ namespace Midarel.SFC
         {
             this.WaitingAction(() =>
             {
-                this.ActiveChild?.Remove();
+                // A cancelled confirmation deletes nothing and leaves the saved state as it was.
+                if (this.ActiveChild?.Remove() != true) return;
                 this.IsSaved = false;
             }, false, false);
         }
@@ -232,7 +236,8 @@ namespace Midarel.SFC
             this.WaitingAction(() =>
             {
                 // A single row copy is the multi-copy path with a count of 1.
-                this.ActiveChild?.RowCopy(1);
+                if (this.ActiveChild == null) return;
+                this.ActiveChild.RowCopy(1);
                 this.IsSaved = false;
             }, false, false);
         }
@@ -253,7 +258,8 @@ namespace Midarel.SFC
                         return;
                     }
 
-                    this.ActiveChild?.RowCopy(window.CopyCount);
+                    if (this.ActiveChild == null) return;
+                    this.ActiveChild.RowCopy(window.CopyCount);
                     this.IsSaved = false;
                 }
             }, false, false);
@@ -266,7 +272,8 @@ namespace Midarel.SFC
         {
             this.WaitingAction(() =>
             {
-                this.ActiveChild?.Increment();
+                if (this.ActiveChild == null) return;
+                this.ActiveChild.Increment();
                 this.IsSaved = false;
             }, false, false);
         }
@@ -278,7 +285,8 @@ namespace Midarel.SFC
         {
             this.WaitingAction(() =>
             {
-                this.ActiveChild?.Decrement();
+                if (this.ActiveChild == null) return;
+                this.ActiveChild.Decrement();
                 this.IsSaved = false;
             }, false, false);
         }

@@ -83,7 +83,7 @@ namespace Midarel.SFC
                 {
                     cultureXml = System.IO.Path.Combine( VALRIVIA.Framework.Util.AppUtils.GetAppPath() , "config" , "culture.xml" );
                 }
-                if(File.Exists(cultureXml))
+                if(System.IO.File.Exists(cultureXml))
                 {
                     GenericXmlSerializer<CultureEntity> serializer =
                        new GenericXmlSerializer<CultureEntity>();

@@ -8,7 +8,6 @@ using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Utility;
-using VALRIVIA.Framework.Text.ElTabelle;
 using VALRIVIA.Framework.Util;
 using System.IO;
 
@@ -64,6 +63,10 @@ namespace Midarel.SFC.Manager
 		/// データ出力する文字列を表します。
 		/// </summary>
 		private readonly string SourceOutput = "OutputEngineerFile";
+
+		// The template areas carry 008's FormatAreas names: Header (header lines), Body (object
+		// blocks), Field (field count of a block), Item (the fields "block_field") and Value (the
+		// CSV separator).
 
 		#endregion
 
@@ -211,13 +214,13 @@ namespace Midarel.SFC.Manager
 		private IEnumerable<EngineerFileResultModel> GetResultData(TemplateEntity template, int index = 0)
 		{
 			int loopCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Object)?.GetOrDefault(x => x.Value), out loopCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Body)?.GetOrDefault(x => x.Value), out loopCount);
 
 			// 明細部のパターン分ループ
 			return Enumerable.Range(0, loopCount)
 				.Select(i =>
 				{
-					FormatEntity loop = template.GetTemplate(FormatAreas.Object, i.ToString());
+					FormatEntity loop = template.GetTemplate(FormatAreas.Body, i.ToString());
 					string[] loopKeys = loop?.Values(',');
 					
 					if (loopKeys == null)
@@ -312,7 +315,7 @@ namespace Midarel.SFC.Manager
 
 			// 繰り返し部のフィールド数を取得
 			int fieldCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString())?.GetOrDefault(x => x.Value), out fieldCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString())?.GetOrDefault(x => x.Value), out fieldCount);
 			
 			// 室内機情報のリストでループ
 			return indoorItems.Select(item =>
@@ -320,7 +323,7 @@ namespace Midarel.SFC.Manager
 				var fieldValues = Enumerable.Range(0, fieldCount)
 					.Select(f =>
 					{
-						FormatEntity field = template.GetTemplate(FormatAreas.SubFields, string.Format("{0}_{1}", objectNo, f));
+						FormatEntity field = template.GetTemplate(FormatAreas.Item, string.Format("{0}_{1}", objectNo, f));
 						
 						if (field == null)
 						{
@@ -405,7 +408,7 @@ namespace Midarel.SFC.Manager
 						{
 							// The status type comes from the first sub-value of this object's
 							// Object entry.
-							EngineerFileObjectStatusType type = template.GetTemplate(FormatAreas.Object, objectNo.ToString()).SubValue[0].GetMatchEnum<EngineerFileObjectStatusType>(true);
+							EngineerFileObjectStatusType type = template.GetTemplate(FormatAreas.Body, objectNo.ToString()).SubValue[0].GetMatchEnum<EngineerFileObjectStatusType>(true);
 							IEnumerable<string> values = field.SubValue.Select(v => GetProjectValue(v, item));
 							EngineerFileStateTextModel localState = new EngineerFileStateTextModel()
 							{
@@ -505,14 +508,14 @@ namespace Midarel.SFC.Manager
 			
 			// 繰り返し部のフィールド数を取得
 			int fieldCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
 
 			// 室外機情報のリストでループ
 			return outdoorItems.Select(item =>
 			{
 				var fieldValues = Enumerable.Range(0, fieldCount).Select(f =>
 				{
-					FormatEntity field = template.GetTemplate(FormatAreas.SubFields, string.Format("{0}_{1}", objectNo, f));
+					FormatEntity field = template.GetTemplate(FormatAreas.Item, string.Format("{0}_{1}", objectNo, f));
 
 					if (field == null)
 					{
@@ -554,14 +557,14 @@ namespace Midarel.SFC.Manager
 			
 			// 繰り返し部のフィールド数を取得
 			int fieldCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
 
 			// リレーユニット情報のリストでループ
 			return interfaceItems.Select(item =>
 			{
 				var fieldValues = Enumerable.Range(0, fieldCount).Select(f =>
 				{
-					FormatEntity field = template.GetTemplate(FormatAreas.SubFields, string.Format("{0}_{1}", objectNo, f));
+					FormatEntity field = template.GetTemplate(FormatAreas.Item, string.Format("{0}_{1}", objectNo, f));
 
 					if (field == null)
 					{
@@ -607,11 +610,11 @@ namespace Midarel.SFC.Manager
 
 			// 繰り返し部のフィールド数を取得
 			int fieldCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
 
 			var fieldValues = Enumerable.Range(0, fieldCount).Select(f =>
 			{
-				FormatEntity field = template.GetTemplate(FormatAreas.SubFields, string.Format("{0}_{1}", objectNo, f));
+				FormatEntity field = template.GetTemplate(FormatAreas.Item, string.Format("{0}_{1}", objectNo, f));
 
 				if (field == null)
 				{
@@ -651,7 +654,7 @@ namespace Midarel.SFC.Manager
 		private IEnumerable<EngineerFileResultModel> GetResultDataCommonMulti(TemplateEntity template, int index, int objectNo, string[] keys)
 		{
 			// 繰り返し情報
-			FormatEntity loopInfo = template.GetTemplate(FormatAreas.Object, objectNo.ToString());
+			FormatEntity loopInfo = template.GetTemplate(FormatAreas.Body, objectNo.ToString());
 			int loopCount = 0;
 			// The repeat count is resolved through the project, so it follows project data such as
 			// a configured count. If it does not parse, the count is 0 and no rows are produced.
@@ -709,7 +712,7 @@ namespace Midarel.SFC.Manager
 		private IEnumerable<EngineerFileResultModel> GetResultDataConst(TemplateEntity template, int index, int objectNo, string[] keys)
 		{
 			// 定義の取得
-			FormatEntity field = template.GetTemplate(FormatAreas.Fields, objectNo.ToString());
+			FormatEntity field = template.GetTemplate(FormatAreas.Field, objectNo.ToString());
 			
 			// キーワードの取得
 			string[] fieldKeys = field?.Values(',') ?? new string[] { };
@@ -749,7 +752,7 @@ namespace Midarel.SFC.Manager
 			if (keys.HasKeyword("*OutputAddPattern"))
 			{
 				int reference = 0;
-				int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString()).GetOrDefault(x => x.Value), out reference);
+				int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString()).GetOrDefault(x => x.Value), out reference);
 
 				// Only patterns with a negative reference number are still unregistered. Each one
 				// gets the next number, starting from the Fields value, and is written out once.
@@ -770,12 +773,17 @@ namespace Midarel.SFC.Manager
 			}
 
 			EngineerFileResultModel stateTextDefine = GetResultDataCommon(template, index, objectNo, keys).FirstOrDefault();
+			// If the common row was suppressed, the block produces no rows.
+			if (stateTextDefine == null)
+			{
+				return new EngineerFileResultModel[] { };
+			}
 			// The row's Index is replaced by the object number, so this row is placed by object
 			// and not by the running counter.
 			stateTextDefine.Index = objectNo;
 
 			// ステートテキスト定義
-			FormatEntity statusDefine = template.GetTemplate(FormatAreas.Object, objectNo.ToString());
+			FormatEntity statusDefine = template.GetTemplate(FormatAreas.Body, objectNo.ToString());
 			EngineerFileObjectStatusType statusType = statusDefine.SubValue[0].GetMatchEnum<EngineerFileObjectStatusType>(true);
 			// With *SetDisableColumn, the second sub-value holds column numbers separated by the
 			// template separator; any entry that is not an integer throws.
@@ -797,7 +805,7 @@ namespace Midarel.SFC.Manager
 
 			// 明細部のフィールド数を取得
 			int fieldCount = 0;
-			int.TryParse(template.GetTemplate(FormatAreas.Fields, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
+			int.TryParse(template.GetTemplate(FormatAreas.Field, objectNo.ToString()).GetOrDefault(x => x.Value), out fieldCount);
 
 			// The empty key array means no *Only filter, so every indoor unit is examined.
 			GetTargetIndoors(new string[] { }).Iterate(item =>
@@ -805,7 +813,7 @@ namespace Midarel.SFC.Manager
 				// 表示プロパティの取得
 				var fieldValues = Enumerable.Range(0, fieldCount).Select(f =>
 				{
-					FormatEntity field = template.GetTemplate(FormatAreas.SubFields, string.Format("{0}_{1}", objectNo, f));
+					FormatEntity field = template.GetTemplate(FormatAreas.Item, string.Format("{0}_{1}", objectNo, f));
 
 					if (field == null)
 					{
@@ -873,19 +881,19 @@ namespace Midarel.SFC.Manager
 			}
 			
 			// 火災信号
-			if (keys.HasKeyword("*HasFireAlarm") && !Settings.HasIoFunction(IOFunctions.FireSignal))
+			if (keys.HasKeyword("*HasFireAlarm") && !Settings.HasIoFunction(IOFunctions.FireAlarm))
 			{
 				return true;
 			}
 			
 			// 停電警報
-			if (keys.HasKeyword("*HasPowerOutage") && !Settings.HasIoFunction(IOFunctions.Electricity))
+			if (keys.HasKeyword("*HasPowerOutage") && !Settings.HasIoFunction(IOFunctions.PowerOutage))
 			{
 				return true;
 			}
 			
 			// 専用電源入力
-			if (keys.HasKeyword("*HasPrivatePower") && !Settings.HasIoFunction(IOFunctions.PrivateInput))
+			if (keys.HasKeyword("*HasPrivatePower") && !Settings.HasIoFunction(IOFunctions.PrivatePowerGeneration))
 			{
 				return true;
 			}
@@ -1112,7 +1120,7 @@ namespace Midarel.SFC.Manager
 				if (int.TryParse(value, out pos))
 				{
                     // An index that is negative or out of range leaves the value unchanged.
-                    if (subValue.Count > pos)
+                    if (pos >= 0 && subValue.Count > pos)
                     {
                         value = subValue[pos];
                         return;
@@ -1181,7 +1189,7 @@ namespace Midarel.SFC.Manager
 			string filepath = Path.Combine(Project.Common.OutputCsvFilesDirectory, fileName);
 
 			// 区切り文字の取得
-			FormatEntity field = template.GetTemplate(FormatAreas.Separator);
+			FormatEntity field = template.GetTemplate(FormatAreas.Value);
 			string separator = GetFieldValue(field);
 
 			// 出力ファイルの取得

@@ -99,8 +99,8 @@ namespace Midarel.SFC.Models
                 switch (bacnetSetting.BACnetSetting.DeviceInstanceNumber)
                 {
                     // IPアドレスで指定する場合
-                    case DeviceInstanceNumberTypes.SettingByIpAddress4Only:
-                    case DeviceInstanceNumberTypes.SettingByIpAddress3And4:
+                    case DeviceInstanceNumberTypes.Low1byte:
+                    case DeviceInstanceNumberTypes.Low2byte:
                     {
                         // The address is checked first so that Split and int.Parse below get four
                         // numeric parts.
@@ -111,7 +111,7 @@ namespace Midarel.SFC.Models
 
                         var ipAddress = bacnetSetting.BACnetServerSetting.IPAddress.Split('.');
                         number = int.Parse(ipAddress[3]);
-                        if (bacnetSetting.BACnetSetting.DeviceInstanceNumber == DeviceInstanceNumberTypes.SettingByIpAddress3And4)
+                        if (bacnetSetting.BACnetSetting.DeviceInstanceNumber == DeviceInstanceNumberTypes.Low2byte)
                         {
                             number += int.Parse(ipAddress[2]) << 8;
                         }
@@ -120,7 +120,7 @@ namespace Midarel.SFC.Models
                     }
 
                     // 手動設定する場合
-                    case DeviceInstanceNumberTypes.Setting:
+                    case DeviceInstanceNumberTypes.UserSetting:
                         // In manual mode the configured instance number is used exactly as stored.
                         number = bacnetSetting.BACnetSetting.InstanceNumberSetting;
                         break;
@@ -202,10 +202,11 @@ namespace Midarel.SFC.Models
         /// </summary>
         public void LoadFile(string newFilePath)
         {
-            // The path is set before reading, so FilePath changes even if reading then throws.
-            FilePath = newFilePath;
+            // The path is set only after the file was read, so a file that cannot be read leaves
+            // the open project and its path as they were.
+            ReadFile(newFilePath);
 
-            ReadFile();
+            FilePath = newFilePath;
         }
 
         /// <summary>
@@ -220,12 +221,18 @@ namespace Midarel.SFC.Models
         /// <summary>
         ///     ファイルを読み込みます。
         /// </summary>
-        private void ReadFile()
+        private void ReadFile(string filePath)
         {
             // Only the four serialized sections are copied in; Common.BACnetSetting is XmlIgnore,
             // so it stays null after loading until ImportSetting runs again.
             var reader = new GenericXmlSerializer<EngineerFileProjectModel>();
-            var data   = reader.ReadObject(FilePath);
+            var data   = reader.ReadObject(filePath);
+
+            // A missing, unreadable or foreign file reads as null.
+            if (data == null)
+            {
+                throw new InvalidDataException(filePath);
+            }
 
             Objects         = data.Objects;
             ObjectStatuses  = data.ObjectStatuses;

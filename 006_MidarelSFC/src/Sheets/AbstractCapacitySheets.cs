@@ -3,7 +3,6 @@ using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.Common;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
-using SFC.Library;
 using System;
 using System.Windows.Forms;
 

@@ -1,11 +1,9 @@
 using System;
 using System.Linq;
 using Midarel.SFC.Models;
-using Midarel.SFC.Specifications;
 using Midarel.SFC.UI.Forms.Control;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.SFC.Extensions;
-using VALRIVIA.Framework.Common;
 using GrapeCity.Win.ElTabelleSheet;
 
 namespace Midarel.SFC.Sheets

@@ -3,11 +3,9 @@ using System.Linq;
 using System.Reflection;
 using VALRIVIA.Framework.Util;
 using Midarel.SFC.Models;
-using Midarel.SFC.Specifications;
 using Midarel.SFC.UI.Forms.Control;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.SFC.Extensions;
-using Common = VALRIVIA.Framework.Common;
 using GrapeCity.Win.ElTabelleSheet;
 using GrapeCity.Win.ElTabelleSheet.Editors;
 

@@ -160,7 +160,7 @@ namespace Midarel.SFC.Sheets
                             Columns unittype_column = (Columns)e.Position.Column; 
                             UnitTypes type = this.GetUnitType(unittype_column);
 
-                            if (type == UnitTypes.DISDI || type == UnitTypes.Other)
+                            if (type == UnitTypes.DI_SDI || type == UnitTypes.Other)
                             {
                                 // DISDI and Other are exclusive types: AND-ing first clears every
                                 // other flag, so the toggle below leaves only this one set (if it
@@ -459,25 +459,25 @@ namespace Midarel.SFC.Sheets
             switch (column)
             {
                 case Columns.UnitType_Mini:
-                    return UnitTypes.Mini;
+                    return UnitTypes.MiniSMMS;
                 case Columns.UnitType_SMMS:
                     return UnitTypes.SMMS;
                 case Columns.UnitType_SHRM:
                     return UnitTypes.SHRM;
                 case Columns.UnitType_DISDI:
-                    return UnitTypes.DISDI;
+                    return UnitTypes.DI_SDI;
                 case Columns.UnitType_SMMSI:
-                    return UnitTypes.SMMSi;
+                    return UnitTypes.SMMSI;
                 case Columns.UnitType_Other:
                     return UnitTypes.Other;
                 case Columns.UnitType_SHRMI:
-                    return UnitTypes.SHRMi;
+                    return UnitTypes.SHRMI;
                 case Columns.UnitType_SMMSE:
-                    return UnitTypes.SMMSe;
+                    return UnitTypes.SMMSE;
                 case Columns.UnitType_SHRME:
-                    return UnitTypes.SHRMe;
+                    return UnitTypes.SHRME;
                 case Columns.UnitType_MiniSMMSE:
-                    return UnitTypes.MiniSMMSe;
+                    return UnitTypes.MiniSMMSE;
                 case Columns.UnitType_SMMS7:
                     return UnitTypes.SMMS7;
                 default:
@@ -515,7 +515,7 @@ namespace Midarel.SFC.Sheets
                 // before new ones are set.
                 this.BaseSheet.Rows[rowIndex].Enabled = true;
 
-                if (EnumExtensions.HasFlag(types, UnitTypes.DISDI))
+                if (EnumExtensions.HasFlag(types, UnitTypes.DI_SDI))
                 {
                     this.ExecuteUnitTypeCells(c => 
                     {

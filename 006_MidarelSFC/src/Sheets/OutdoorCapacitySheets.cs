@@ -6,7 +6,6 @@ using Midarel.Common.Util;
 using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
-using SFC.Library;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -99,7 +98,7 @@ namespace Midarel.SFC.Sheets
                         // through the same band-type check as any typed number.
                         int.TryParse(e.Value?.ToString(), out newNo);
                         // A temporary OutdoorCapacity is built only to learn which band type the
-                        // number falls in. Only General numbers may be typed, and only if no band
+                        // number falls in. Only User numbers may be typed, and only if no band
                         // already uses them.
                         var newType = new OutdoorCapacity()
                         {
@@ -107,7 +106,7 @@ namespace Midarel.SFC.Sheets
                         }.CapacityType;
 
                         // 更新可能な番号以外、または、重複する容量帯番号がある場合
-                        if (newType != ModelCapacityType.General
+                        if (newType != ModelCapacityType.User
                             || this.OutdoorModel.Capacity.Any(x => x.No == newNo))
                         {
                             // 値変更キャンセル
@@ -301,9 +300,9 @@ namespace Midarel.SFC.Sheets
                 var newRow = this.BaseSheet.MaxRows - 1;
                 Row row = this.BaseSheet.Rows[newRow];
 
-                // The new band takes the next free General number, so its number is valid under
+                // The new band takes the next free User number, so its number is valid under
                 // the rule used when editing numbers.
-                newCapacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.General);
+                newCapacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.User);
                 newCapacity.UnitType = (UnitTypes)this.OutdoorModel.No;
 
                 // 容量帯Noだけは生成させるために表示に一時設定する
@@ -461,7 +460,7 @@ namespace Midarel.SFC.Sheets
                 }
             }
 
-            // Standard and General bands both get a disabled row. Only other bands can be edited.
+            // Standard and General bands both get a disabled row. Only User bands can be edited.
             rowItem.Enabled = !outdoor.IsStandardModel && !outdoor.IsGeneralModel;
 
             // The Tag is set back only after the row is filled, which makes the row editable
@@ -501,7 +500,7 @@ namespace Midarel.SFC.Sheets
             // ※新規コピーの容量No生成、名称は変更するが、組み合わせ値などはそのまま
 
             // 新規コピーした容量情報をセット
-            capacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.General);
+            capacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.User);
             capacity.Name = this.GetIncrementName(capacity.Name);
             this.OutdoorModel.Capacity.Add(capacity);
 

@@ -10,7 +10,6 @@ namespace Midarel.SFC.UI
     using Midarel.SFC.Extensions;
     using VALRIVIA.Framework.Globalization.Localizer;
     using System.Drawing;
-    using VALRIVIA.Framework.UI.Forms.ElTabelle;
     using Entity;
     /// <summary>
     /// 窗口の基底クラスです。

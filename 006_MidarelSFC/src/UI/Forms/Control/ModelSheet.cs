@@ -12,7 +12,6 @@ namespace Midarel.SFC.UI.Forms.Control
     using global::GrapeCity.Win.ElTabelleSheet.Editors;
     using VALRIVIA.Framework.UI.Forms.Control;
     using Midarel.Common.Util;
-    using Midarel.Components;
     using Midarel.SFC.Extensions;
     using Midarel.SFC.Utility;
 
@@ -295,7 +294,7 @@ namespace Midarel.SFC.UI.Forms.Control
             if (this.ActivePosition.Row == this.MaxRows - 1)
             {
                 // 下セルへ移動をしない
-                KeyAction(KeyAction.EditLeave);
+                this.EditState = false;
             }
         }
 
@@ -1289,12 +1288,6 @@ namespace Midarel.SFC.UI.Forms.Control
         /// <returns>変換後の文字列</returns>
         private string ConvertSpecialChar(string targetText)
         {
-            // &amp;
-            if (targetText.Contains("&amp;"))
-            {
-                targetText = this.ConvertSpecialChar(targetText, "&amp;", "&");
-            }
-
             // &lt;
             if (targetText.Contains("&lt;"))
             {
@@ -1317,6 +1310,12 @@ namespace Midarel.SFC.UI.Forms.Control
             if (targetText.Contains("&apos;"))
             {
                 targetText = this.ConvertSpecialChar(targetText, "&apos;", "'");
+            }
+
+            // &amp; comes last, so a text such as "&amp;lt;" stays "&lt;"
+            if (targetText.Contains("&amp;"))
+            {
+                targetText = this.ConvertSpecialChar(targetText, "&amp;", "&");
             }
 
             return targetText;
