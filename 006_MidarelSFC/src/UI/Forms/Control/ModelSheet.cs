@@ -1098,8 +1098,8 @@ namespace Midarel.SFC.UI.Forms.Control
                 string rowSplitTarget = rowArrayList[rc];
 
                 int cellStartNumber = 0;
-                // Cells are filled in order. An Index attribute that skips columns is not read, so
-                // later values move left.
+                // Cells are filled in order; a cell after skipped columns names its column with
+                // Index= (1-based).
                 var indexCount = 0;
                 while (true)
                 {
@@ -1114,6 +1114,14 @@ namespace Midarel.SFC.UI.Forms.Control
 
                     // 編集項目(列数)カウント
                     indexCount++;
+
+                    // 「Index=」があればその列へ
+                    var cellTag = rowSplitTarget.Substring(indexNumber, rowSplitTarget.IndexOf(TagEnd, indexNumber, StringComparison.Ordinal) + 1 - indexNumber);
+                    var cellIndex = this.GetXmlSearchTextValue(cellTag, XmlIndexValue);
+                    if (!string.IsNullOrEmpty(cellIndex))
+                    {
+                        indexCount = int.Parse(cellIndex);
+                    }
 
                     // The last expected cell is bounded by the Row end tag, and earlier cells by
                     // the next Cell tag.
