@@ -40,7 +40,7 @@ Namespace Manager
             Dim backupFilePath As String = Utility.FileUtility.GetNumberingPath(IO.Path.Combine(IO.Path.GetDirectoryName(baseFilePath), String.Format(backupFileNameFormat, Date.Now)), NumberingLength, "_")
             ' With overwrite True, an existing file at the backup path is replaced instead of
             ' raising IOException.
-            File.Copy(baseFilePath, backupFilePath, overwrite)
+            IO.File.Copy(baseFilePath, backupFilePath, overwrite)
 
         End Sub
 
@@ -59,7 +59,7 @@ Namespace Manager
             ' Overwrites the live file with no check or backup of its own, so run
             ' CheckTargetModelListFile and MakeBackupModelListFile first when the old list must
             ' stay recoverable.
-            File.Copy(updateFilePath, baseFilePath, True)
+            IO.File.Copy(updateFilePath, baseFilePath, True)
         End Sub
     End Class
 

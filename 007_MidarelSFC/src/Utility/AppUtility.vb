@@ -14,7 +14,7 @@ Public Class AppUtility
     ''' <remarks></remarks>
     Public Shared Function GetAllUsersAppDataPath() As String
         ' Delegates unchanged, so callers must handle Nothing when the path cannot be obtained.
-        Return Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath
+        Return VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath
     End Function
 End Class
 End Namespace
