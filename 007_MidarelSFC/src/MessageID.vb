@@ -305,6 +305,8 @@ Public Enum MessageID
     <ValueAttribute()> M1840 = 1840
     <ValueAttribute()> M1841 = 1841
     <ValueAttribute()> M1842 = 1842
+    ' The multi-remote Excel import's limit on outdoor units in one system (MultiRemoteExcelManager).
+    <ValueAttribute()> M1843 = 1843
 
     ''' <summary>
     ''' The download tags start with "Download", so none of them equals an upload tag in series 15

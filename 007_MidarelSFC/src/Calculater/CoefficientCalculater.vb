@@ -44,17 +44,17 @@ Namespace Calculater
     Public Function GetGroupValue(ByVal name As String, ByVal item As IndoorSetting) As Double
       Dim result As Double = 0.0#
       Select Case Me.Settings.SystemSetting.EnergyMonitoring
-        Case EnergyMonitorings.Individually
+        Case EnergyMonitorings.Void
           result = 0.0#
           Exit Select
-        Case EnergyMonitorings.Total, EnergyMonitorings.TotalAndIndividually
+        Case EnergyMonitorings.VoidWithCapacityDemand, EnergyMonitorings.VoidWithOperationHours
           ' For a multi unit the value is the sum over its whole family group. A value that does
           ' not parse as a number adds 0 instead of failing.
           If item.IsMulti Then
             Dim value As Double = 0.0
             For Each indoor As IndoorSetting In Me.Settings.ZoneSetting.GetFamilyGroupAll(item)
               Dim capacity As IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(indoor.ModelType, indoor.CapacityNo)
-              Dim strValue As String = ReflectionUtils.GetPropertyValue(name, capacity).ToString()
+              Dim strValue As String = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(name, capacity).ToString()
               Dim itemvalue As Double = 0.0
               If Double.TryParse(strValue, itemvalue) Then
                 value += itemvalue
@@ -64,7 +64,7 @@ Namespace Calculater
           ElseIf item.IsCustom Then
             Dim capacity As IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(item.ModelType, item.CapacityNo)
             ' If parsing fails, result ends up 0.
-            Double.TryParse(ReflectionUtils.GetPropertyValue(name, capacity).ToString(), result)
+            Double.TryParse(VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(name, capacity).ToString(), result)
           ElseIf item.IsGeneric Then
             result = 0.0#
           End If
@@ -87,16 +87,16 @@ Namespace Calculater
     Public Function GetGroupOutdoorHeater(ByVal item As IndoorSetting, heaterNo As Integer) As Double
       Dim heater As Double = 0.0#
       Select Case Settings.SystemSetting.EnergyMonitoring
-        Case EnergyMonitorings.Individually
+        Case EnergyMonitorings.Void
           '分别计量
           heater = 0.0#
           Exit Select
-        Case EnergyMonitorings.Total
+        Case EnergyMonitorings.VoidWithCapacityDemand
           Select Case Settings.SystemSetting.DivideType
-            Case DivideTypes.Null
+            Case DivideTypes.IncludingHeater
               heater = 0.0#
               Exit Select
-            Case DivideTypes.ByHorsePower, DivideTypes.ByNumber, DivideTypes.Others
+            Case DivideTypes.ProportionalPower, DivideTypes.Equality, DivideTypes.NotIncludingHeater
               If item.IsMulti Then
                 ' A missing outdoor setting or capacity returns 0 at once and skips the
                 ' divide-type branches.
@@ -109,7 +109,7 @@ Namespace Calculater
                   Return 0
                 End If
                 Dim list = Me.Settings.ZoneSetting.GetLineList(item, True)
-                If Settings.SystemSetting.DivideType = DivideTypes.ByHorsePower Then
+                If Settings.SystemSetting.DivideType = DivideTypes.ProportionalPower Then
                   Dim totalHp As Double = 0
                   For Each tempIndoor In list
                     totalHp += Me.GetGroupValue("HorsePower", tempIndoor)
@@ -131,8 +131,8 @@ Namespace Calculater
                       curHeater = outdoorCapacity.Heater1
                   End Select
                   heater = curHeater * curOutdoorRate
-                ElseIf Settings.SystemSetting.DivideType = DivideTypes.ByNumber _
-                    OrElse Settings.SystemSetting.DivideType = DivideTypes.Others Then
+                ElseIf Settings.SystemSetting.DivideType = DivideTypes.Equality _
+                    OrElse Settings.SystemSetting.DivideType = DivideTypes.NotIncludingHeater Then
                   '根号选择7.2.2的a01~a05 序号sf.167  2020.10.12
                   heaterNo = If(heaterNo < 1, outdoorCapacity.CrankcaseHeaterNo, heaterNo)
 
@@ -164,7 +164,7 @@ Namespace Calculater
               End If
           End Select
         ' Unlike GetGroupValue, combined metering gives no heater share here.
-        Case EnergyMonitorings.TotalAndIndividually
+        Case EnergyMonitorings.VoidWithOperationHours
           heater = 0.0#
       End Select
 
@@ -178,7 +178,7 @@ Namespace Calculater
     ''' <remarks></remarks>
     Public Function GetOutdoorHorsePower(ByVal item As IndoorSetting) As Double
       ' In simple setting mode no horsepower is apportioned.
-      If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.Permitted Then
+      If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.Allowed Then
         Return 0.0#
       End If
 
@@ -206,7 +206,7 @@ Namespace Calculater
     End Function
 
     Public Function GetOutdoorHeater(ByVal item As IndoorSetting, heaterNo As Integer) As Double
-      If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.Permitted Then
+      If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.Allowed Then
         Return 0.0#
       End If
 
@@ -243,19 +243,19 @@ Namespace Calculater
     Public Function GetGroupInterfaceCoefficient(ByVal item As IndoorSetting) As Double
       ' Only Total model items carry a coefficient. It is 1.0 under total metering and 0
       ' otherwise.
-      If item.ModelType <> ModelTypes.Total Then
+      If item.ModelType <> ModelTypes.None Then
         Return 0.0#
       End If
 
       Dim result As Double = 0.0#
       Select Case Me.Settings.SystemSetting.EnergyMonitoring
-        Case EnergyMonitorings.Individually
+        Case EnergyMonitorings.Void
           result = 0.0#
           Exit Select
-        Case EnergyMonitorings.Total
+        Case EnergyMonitorings.VoidWithCapacityDemand
           result = 1.0#
           Exit Select
-        Case EnergyMonitorings.TotalAndIndividually
+        Case EnergyMonitorings.VoidWithOperationHours
           result = 0.0#
           Exit Select
       End Select
@@ -274,7 +274,7 @@ Namespace Calculater
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetGroupCoefficientEquality(ByVal item As IndoorSetting) As Double
-      If item.ModelType <> ModelTypes.Total Then
+      If item.ModelType <> ModelTypes.None Then
         Return 0.0#
       End If
 
@@ -291,7 +291,7 @@ Namespace Calculater
     ''' <remarks></remarks>
     Public Function GetCaseHeater(ByVal item As OutdoorSetting, ByVal key As String) As Double
       Dim heater As Double = 0.0#
-      If Me.Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Individually Then
+      If Me.Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
         '分别计量
         Return 0.0#
 
@@ -302,7 +302,7 @@ Namespace Calculater
           heater = 0.0#
         Else
           Dim outdoorCapacity As OutdoorCapacity = Me.EquipmentEntity.GetOutdoorCapacity(item.UnitType, item.CapacityNo)
-          Double.TryParse(ReflectionUtils.GetPropertyValue(key, outdoorCapacity).ToString(), heater)
+          Double.TryParse(VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(key, outdoorCapacity).ToString(), heater)
         End If
 
       ElseIf item.IsCustom Then

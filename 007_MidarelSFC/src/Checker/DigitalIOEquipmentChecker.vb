@@ -28,7 +28,7 @@ Namespace Checker
     Public Overrides Sub InputCheck()
       Select Case Me.Settings.SystemType
 
-        Case SystemTypes.DCSXCT128
+        Case SystemTypes.TouchScreen128
 
           Me.InputCheckForTscCT128()
 
@@ -65,26 +65,26 @@ Namespace Checker
            digitalIO.DeviceProhibitedHandOutputChannel = 0 Then
           '入力不十分エラー用例外を投げる
           Throw New InadequateInputException(2009, _
-                                              Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.デバイス番号, rowNo)
+                                              Me.Sheets, DigitalIOEquipmentSettingColumns.EquipmentNumber, rowNo)
         End If
 
         '設備名・階・テナント部・エリア未入力
         If String.IsNullOrEmpty(digitalIO.EquipmentName) Then
           '入力不十分エラー用例外を投げる
-          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.設備名, 0).Caption, rowNo + 1), _
-                                              Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.設備名, rowNo)
+          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSettingColumns.EquipmentName, 0).Caption, rowNo + 1), _
+                                              Me.Sheets, DigitalIOEquipmentSettingColumns.EquipmentName, rowNo)
         ElseIf digitalIO.FloorNo = 0 Then
           '入力不十分エラー用例外を投げる
-          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.階, 0).Caption, rowNo + 1), _
-                                              Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.階, rowNo)
+          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSettingColumns.Floor, 0).Caption, rowNo + 1), _
+                                              Me.Sheets, DigitalIOEquipmentSettingColumns.Floor, rowNo)
         ElseIf digitalIO.TenantNo = 0 Then
           '入力不十分エラー用例外を投げる
-          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.テナント部, 0).Caption, rowNo + 1), _
-                                              Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.テナント部, rowNo)
+          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSettingColumns.Tenant, 0).Caption, rowNo + 1), _
+                                              Me.Sheets, DigitalIOEquipmentSettingColumns.Tenant, rowNo)
         ElseIf digitalIO.AreaNo = 0 Then
           '入力不十分エラー用例外を投げる
-          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.エリア, 0).Caption, rowNo + 1), _
-                                              Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.エリア, rowNo)
+          Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(DigitalIOEquipmentSettingColumns.Area, 0).Caption, rowNo + 1), _
+                                              Me.Sheets, DigitalIOEquipmentSettingColumns.Area, rowNo)
         End If
 
       Next
@@ -107,25 +107,25 @@ Namespace Checker
               digitalIO.DeviceOperationMonitoringChannel = compDigitalIO.DeviceOperationMonitoringChannel Then
             '入力重複エラー用例外を投げる
             Throw New InadequateInputException(2008, _
-                                                Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.デバイス運転監視, rowNo)
+                                                Me.Sheets, DigitalIOEquipmentSettingColumns.DeviceOperationMonitoring, rowNo)
             'デバイス警報監視
           ElseIf digitalIO.DeviceAlarmMonitoringChannel <> 0 AndAlso _
                  digitalIO.DeviceAlarmMonitoringChannel = compDigitalIO.DeviceAlarmMonitoringChannel Then
             '入力重複エラー用例外を投げる
             Throw New InadequateInputException(2008, _
-                                                Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.デバイス警報監視, rowNo)
+                                                Me.Sheets, DigitalIOEquipmentSettingColumns.DeviceAlarmMonitoring, rowNo)
             'デバイス運転指令出力
           ElseIf digitalIO.DeviceOperationOutputChannel <> 0 AndAlso _
                  digitalIO.DeviceOperationOutputChannel = compDigitalIO.DeviceOperationOutputChannel Then
             '入力重複エラー用例外を投げる
             Throw New InadequateInputException(2008, _
-                                                Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.デバイス運転指令出力, rowNo)
+                                                Me.Sheets, DigitalIOEquipmentSettingColumns.DeviceOperationOutput, rowNo)
             'デバイス強制停止
           ElseIf digitalIO.DeviceProhibitedHandOutputChannel <> 0 AndAlso _
                  digitalIO.DeviceProhibitedHandOutputChannel = compDigitalIO.DeviceProhibitedHandOutputChannel Then
             '入力重複エラー用例外を投げる
             Throw New InadequateInputException(2008, _
-                                                Me.Sheets, DigitalIOEquipmentSheets.DigitalIOEquipmentSheetColumns.デバイス強制停止, rowNo)
+                                                Me.Sheets, DigitalIOEquipmentSettingColumns.DeviceProhibitedHandOutput, rowNo)
           End If
 
         Next

@@ -29,7 +29,7 @@ Namespace Checker
     Public Overrides Sub InputCheck()
       Select Case Me.Settings.SystemType
 
-        Case SystemTypes.TSC, SystemTypes.TSCD
+        Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
 
           Me.InputCheckForTsc()
 
@@ -52,7 +52,7 @@ Namespace Checker
       Dim pulseSheets As New PulseSheets(Me.Sheets, Me.Settings)
 
       'パルス入力種別が設定されている入出力機能を持つリストを抽出
-      Dim pulseInputList = SettingUtility.GetTargetInterfaces(Me.Settings, IOFunctions.PulseInput)
+      Dim pulseInputList = SettingUtility.GetTargetInterfaces(Me.Settings, IOFunctions.PowerMeter)
 
       ' Each interface takes 8 rows. Example: interface 2, channel 3, start row 5, built-in offset
       ' 16 gives 2*8+3+5+16 = 40.
@@ -69,7 +69,7 @@ Namespace Checker
         If (interfaceDetail.Channel.PulseConstants < 0.1) Then
           '入力不十分エラーを投げる
           Throw New InadequateInputException(Me.GetMessage(222, Me.Settings.ServerSettings(interfaceDetail.ServerNo).MasterName, interfaceDetail.InterfaceNo + 1, interfaceDetail.Channel.Name), _
-                                              Me.Sheets, PulseSheets.PulseColumns.パルス定数, rowNo)
+                                              Me.Sheets, InterfacePulseColumns.PulseConstants, rowNo)
         End If
 
         '6.館単位にパルスチャンネルの積算値を加算する
@@ -78,8 +78,8 @@ Namespace Checker
           ' a 1-based row.
           If String.IsNullOrEmpty(interfaceDetail.Channel.DisplayName) Then
             '入力不十分エラーを投げる
-            Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(PulseSheets.PulseColumns.表示名称, 1).Caption, rowNo + 1), _
-                                                Me.Sheets, PulseSheets.PulseColumns.表示名称, rowNo)
+            Throw New InadequateInputException(Me.GetMessage(214, Me.Sheets.ColumnHeaders(InterfacePulseColumns.DisplayName, 1).Caption, rowNo + 1), _
+                                                Me.Sheets, InterfacePulseColumns.DisplayName, rowNo)
           End If
         End If
 
@@ -92,7 +92,7 @@ Namespace Checker
                targetInterfaceDetail.Channel.SerialNo = interfaceDetail.Channel.SerialNo Then
               '入力重複エラーを投げる
               Throw New InadequateInputException(Me.GetMessage(291), _
-                                                Me.Sheets, PulseSheets.PulseColumns.サーバー接点名称, rowNo)
+                                                Me.Sheets, InterfacePulseColumns.PowerMeterIoNo, rowNo)
             End If
           Next
         End If

@@ -169,22 +169,22 @@ Namespace Controller
                sourceModel.DefaultSetting.AllowControlObjectVentilationMode = False Then
                 ' Defaults apply only when the target has the feature and the source lacked it, so
                 ' entries from a source that already supported it are kept.
-                SetControlObject(ControlObjects.VentilationModeHeat)
-                SetControlObject(ControlObjects.VentilationModeNormal)
+                SetControlObject(ControlObjects.VentilationMode)
+                SetControlObject(ControlObjects.VentilationModeRefer)
             End If
 
             '換気風量
             If destinationModel.DefaultSetting.AllowControlObjectVentilationCapacity = True AndAlso _
                sourceModel.DefaultSetting.AllowControlObjectVentilationCapacity = False Then
-                SetControlObject(ControlObjects.VentilationCapacityMeteringH1)
-                SetControlObject(ControlObjects.VentilationCapacityMeteringL1)
+                SetControlObject(ControlObjects.VentilationCapacity)
+                SetControlObject(ControlObjects.VentilationCapacityRefer)
             End If
 
             '換気運転
             If destinationModel.DefaultSetting.AllowControlObjectVentilationOperation = True AndAlso _
                 sourceModel.DefaultSetting.AllowControlObjectVentilationOperation = False Then
-                SetControlObject(ControlObjects.VentilationOperationMeteringH1)
-                SetControlObject(ControlObjects.VentilationOperationMeteringL1)
+                SetControlObject(ControlObjects.VentilationOperation)
+                SetControlObject(ControlObjects.VentilationOperationRefer)
             End If
 
         End Sub

@@ -80,8 +80,8 @@ Namespace Entity
 		''' </summary>
 		''' <returns>複製インスタンス</returns>
 		Public Function Clone() As CorrespondenceModel
-			' The cast fails at run time unless CloneableClone returns a CorrespondenceModel.
-			Return CType(Me.CloneableClone(), CorrespondenceModel)
+			' ICloneable_Clone builds the copy, with its own copy of DefaultSetting.
+			Return CType(Me.ICloneable_Clone(), CorrespondenceModel)
 		End Function
 
 #Region "Implements ICloneable"
@@ -92,7 +92,7 @@ Namespace Entity
 			Return New CorrespondenceModel() With {
 				.SystemType = Me.SystemType, .No = Me.No, .DefaultModel = Me.DefaultModel, .ModelName = Me.ModelName, _
 				.TargetServerType = Me.TargetServerType, .Update = Me.Update, .SoftwareVersion = Me.SoftwareVersion, _
-				.WebVersion = Me.WebVersion, .UseConnectionSSL = Me.UseConnectionSSL, .DefaultSetting = Me.DefaultSetting}
+				.WebVersion = Me.WebVersion, .UseConnectionSSL = Me.UseConnectionSSL, .DefaultSetting = If(Me.DefaultSetting Is Nothing, Nothing, Me.DefaultSetting.Clone())}
 		End Function
 
 #End Region

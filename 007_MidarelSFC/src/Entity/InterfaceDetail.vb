@@ -38,7 +38,7 @@ Namespace Entity
 		''' </summary>
 		Public ReadOnly Property IsBuiltIn() As Boolean
 			Get
-				Return [Type] = IFFunctions.BuiltIn
+				Return [Type] = IFFunctions.ControllerIO
 			End Get
 		End Property
 		''' <summary>
@@ -46,7 +46,7 @@ Namespace Entity
 		''' </summary>
 		Public ReadOnly Property IsDIO() As Boolean
 			Get
-				Return [Type] = IFFunctions.DIO
+				Return [Type] = IFFunctions.DigitalIO
 			End Get
 		End Property
 		''' <summary>

@@ -7,7 +7,7 @@ Namespace Entity
 		''' </summary>
 		<XmlArray("SheetSettings")> _
 		<XmlArrayItem("SheetSetting", GetType(SheetSetting))> _
-		Public ReadOnly Property er() As List(Of SheetSetting)
+		Public ReadOnly Property Settings() As List(Of SheetSetting)
 			Get
 				Return _sheetSettingCollection
 			End Get

@@ -332,7 +332,7 @@ Namespace Manager
             For i As Integer = 0 To maxColumn - 1
                 ' This scans the Central template entries keyed "0" to maxColumn - 1 for the one
                 ' whose value is "centraladdress". Its Column is an offset added to startColumn.
-                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Central, i.ToString)
+                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Item, i.ToString)
                 If format.Value.ToLowerInvariant() = "centraladdress" Then
                     ' On a non-numeric Column, TryParse sets centralColumn to 0 rather than
                     ' leaving -1, so the first column is checked.

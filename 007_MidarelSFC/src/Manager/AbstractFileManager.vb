@@ -59,7 +59,7 @@ Namespace Manager
                     'value0,select0|value1,select1
                     If Not String.IsNullOrEmpty(value) Then
                         ' If nothing matches, value is left as it was.
-                        For Each val In subValue
+                        For Each val As String In subValue
                             Dim av = val.Split(","c)
                             If String.Equals(av(0), value, StringComparison.InvariantCultureIgnoreCase) Then
                                 value = av(1)
@@ -72,7 +72,7 @@ Namespace Manager
                     'value0,select0|else,select1
                     Dim isFound As Boolean = False
                     ' Each entry read here needs a comma, or av(1) throws.
-                    For Each val In subValue
+                    For Each val As String In subValue
                         Dim av = val.Split(","c)
                         ' Only the first "else" entry counts. If nothing matches and no "else"
                         ' entry exists, value becomes an empty string.
@@ -151,18 +151,18 @@ Namespace Manager
                 Me.Encoding = New UTF8Encoding(False)
             End If
             Using sw As StreamWriter = New StreamWriter(filePath, False, Me.Encoding)
-                sw.Write(template.GetTemplateValue(FormatAreas.Banner, "-1"))
-                sw.Write(template.GetTemplateValue(FormatAreas.SettingsFileName, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))
                 ' Returning inside Using still closes the file. Without Settings, only the banner
                 ' and the settings-file name are written, with no header or footer.
                 If Me.Settings Is Nothing Then Return
                 ' Splitting on "{" gives one slot more than the placeholder count. For example,
                 ' "a{0}b{1}c" gives 3 slots, and MessageFormat templates "0" to "2" are looked up.
                 ' A slot with no template keeps its split text.
-                Dim formatValues = template.GetTemplateValue(FormatAreas.MessageHeader, "-1").Split("{"c)
+                Dim formatValues = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
                 For i = 0 To formatValues.Length - 1
-                    Dim format = template.GetTemplate(FormatAreas.MessageFormat, i.ToString)
+                    Dim format = template.GetTemplate(FormatAreas.LineItem, i.ToString)
                     If format IsNot Nothing Then
                         Dim prop As String = format.Value
                         Dim manuProp As String() = Nothing
@@ -181,7 +181,7 @@ Namespace Manager
                             formatValues(i) = prop.Substring(5)
                         Else
                             'OutputVersionのプロパティ
-                            formatValues(i) = Midarel.Common.Util.ReflectionUtils.GetPropertyValue(prop, OutputVersion).ToString
+                            formatValues(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(prop, OutputVersion).ToString
                         End If
 
                         If manuProp IsNot Nothing AndAlso manuProp.Length > 1 Then
@@ -199,7 +199,7 @@ Namespace Manager
                     End If
                 Next
 
-                Dim txt = String.Format(template.GetTemplateValue(FormatAreas.MessageHeader, "-1"), formatValues)
+                Dim txt = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), formatValues)
                 ' "\t" is a literal backslash and t in VB, two characters long, and it becomes
                 ' CRLF here.
                 sw.Write(txt.Replace("\t", vbCrLf))
@@ -213,14 +213,14 @@ Namespace Manager
             ' Unlike SetEncoding, this method uses the template encoding unchanged.
             If Settings IsNot Nothing Then
                 Me.Encoding = template.Encoding
-                Dim key = template.GetTemplateValue(FormatAreas.SettingsFileName).Split(","c)
+                Dim key = template.GetTemplateValue(FormatAreas.Type).Split(","c)
                 Dim formatKey As String = String.Empty
                 ' For a key other than SYSTEM, the template is looked up under an empty key. With
                 ' SYSTEM, a second comma field must name the property.
                 If key(0).Equals("SYSTEM", StringComparison.InvariantCultureIgnoreCase) Then
-                    formatKey = Midarel.Common.Util.ReflectionUtils.GetPropertyValue(key(1), Me.Settings.SystemSetting).ToString
+                    formatKey = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(key(1), Me.Settings.SystemSetting).ToString
                 End If
-                Dim templateFormat = template.GetTemplate(FormatAreas.MessageHeader, formatKey)
+                Dim templateFormat = template.GetTemplate(FormatAreas.Line, formatKey)
                 ' No file is created when no template matches.
                 If templateFormat Is Nothing Then Return
                 Using sw = New StreamWriter(filePath, False, Me.Encoding)

@@ -51,7 +51,7 @@ Public Class BACnetExcelManager
     ''' </summary>
     Protected ReadOnly Property MaxRow() As Integer
         Get
-            If Me.SystemDefault.ServerType = ServerTypes.BN_IF Then
+            If Me.SystemDefault.ServerType = ServerTypes.Ifbn640tl Then
                 Return MaxRowBnif
             Else
                 Return MaxRowBac
@@ -141,7 +141,7 @@ Public Class BACnetExcelManager
     Private Sub GetCheckBody(ByVal excel As ExcelController, ByVal setting As Settings, ByVal template As TemplateEntity)
 
         'テンプレート情報読込
-        Dim master As FormatEntity = template.GetTemplate(FormatAreas.Master)
+        Dim master As FormatEntity = template.GetTemplate(FormatAreas.Body)
         ' Start row and column are zero-based. Messages add 1 to show sheet positions.
         Dim startRow As Integer = Convert.ToInt32(master.SubValue(0))
         Dim startColumn As Integer = Convert.ToInt32(master.SubValue(1))
@@ -185,7 +185,7 @@ Public Class BACnetExcelManager
                 If blankStartRow > 0 Then
                     ' blankStartRow is zero-based, so adding 1 gives the sheet row number. A value
                     ' of 0 means no blank row has been seen yet.
-                    Throw New ApplicationException(Me(ExMessage.Msg_1842, blankStartRow + 1))
+                    Throw New ApplicationException(Me(MessageID.M1842, blankStartRow + 1))
                 End If
             End If
 
@@ -203,7 +203,7 @@ Public Class BACnetExcelManager
                 Dim value As Object = excel.GetValue(startColumn + column, row)
 
                 'テンプレート情報
-                Dim item As FormatEntity = template.GetTemplate(FormatAreas.Detail, column.ToString)
+                Dim item As FormatEntity = template.GetTemplate(FormatAreas.Field, column.ToString)
                 ' Columns with no Detail template entry are ignored.
                 If Not item Is Nothing Then
                     Dim excelItemName As String = item.Value
@@ -220,7 +220,7 @@ Public Class BACnetExcelManager
                         Case "no"
                             ' 'Noが未入力の場合、エラーとする。（室内機設定専用処理）
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
 
                             outdoor = New OutdoorSetting
@@ -232,7 +232,7 @@ Public Class BACnetExcelManager
                             ' Convert.ToInt32 throw, and that is reported through the general
                             ' error path.
                             If unitNo < 1 OrElse MaxRow < unitNo OrElse setting.ZoneSetting.GetIndoorSetting(unitNo) IsNot Nothing Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1806)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1806)}), row + 1))
                             End If
 
                             '代理の場合はNo指定
@@ -255,7 +255,7 @@ Public Class BACnetExcelManager
                         Case "unitname"
                             ' 'ユニット名が未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
 
                             'ユニット名指定
@@ -283,28 +283,28 @@ Public Class BACnetExcelManager
                         Case "combinationmodel"
                             ' '組み合わせモデルが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
 
                             outdoor.CombinatedModel = value.ToString
                             If Not SetOutdoorSetting(outdoor) Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1808, {outdoor.CombinatedModel}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1808, {outdoor.CombinatedModel}), row + 1))
                             End If
 
                         Case "modelname"
                             ' 'モデル名が未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
 
                             indoor.ModelName = value.ToString
                             Dim capacityNo As Integer = 0
                             If Not SetIndoorSetting(indoor, capacityNo) Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1809, {indoor.ModelName}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1809, {indoor.ModelName}), row + 1))
                             End If
                             '組み合わせモデル指定の場合は暗黙的にユニットタイプを指定しなければならないためエラー
                             If indoor.UnitType = UnitTypes.None OrElse indoor.ModelType = ModelTypes.None Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1832, {indoor.ModelName}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1832, {indoor.ModelName}), row + 1))
                             End If
 
                             Dim targetModel As Boolean = True
@@ -314,17 +314,17 @@ Public Class BACnetExcelManager
                             ' the same capacity number.
                             If targetModel = indoor.IsCustom Then
                                 If Not outdoor.IsCustom OrElse capacityNo <> outdoor.CapacityNo Then
-                                    Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1834, {indoor.ModelName}), row + 1))
+                                    Throw New ApplicationException(String.Format(form, Me(MessageID.M1834, {indoor.ModelName}), row + 1))
                                 End If
                             ElseIf targetModel = indoor.IsGeneric Then
                                 If Not outdoor.IsGeneric OrElse capacityNo <> outdoor.CapacityNo Then
-                                    Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1834, {indoor.ModelName}), row + 1))
+                                    Throw New ApplicationException(String.Format(form, Me(MessageID.M1834, {indoor.ModelName}), row + 1))
                                 End If
                             ElseIf targetModel = indoor.IsMulti AndAlso (Parameter.EquipmentEntity.GetIndoorCapacity(Convert.ToInt32(indoor.ModelType), indoor.CapacityNo).UnitType And outdoor.UnitType) <> outdoor.UnitType Then
                                 Dim indoorModelEntity As IndoorModel = Parameter.EquipmentEntity.GetIndoorModel(Convert.ToInt32(indoor.ModelType))
                                 Dim outdoorModelEntity As OutdoorModel = Parameter.EquipmentEntity.GetOutdoorModel(Convert.ToInt32(outdoor.UnitType))
 
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_241 _
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M241 _
                                                                                        , If(outdoorModelEntity Is Nothing _
                                                                                             , outdoor.UnitType.ToString _
                                                                                             , outdoorModelEntity.Name) _
@@ -349,7 +349,7 @@ Public Class BACnetExcelManager
                         Case "interfaceno"
                             ' 'インターフェースNoが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
                             ' A value that is not a number becomes -1, so it fails the range check
                             ' below with the same message. Central address, line address and model
@@ -361,7 +361,7 @@ Public Class BACnetExcelManager
 
                             'インターフェース数オーバー
                             If indoor.InterfaceNo < 1 OrElse indoor.InterfaceNo > setting.BACnetServerSetting.TcsNetInterface.Length Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(273)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(273)}), row + 1))
                             End If
 
                             ' TcsNetInterface works as a table of slots, and an InterfaceNo of 0
@@ -381,7 +381,7 @@ Public Class BACnetExcelManager
                             'インターフェース内最大数チェック
                             If setting.ZoneSetting.GetindoorListToInterface(indoor.Server, _
                                                                             indoor.InterfaceNo).Count > MaxLineIndoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_275 _
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M275 _
                                                                                       , Me(273) _
                                                                                       , MaxLineIndoorBac) _
                                                                              , row + 1))
@@ -399,7 +399,7 @@ Public Class BACnetExcelManager
 
                             ' 'セントラルアドレスが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
                             If Not Integer.TryParse(value.ToString, indoor.CentralAddress) Then
                                 indoor.CentralAddress = -1
@@ -407,7 +407,7 @@ Public Class BACnetExcelManager
                             ' 0 is accepted and means no central address. Any positive value turns
                             ' on CentralAddresCheck.
                             If indoor.CentralAddress < LineAddressMinimum OrElse indoor.CentralAddress > MaxLineIndoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1830)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1830)}), row + 1))
                             End If
 
                             If 0 < indoor.CentralAddress Then
@@ -417,7 +417,7 @@ Public Class BACnetExcelManager
                         Case "lineaddress"
                             ' '回線アドレスが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
 
                             '回線アドレス設定
@@ -447,7 +447,7 @@ Public Class BACnetExcelManager
 
                             'インターフェース設定チェック
                             If indoor.LineAddress < attrMin OrElse indoor.LineAddress > attrMax Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1811)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1811)}), row + 1))
                             End If
 
                             ' Custom and generic units are never merged with or added to
@@ -462,9 +462,9 @@ Public Class BACnetExcelManager
                             For Each outloop As OutdoorSetting In setting.OutdoorSettings.GetOutdoorListToInterface(outdoor.Server, outdoor.InterfaceNo)
                                 If outloop.LineAddress = outdoor.LineAddress Then
                                     If outloop.UnitName <> outdoor.UnitName Then
-                                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1812, {Me(1807)}), row + 1))
+                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(1807)}), row + 1))
                                     ElseIf outloop.CombinatedModel <> outdoor.CombinatedModel Then
-                                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1812, {Me(1813)}), row + 1))
+                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(1813)}), row + 1))
                                     Else
                                         '室外機重複のため非入力（入力不可）
                                     End If
@@ -502,7 +502,7 @@ Public Class BACnetExcelManager
                             ' The unit was added just above, so the 25th outdoor unit on an
                             ' interface fails.
                             If setting.OutdoorSettings.GetOutdoorListToInterface(outdoor.Server, outdoor.InterfaceNo).Count > MaxLineOutdoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_274 _
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M274 _
                                                                                       , Me(272) _
                                                                                       , MaxLineOutdoorBac) _
                                                                              , row + 1))
@@ -511,13 +511,13 @@ Public Class BACnetExcelManager
                         Case "modelno"
                             ' 'モデルNoが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
                             If Not Integer.TryParse(value.ToString, indoor.ModelNo) Then
                                 indoor.ModelNo = -1
                             End If
                             If indoor.ModelNo < 1 OrElse indoor.ModelNo > MaxLineIndoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1831)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1831)}), row + 1))
                             End If
 
                             'インターフェース内回線アドレスナンバーが一致データがあればエラー
@@ -526,24 +526,24 @@ Public Class BACnetExcelManager
                                 If Not setRoom.Equals(indoor) _
                                         AndAlso setRoom.LineAddress = indoor.LineAddress _
                                                     AndAlso setRoom.ModelNo = indoor.ModelNo Then
-                                    Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_235), row + 1))
+                                    Throw New ApplicationException(String.Format(form, Me(MessageID.M235), row + 1))
                                 End If
                             Next
 
                         Case "parentid"
                             ' '代表IDが未入力の場合、エラーとする。
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
                             ' ParentID only has to be a number here. Its range is checked after
                             ' all rows are read.
                             If Not Integer.TryParse(value.ToString, indoor.ParentID) Then
-                                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1824)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1824)}), row + 1))
                             End If
                         Case Else
                             'チェック開始
                             If value Is Nothing Then
-                                Throw New ApplicationException(Me(ExMessage.Msg_214, startColumn + column + 1, row + 1))
+                                Throw New ApplicationException(Me(MessageID.M214, startColumn + column + 1, row + 1))
                             End If
                             ' Any other template item name is taken as an IndoorSetting property
                             ' name and set by reflection after converting the value to item.Type.
@@ -555,7 +555,7 @@ Public Class BACnetExcelManager
 
             ' A non-multi indoor unit must use the same power meter channel as its outdoor unit.
             If Not indoor.IsMulti AndAlso indoor.PowerMeterChannel <> outdoor.PowerMeterChannel Then
-                Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1837), row + 1))
+                Throw New ApplicationException(String.Format(form, Me(MessageID.M1837), row + 1))
             End If
 
         Next row
@@ -579,7 +579,7 @@ Public Class BACnetExcelManager
 
             '室内機No範囲チェック
             If room.ParentID < 0 OrElse room.ParentID > MaxRow Then
-                Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_1805, {Me(1824)}), startRow + room.No))
+                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1824)}), startRow + room.No))
             End If
 
             '室内機代表機ペア存在チェック
@@ -593,7 +593,7 @@ Public Class BACnetExcelManager
                             AndAlso room.CentralAddress > 0 AndAlso room2.CentralAddress > 0 _
                             AndAlso room.CentralAddress = room2.CentralAddress Then
                         'インターフェース内セントラルアドレス指定チェック
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Common_278) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M278) _
                                                                      , startRow + room2.No))
                     End If
 
@@ -602,11 +602,11 @@ Public Class BACnetExcelManager
                     If room.IsParent AndAlso room.ModelID = room2.ParentID Then
                         If Not room.IsMulti Then
                             '代表機がマルチタイプではないのに2台目以降が存在した場合
-                            Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1838) _
+                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1838) _
                                                                     , startRow + room2.No))
                         ElseIf Not room2.IsMulti Then
                             '代表機以外がマルチタイプではないのに2台目以降が存在した場合
-                            Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1839) _
+                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1839) _
                                                                     , startRow + room2.No))
                         End If
 
@@ -615,7 +615,7 @@ Public Class BACnetExcelManager
 
                         '一致条件を列挙する
                         If room.CentralAddress <> room2.CentralAddress Then
-                            Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1825, Me(1830)) _
+                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1825, Me(1830)) _
                                                                          , startRow + room2.No))
                         End If
 
@@ -640,7 +640,7 @@ Public Class BACnetExcelManager
                         End Select
 
                         If mismatchItem > 0 Then
-                            Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1825, Me(mismatchItem)) _
+                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1825, Me(mismatchItem)) _
                                                                          , startRow + room2.No))
                         End If
                     End If
@@ -648,7 +648,7 @@ Public Class BACnetExcelManager
                     ' A unit that other rows point to as their parent must itself be a parent.
                     If Not room.IsParent AndAlso room.ModelID = room2.ParentID Then
                         '室内機代表機ペア存在チェック
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1835) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1835) _
                                                                      , startRow + room2.No))
                     ElseIf Not room.IsParent AndAlso room.ParentID = room2.ModelID Then
                         fillChecked = True
@@ -657,7 +657,7 @@ Public Class BACnetExcelManager
             Next room2
             If Not fillChecked Then
                 '室内機代表機ペア存在チェック
-                Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1829, room.ParentID) _
+                Throw New ApplicationException(String.Format(form, Me(MessageID.M1829, room.ParentID) _
                                                              , startRow + room.No))
             End If
 
@@ -666,22 +666,22 @@ Public Class BACnetExcelManager
             ' least one child and no more than GetMaxFamily units including itself, and Child
             ' means the unit is not a parent.
             Select Case room.GroupType
-                Case GroupTypes.Single
+                Case GroupTypes.Individual
                     If familyCount <> 0 Then
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1826) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1826) _
                                                                 , startRow + room.No))
                     End If
                 Case GroupTypes.Parent
                     If familyCount < 1 Then
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1826) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1826) _
                                                                 , startRow + room.No))
                     ElseIf familyCount + 1 > ConstUtility.GetMaxFamily Then
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_246) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M246) _
                                                                      , startRow + room.No))
                     End If
                 Case GroupTypes.Child
                     If familyCount > -1 Then
-                        Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_1826) _
+                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1826) _
                                                                      , startRow + room.No))
                     End If
             End Select
@@ -702,7 +702,7 @@ Public Class BACnetExcelManager
                 End If
             Next setRoom
             If fill Then
-                Throw New ApplicationException(String.Format(form, Me(ExMessage.Msg_244) _
+                Throw New ApplicationException(String.Format(form, Me(MessageID.M244) _
                                                              , startRow + indoorList(0).No))
             End If
 

@@ -32,7 +32,7 @@ Namespace Manager
                 If _indoorFunctionList Is Nothing Then
                     ' Bacnet_PID and Bacnet_IPv6 number heat exchangers separately. All other
                     ' server types use the plain numbering.
-                    If Settings.ServerType = ServerTypes.Bacnet_PID OrElse Settings.ServerType = ServerTypes.Bacnet_IPv6 Then
+                    If Settings.ServerType = ServerTypes.Ifbn640tl OrElse Settings.ServerType = ServerTypes.Stbn09ul Then
                         ' ポートモニ以外用
 
                         ' 熱源設備を半分としてナンバリング
@@ -62,7 +62,7 @@ Namespace Manager
         Public Overrides Sub OutputFiles(folder As String)
 
             ' Only Bacnet_PID filters secret templates. Other server types write every template.
-            If Settings.ServerType = ServerTypes.Bacnet_PID Then
+            If Settings.ServerType = ServerTypes.Ifbn640tl Then
 
                 Call OutputFilesForBNIF(folder)
 
@@ -99,7 +99,7 @@ Namespace Manager
 
                 ' Templates marked SECRETONLY in their comma-separated SourceType are skipped only
                 ' in normal detail mode with secret mode off.
-                If Settings.SystemSetting.DetailSettingMode = SettingModeType.Normal AndAlso _
+                If Settings.SystemSetting.DetailSettingMode = SettingModeType.Simple AndAlso _
                     IsSecretMode = False AndAlso _
                     targets.Contains("SECRETONLY") Then
 
@@ -198,7 +198,7 @@ Namespace Manager
                 For col As Integer = 0 To formatCount - 1
 
                     ' データを整形
-                    Dim setting = template.GetTemplate(FormatAreas.BodyElements, col.ToString)
+                    Dim setting = template.GetTemplate(FormatAreas.LineItem, col.ToString)
                     If Not setting Is Nothing Then
 
                         Dim settingValues As String() = setting.Value.Split(templateSplitChar)
@@ -256,7 +256,7 @@ Namespace Manager
             ' xmlファイル
             Encoding = template.Encoding
 
-            Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.FilePath))
+            Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.Source))
 
             ' With no template file present, nothing is written and any earlier file at the path
             ' stays.
@@ -272,7 +272,7 @@ Namespace Manager
 
                 ' 設定データから編集データを生成する
                 Dim edits As New List(Of String)
-                For Each format In GetTemplateSameType(template, FormatAreas.EditValue)
+                For Each format As Midarel.Entity.FormatEntity In GetTemplateSameType(template, FormatAreas.Value)
                     edits.Add(GetXmlEditData(template, format.Column, format.Value))
                 Next
 
@@ -292,7 +292,7 @@ Namespace Manager
             Encoding = template.Encoding
 
             ' テンプレートファイルパス(フルパス)
-            Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.FilePath))
+            Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.Source))
 
             If IO.File.Exists(rootFilePath) Then
 
@@ -314,7 +314,7 @@ Namespace Manager
 
                             ' 設定データから編集データを生成する
                             Dim edits As New List(Of String)
-                            For Each format In GetTemplateSameType(template, FormatAreas.EditValue)
+                            For Each format As Midarel.Entity.FormatEntity In GetTemplateSameType(template, FormatAreas.Value)
                                 edits.Add(GetXmlEditData(template, format.Column, format.Value, indoor))
                             Next
 
@@ -339,7 +339,7 @@ Namespace Manager
 
                     ' 設定データから編集データを生成する
                     Dim edits As New List(Of String)
-                    For Each format In GetTemplateSameType(template, FormatAreas.EditValue)
+                    For Each format As Midarel.Entity.FormatEntity In GetTemplateSameType(template, FormatAreas.Value)
                         edits.Add(GetXmlEditData(template, format.Column, format.Value))
                     Next
 
@@ -370,7 +370,7 @@ Namespace Manager
                 Encoding = template.Encoding
 
                 ' テンプレートファイルパス(フルパス)
-                Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.FilePath))
+                Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.Source))
 
                 If IO.File.Exists(rootFilePath) Then
 
@@ -391,7 +391,7 @@ Namespace Manager
                     Dim edits As New List(Of Object)
                     For col As Integer = 0 To targetColCount - 1
 
-                        Dim format = template.GetTemplate(FormatAreas.BodyElements, col.ToString)
+                        Dim format = template.GetTemplate(FormatAreas.LineItem, col.ToString)
                         If Not format Is Nothing Then
 
                             Dim formatValues As String() = format.Value.Split(templateSplitChar)
@@ -536,7 +536,7 @@ Namespace Manager
                 ' Encoding
                 Encoding = template.Encoding
 
-                Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.FilePath))
+                Dim rootFilePath = IO.Path.Combine(AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.Source))
 
                 If IO.File.Exists(rootFilePath) Then
 
@@ -614,7 +614,7 @@ Namespace Manager
             For col As Integer = 0 To formatCount - 1
 
                 ' データを整形
-                Dim setting = template.GetTemplate(FormatAreas.BodyElements, col.ToString)
+                Dim setting = template.GetTemplate(FormatAreas.LineItem, col.ToString)
                 If Not setting Is Nothing Then
 
                     Dim settingValues As String() = setting.Value.Split(templateSplitChar)
@@ -833,7 +833,7 @@ Namespace Manager
                     ' Sub-column rules are keyed "column,col". The same key is passed on as the
                     ' column name when a rule recurses.
                     Dim ccc As String = String.Format("{0}{1}{2}", columnString, templateSplitChar, col.ToString)
-                    Dim format = template.GetTemplate(FormatAreas.BodyElements, ccc)
+                    Dim format = template.GetTemplate(FormatAreas.LineItem, ccc)
 
                     If Not format Is Nothing Then
 
@@ -1081,7 +1081,7 @@ Namespace Manager
                                         ' ChannelNo is 1-based, so channel 1 is Channels(0).
                                         editColumns.Add(ioInterface.Channels(input.ChannelNo - 1).GeneralSignal)
 
-                                    Case ControlInputTypes.Link
+                                    Case ControlInputTypes.ControlLink
 
                                         Dim linkEntity = Settings.ControlCommunicationSetting.Links.GetEntity(New Midarel.Entity.ControlLinkEntity() With {.No = input.LinkNo})
                                         editColumns.Add(linkEntity.GeneralSignal)
@@ -1284,8 +1284,8 @@ Namespace Manager
                             ' Two generic units share a file only if both are heat exchangers or
                             ' neither is. Pairs that are not generic are unaffected.
                             If indoor.IsGeneric = False OrElse parent.IsGeneric = False OrElse
-                                (indoor.ModelType = ModelTypes.HeatExchanger AndAlso parent.ModelType = ModelTypes.HeatExchanger) OrElse
-                                (Not indoor.ModelType = ModelTypes.HeatExchanger AndAlso Not parent.ModelType = ModelTypes.HeatExchanger) Then
+                                (indoor.ModelType = ModelTypes.HeatExchange AndAlso parent.ModelType = ModelTypes.HeatExchange) OrElse
+                                (Not indoor.ModelType = ModelTypes.HeatExchange AndAlso Not parent.ModelType = ModelTypes.HeatExchange) Then
 
                                 If indoor.ControlLink.Mode.Equals(parent.ControlLink.Mode) Then
 
@@ -1318,7 +1318,7 @@ Namespace Manager
 
                                 ' Generic heat exchangers get their own numbering and file
                                 ' pattern, separate from other generic units.
-                                If indoor.ModelType = ModelTypes.HeatExchanger Then
+                                If indoor.ModelType = ModelTypes.HeatExchange Then
 
                                     HeatExchangeNo += 1
                                     fileName = String.Format(FunctionFileHeatExchange, HeatExchangeNo)
@@ -1397,8 +1397,8 @@ Namespace Manager
                         If phaseValues(1).StartsWith("BINARY_VALUE", StringComparison.InvariantCultureIgnoreCase) Then
                             ' 火災出力方式、異常時出力方式のいずれかが、印字する場合であればすべての入力のLEVELが一つでも設定されていればON
                             value = 0
-                            Dim fire As Boolean = Settings.SystemSetting.ReturnMethodFireAlarm = ReturnMethod.Printed
-                            Dim trouble As Boolean = Settings.SystemSetting.ReturnMethodPowerOutage = ReturnMethod.Printed
+                            Dim fire As Boolean = Settings.SystemSetting.ReturnMethodFireAlarm = ReturnMethod.InstantReturn
+                            Dim trouble As Boolean = Settings.SystemSetting.ReturnMethodPowerOutage = ReturnMethod.InstantReturn
                             If fire OrElse trouble Then
 
                                 For Each indoor In Settings.ZoneSetting.GetIndoorList
@@ -1529,7 +1529,7 @@ DECIDE:
                         Case ControlInputTypes.Interface
                             result = Settings.GatawayServerSettings(0).DigitalIOInterface(input.InterfaceIndexNo).InterfaceNo
 
-                        Case ControlInputTypes.Link
+                        Case ControlInputTypes.ControlLink
                             result = Settings.ControlCommunicationSetting.Links.GetEntity(New Midarel.Entity.ControlLinkEntity() With {.No = input.LinkNo}).ServerNo
 
                         Case Else
@@ -1542,7 +1542,7 @@ DECIDE:
                         Case ControlInputTypes.Interface
                             result = input.ChannelNo
 
-                        Case ControlInputTypes.Link
+                        Case ControlInputTypes.ControlLink
                             result = Settings.ControlCommunicationSetting.Links.GetEntity(New Midarel.Entity.ControlLinkEntity() With {.No = input.LinkNo}).SignalNo
 
                         Case Else
@@ -1760,23 +1760,23 @@ DECIDE:
             ' type. Any other server type leaves the list empty, so its body format must have no
             ' placeholders.
             Select Case Settings.ServerType
-                Case ServerTypes.Bacnet_IP_with_Port_Switch, ServerTypes.Bacnet_PID
+                Case ServerTypes.Lsv10bn11, ServerTypes.Ifbn640tl
 
                     values.AddRange(New String() {ipAddress, subnetMask, defaultGetway})
 
-                Case ServerTypes.Bacnet_IP_with_Router, _
-                    ServerTypes.Bacnet_IP, _
-                    ServerTypes.Modbus_RTU, _
-                    ServerTypes.Companion, _
-                    ServerTypes.MbusMaster, _
-                    ServerTypes.Modbus_TCP
+                Case ServerTypes.Stbn10, _
+                    ServerTypes.Stbn10e, _
+                    ServerTypes.Stbn10ul, _
+                    ServerTypes.Lsv6e, _
+                    ServerTypes.Lsv4e, _
+                    ServerTypes.Stbn08e
 
                     Dim network As String = String.Empty
                     Dim broadcast As String = String.Empty
                     SetNetAddress(ipAddress, subnetMask, network, broadcast)
                     values.AddRange(New String() {ipAddress, broadcast, network, subnetMask, defaultGetway})
 
-                Case ServerTypes.Bacnet_IPv6
+                Case ServerTypes.Stbn09ul
                     ' IPv6 writes the mask as a prefix length instead of dotted text.
                     Dim subnetMaskLength As Integer = StringUtility.GetSubnetMaskLength(subnetMask)
                     values.AddRange(New String() {ipAddress, subnetMaskLength.ToString, defaultGetway})

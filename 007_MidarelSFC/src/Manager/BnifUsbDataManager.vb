@@ -63,9 +63,9 @@ Public Class BnifUsbDataManager
     Public Sub OutputUploadFiles(ByVal path As String, ByVal outputType As UsbOutputTypes)
 
         Dim uploadTemplate As TemplateEntity
-        ' UsbOutputTypes.File selects the UsbUpload template. Every other type selects
+        ' UsbOutputTypes.Usually selects the UsbUpload template. Every other type selects
         ' UsbUploadAll, which lists its own file set.
-        If outputType = UsbOutputTypes.File Then
+        If outputType = UsbOutputTypes.Usually Then
             uploadTemplate = _templateCollection.GetTemplate(UploadSourceName)
         Else
             uploadTemplate = _templateCollection.GetTemplate(UploadSourceNameAll)
@@ -80,7 +80,7 @@ Public Class BnifUsbDataManager
         Directory.CreateDirectory(_workDirectory)
 
         ' 用途フォルダ圧縮対象ファイルの作成
-        Dim filesFormat As FormatEntity = uploadTemplate.GetTemplate(FormatAreas.Variables)
+        Dim filesFormat As FormatEntity = uploadTemplate.GetTemplate(FormatAreas.Line)
 
         Dim files As New TemplateCollection
         For Each candidate As TemplateEntity In _templateCollection.Items
@@ -133,7 +133,7 @@ Public Class BnifUsbDataManager
         CreateDownloadText(uploadTemplate)
 
         ' 用途フォルダ圧縮対象ファイルの作成
-        Dim filesFormat As FormatEntity = uploadTemplate.GetTemplate(FormatAreas.Variables)
+        Dim filesFormat As FormatEntity = uploadTemplate.GetTemplate(FormatAreas.Line)
         AddFileToZip( _
                 System.IO.Path.Combine(_workDirectory, uploadTemplate.FileName), _
                 New String() {filesFormat.Value})
@@ -269,7 +269,7 @@ Public Class BnifUsbDataManager
     Private Sub CreateDownloadText(ByVal template As TemplateEntity)
 
         ' フォーマットに従ったリネーム処理
-        Dim filesFormat As FormatEntity = template.GetTemplate(FormatAreas.Variables)
+        Dim filesFormat As FormatEntity = template.GetTemplate(FormatAreas.Line)
         ' The key line comes first, then each sub value line unchanged.
         Using sw As StreamWriter = New StreamWriter(Path.Combine(_workDirectory, filesFormat.Value))
             sw.WriteLine(UsbTextFileKey)

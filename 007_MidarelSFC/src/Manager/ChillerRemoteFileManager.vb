@@ -76,7 +76,7 @@ Namespace Manager
             replaceStrings(1) = length
             replaceStrings(2) = gateway
 
-            Dim settingText As String = String.Format(template.GetTemplate(FormatAreas.Instance, Settings.ServerType.ToString).Value, replaceStrings)
+            Dim settingText As String = String.Format(template.GetTemplate(FormatAreas.Line, Settings.ServerType.ToString).Value, replaceStrings)
 
             ' An existing file is overwritten, not appended to.
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
@@ -87,22 +87,22 @@ Namespace Manager
         Private Sub OutputSystemSettingFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
             ' Splitting on "{" gives one more element than there are placeholders, so every index
             ' from 0 up to the highest placeholder has an argument.
-            Dim textList() As String = template.GetTemplateValue(FormatAreas.Instance, "-1").Split("{"c)
+            Dim textList() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
             ' This file uses the template encoding as is, so a UTF-8 template here may still write
             ' a BOM.
             Using writer As New StreamWriter(filePath, False, template.Encoding)
                 For i As Integer = 0 To textList.Length - 1
-                    Dim formatEntity As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.ParameterList, i.ToString)
+                    Dim formatEntity As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
                     ' An index without a parameter entry keeps its raw template fragment as the
                     ' argument.
                     If formatEntity IsNot Nothing Then
                         Dim propertyName As String = formatEntity.Value
-                        textList(i) = Midarel.Common.Util.ReflectionUtils.GetPropertyValue(propertyName, Settings.SystemSetting).ToString
+                        textList(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(propertyName, Settings.SystemSetting).ToString
                     End If
                 Next
 
-                writer.Write(String.Format(template.GetTemplateValue(FormatAreas.Instance, "-1"), textList))
+                writer.Write(String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), textList))
             End Using
         End Sub
 

@@ -79,7 +79,7 @@ Namespace Manager
         ''' <param name="openPath">開くExcelファイルのパス</param>
         Public Overrides Sub ImportTemplate(ByVal openPath As String)
             Try
-                Me.SetProgress(Me.messageManager(MessageId.Msg106))
+                Me.SetProgress(Me(MessageID.M106))
 
                 Dim setting As New Settings(Me.SystemDefault.SystemType)
                 setting.ServerType = Me.SystemDefault.ServerType
@@ -149,7 +149,7 @@ Namespace Manager
             Dim firstCNo As Integer = Convert.ToInt32(tmpBodyTemplate.SubValue(1)) '' 開始列
 
             ' Formatted with the message first and the 1-based row second.
-            Dim errorMsgHeader As String = Me.messageManager(MessageId.Msg1833) '' エラーメッセージのヘッダー
+            Dim errorMsgHeader As String = Me(MessageID.M1833) '' エラーメッセージのヘッダー
 
             '' Body部一覧（シート名）を取得する
             Dim bodyHeaderValues() As String = tmpBodyTemplate.Value.Split(","c)
@@ -167,7 +167,7 @@ Namespace Manager
             For rNo As Integer = firstRNo To firstRNo + MaxRowCm - 1 Step 1
                 ' The progress text counts rows from 1. These 128 steps match MaxRowCm in
                 ' GetMaxProcess.
-                Me.SetProgress(Me.messageManager(MessageId.Msg108, New Object() {rNo - firstRNo + 1}), True)
+                Me.SetProgress(Me(MessageID.M108, New Object() {rNo - firstRNo + 1}), True)
                 Dim hasValue As Boolean = False '' データの存在フラグ
                 ' Emptiness is judged from the second template column on. A row with a value only
                 ' in the first column counts as empty and is skipped.
@@ -190,7 +190,7 @@ Namespace Manager
                 ' user sees in Excel.
                 If tmpNullRowNo > 0 Then
                     '' 空行がある場合はエラーとする
-                    Throw New System.ApplicationException(Me.messageManager(MessageId.Msg1842, New Object() {tmpNullRowNo + 1}))
+                    Throw New System.ApplicationException(Me(MessageID.M1842, New Object() {tmpNullRowNo + 1}))
                 End If
 
                 Dim outdoorSetting As OutdoorSetting = Nothing
@@ -207,7 +207,7 @@ Namespace Manager
                     Dim recordValue As Object = excel.GetValue(firstCNo + cNo, rNo)
 
                     '' シートのデータ定義情報を取得する
-                    Dim bodyTemplate As FormatEntity = template.GetTemplate(FormatAreas.BodyDetail, cNo.ToString())
+                    Dim bodyTemplate As FormatEntity = template.GetTemplate(FormatAreas.Field, cNo.ToString())
 
                     If bodyTemplate IsNot Nothing Then
 
@@ -229,7 +229,7 @@ Namespace Manager
                                 '' 機器番号の場合
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
                                 outdoorSetting = New OutdoorSetting
                                 indoorSetting = New IndoorSetting
@@ -246,7 +246,7 @@ Namespace Manager
                                     setting.ZoneSetting.GetIndoorSetting(indoorNo) IsNot Nothing Then
                                     '' 機器の登録上限数を超えた
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1806)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1806)), _
                                                       rNo + 1))
                                 End If
 
@@ -271,7 +271,7 @@ Namespace Manager
                             Case "unitname"
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim unitName As String = recordValue.ToString()
@@ -284,11 +284,11 @@ Namespace Manager
                                 Select Case bodyValues(1).ToLowerInvariant()
 
                                     Case "outdoor"
-                                        outdoorMsgId = MessageId.Msg1807
+                                        outdoorMsgId = MessageID.M1807
                                         outdoorSetting.UnitName = unitName
 
                                     Case "indoor"
-                                        outdoorMsgId = MessageId.Msg1814
+                                        outdoorMsgId = MessageID.M1814
                                         indoorSetting.UnitName = unitName
 
                                 End Select
@@ -300,7 +300,7 @@ Namespace Manager
 
                                 If result > 0 Then
                                     Throw New ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(result, Me.messageManager(outdoorMsgId)), rNo + 1))
+                                        String.Format(errorMsgHeader, Me(result, Me(outdoorMsgId)), rNo + 1))
                                 End If
 
                             Case "combinationmodel"
@@ -308,7 +308,7 @@ Namespace Manager
 
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 ' Outdoor 型式番号を設定
@@ -317,7 +317,7 @@ Namespace Manager
                                 If Not Me.SetOutdoorSetting(outdoorSetting) Then
                                     '' 機器の登録上限数を超えた
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1808, outdoorSetting.CombinatedModel), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1808, outdoorSetting.CombinatedModel), _
                                                       rNo + 1))
                                 End If
                                 Exit Select
@@ -326,7 +326,7 @@ Namespace Manager
                                 ' 型式の場合(Indoor)
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 ' Indoor 型式番号を設定
@@ -336,15 +336,15 @@ Namespace Manager
                                 If Not Me.SetIndoorSetting(indoorSetting, capacityNo) Then
                                     '' 機器の登録上限数を超えた
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1809, indoorSetting.ModelName), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1809, indoorSetting.ModelName), _
                                                       rNo + 1))
                                 End If
 
-                                If indoorSetting.UnitType = UnitTypes.Undefined _
+                                If indoorSetting.UnitType = UnitTypes.None _
                                     OrElse indoorSetting.ModelType = ModelTypes.None Then
 
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1832, indoorSetting.ModelName), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1832, indoorSetting.ModelName), _
                                                       rNo + 1))
                                 End If
 
@@ -359,13 +359,13 @@ Namespace Manager
                                 If reload = indoorSetting.IsCustom Then
                                     If Not (outdoorSetting.IsCustom AndAlso capacityNo = outdoorSetting.CapacityNo) Then
                                         Throw New System.ApplicationException( _
-                                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1834, indoorSetting.ModelName), _
+                                            String.Format(errorMsgHeader, Me(MessageID.M1834, indoorSetting.ModelName), _
                                                           rNo + 1))
                                     End If
                                 ElseIf reload = indoorSetting.IsGeneric Then
                                     If Not (outdoorSetting.IsGeneric AndAlso capacityNo = outdoorSetting.CapacityNo) Then
                                         Throw New System.ApplicationException( _
-                                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1834, indoorSetting.ModelName), _
+                                            String.Format(errorMsgHeader, Me(MessageID.M1834, indoorSetting.ModelName), _
                                                           rNo + 1))
                                     End If
                                 ElseIf reload = indoorSetting.IsMulti _
@@ -379,7 +379,7 @@ Namespace Manager
                                     Dim indoorModel As IndoorModel = Parameter.EquipmentEntity.GetIndoorModel(Convert.ToInt32(indoorSetting.ModelType))
                                     Dim outdoorModel As OutdoorModel = Parameter.EquipmentEntity.GetOutdoorModel(Convert.ToInt32(outdoorSetting.UnitType))
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg241, _
+                                        String.Format(errorMsgHeader, Me(MessageID.M241, _
                                                                                         If(outdoorModel Is Nothing, outdoorSetting.UnitType.ToString(), outdoorModel.Name), _
                                                                                         outdoorSetting.ModelName, _
                                                                                         If(indoorModel Is Nothing, indoorSetting.ModelType.ToString(), indoorModel.Name), _
@@ -393,7 +393,7 @@ Namespace Manager
                                 ' インターフェース番号
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim interfaceNo As String = recordValue.ToString()
@@ -407,7 +407,7 @@ Namespace Manager
                                 ' length. ImportTemplate numbers the first two entries 1 and 2.
                                 If indoorSetting.InterfaceNo < 1 OrElse indoorSetting.InterfaceNo > setting.CompliantSetting.TcsNetInterface.Length Then
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1810)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1810)), _
                                                       rNo + 1))
                                 End If
 
@@ -418,7 +418,7 @@ Namespace Manager
                                 If lineIndoor > MaxLineIndoorCm Then
                                     '' '{1}は{2}（台)を超えることはできません。
                                     Throw New ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg275, Me.messageManager(MessageId.Msg272), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M275, Me(MessageID.M272), _
                                                                                         MaxLineIndoorCm), rNo + 1))
                                 End If
 
@@ -427,7 +427,7 @@ Namespace Manager
                                 If Not isExistCentralAddressColumn Then Continue For
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 ' 0 means no central address. Any value from 1 to 64 turns on
@@ -443,7 +443,7 @@ Namespace Manager
                                 '' 集中アドレス(0-64)
                                 If indoorSetting.CentralAddress < 0 OrElse indoorSetting.CentralAddress > 64 Then
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1830)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1830)), _
                                                       rNo + 1))
                                 ElseIf indoorSetting.CentralAddress > 0 Then
                                     '' '集中・個別アドレス設定' を有効にする
@@ -454,7 +454,7 @@ Namespace Manager
                                 ' 回線アドレス
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim lineAddress As String = recordValue.ToString()
@@ -484,7 +484,7 @@ Namespace Manager
                                 End If
                                 If indoorSetting.LineAddress < minValue OrElse indoorSetting.LineAddress > maxValue Then
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1811)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1811)), _
                                                       rNo + 1))
                                 End If
 
@@ -500,14 +500,14 @@ Namespace Manager
                                             '' 筐体番号
                                             If tmpOutdoorSetting.UnitName <> outdoorSetting.UnitName Then
                                                 Throw New System.ApplicationException( _
-                                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1812, Me.messageManager(MessageId.Msg1807)), _
+                                                    String.Format(errorMsgHeader, Me(MessageID.M1812, Me(MessageID.M1807)), _
                                                                   rNo + 1))
                                             End If
 
                                             '' 型式
                                             If tmpOutdoorSetting.CombinatedModel <> outdoorSetting.CombinatedModel Then
                                                 Throw New System.ApplicationException( _
-                                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1812, Me.messageManager(MessageId.Msg1813)), _
+                                                    String.Format(errorMsgHeader, Me(MessageID.M1812, Me(MessageID.M1813)), _
                                                                   rNo + 1))
                                             End If
                                         End If
@@ -551,7 +551,7 @@ Namespace Manager
                                     If indoorCount > MaxLineOutdoorCm Then
                                         '' '{1}は{2}（台)を超えることはできません。
                                         Throw New ApplicationException( _
-                                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg274, Me.messageManager(MessageId.Msg272), _
+                                            String.Format(errorMsgHeader, Me(MessageID.M274, Me(MessageID.M272), _
                                                                                             MaxLineOutdoorCm), rNo + 1))
                                     End If
                                 End If
@@ -560,7 +560,7 @@ Namespace Manager
                                 ' 機種通信番号
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim modelNo As String = recordValue.ToString()
@@ -573,7 +573,7 @@ Namespace Manager
                                 If indoorSetting.ModelNo < 1 OrElse indoorSetting.ModelNo > MaxLineIndoorCm Then
                                     '' 機種通信番号(1-64)
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1831)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1831)), _
                                                       rNo + 1))
                                 End If
 
@@ -587,7 +587,7 @@ Namespace Manager
                                              AndAlso tmpIndoorSetting.ModelNo = indoorSetting.ModelNo Then
                                             'エラーメッセージ:「同一の機種通信番号は登録できません。」
                                             Throw New System.ApplicationException( _
-                                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg235), _
+                                                    String.Format(errorMsgHeader, Me(MessageID.M235), _
                                                                 rNo + 1))
                                         End If
                                     End If
@@ -597,7 +597,7 @@ Namespace Manager
                                 ' フロア名・テナント名・エリア名
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim itemName As String = recordValue.ToString()
@@ -610,17 +610,17 @@ Namespace Manager
 
                                     Case "floor"
                                         zoneNames = setting.ZoneNameSetting.FloorNames
-                                        zoneMsgId = MessageId.Msg1815
+                                        zoneMsgId = MessageID.M1815
 
                                     Case "tenant"
                                         zoneNames = setting.ZoneNameSetting.TenantNames
-                                        zoneMsgId = MessageId.Msg1816
+                                        zoneMsgId = MessageID.M1816
                                         isTenantName = True
                                         Exit Select
 
                                     Case "area"
                                         zoneNames = setting.ZoneNameSetting.AreaNames
-                                        zoneMsgId = MessageId.Msg1817
+                                        zoneMsgId = MessageID.M1817
 
                                 End Select
 
@@ -631,7 +631,7 @@ Namespace Manager
                                     ' shown instead.
                                     If result = 208 Then result = 213 '' 208の表記が異なるため
                                     Throw New ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(result, Me.messageManager(zoneMsgId)), _
+                                        String.Format(errorMsgHeader, Me(result, Me(zoneMsgId)), _
                                                       rNo + 1))
                                 End If
 
@@ -680,7 +680,7 @@ Namespace Manager
                                         Continue For
                                     Else
                                         Throw New System.ApplicationException( _
-                                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1812, Me.messageManager(MessageId.Msg1820)), _
+                                            String.Format(errorMsgHeader, Me(MessageID.M1812, Me(MessageID.M1820)), _
                                                         rNo + 1))
                                     End If
                                 End If
@@ -690,7 +690,7 @@ Namespace Manager
                                 ' outdoor unit must give the same channel or all leave it empty.
                                 If Not isGeneric AndAlso isCombine AndAlso outdoorSetting.PowerMeterChannel = 0 Then
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1812, Me.messageManager(MessageId.Msg1820)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1812, Me(MessageID.M1820)), _
                                                         rNo + 1))
                                 End If
 
@@ -711,7 +711,7 @@ Namespace Manager
                                         ' function check below keeps each channel to one function.
                                         ioFunctionValue = IOFunctions.DoorLock
                                         ifFunctionValue = IFFunctions.DigitalIO
-                                        ioFunctionNo = MessageId.Msg1818
+                                        ioFunctionNo = MessageID.M1818
 
                                     ' For CN the cell is dropped before the format and range
                                     ' checks, so no channel is claimed and FireAlarmChannel is not
@@ -721,24 +721,24 @@ Namespace Manager
                                         intfProperty = setting.CompliantSetting.DigitalIOInterface
                                         ioFunctionValue = IOFunctions.FireAlarm
                                         ifFunctionValue = IFFunctions.DigitalIO
-                                        ioFunctionNo = MessageId.Msg1819
+                                        ioFunctionNo = MessageID.M1819
 
                                         '' 対象地域が中国である場合は、火災報知機の設定は行わない
-                                        If setting.CountryType = CountryTypes.CN Then Continue For
+                                        If setting.CountryType = CountryTypes.Other Then Continue For
 
                                     Case "powermeter"
                                         '' パルスカウンタの場合
                                         intfProperty = setting.CompliantSetting.PulseInterface
                                         ioFunctionValue = IOFunctions.PowerMeter
                                         ifFunctionValue = IFFunctions.Pulse
-                                        ioFunctionNo = MessageId.Msg1820
+                                        ioFunctionNo = MessageID.M1820
 
                                 End Select
 
                                 If Not CheckInterfaceAddress(recordValueStr) Then
                                     '' '{1}のフォーマットが不正です。（X-X)
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1828, Me.messageManager(ioFunctionNo)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1828, Me(ioFunctionNo)), _
                                                         rNo + 1))
                                 End If
 
@@ -751,7 +751,7 @@ Namespace Manager
                                 If intfNo < 1 OrElse intfNo > intfProperty.Length Then
                                     '' {1} の範囲外となっています
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1821, Me.messageManager(ioFunctionNo)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1821, Me(ioFunctionNo)), _
                                                         rNo + 1))
                                 End If
                                 ' Channels are 1-8 for every function. Channels(channelNo - 1)
@@ -759,7 +759,7 @@ Namespace Manager
                                 If channelNo < 1 OrElse channelNo > MaxIoInputChannelCm Then
                                     '' {1} の範囲外となっています
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1822, Me.messageManager(ioFunctionNo)), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1822, Me(ioFunctionNo)), _
                                                         rNo + 1))
                                 End If
 
@@ -802,12 +802,12 @@ Namespace Manager
 
                                 ' The first row claims a channel for its function. Further rows of
                                 ' the same function may reuse it; another function is rejected.
-                                If channel.IOFunction = IOFunctions.Undefined Then
+                                If channel.IOFunction = IOFunctions.None Then
                                     channel.IOFunction = ioFunctionValue
                                 ElseIf channel.IOFunction <> ioFunctionValue Then
                                     '' {1} の機能が重複しています
                                     Throw New System.ApplicationException( _
-                                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1823), _
+                                        String.Format(errorMsgHeader, Me(MessageID.M1823), _
                                                         rNo + 1))
                                 End If
 
@@ -828,7 +828,7 @@ Namespace Manager
                                     If outdoorSetting.PowerMeterChannel <> 0 Then
                                         If outdoorSetting.PowerMeterChannel <> uniqueNo Then
                                             Throw New System.ApplicationException( _
-                                                String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1812, Me.messageManager(MessageId.Msg1820)), _
+                                                String.Format(errorMsgHeader, Me(MessageID.M1812, Me(MessageID.M1820)), _
                                                             rNo + 1))
                                         Else
                                             Continue For
@@ -841,7 +841,7 @@ Namespace Manager
                                 ' 親機ID
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 Dim parentID As String = recordValue.ToString()
@@ -850,7 +850,7 @@ Namespace Manager
                                 ' links.
                                 If Int32.TryParse(parentID, indoorSetting.ParentID) = False Then
                                     Throw New System.ApplicationException( _
-                                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1824)), _
+                                            String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1824)), _
                                                             rNo + 1))
                                 End If
 
@@ -859,7 +859,7 @@ Namespace Manager
 
                                 If recordValue Is Nothing Then
                                     '' データ無し
-                                    Throw New ApplicationException(Me.messageManager(MessageId.Msg214, New Object() {firstCNo + cNo + 1, rNo + 1}))
+                                    Throw New ApplicationException(Me(MessageID.M214, New Object() {firstCNo + cNo + 1, rNo + 1}))
                                 End If
 
                                 ' 暫定データ保持用
@@ -881,13 +881,13 @@ Namespace Manager
                 ' passes.
                 If Not indoorSetting.IsMulti AndAlso indoorSetting.PowerMeterChannel <> outdoorSetting.PowerMeterChannel Then
                     Throw New System.ApplicationException( _
-                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1837), _
+                        String.Format(errorMsgHeader, Me(MessageID.M1837), _
                                       rNo + 1))
 
                 End If
             Next
 
-            Me.SetProgress(Me.messageManager(MessageId.Msg109), True)
+            Me.SetProgress(Me(MessageID.M109), True)
 
             ''親子間関係チェック
             Dim indoors As List(Of IndoorSetting) = setting.ZoneSetting.GetIndoorList()
@@ -905,7 +905,7 @@ Namespace Manager
                 If tmpIndoorSetting.ParentID < 0 OrElse _
                      tmpIndoorSetting.ParentID > MaxRowCm Then
                     Throw New System.ApplicationException( _
-                        String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1805, Me.messageManager(MessageId.Msg1824)), _
+                        String.Format(errorMsgHeader, Me(MessageID.M1805, Me(MessageID.M1824)), _
                                       firstRNo + tmpIndoorSetting.No))
                 End If
 
@@ -922,7 +922,7 @@ Namespace Manager
                                 AndAlso tmpIndoorSetting.CentralAddress = tmpParentIndoor.CentralAddress Then
                             'エラーメッセージ : 集中アドレスが重複しているため、制御範囲設定ができませんでした. / {0}行目
                             Throw New System.ApplicationException( _
-                                String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg278), _
+                                String.Format(errorMsgHeader, Me(MessageID.M278), _
                                               firstRNo + tmpParentIndoor.No))
                         End If
 
@@ -931,12 +931,12 @@ Namespace Manager
                         If tmpIndoorSetting.IsParent AndAlso tmpIndoorSetting.ModelID = tmpParentIndoor.ParentID Then
                             If Not tmpIndoorSetting.IsMulti Then
                                 Throw New System.ApplicationException( _
-                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1838), _
+                                    String.Format(errorMsgHeader, Me(MessageID.M1838), _
                                               firstRNo + tmpParentIndoor.No))
                             End If
                             If Not tmpParentIndoor.IsMulti Then
                                 Throw New System.ApplicationException( _
-                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1839), _
+                                    String.Format(errorMsgHeader, Me(MessageID.M1839), _
                                               firstRNo + tmpParentIndoor.No))
                             End If
 
@@ -944,7 +944,7 @@ Namespace Manager
                             '親機：集中アドレス
                             If tmpIndoorSetting.CentralAddress <> tmpParentIndoor.CentralAddress Then
                                 Throw New System.ApplicationException( _
-                                   String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1825, Me.messageManager(MessageId.Msg1830)), _
+                                   String.Format(errorMsgHeader, Me(MessageID.M1825, Me(MessageID.M1830)), _
                                              firstRNo + tmpParentIndoor.No))
                             End If
                             ' A child must match its parent in central address and in each zone
@@ -954,28 +954,28 @@ Namespace Manager
                             Select Case True
                                 Case tmpIndoorSetting.FloorNo <> tmpParentIndoor.FloorNo
                                     'フロア名称
-                                    msgID = MessageId.Msg1815
+                                    msgID = MessageID.M1815
                                 Case tmpIndoorSetting.TenantNo <> tmpParentIndoor.TenantNo
                                     'テナント名称
-                                    msgID = MessageId.Msg1816
+                                    msgID = MessageID.M1816
                                 Case tmpIndoorSetting.AreaNo <> tmpParentIndoor.AreaNo
                                     'エリア名称
-                                    msgID = MessageId.Msg1817
+                                    msgID = MessageID.M1817
 
                                 Case tmpIndoorSetting.DoorLockChannel <> tmpParentIndoor.DoorLockChannel
                                     'ドアロック・チャンネルNo.
-                                    msgID = MessageId.Msg1818
+                                    msgID = MessageID.M1818
                                 Case tmpIndoorSetting.FireAlarmChannel <> tmpParentIndoor.FireAlarmChannel
                                     '火災報知機・チャンネルNo.
-                                    msgID = MessageId.Msg1819
+                                    msgID = MessageID.M1819
                                 Case tmpIndoorSetting.PowerMeterChannel <> tmpParentIndoor.PowerMeterChannel
                                     'パルスカウンタ・チャンネルNo.
-                                    msgID = MessageId.Msg1820
+                                    msgID = MessageID.M1820
                             End Select
                             If msgID > 0 Then
                                 'エラーメッセージ： 親機：'{1}'がM-NET機器の子機と異なっている為、制御範囲設定ができませんでした. / {0}行目
                                 Throw New System.ApplicationException( _
-                                String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1825, Me.messageManager(msgID)), firstRNo + tmpParentIndoor.No))
+                                String.Format(errorMsgHeader, Me(MessageID.M1825, Me(msgID)), firstRNo + tmpParentIndoor.No))
 
                             End If
                         End If
@@ -984,7 +984,7 @@ Namespace Manager
                         ' unit.
                         If Not tmpIndoorSetting.IsParent AndAlso tmpIndoorSetting.ModelID = tmpParentIndoor.ParentID Then
                             Throw New System.ApplicationException( _
-                                    String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1835), _
+                                    String.Format(errorMsgHeader, Me(MessageID.M1835), _
                                               firstRNo + tmpParentIndoor.No))
                         End If
                         If Not tmpIndoorSetting.IsParent AndAlso tmpIndoorSetting.ParentID = tmpParentIndoor.ModelID Then
@@ -996,7 +996,7 @@ Namespace Manager
                 If Not isFindParentCentralAddress Then
                     '親機ID: {0} が 集中アドレス設定されている室内機の機種通信番号として存在しない
                     Throw New System.ApplicationException( _
-                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1829, tmpIndoorSetting.ParentID), _
+                            String.Format(errorMsgHeader, Me(MessageID.M1829, tmpIndoorSetting.ParentID), _
                                               firstRNo + tmpIndoorSetting.No))
                 End If
 
@@ -1004,32 +1004,32 @@ Namespace Manager
                 ' Parent needs a parent with 1-7 children, and Child needs a non-parent. For
                 ' example, a Child row with IsParent True gets childCount 0 or more and fails.
                 Select Case tmpIndoorSetting.GroupType
-                    Case GroupTypes.Single
+                    Case GroupTypes.Individual
                         '単独グループ
                         If childCount <> 0 Then
                             '単独グループ：数不正
                             Throw New System.ApplicationException( _
-                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1826), firstRNo + tmpIndoorSetting.No))
+                            String.Format(errorMsgHeader, Me(MessageID.M1826), firstRNo + tmpIndoorSetting.No))
                         End If
                     Case GroupTypes.Parent
                         '親機グループ
                         If childCount < 1 Then
                             '親機グループ：数不正
                             Throw New System.ApplicationException( _
-                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1826), firstRNo + tmpIndoorSetting.No))
+                            String.Format(errorMsgHeader, Me(MessageID.M1826), firstRNo + tmpIndoorSetting.No))
                         End If
 
                         If childCount > 7 Then
                             'M-NET子機が台数制限を超えています。「子機の数」は７台以下としてください。 / {0}行目
                             Throw New System.ApplicationException( _
-                                String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg246), firstRNo + tmpIndoorSetting.No))
+                                String.Format(errorMsgHeader, Me(MessageID.M246), firstRNo + tmpIndoorSetting.No))
                         End If
                     Case GroupTypes.Child
                         '子機グループ
                         If childCount > -1 Then
                             '子機グループ：数不正
                             Throw New System.ApplicationException( _
-                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg1826), firstRNo + tmpIndoorSetting.No))
+                            String.Format(errorMsgHeader, Me(MessageID.M1826), firstRNo + tmpIndoorSetting.No))
                         End If
                 End Select
 
@@ -1050,7 +1050,7 @@ Namespace Manager
                 '１台も登録されていない場合、エラー
                 If existParent Then
                     Throw New System.ApplicationException( _
-                            String.Format(errorMsgHeader, Me.messageManager(MessageId.Msg244), firstRNo + indoorSettings.Item(0).No))
+                            String.Format(errorMsgHeader, Me(MessageID.M244), firstRNo + indoorSettings.Item(0).No))
                 End If
 
             Next
@@ -1060,17 +1060,17 @@ Namespace Manager
             If setting.ZoneNameSetting.FloorNames.Count > FloorMaxNamesCm Then
                 ' フロア名称の登録数が登録上限(32件)を超えている場合、エラー
                 Throw New System.ApplicationException( _
-                        Me.messageManager(MessageId.Msg1827, Me.messageManager(MessageId.Msg1815)))
+                        Me(MessageID.M1827, Me(MessageID.M1815)))
             End If
             If setting.ZoneNameSetting.TenantNames.Count > TenantMaxNamesCm Then
                 ' テナント名称の登録数が登録上限(32件)を超えている場合、エラー
                 Throw New System.ApplicationException( _
-                        Me.messageManager(MessageId.Msg1827, Me.messageManager(MessageId.Msg1816)))
+                        Me(MessageID.M1827, Me(MessageID.M1816)))
             End If
             If setting.ZoneNameSetting.AreaNames.Count > AreaMaxNamesCm Then
                 ' エリア名称の登録数が登録上限(64件)を超えている場合、エラー
                 Throw New System.ApplicationException( _
-                        Me.messageManager(MessageId.Msg1827, Me.messageManager(MessageId.Msg1817)))
+                        Me(MessageID.M1827, Me(MessageID.M1817)))
             End If
 
             '最終ゾーン設定をセット

@@ -8,7 +8,7 @@ Namespace Manager
 
 #Region "コンストラクタ"
 
-    Public Sub New(ByVal settings As Entity.Settings, ByVal equipmentEntity As Entity.EquipmentEntity, ByVal templateCollection As Entity.TemplateCollection)
+    Public Sub New(ByVal settings As Midarel.Entity.Settings, ByVal equipmentEntity As Midarel.Entity.EquipmentEntity, ByVal templateCollection As Midarel.Entity.TemplateCollection)
       MyBase.New(settings, equipmentEntity, templateCollection)
     End Sub
 
@@ -19,7 +19,7 @@ Namespace Manager
     ''' other extensions are ignored.
     ''' </summary>
     Public Overrides Sub OutputFiles(ByVal folder As String)
-      For Each template As Entity.TemplateEntity In MyBase.TemplateCollection.Items
+      For Each template As Midarel.Entity.TemplateEntity In MyBase.TemplateCollection.Items
         Select Case IO.Path.GetExtension(template.FileName).ToLowerInvariant
           Case ".def"
             OutputDefFile(String.Format("{0}\{1}", folder, template.FileName), template)
@@ -33,7 +33,7 @@ Namespace Manager
       Next
     End Sub
 
-    Private Sub OutputDefFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
 
       ' SourceType may carry comma-separated items after the prefix, e.g. "indoor,parentonly";
       ' only the prefix selects the writer.
@@ -56,25 +56,25 @@ Namespace Manager
       End If
     End Sub
 
-    Private Sub OutputDeuFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDeuFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
 
       If template.SourceType.StartsWith("setting", StringComparison.InvariantCultureIgnoreCase) Then
         OutputDeuReportFile(filePath, template)
       End If
     End Sub
 
-    Private Sub OutputPrmFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputPrmFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       If template.SourceType.StartsWith("TccLink", StringComparison.InvariantCultureIgnoreCase) Then
         OutputTccLinkFile(filePath, template)
       End If
     End Sub
 
-    Private Sub OutputXmlFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputXmlFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
     End Sub
 
 #Region "Setting.defファイル"
 
-    Private Sub OutputDefSettingFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefSettingFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
       ' Any UTF8Encoding is replaced with one that writes no byte-order mark.
@@ -83,7 +83,7 @@ Namespace Manager
       End If
 
       'テンプレート取得
-      If Me.CheckAllowOutput(template.GetTemplate(Entity.FormatAreas.H)) = False Then
+      If Me.CheckAllowOutput(template.GetTemplate(FormatAreas.Header)) = False Then
         ' When the H area does not allow output, no file is created and an existing one is left as
         ' it is.
         Exit Sub
@@ -92,8 +92,8 @@ Namespace Manager
       'ファイル書き込み
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -102,14 +102,14 @@ Namespace Manager
         End If
 
         'ループ回数計算
-        Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+        Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
         'フォーマットデータ設定
         For i As Integer = 0 To values.Length - 1
           ' Splitting the L area on "{" gives one slot per placeholder plus one, e.g. "{0},{1}\t"
           ' gives 3 slots. Each slot is filled from the O entry keyed by its index. A slot with no
           ' O entry keeps the text the split left there, and String.Format substitutes that text.
-          Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+          Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
           If tf Is Nothing = False Then
             Dim value As String = tf.Value
@@ -164,7 +164,7 @@ Namespace Manager
             ElseIf value.StartsWith("floorname", StringComparison.InvariantCultureIgnoreCase) Then
               Dim values2 As String = String.Empty
 
-              For Each floorNameEntity As Entity.ZoneNameEntity In Settings.ZoneNameSetting.FloorNames
+              For Each floorNameEntity As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.FloorNames
                 ' Each name becomes "No,Name,1" on its own line.
                 values2 = String.Format("{0}{1},{2},{3}{4}", values2, floorNameEntity.No, floorNameEntity.Name, 1, vbCrLf)
               Next
@@ -173,7 +173,7 @@ Namespace Manager
             ElseIf value.StartsWith("tenantname", StringComparison.InvariantCultureIgnoreCase) Then
               Dim values2 As String = String.Empty
 
-              For Each tenantNameEntity As Entity.ZoneNameEntity In Settings.ZoneNameSetting.TenantNames
+              For Each tenantNameEntity As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.TenantNames
                 values2 = String.Format("{0}{1},{2},{3}{4}", values2, tenantNameEntity.No, tenantNameEntity.Name, 1, vbCrLf)
               Next
 
@@ -181,7 +181,7 @@ Namespace Manager
             ElseIf value.StartsWith("areaname", StringComparison.InvariantCultureIgnoreCase) Then
               Dim values2 As String = String.Empty
 
-              For Each tenantNameEntity As Entity.ZoneNameEntity In Settings.ZoneNameSetting.AreaNames
+              For Each tenantNameEntity As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.AreaNames
                 values2 = String.Format("{0}{1},{2},{3}{4}", values2, tenantNameEntity.No, tenantNameEntity.Name, 1, vbCrLf)
               Next
 
@@ -189,7 +189,7 @@ Namespace Manager
             ElseIf value.StartsWith("anbunname", StringComparison.InvariantCultureIgnoreCase) Then
               Dim values2 As String = String.Empty
 
-              For Each tenantNameEntity As Entity.ZoneNameEntity In Settings.ZoneNameSetting.MonthlyReportTenants
+              For Each tenantNameEntity As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.MonthlyReportTenants
                 ' The third column here is the tally classification as an integer, not the fixed
                 ' 1.
                 values2 = String.Format("{0}{1},{2},{3}{4}", values2, tenantNameEntity.No, tenantNameEntity.Name, Convert.ToInt32(tenantNameEntity.TallyClassification), vbCrLf)
@@ -199,12 +199,12 @@ Namespace Manager
             ElseIf value.StartsWith("anbunmap", StringComparison.InvariantCultureIgnoreCase) Then
               Dim values2 As String = String.Empty
 
-              For Each tenantNameEntity As Entity.ZoneNameEntity In Settings.ZoneNameSetting.TenantNames
+              For Each tenantNameEntity As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.TenantNames
                 ' One line per tenant: its No and a comma, then the No of the first monthly report
                 ' tenant it maps to, or nothing when none matches.
                 values2 = String.Format("{0}{1},", values2, tenantNameEntity.No.ToString)
 
-                For Each monthlyReportTenant As Entity.ZoneNameEntity In Settings.ZoneNameSetting.MonthlyReportTenants
+                For Each monthlyReportTenant As Midarel.Entity.ZoneNameEntity In Settings.ZoneNameSetting.MonthlyReportTenants
                   If tenantNameEntity.MonthlyReportTenantNo = monthlyReportTenant.No Then
                     values2 = String.Format("{0}{1}", values2, monthlyReportTenant.No.ToString)
 
@@ -216,7 +216,7 @@ Namespace Manager
 
               values(i) = values2
             ElseIf value.StartsWith("contipaddress", StringComparison.InvariantCultureIgnoreCase) Then
-              Dim controllerSetting As Entity.ServerSetting = Settings.ControllerSetting
+              Dim controllerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
               values(i) = controllerSetting.IPAddress.ToString
 
             ElseIf value.StartsWith("localserver", StringComparison.InvariantCultureIgnoreCase) Then
@@ -229,7 +229,7 @@ Namespace Manager
                 values(i + m - 1) = String.Empty
 
                 If Settings.SystemSetting.GatewayCount >= m Then
-                  Dim controllerSetting As Entity.ServerSetting = Settings.CompliantSetting
+                  Dim controllerSetting As Midarel.Entity.ServerSetting = Settings.CompliantSetting
                   values(i + m - 1) = String.Format("{0},{1}", m, controllerSetting.IPAddress)
                 End If
               Next
@@ -249,12 +249,12 @@ Namespace Manager
 
               values(i) = values2
             ElseIf value.StartsWith("ioipaddress", StringComparison.InvariantCultureIgnoreCase) Then
-              Dim pp As System.Reflection.PropertyInfo = GetType(Entity.SystemSetting).GetProperty("IOKitCount")
+              Dim pp As System.Reflection.PropertyInfo = GetType(Midarel.Entity.SystemSetting).GetProperty("IOKitCount")
               If pp Is Nothing = False Then
                 values(i) = CType(pp.GetValue(Settings.SystemSetting, Nothing), String()).ToString
                 Dim count As Integer
                 If Integer.TryParse(values(i), count) AndAlso count > 0 Then
-                  Dim ioKitInterface As Entity.IOKitInterface = Settings.IOKitSettings(0)
+                  Dim ioKitInterface As Midarel.Entity.IOKitInterface = Settings.IOKitSettings(0)
                   values(i) = ioKitInterface.IPAddress.ToString
                 End If
               End If
@@ -270,25 +270,25 @@ Namespace Manager
               ' falls back to the controller address.
               If no > Settings.SystemSetting.GatewayCount Then
                 If no = 1 AndAlso value.StartsWith("ipaddress", StringComparison.InvariantCultureIgnoreCase) Then
-                  values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, Settings.ControllerSetting).ToString
+                  values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, Settings.ControllerSetting).ToString
                 Else
                   values(i) = String.Empty
                 End If
               Else
-                values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, Settings.CompliantSetting).ToString
+                values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, Settings.CompliantSetting).ToString
               End If
             ElseIf value.StartsWith("levelsetting", StringComparison.InvariantCultureIgnoreCase) Then
               ' This branch and levelname must stay ahead of the plain "level" branch. Otherwise
               ' that branch takes them and fails to parse the letter after "level" as a digit.
               value = value.Substring(12)
-              values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, Settings.LevelSetting).ToString
+              values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, Settings.LevelSetting).ToString
 
             ElseIf value.StartsWith("level", StringComparison.InvariantCultureIgnoreCase) Then
               value = value.Substring(5)
               ' The form is level<digit><property>; the digit indexes LevelSetting.Items.
               Dim no As Integer = Integer.Parse(value.Substring(0, 1))
               value = value.Substring(1)
-              values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, Settings.LevelSetting.Items(no)).ToString
+              values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, Settings.LevelSetting.Items(no)).ToString
 
             ElseIf value.StartsWith("system", StringComparison.InvariantCultureIgnoreCase) Then
               value = value.Substring(6)
@@ -300,7 +300,7 @@ Namespace Manager
                 value = value.Substring(0, value.Length - 1)
               End If
 
-              Dim pp As System.Reflection.PropertyInfo = GetType(Entity.SystemSetting).GetProperty(value)
+              Dim pp As System.Reflection.PropertyInfo = GetType(Midarel.Entity.SystemSetting).GetProperty(value)
               If pp Is Nothing = False Then
                 If no >= 0 Then
                   values(i) = CType(pp.GetValue(Settings.SystemSetting, Nothing), String())(no)
@@ -371,13 +371,13 @@ Namespace Manager
         Next
 
         '歓迎メッセージの改行差し替え対策
-        Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+        Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
         ' "\t" here is the two characters backslash and t, since VB strings have no escapes. After
         ' formatting, every occurrence, in the template or in a value, becomes CRLF.
         sw.Write(value2.Replace("\t", vbCrLf))
 
         'フッター
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+        sw.Write(template.GetTemplateValue(FormatAreas.Footer))
       End Using
     End Sub
 
@@ -386,7 +386,7 @@ Namespace Manager
 
 #Region "Indoor.defファイル"
 
-    Private Sub OutputDefIndoorFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefIndoorFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
       If TypeOf Me.Encoding Is Text.UTF8Encoding Then
@@ -396,8 +396,8 @@ Namespace Manager
       'ファイル書き込み
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -411,23 +411,23 @@ Namespace Manager
         End If
 
         'ユニット一覧構築
-        Dim indoorList As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
+        Dim indoorList As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
         ' Rows are written in IndoorSetting sort order.
         indoorList.Sort()
 
-        For Each indoor As Entity.IndoorSetting In indoorList
-          If indoor.FileWrite = Entity.Permissions.Allow Then
+        For Each indoor As Midarel.Entity.IndoorSetting In indoorList
+          If indoor.FileWrite = Permissions.Allowed Then
             ' A second SourceType item starting with parentonly limits rows to parent units.
             If sourceTypes Is Nothing = False AndAlso sourceTypes(1).StartsWith("parentonly", StringComparison.InvariantCultureIgnoreCase) AndAlso indoor.IsParent = False Then
               Continue For
             End If
 
             'ループ回数計算
-            Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+            Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
             'フォーマットデータ設定
             For i As Integer = 0 To values.Length - 1
-              Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+              Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
               If tf Is Nothing = False Then
                 Dim value As String = tf.Value
@@ -453,7 +453,7 @@ Namespace Manager
                   value = value.Substring(11)
 
                   values(i) = String.Empty
-                  Dim im As Entity.IndoorModel = Me.EquipmentEntity.GetIndoorModel(CInt(indoor.ModelType))
+                  Dim im As Midarel.Entity.IndoorModel = Me.EquipmentEntity.GetIndoorModel(CInt(indoor.ModelType))
                   If value.StartsWith("name", StringComparison.InvariantCultureIgnoreCase) Then
                     values(i) = im.Name
                   End If
@@ -461,13 +461,13 @@ Namespace Manager
                   value = value.Substring(14)
 
                   values(i) = String.Empty
-                  Dim ic As Entity.IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(CInt(indoor.ModelType), indoor.CapacityNo)
+                  Dim ic As Midarel.Entity.IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(CInt(indoor.ModelType), indoor.CapacityNo)
                   If value.StartsWith("modelname", StringComparison.InvariantCultureIgnoreCase) AndAlso ic.CombinedModel.Count > 0 Then
                     values(i) = ic.CombinedModel(0)
                   End If
                 ElseIf value.StartsWith("doorlockchannel", StringComparison.InvariantCultureIgnoreCase) Then
                   If indoor.IsParent Then
-                    values(i) = Settings.GetChannelSerialNo(indoor.DoorLockChannel, Entity.IOFunctions.DoorLock).ToString
+                    values(i) = Settings.GetChannelSerialNo(indoor.DoorLockChannel, IOFunctions.DoorLock).ToString
                   Else
                     values(i) = "0"
                   End If
@@ -476,8 +476,8 @@ Namespace Manager
                     ' With the controller's built-in input enabled, fire alarm number 1 belongs to
                     ' that input, so board channels shift up by one. OutputDefInterfaceFile and
                     ' GetIDioChannelLine use the same shift.
-                    Dim fireAlarmChNo As Integer = Settings.GetChannelSerialNo(indoor.FireAlarmChannel, Entity.IOFunctions.FireAlarm)
-                    If Settings.SystemSetting.ControllerBuiltInIO = Entity.Permissions.Allow Then
+                    Dim fireAlarmChNo As Integer = Settings.GetChannelSerialNo(indoor.FireAlarmChannel, IOFunctions.FireAlarm)
+                    If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                       fireAlarmChNo += 1
                     End If
 
@@ -494,7 +494,7 @@ Namespace Manager
 
                 ElseIf value.StartsWith("outdoorlocalserialno", StringComparison.InvariantCultureIgnoreCase) Then
                   If indoor.IsMulti Then
-                    Dim outDoor As Entity.OutdoorSetting = Settings.OutdoorSettings.GetConnectedOutdoorSetting(indoor)
+                    Dim outDoor As Midarel.Entity.OutdoorSetting = Settings.OutdoorSettings.GetConnectedOutdoorSetting(indoor)
                     values(i) = outDoor.LocalSerialNo.ToString
                   Else
                     ' Non-multi units take the outdoor number from their model type; CustomSheets
@@ -513,7 +513,7 @@ Namespace Manager
                     If value.StartsWith("outdoorheater", StringComparison.InvariantCultureIgnoreCase) Then
                       values(i) = calculator.GetGroupOutdoorHeater(indoor).ToString
                     ElseIf value.StartsWith("interfacecoefficient", StringComparison.InvariantCultureIgnoreCase) Then
-                      If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                      If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                         values(i) = "0"
                       Else
                         ' With energy monitoring on, this is the sum of the indoor and outdoor
@@ -523,11 +523,11 @@ Namespace Manager
                     ElseIf value.StartsWith("powerconsumption", StringComparison.InvariantCultureIgnoreCase) Then
                       ' Generic mini-split units take power consumption from the catalogue
                       ' capacity; all other units use the calculator.
-                      If indoor.IsGeneric AndAlso indoor.ModelType = Entity.ModelTypes.MiniSplit Then
-                        If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                      If indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.HighWall1 Then
+                        If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                           values(i) = "0"
                         Else
-                          Dim ic As Entity.IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(CInt(indoor.ModelType), indoor.CapacityNo)
+                          Dim ic As Midarel.Entity.IndoorCapacity = Me.EquipmentEntity.GetIndoorCapacity(CInt(indoor.ModelType), indoor.CapacityNo)
                           values(i) = ic.PowerConsumption.ToString
                         End If
                       Else
@@ -561,19 +561,19 @@ Namespace Manager
                     values(i) = "0"
                   ElseIf indoor.IsCustom Then
                     values(i) = "1"
-                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = Entity.ModelTypes.HUM Then
+                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.FAIntake Then
                     values(i) = "2"
-                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = Entity.ModelTypes.MiniSplit Then
+                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.HighWall1 Then
                     values(i) = "1"
                   End If
                 ElseIf value.StartsWith("generalpurposeinterfaceindoor", StringComparison.InvariantCultureIgnoreCase) Then
-                  If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                  If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                     values(i) = "0"
                   Else
                     values(i) = indoor.GeneralPurposeInterfaceIndoor.ToString
                   End If
                 ElseIf value.StartsWith("generalpurposeinterfaceoutdoor", StringComparison.InvariantCultureIgnoreCase) Then
-                  If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                  If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                     values(i) = "0"
                   Else
                     values(i) = indoor.GeneralPurposeInterfaceOutdoor.ToString
@@ -583,7 +583,7 @@ Namespace Manager
                     values(i) = "13"
                   ElseIf indoor.IsCustom Then
                     values(i) = "11"
-                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = Entity.ModelTypes.MiniSplit Then
+                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.HighWall1 Then
                     values(i) = "11"
                   Else
                     values(i) = "0"
@@ -593,7 +593,7 @@ Namespace Manager
                     values(i) = "4"
                   ElseIf indoor.IsCustom Then
                     values(i) = "4"
-                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = Entity.ModelTypes.MiniSplit Then
+                  ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.HighWall1 Then
                     values(i) = "4"
                   Else
                     values(i) = "0"
@@ -602,7 +602,7 @@ Namespace Manager
                   values(i) = "0"
                 Else
                   ' Any other source name is read as the indoor unit's property of that name.
-                  values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, indoor).ToString
+                  values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, indoor).ToString
                 End If
 
                 If splitedSource Is Nothing = False Then
@@ -622,13 +622,13 @@ Namespace Manager
                       ' RC system. Mini-splits always get 5, and other model types keep the value.
                       If String.Equals(splitedSource(2).ToLowerInvariant, "sp") Then
                         Select Case indoor.ModelType
-                          Case Entity.ModelTypes.TCC_LINK
-                            If Settings.CountryType <> Entity.CountryTypes.Japan AndAlso Settings.SystemType = Entity.SystemTypes.RC Then
+                          Case ModelTypes.ConsoleType
+                            If Settings.CountryType <> CountryTypes.Japan AndAlso Settings.SystemType = SystemTypes.Compliant0Series Then
                               Continue For
                             End If
                             values(i) = String.Format("1{0}", values(i))
 
-                          Case Entity.ModelTypes.MiniSplit
+                          Case ModelTypes.HighWall1
                             values(i) = "5"
 
                           Case Else
@@ -647,13 +647,13 @@ Namespace Manager
             Next
 
             '歓迎メッセージの改行差し替え対策
-            Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+            Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
             sw.Write(value2.Replace("\t", vbCrLf))
           End If
         Next
 
         'フッター
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+        sw.Write(template.GetTemplateValue(FormatAreas.Footer))
       End Using
     End Sub
 
@@ -662,7 +662,7 @@ Namespace Manager
 
 #Region "Outdoor.defファイル"
 
-    Private Sub OutputDefOutdoorFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefOutdoorFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
       If TypeOf Me.Encoding Is Text.UTF8Encoding Then
@@ -672,8 +672,8 @@ Namespace Manager
       'ファイル書き込み
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -688,15 +688,15 @@ Namespace Manager
         End If
 
         'ユニット一覧構築
-        Dim outdoorList As New List(Of Entity.OutdoorSetting)
+        Dim outdoorList As New List(Of Midarel.Entity.OutdoorSetting)
         ' The list includes combined-model copies and virtual rows from non-multi indoors.
         outdoorList.AddRange(MakeOutputOutdoorList(sourceTypes))
 
         ' countNo is shared by both passes, so countup numbers in the whm_out_map rows continue
         ' after the main rows. For example, 3 main rows make the first map row 4.
         Dim countNo As Integer = 0
-        For Each outdoor As Entity.OutdoorSetting In outdoorList
-          If outdoor.FileWrite = Entity.Permissions.Allow Then
+        For Each outdoor As Midarel.Entity.OutdoorSetting In outdoorList
+          If outdoor.FileWrite = Permissions.Allowed Then
             ' multionly drops custom and generic rows.
             If sourceTypes Is Nothing = False AndAlso sourceTypes.Contains("multionly") AndAlso (outdoor.IsCustom OrElse outdoor.IsGeneric) Then
               Continue For
@@ -707,11 +707,11 @@ Namespace Manager
             End If
 
             'ループ回数計算
-            Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+            Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
             'フォーマットデータ設定
             For i As Integer = 0 To values.Length - 1
-              Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+              Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
               If tf Is Nothing = False Then
                 Dim value As String = tf.Value
                 Dim splitedSource() As String = Nothing
@@ -730,10 +730,10 @@ Namespace Manager
                 ElseIf value.StartsWith("heater", StringComparison.InvariantCultureIgnoreCase) Then
                   value = value.Substring(6)
 
-                  If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                  If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                     values(i) = "0"
                   Else
-                    Dim unitCapacity As Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
+                    Dim unitCapacity As Midarel.Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
                     ' Heaters 1 to 3 come from the catalogue capacity; custom is always 0 in this
                     ' pass.
                     Select Case value
@@ -751,11 +751,11 @@ Namespace Manager
                   values(i) = "0"
                 ElseIf value.StartsWith("outdoorcapacity", StringComparison.InvariantCultureIgnoreCase) Then
                   value = value.Substring(15)
-                  Dim outdoorCapacity As Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
+                  Dim outdoorCapacity As Midarel.Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
 
                   ' outdoorcapacity<property> reads that property from the capacity for the unit
                   ' type and capacity number.
-                  values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, outdoorCapacity).ToString
+                  values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, outdoorCapacity).ToString
                 ElseIf value.StartsWith("countup", StringComparison.InvariantCultureIgnoreCase) Then
                   countNo += 1
                   values(i) = countNo.ToString
@@ -765,7 +765,7 @@ Namespace Manager
                   values(i) = "0"
                 Else
 
-                  values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, outdoor).ToString
+                  values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, outdoor).ToString
                 End If
 
                 If splitedSource Is Nothing = False Then
@@ -788,26 +788,26 @@ Namespace Manager
             Next
 
             '歓迎メッセージの改行差し替え対策
-            Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+            Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
             sw.Write(value2.Replace("\t", vbCrLf))
           End If
         Next
 
         'フッター
         If sourceTypes Is Nothing Then
-          sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+          sw.Write(template.GetTemplateValue(FormatAreas.Footer))
           Return
         End If
 
         ' Only a whm_out_map item adds the second pass. Otherwise the footer is written, and
         ' Return leaves the Using block, which still closes the writer.
         If sourceTypes.Contains("whm_out_map") = False Then
-          sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+          sw.Write(template.GetTemplateValue(FormatAreas.Footer))
           Return
         End If
 
-        For Each outdoor As Entity.OutdoorSetting In outdoorList
-          If outdoor.FileWrite <> Entity.Permissions.Allow Then
+        For Each outdoor As Midarel.Entity.OutdoorSetting In outdoorList
+          If outdoor.FileWrite <> Permissions.Allowed Then
             Continue For
           End If
 
@@ -821,11 +821,11 @@ Namespace Manager
           End If
 
           'ループ回数計算
-          Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+          Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
           'フォーマットデータ設定
           For i As Integer = 0 To values.Length - 1
-            Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+            Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
             If tf Is Nothing = False Then
               Dim value As String = tf.Value
@@ -857,7 +857,7 @@ Namespace Manager
                 values(i) = outdoor.ModelNo.ToString
               ElseIf value.StartsWith("heater", StringComparison.InvariantCultureIgnoreCase) Then
                 value = value.Substring(6)
-                If Settings.SystemSetting.EnergyMonitoring = Entity.EnergyMonitorings.None Then
+                If Settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.Void Then
                   values(i) = "0"
                 Else
                   Select Case value
@@ -880,9 +880,9 @@ Namespace Manager
                 End If
               ElseIf value.StartsWith("outdoorcapacity", StringComparison.InvariantCultureIgnoreCase) Then
                 value = value.Substring(15)
-                Dim outdoorCapacity As Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
+                Dim outdoorCapacity As Midarel.Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(outdoor.UnitType, outdoor.CapacityNo)
 
-                values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, outdoorCapacity).ToString
+                values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, outdoorCapacity).ToString
               ElseIf value.StartsWith("countup", StringComparison.InvariantCultureIgnoreCase) Then
                 countNo += 1
                 values(i) = countNo.ToString
@@ -890,29 +890,29 @@ Namespace Manager
                 If value.StartsWith("indoorlocalserialno", StringComparison.InvariantCultureIgnoreCase) Then
                   ' The first connected indoor whose ModelID equals the row's IndoorSerialNo
                   ' supplies the value.
-                  Dim connectedIndoors As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetConnectedIndoorList(outdoor, True)
-                  For Each connectedIndoor As Entity.IndoorSetting In connectedIndoors
+                  Dim connectedIndoors As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetConnectedIndoorList(outdoor, True)
+                  For Each connectedIndoor As Midarel.Entity.IndoorSetting In connectedIndoors
                     If connectedIndoor.ModelID = outdoor.IndoorSerialNo Then
                       values(i) = connectedIndoor.LocalSerialNo.ToString
                       Exit For
                     End If
                   Next
                 ElseIf value.StartsWith("customunittype", StringComparison.InvariantCultureIgnoreCase) Then
-                  Dim connectedIndoors As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetConnectedIndoorList(outdoor, True)
-                  For Each connectedIndoor As Entity.IndoorSetting In connectedIndoors
+                  Dim connectedIndoors As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetConnectedIndoorList(outdoor, True)
+                  For Each connectedIndoor As Midarel.Entity.IndoorSetting In connectedIndoors
                     If connectedIndoor.ModelID = outdoor.IndoorSerialNo Then
                       If connectedIndoor.IsCustom Then
                         values(i) = "1"
-                      ElseIf connectedIndoor.IsGeneric AndAlso connectedIndoor.ModelType = Entity.ModelTypes.HUM Then
+                      ElseIf connectedIndoor.IsGeneric AndAlso connectedIndoor.ModelType = ModelTypes.FAIntake Then
                         values(i) = "2"
-                      ElseIf connectedIndoor.IsGeneric AndAlso connectedIndoor.ModelType = Entity.ModelTypes.MiniSplit Then
+                      ElseIf connectedIndoor.IsGeneric AndAlso connectedIndoor.ModelType = ModelTypes.HighWall1 Then
                         values(i) = "1"
                       End If
                       Exit For
                     End If
                   Next
                 Else
-                  values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, outdoor).ToString
+                  values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, outdoor).ToString
                 End If
               End If
               If splitedSource Is Nothing = False Then
@@ -935,12 +935,12 @@ Namespace Manager
           Next
 
           '歓迎メッセージの改行差し替え対策
-          Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+          Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
           sw.Write(value2.Replace("\t", vbCrLf))
         Next
 
         'フッター
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+        sw.Write(template.GetTemplateValue(FormatAreas.Footer))
       End Using
     End Sub
 
@@ -948,7 +948,7 @@ Namespace Manager
 #End Region
 
 #Region "Interface.defファイル"
-    Private Sub OutputDefInterfaceFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefInterfaceFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       Dim sb As New Text.StringBuilder
 
       'テンプレート情報を設定
@@ -960,8 +960,8 @@ Namespace Manager
       'ファイル書き込み
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -974,29 +974,29 @@ Namespace Manager
         End If
 
         '------------------------------------------------------------------
-        Dim powerServer As Entity.ServerSetting = Settings.CompliantSetting
+        Dim powerServer As Midarel.Entity.ServerSetting = Settings.CompliantSetting
 
         ' The second SourceType item, tsc..., picks which IO function's channels are listed.
         If targetInfo Is Nothing = False AndAlso targetInfo(1).StartsWith("tsc", StringComparison.InvariantCultureIgnoreCase) Then
-          Dim targetFunction As Entity.IOFunctions
+          Dim targetFunction As IOFunctions
 
           Select Case targetInfo(1).ToLowerInvariant
             Case "tsclock"
-              targetFunction = Entity.IOFunctions.DoorLock
+              targetFunction = IOFunctions.DoorLock
             Case "tscfire"
-              targetFunction = Entity.IOFunctions.FireAlarm
+              targetFunction = IOFunctions.FireAlarm
             Case "tscfailt"
-              targetFunction = Entity.IOFunctions.Failure
+              targetFunction = IOFunctions.FaultSignal
             Case "tscpower"
-              targetFunction = Entity.IOFunctions.PULSE
+              targetFunction = IOFunctions.PowerMeter
             Case "tscdemand"
-              targetFunction = Entity.IOFunctions.DemandAlarm
+              targetFunction = IOFunctions.Demand
           End Select
 
           Select Case targetFunction
-            Case Entity.IOFunctions.FireAlarm, Entity.IOFunctions.DoorLock, Entity.IOFunctions.Failure, Entity.IOFunctions.DemandAlarm
+            Case IOFunctions.FireAlarm, IOFunctions.DoorLock, IOFunctions.FaultSignal, IOFunctions.Demand
 
-              If targetFunction = Entity.IOFunctions.FireAlarm AndAlso Settings.SystemSetting.ControllerBuiltInIO = Entity.Permissions.Allow Then
+              If targetFunction = IOFunctions.FireAlarm AndAlso Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                 ' The built-in input is always fire alarm 1 on interface 10, channel 3, written
                 ' ahead of the shifted board channels.
                 sb.AppendLine(String.Format("1,10,3,{0}", Convert.ToInt32(Settings.CompliantSetting.BuiltInIOInterface(0).Channels(0).SignalLogic)))
@@ -1005,7 +1005,7 @@ Namespace Manager
 
               '   IOボード
               For i As Integer = 0 To powerServer.DigitalIOCount - 1
-                Dim relay As Entity.RelayInterface = powerServer.DigitalIOInterface(i)
+                Dim relay As Midarel.Entity.RelayInterface = powerServer.DigitalIOInterface(i)
 
                 For j As Integer = 0 To relay.Channels.Length - 1
                   '   IOボードのインターフェースに書き込む
@@ -1015,10 +1015,10 @@ Namespace Manager
                   End If
                 Next
               Next
-            Case Entity.IOFunctions.PULSE
+            Case IOFunctions.PowerMeter
               '   パルスボード
               For i As Integer = 0 To powerServer.PulseCount - 1
-                Dim relay As Entity.RelayInterface = powerServer.PulseInterface(i)
+                Dim relay As Midarel.Entity.RelayInterface = powerServer.PulseInterface(i)
 
                 For j As Integer = 0 To relay.Channels.Length - 1
                   Dim line As String = GetPulseChannelLine(relay, j, targetFunction, i)
@@ -1033,11 +1033,11 @@ Namespace Manager
           Dim indoorList As New List(Of Integer)
           ' The suffix of the second item picks indoor or outdoor units.
           If targetInfo(1).EndsWith("indoor", StringComparison.InvariantCultureIgnoreCase) Then
-            Dim indoors As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
+            Dim indoors As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
             indoors.Sort()
 
-            For Each indoor As Entity.IndoorSetting In indoors
-              If indoor.FileWrite <> Entity.Permissions.Allow Then
+            For Each indoor As Midarel.Entity.IndoorSetting In indoors
+              If indoor.FileWrite <> Permissions.Allowed Then
                 Continue For
               End If
 
@@ -1051,7 +1051,7 @@ Namespace Manager
                 indoorList.Add(indoor.LocalSerialNo)
               End If
 
-              For Each demand As Entity.DemandAlarmEntity In indoor.DemandAlarmSetting
+              For Each demand As Midarel.Entity.DemandAlarmEntity In indoor.DemandAlarmSetting
                 Dim demandMode As Entity.DemandModeEntity = GetDemandMode(demand, indoor.LocalSerialNo)
 
                 If demandMode Is Nothing = False Then
@@ -1072,8 +1072,8 @@ Namespace Manager
           End If
 
           If targetInfo(1).EndsWith("outdoor", StringComparison.InvariantCultureIgnoreCase) Then
-            For Each outdoor As Entity.OutdoorSetting In Settings.OutdoorSettings
-              If outdoor.FileWrite <> Entity.Permissions.Allow Then
+            For Each outdoor As Midarel.Entity.OutdoorSetting In Settings.OutdoorSettings
+              If outdoor.FileWrite <> Permissions.Allowed Then
                 Continue For
               End If
 
@@ -1082,7 +1082,7 @@ Namespace Manager
                 indoorList.Add(outdoor.LocalSerialNo)
               End If
 
-              For Each demand As Entity.DemandAlarmEntity In outdoor.DemandAlarmSetting
+              For Each demand As Midarel.Entity.DemandAlarmEntity In outdoor.DemandAlarmSetting
                 Dim demandMode As Entity.DemandModeEntity = GetDemandMode(demand, outdoor.LocalSerialNo)
 
                 If demandMode Is Nothing = False Then
@@ -1151,7 +1151,7 @@ Namespace Manager
 #Region "Owner.defファイル"
 
 
-    Private Sub OutputDefOwnerFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefOwnerFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
       If TypeOf Me.Encoding Is Text.UTF8Encoding Then
@@ -1161,8 +1161,8 @@ Namespace Manager
       'ファイル書き込み
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -1177,10 +1177,10 @@ Namespace Manager
         'Backdraft&Purge対応３　start
         If sourceTypes Is Nothing = False AndAlso sourceTypes(1).StartsWith("indoor", StringComparison.InvariantCultureIgnoreCase) Then
           'ID一覧構築
-          Dim indoorList As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
+          Dim indoorList As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList
           indoorList.Sort()
-          For Each indoor As Entity.IndoorSetting In indoorList
-            If indoor.FileWrite = Entity.Permissions.Allow Then
+          For Each indoor As Midarel.Entity.IndoorSetting In indoorList
+            If indoor.FileWrite = Permissions.Allowed Then
               'parentonly
               If sourceTypes.Length >= 3 AndAlso sourceTypes(2).StartsWith("parentonly", StringComparison.InvariantCultureIgnoreCase) AndAlso indoor.IsParent = False Then
                 Continue For
@@ -1193,11 +1193,11 @@ Namespace Manager
               End If
 
               'ループ回数計算
-              Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+              Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
               'フォーマットデータ設定
               For i As Integer = 0 To values.Length - 1
-                Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+                Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
                 If tf Is Nothing = False Then
                   Dim value As String = tf.Value
@@ -1217,7 +1217,7 @@ Namespace Manager
                     values(i) = indoor.ModelID.ToString
 
                   Else
-                    values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, indoor).ToString
+                    values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, indoor).ToString
                   End If
 
                   If splitedSource Is Nothing = False Then
@@ -1239,7 +1239,7 @@ Namespace Manager
               Next
 
               '歓迎メッセージの改行差し替え対策
-              Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+              Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
               sw.Write(value2.Replace("\t", vbCrLf))
             End If
           Next
@@ -1248,15 +1248,15 @@ Namespace Manager
 
           ' Without an indoor item there is one row per demand. Every source name here, including
           ' an empty one, is read as a property of the demand.
-          For Each Demand As Entity.DemandEntity In Settings.DemandCollection.Demands
+          For Each Demand As Midarel.Entity.DemandEntity In Settings.DemandCollection.Demands
 
 
             'ループ回数計算
-            Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+            Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
             'フォーマットデータ設定
             For i As Integer = 0 To values.Length - 1
-              Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+              Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
               If tf Is Nothing = False Then
                 Dim value As String = tf.Value
@@ -1266,7 +1266,7 @@ Namespace Manager
                   splitedSource = value.Split(","c)
                   value = splitedSource(0)
                 End If
-                values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, Demand).ToString
+                values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, Demand).ToString
 
                 If splitedSource Is Nothing = False Then
                   If splitedSource.Length > 1 Then
@@ -1287,14 +1287,14 @@ Namespace Manager
             Next
 
             '歓迎メッセージの改行差し替え対策
-            Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+            Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
             sw.Write(value2.Replace("\t", vbCrLf))
           Next
         End If
         'Backdraft&Purge対応３　end
 
         'フッター
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+        sw.Write(template.GetTemplateValue(FormatAreas.Footer))
 
       End Using
     End Sub
@@ -1303,7 +1303,7 @@ Namespace Manager
 
 #Region "deu_report.deuファイル"
 
-    Private Sub OutputDeuReportFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDeuReportFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
 
       ' The array holds 51 bytes, indices 0 to 50. Byte 0 is the daily report hour, byte 1 its
       ' minute and byte 2 the monthly report value. Then month m takes four bytes at 4m-1 to 4m+2,
@@ -1322,7 +1322,7 @@ Namespace Manager
 
       If Me.Settings.SystemSetting.MonthlyMeterReadings.Count > 0 Then
         For i As Integer = 1 To 12
-          Dim tempMonthlyMeterReading As Entity.MonthlyMeterReadingEntity = Me.Settings.SystemSetting.MonthlyMeterReadings.Find(Function(x) x.YearMonth.Month = i)
+          Dim tempMonthlyMeterReading As Midarel.Entity.MonthlyMeterReadingEntity = Me.Settings.SystemSetting.MonthlyMeterReadings.Find(Function(x) x.YearMonth.Month = i)
           If tempMonthlyMeterReading Is Nothing = False Then
             ' The year is written low byte first, then high byte, followed by the first and second
             ' day. Convert.ToByte throws OverflowException above 255. Months with no reading stay
@@ -1346,7 +1346,7 @@ Namespace Manager
 
 #Region "DefNo.defファイル"
 
-    Private Sub OutputDefNoFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefNoFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
 
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
@@ -1362,8 +1362,8 @@ Namespace Manager
 
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
         'ヘッダー
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.H))
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.E))
+        sw.Write(template.GetTemplateValue(FormatAreas.Header))
+        sw.Write(template.GetTemplateValue(FormatAreas.Type))
 
         '本体データ設定------------------------------------------------------------
         If Settings Is Nothing Then
@@ -1371,11 +1371,11 @@ Namespace Manager
         End If
 
         'ループ回数計算
-        Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.L).Split("{"c)
+        Dim values() As String = template.GetTemplateValue(FormatAreas.Line).Split("{"c)
 
         'フォーマットデータ設定
         For i As Integer = 0 To values.Length - 1
-          Dim tf As Entity.FormatEntity = template.GetTemplate(Entity.FormatAreas.O, i.ToString)
+          Dim tf As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
 
           If tf Is Nothing = False Then
             Dim value As String = tf.Value
@@ -1392,9 +1392,9 @@ Namespace Manager
               values(i) = value.Substring(5)
             ElseIf value.StartsWith("no", StringComparison.InvariantCultureIgnoreCase) Then
               ' Any source name starting with "no" is read here.
-              values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, defNo).ToString
+              values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, defNo).ToString
             ElseIf value.StartsWith("information", StringComparison.InvariantCultureIgnoreCase) Then
-              values(i) = Common.Util.ReflectionUtils.GetPropertyValue(value, defNo).ToString
+              values(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(value, defNo).ToString
             End If
 
             If splitedSource Is Nothing = False Then
@@ -1416,11 +1416,11 @@ Namespace Manager
         Next
 
         '歓迎メッセージの改行差し替え対策
-        Dim value2 As String = String.Format(template.GetTemplateValue(Entity.FormatAreas.L), values)
+        Dim value2 As String = String.Format(template.GetTemplateValue(FormatAreas.Line), values)
         sw.Write(value2.Replace("\t", vbCrLf))
 
         'フッター
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.F))
+        sw.Write(template.GetTemplateValue(FormatAreas.Footer))
       End Using
     End Sub
 
@@ -1428,7 +1428,7 @@ Namespace Manager
 
 #Region "コピーファイル"
 
-    Private Sub OutputDefCopyFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputDefCopyFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       If Me.Settings Is Nothing Then
         Exit Sub
       End If
@@ -1440,7 +1440,7 @@ Namespace Manager
       Me.Encoding = template.Encoding
 
       'テンプレートファイル名を取得
-      Dim sourceFile As String = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath, template.GetTemplateValue(Entity.FormatAreas.S))
+      Dim sourceFile As String = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath, template.GetTemplateValue(FormatAreas.Source))
 
       If sourceFile.IndexOf("{"c) >= 0 Then
         ' A source name with a placeholder takes CodeFileLanguage as {0}, which selects the
@@ -1466,7 +1466,7 @@ Namespace Manager
 
 #Region "TccLink.prmファイル"
 
-    Private Sub OutputTccLinkFile(ByVal filePath As String, ByVal template As Entity.TemplateEntity)
+    Private Sub OutputTccLinkFile(ByVal filePath As String, ByVal template As Midarel.Entity.TemplateEntity)
       Dim isSystemMode As Boolean = True
       If Me.Settings Is Nothing Then
         Exit Sub
@@ -1475,20 +1475,20 @@ Namespace Manager
       'テンプレート情報を設定
       Me.Encoding = template.Encoding
       'テンプレートファイル名を取得
-      Dim values() As String = template.GetTemplateValue(Entity.FormatAreas.E).Split(","c)
+      Dim values() As String = template.GetTemplateValue(FormatAreas.Type).Split(","c)
       Dim value As String = String.Empty
 
       ' Comparing with True only tests the match. The E area is "SYSTEM,<property>", and that
       ' SystemSetting property is passed into the L area. Any other first item passes an empty
       ' value.
       If isSystemMode = values(0).Equals("SYSTEM", StringComparison.InvariantCultureIgnoreCase) Then
-        value = Common.Util.ReflectionUtils.GetPropertyValue(values(1), Me.Settings.SystemSetting).ToString
+        value = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(values(1), Me.Settings.SystemSetting).ToString
       End If
 
       ' Unlike the .def writers, this uses the template encoding as given, including a byte-order
       ' mark if that encoding emits one.
       Using sw As New IO.StreamWriter(filePath, False, Me.Encoding)
-        sw.Write(template.GetTemplateValue(Entity.FormatAreas.L, value))
+        sw.Write(template.GetTemplateValue(FormatAreas.Line, value))
       End Using
 
     End Sub
@@ -1497,10 +1497,10 @@ Namespace Manager
 #End Region
 
 #Region "共通メソッド"
-    Private Function MakeOutputOutdoorList(ByVal conditions As IList(Of String)) As Entity.OutdoorSetting()
-      Dim result As New List(Of Entity.OutdoorSetting)
+    Private Function MakeOutputOutdoorList(ByVal conditions As IList(Of String)) As Midarel.Entity.OutdoorSetting()
+      Dim result As New List(Of Midarel.Entity.OutdoorSetting)
 
-      For Each outdoor As Entity.OutdoorSetting In Settings.OutdoorSettings
+      For Each outdoor As Midarel.Entity.OutdoorSetting In Settings.OutdoorSettings
         ' Clones keep the inserted copies and later edits out of Settings.OutdoorSettings.
         result.Add(outdoor.Clone)
       Next
@@ -1512,14 +1512,14 @@ Namespace Manager
         ' already added. VB fixed the For bound at the original count when the loop started.
         ' Example: A with two combined models and B with one. At i=0 the loop reads A, inserts A'
         ' at 1 and sets customCount=1. At i=1 it reads result(2), which is B.
-        Dim customOutdoor As Entity.OutdoorSetting = result(i + customCount)
-        Dim unitCapacicy As Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(customOutdoor.UnitType, customOutdoor.CapacityNo)
+        Dim customOutdoor As Midarel.Entity.OutdoorSetting = result(i + customCount)
+        Dim unitCapacicy As Midarel.Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(customOutdoor.UnitType, customOutdoor.CapacityNo)
 
         ' A capacity with N combined models gets N-1 copies placed right after the unit. Copy j
         ' takes No+j, the base No as ParentID, ModelNo j+1 and CombinedModel(j) as its name. The
         ' base unit keeps its own values.
         For j As Integer = 1 To unitCapacicy.CombinedModel.Count - 1
-          Dim copiedOutdoor As Entity.OutdoorSetting = customOutdoor.Clone
+          Dim copiedOutdoor As Midarel.Entity.OutdoorSetting = customOutdoor.Clone
           copiedOutdoor.No = customOutdoor.No + j
           copiedOutdoor.ParentID = customOutdoor.No
           copiedOutdoor.ModelNo = j + 1
@@ -1534,19 +1534,19 @@ Namespace Manager
       Next
 
       'Indoorから作るOutdoorはIndoor情報を取り出して足す
-      For Each indoor As Entity.IndoorSetting In Settings.ZoneSetting.GetIndoorList
+      For Each indoor As Midarel.Entity.IndoorSetting In Settings.ZoneSetting.GetIndoorList
         ' Every written non-multi indoor unit adds a virtual outdoor row, built from its indoor
         ' and outdoor capacities. These rows follow all real outdoor rows.
-        If indoor.FileWrite = Entity.Permissions.Allow Then
+        If indoor.FileWrite = Permissions.Allowed Then
           If (indoor.IsMulti = True) Then
             Continue For
           End If
 
-          Dim unitCapacicy As Entity.IndoorCapacity = EquipmentEntity.GetIndoorCapacity(CType(indoor.ModelType, Integer), indoor.CapacityNo)
+          Dim unitCapacicy As Midarel.Entity.IndoorCapacity = EquipmentEntity.GetIndoorCapacity(CType(indoor.ModelType, Integer), indoor.CapacityNo)
 
 
-          Dim ourdoorCapacity As Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(indoor.UnitType, unitCapacicy.OutdoorNo)
-          Dim virtualOurdoor As New Entity.OutdoorSetting(indoor, unitCapacicy, ourdoorCapacity)
+          Dim ourdoorCapacity As Midarel.Entity.OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(indoor.UnitType, unitCapacicy.OutdoorNo)
+          Dim virtualOurdoor As New Midarel.Entity.OutdoorSetting(indoor, unitCapacicy, ourdoorCapacity)
           virtualOurdoor.No = indoor.OutdoorUnitNo
           virtualOurdoor.LocalSerialNo = indoor.OutdoorLocalSerialNo
           ' IndoorSerialNo carries the indoor ModelID. The whm_out_map pass matches connected
@@ -1558,7 +1558,7 @@ Namespace Manager
       Next
 
       Dim writedList As New Dictionary(Of String, Integer)
-      For Each outdoor As Entity.OutdoorSetting In result
+      For Each outdoor As Midarel.Entity.OutdoorSetting In result
         Dim key As String = outdoor.Server.ToString & outdoor.InterfaceNo.ToString
         If (outdoor.IsCustom OrElse outdoor.IsGeneric) Then
 
@@ -1581,17 +1581,17 @@ Namespace Manager
     ''' Non-multi units give 0. Otherwise the count is the unit itself plus every unit on the same
     ''' server whose ParentID is its ModelID.
     ''' </summary>
-    Private Function GetIndoorUnitGroupCount(ByVal indoor As Entity.IndoorSetting) As Integer
+    Private Function GetIndoorUnitGroupCount(ByVal indoor As Midarel.Entity.IndoorSetting) As Integer
       If indoor.IsMulti = False Then
         Return 0
       End If
 
       Dim serverNo As Integer = indoor.Server
       Dim count As Integer = 1
-      Dim list As List(Of Entity.IndoorSetting) = Me.Settings.ZoneSetting.GetIndoorListToServer(serverNo)
+      Dim list As List(Of Midarel.Entity.IndoorSetting) = Me.Settings.ZoneSetting.GetIndoorListToServer(serverNo)
       list.Sort()
 
-      For Each comparisonSource As Entity.IndoorSetting In list
+      For Each comparisonSource As Midarel.Entity.IndoorSetting In list
         If indoor.ModelID = comparisonSource.ParentID Then
 
           count += 1
@@ -1605,14 +1605,14 @@ Namespace Manager
     ''' <summary>
     '''   指定リレーインターフェースの指定Channelの1行を取得する
     ''' </summary>
-    Private Function GetIDioChannelLine(ByVal relay As Entity.RelayInterface, ByVal counterNo As Integer, ByVal targetIOFunction As Entity.IOFunctions, ByVal serverNo As Integer, ByVal interfaceNo As Integer) As String
+    Private Function GetIDioChannelLine(ByVal relay As Midarel.Entity.RelayInterface, ByVal counterNo As Integer, ByVal targetIOFunction As IOFunctions, ByVal serverNo As Integer, ByVal interfaceNo As Integer) As String
 
       ' PULSE channels never produce a line here; GetPulseChannelLine writes them.
-      If relay.Channels(counterNo).IOFunction <> targetIOFunction OrElse relay.Channels(counterNo).IOFunction = Entity.IOFunctions.PULSE Then
+      If relay.Channels(counterNo).IOFunction <> targetIOFunction OrElse relay.Channels(counterNo).IOFunction = IOFunctions.PowerMeter Then
         Return String.Empty
       End If
 
-      Dim checkInfo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, interfaceNo, counterNo, Entity.IFFunctions.IOBoard)
+      Dim checkInfo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, interfaceNo, counterNo, IFFunctions.DigitalIO)
 
       ' A negative unique number means the channel has none, so no line is written.
       If checkInfo < 0 Then
@@ -1630,7 +1630,7 @@ Namespace Manager
 
       Dim chNo As Integer = Settings.GetChannelSerialNo(checkInfo, targetIOFunction)
 
-      If targetIOFunction = Entity.IOFunctions.FireAlarm AndAlso Settings.SystemSetting.ControllerBuiltInIO = Entity.Permissions.Allow Then
+      If targetIOFunction = IOFunctions.FireAlarm AndAlso Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
         chNo += 1
       End If
 
@@ -1643,8 +1643,8 @@ Namespace Manager
       retVal = String.Format("{0},{1}", retVal, channel)
 
       Select Case targetIOFunction
-        Case Entity.IOFunctions.DoorLock, Entity.IOFunctions.FireAlarm, Entity.IOFunctions.DemandAlarm
-          Dim p As System.Reflection.PropertyInfo = GetType(Entity.SystemSetting).GetProperty("SignalLogic")
+        Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.Demand
+          Dim p As System.Reflection.PropertyInfo = GetType(Midarel.Entity.SystemSetting).GetProperty("SignalLogic")
           ' The line is "chNo,ifno,channel". Signal logic is appended only for door lock, fire
           ' alarm and demand, and only when SystemSetting has a SignalLogic property equal to 1.
           If p Is Nothing = False AndAlso CInt(p.GetValue(Me.Settings.SystemSetting, Nothing)) = 1 Then
@@ -1659,14 +1659,14 @@ Namespace Manager
     ''' <summary>
     '''   指定リレーインターフェースの指定Channelの1行を取得する
     ''' </summary>
-    Private Function GetPulseChannelLine(ByVal relay As Entity.RelayInterface, ByVal counterNo As Integer, ByVal targetIOFunction As Entity.IOFunctions, ByVal interfaceNo As Integer) As String
+    Private Function GetPulseChannelLine(ByVal relay As Midarel.Entity.RelayInterface, ByVal counterNo As Integer, ByVal targetIOFunction As IOFunctions, ByVal interfaceNo As Integer) As String
 
-      If relay.Channels(counterNo).IOFunction <> targetIOFunction OrElse relay.Channels(counterNo).IOFunction <> Entity.IOFunctions.PULSE Then
+      If relay.Channels(counterNo).IOFunction <> targetIOFunction OrElse relay.Channels(counterNo).IOFunction <> IOFunctions.PowerMeter Then
         Return String.Empty
       End If
       ' Pulse boards are looked up on server 0, the same numbering GetPowerMeterNo matches
       ' against.
-      Dim checkInfo As Integer = Me.Settings.GetInterfaceUniqueNo(0, interfaceNo, counterNo, Entity.IFFunctions.PULSEBoard)
+      Dim checkInfo As Integer = Me.Settings.GetInterfaceUniqueNo(0, interfaceNo, counterNo, IFFunctions.Pulse)
 
       If checkInfo < 0 Then
         Return String.Empty
@@ -1681,7 +1681,7 @@ Namespace Manager
       retVal = String.Format("{0},{1}", retVal, counterNo + 1)
 
       '機能=PULSE入力の場合はパルス定数を出力可能にする
-      Dim p As System.Reflection.PropertyInfo = GetType(Entity.SystemSetting).GetProperty("PulseConstants")
+      Dim p As System.Reflection.PropertyInfo = GetType(Midarel.Entity.SystemSetting).GetProperty("PulseConstants")
       If p Is Nothing = False AndAlso CInt(p.GetValue(Me.Settings.SystemSetting, Nothing)) = 1 Then
         ' The line is "SerialNo,ifno,counterNo+1" with no wrap at eight. The pulse constant is
         ' appended in invariant format, so the decimal separator is always ".".
@@ -1691,7 +1691,7 @@ Namespace Manager
       Return retVal
     End Function
 
-    Private Function GetDemandMode(ByVal demand As Entity.DemandAlarmEntity, ByVal targetUnitNo As Integer) As Entity.DemandModeEntity
+    Private Function GetDemandMode(ByVal demand As Midarel.Entity.DemandAlarmEntity, ByVal targetUnitNo As Integer) As Entity.DemandModeEntity
       Dim newMode As New Entity.DemandModeEntity
 
       ' -1 means this entry has no demand alarm.
@@ -1700,10 +1700,10 @@ Namespace Manager
       End If
 
       ' ChannelNo is 1-based in the demand setting, but the lookup takes it 0-based.
-      Dim checkInfo As Integer = Settings.GetInterfaceUniqueNo(demand.ServerNo, demand.InterfaceNo, demand.ChannelNo - 1, Entity.IFFunctions.IOBoard)
+      Dim checkInfo As Integer = Settings.GetInterfaceUniqueNo(demand.ServerNo, demand.InterfaceNo, demand.ChannelNo - 1, IFFunctions.DigitalIO)
 
       If checkInfo >= 0 Then
-        newMode.DemandNo = Settings.GetChannelSerialNo(checkInfo, Entity.IOFunctions.DemandAlarm)
+        newMode.DemandNo = Settings.GetChannelSerialNo(checkInfo, IOFunctions.Demand)
       Else
         Return Nothing
       End If
@@ -1717,16 +1717,16 @@ Namespace Manager
 
     '基本的にIDio版をコピーしている　（１．０．２．２　Pulse流用コード対応）
     Private Function GetPowerMeterNo(ByVal powerMeterChannel As Integer) As Integer
-      Dim relay As Entity.ServerSetting = Settings.CompliantSetting
+      Dim relay As Midarel.Entity.ServerSetting = Settings.CompliantSetting
 
       For i As Integer = 0 To relay.PulseCount - 1
-        Dim pulseRelay As Entity.RelayInterface = relay.PulseInterface(i)
+        Dim pulseRelay As Midarel.Entity.RelayInterface = relay.PulseInterface(i)
 
         For j As Integer = 0 To pulseRelay.Channels.Length - 1
-          Dim channel As Entity.Channel = pulseRelay.Channels(j)
+          Dim channel As Midarel.Entity.Channel = pulseRelay.Channels(j)
           ' Returns the SerialNo of the PULSE channel whose unique number equals
           ' powerMeterChannel; the function returns 0 when none matches.
-          If channel.IOFunction = Entity.IOFunctions.PULSE AndAlso Me.Settings.GetInterfaceUniqueNo(0, i, j, Entity.IFFunctions.PULSEBoard) = powerMeterChannel Then
+          If channel.IOFunction = IOFunctions.PowerMeter AndAlso Me.Settings.GetInterfaceUniqueNo(0, i, j, IFFunctions.Pulse) = powerMeterChannel Then
             Return channel.SerialNo
           End If
         Next

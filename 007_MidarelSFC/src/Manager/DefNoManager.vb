@@ -62,7 +62,7 @@ Namespace Manager
                 For i As Integer = 0 To values.Length - 1
                     ' The column index, as a string, selects the field mapping. Columns with no
                     ' mapping are ignored.
-                    Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.Item200, i.ToString())
+                    Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.LineItem, i.ToString())
                     If cur Is Nothing Then Continue For
                     VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(cur.Value, record, Me.ConvertValue(values(i), cur.Type))
                 Next
@@ -94,7 +94,7 @@ Namespace Manager
                     Dim format1 As String = template.GetTemplateValue(FormatAreas.Item)
                     Dim format2 As String() = format1.Split("}"c)
                     For i As Integer = 0 To format2.Length - 1
-                        Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.Item200, i.ToString())
+                        Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.LineItem, i.ToString())
                         If (cur Is Nothing) Then Continue For
                         Dim keys As String() = cur.Value.Split(","c)
                         Dim curKey As String = keys(0)

@@ -121,7 +121,7 @@ Namespace Manager
         ''' </summary>
         Private Function GetParameter(filePath As String) As String()
             Dim GroupNames As New List(Of String)()
-            If File.Exists(filePath) Then
+            If IO.File.Exists(filePath) Then
                 Using sr As New StreamReader(filePath, _encoding)
                     While Not sr.EndOfStream
                         Dim s As String = sr.ReadLine()

@@ -92,7 +92,7 @@ Namespace Manager
             ' traced and gives Nothing, so the base model set is used alone.
             Try
                 result = deserializer.Deserialize(addModelFilePath)
-                If Not File.Exists(result.Path) Then
+                If Not IO.File.Exists(result.Path) Then
                     result = Nothing
                 End If
             Catch ex As Exception

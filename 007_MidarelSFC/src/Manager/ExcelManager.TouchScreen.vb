@@ -61,7 +61,7 @@ Namespace Manager
 
     Private ReadOnly Property MaxRow() As Integer
       Get
-        If (Me.TargetSystemType = Entity.SystemTypes.TEL128) Then
+        If (Me.TargetSystemType = SystemTypes.TouchScreen128) Then
           Return TouchScreenExcelManager.MaxRowTsc128
         Else
           Return TouchScreenExcelManager.MaxRowTsc
@@ -191,7 +191,7 @@ Namespace Manager
 
           ' Columns with no DataColumn entry are ignored. The entry's value names the property,
           ' with an optional suffix after a comma.
-          Dim formatColumn As FormatEntity = template.GetTemplate(FormatAreas.DataColumn, i.ToString)
+          Dim formatColumn As FormatEntity = template.GetTemplate(FormatAreas.Field, i.ToString)
           If formatColumn Is Nothing Then Continue For
           Dim propertyName As String = formatColumn.Value
           Dim subValues() As String = Nothing
@@ -264,7 +264,7 @@ Namespace Manager
               outdoor.CombinatedModel = cellValue.ToString
               Dim existCombinationModel As Boolean = Me.SetOutdoorSetting(outdoor)
               If (Not existCombinationModel) Then
-                Dim specialOutdoorModel As IndoorModel = Me.Parameter.EquipmentEntity.GetIndoorModel(ModelTypes.Builtin)
+                Dim specialOutdoorModel As IndoorModel = Me.Parameter.EquipmentEntity.GetIndoorModel(ModelTypes.DigitalIO)
                 If (specialOutdoorModel IsNot Nothing) Then
                   For Each capacity As IndoorCapacity In specialOutdoorModel.Capacity
                     If capacity.Name = outdoor.CombinatedModel Then
@@ -302,7 +302,7 @@ Namespace Manager
                 ElseIf (notExistCombination = indoor.IsGeneric) Then
                   If ((Not outdoor.IsGeneric) OrElse (capacityNo <> outdoor.CapacityNo)) Then
                     Throw New ApplicationException(String.Format(messageAddress, Me(1834, indoor.ModelName), CObj(rowIndex + 1)))
-                  ElseIf indoor.ModelType = ModelTypes.Builtin Then
+                  ElseIf indoor.ModelType = ModelTypes.DigitalIO Then
                     If (outdoor.CombinatedModel <> indoor.ModelName) Then
                       Throw New ApplicationException(String.Format(messageAddress, Me(1834, indoor.ModelName), CObj(rowIndex + 1)))
                     End If
@@ -325,7 +325,7 @@ Namespace Manager
                 End If
                 indoor.UnitType = outdoor.UnitType
 
-                If indoor.ModelType = ModelTypes.Builtin Then
+                If indoor.ModelType = ModelTypes.DigitalIO Then
                   ' Every 12 capacity numbers from 7 upward map to one DIO interface, numbered
                   ' from 1. For example, CapacityNo 20 gives (20 - 7) \ 12 + 1 = 2 and channel 13
                   ' Mod 12 = 1.
@@ -354,11 +354,11 @@ Namespace Manager
                   If ioChannel.IOFunction <> IOFunctions.NONE Then
                     Throw New ApplicationException(String.Format(messageAddress, Me(1823), CObj(rowIndex + 1)))
                   End If
-                  ioChannel.IOFunction = IOFunctions.ModelSelect
+                  ioChannel.IOFunction = IOFunctions.General
                   ' From here CapacityNo holds the unique interface number instead of the value
                   ' set by SetIndoorSetting; later columns that derive a group and channel from
                   ' CapacityNo work on this new value.
-                  indoor.CapacityNo = setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, interfaceIndex - 1, ioGroup, IFFunctions.DIO_IF)
+                  indoor.CapacityNo = setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, interfaceIndex - 1, ioGroup, IFFunctions.DigitalIO)
                 End If
               End If
             Case "interfaceno"
@@ -373,7 +373,7 @@ Namespace Manager
                 indoor.InterfaceNo = -1
               End If
               outdoor.InterfaceNo = indoor.InterfaceNo
-              If (indoor.ModelType <> ModelTypes.Builtin) Then
+              If (indoor.ModelType <> ModelTypes.DigitalIO) Then
                 If (indoor.InterfaceNo < 1 OrElse setting.ControllerSetting.TcsNetInterface.Length < indoor.InterfaceNo) Then
                   Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(273)), CObj(rowIndex + 1)))
                 End If
@@ -444,7 +444,7 @@ Namespace Manager
               ElseIf indoor.IsCustom Then
                 lineAddressMin = TouchScreenExcelManager.CustomLineAddressMinimum
                 lineAddressMax = TouchScreenExcelManager.CustomLineAddressMaximum
-              ElseIf indoor.ModelType = ModelTypes.Builtin Then
+              ElseIf indoor.ModelType = ModelTypes.DigitalIO Then
                 lineAddressMin = TouchScreenExcelManager.DioLineAddressMaxMin
                 lineAddressMax = TouchScreenExcelManager.DioLineAddressMaxMin
               ElseIf indoor.IsGeneric Then
@@ -514,7 +514,7 @@ Namespace Manager
               End If
 
               Select Case indoor.ModelType
-                Case ModelTypes.Builtin
+                Case ModelTypes.DigitalIO
                   ' The expected model number is the channel within the group minus 7. For
                   ' example, (CapacityNo - 7) Mod 12 = 9 requires a model number of 2.
                   Dim ioUnitGroupAddress As Integer = (indoor.CapacityNo - 7) Mod 12 - 7
@@ -604,7 +604,7 @@ Namespace Manager
                   ioFunction = IOFunctions.DoorLock
                   messageChannelID = 1818
                 Case "firealarm"
-                  ioFunction = IOFunctions.Smoke
+                  ioFunction = IOFunctions.FireAlarm
                   messageChannelID = 1819
               End Select
               'ポートNo
@@ -616,7 +616,7 @@ Namespace Manager
                   OrElse interfaceNo < 1 OrElse 3 < interfaceNo) Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1822, Me(messageChannelID)), CObj(rowIndex + 1)))
               End If
-              setting.SystemSetting.ControllerBuiltInIO = Permissions.Enable
+              setting.SystemSetting.ControllerBuiltInIO = Permissions.Allowed
               Dim relyInterface As Channel = setting.ControllerBuildInSetting.IOInterface(interfaceNo - 1).Channels(0)
               If (relyInterface.IOFunction = IOFunctions.NONE) Then
                 relyInterface.IOFunction = ioFunction
@@ -624,7 +624,7 @@ Namespace Manager
                 Throw New ApplicationException(String.Format(messageAddress, Me(1840), CObj(rowIndex + 1)))
               End If
               Dim uniqueNo As Integer = setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, 0, interfaceNo - 1, _
-                                                                     IFFunctions.Builtin)
+                                                                     IFFunctions.ControllerIO)
               VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(String.Format("{0}Channel", subValues(1)), indoor, CObj(uniqueNo))
 
             Case "doorlock", "firealarm", "powermeter"
@@ -664,7 +664,7 @@ Namespace Manager
                 Case "doorlock"
                   relayInterfaces = setting.ControllerSetting.DigitalIOInterface
                   ioFunction = IOFunctions.DoorLock
-                  interfaceType = IFFunctions.DIO_IF
+                  interfaceType = IFFunctions.DigitalIO
                   groupAddressMaximum = relayInterfaces.Length
                   messageChannelID = 1818
 
@@ -675,13 +675,13 @@ Namespace Manager
 
                 Case "firealarm"
                   relayInterfaces = setting.ControllerSetting.DigitalIOInterface
-                  ioFunction = IOFunctions.Smoke
-                  interfaceType = IFFunctions.DIO_IF
+                  ioFunction = IOFunctions.FireAlarm
+                  interfaceType = IFFunctions.DigitalIO
                   groupAddressMaximum = relayInterfaces.Length
                   messageChannelID = 1819
 
                   ' For China the fire alarm column is skipped entirely and gets no channel.
-                  If setting.CountryType = CountryTypes.CHINA Then
+                  If setting.CountryType = CountryTypes.Other Then
                     Continue For
                   End If
                   If (indoor.FireAlarmChannel <> 0) Then
@@ -692,8 +692,8 @@ Namespace Manager
                   ' Only Taiwan with TCS2048 or TCS128 uses the controller's built-in pulse
                   ' interfaces. The upper bound and the slot count still come from
                   ' ControllerSetting.
-                  If (setting.CountryType = CountryTypes.TAIWAN) Then
-                    If (setting.SystemType = SystemTypes.TCS2048 OrElse setting.SystemType = SystemTypes.TCS128) Then
+                  If (setting.CountryType = CountryTypes.Other) Then
+                    If (setting.SystemType = SystemTypes.TouchScreen1Series OrElse setting.SystemType = SystemTypes.TouchScreen128) Then
                       relayInterfaces = setting.ControllerBuildInSetting.PulseInterface
                     Else
                       relayInterfaces = setting.ControllerSetting.PulseInterface
@@ -701,8 +701,8 @@ Namespace Manager
                   Else
                     relayInterfaces = setting.ControllerSetting.PulseInterface
                   End If
-                  ioFunction = IOFunctions.PulseInput
-                  interfaceType = IFFunctions.PULSE_IF
+                  ioFunction = IOFunctions.PowerMeter
+                  interfaceType = IFFunctions.Pulse
                   groupAddressMaximum = setting.ControllerSetting.PulseInterface.Length
                   messageChannelID = 1820
 
@@ -737,11 +737,11 @@ Namespace Manager
 
               If ioInterface Is Nothing Then
                 Select Case interfaceType
-                  Case IFFunctions.PULSE_IF
+                  Case IFFunctions.Pulse
                     ioInterface = relayInterfaces(setting.ControllerSetting.PulseCount)
                     setting.ControllerSetting.PulseCount += 1
                     interfaceIndex = setting.ControllerSetting.PulseCount
-                  Case IFFunctions.DIO_IF
+                  Case IFFunctions.DigitalIO
                     ioInterface = relayInterfaces(setting.ControllerSetting.DigitalIOCount)
                     setting.ControllerSetting.DigitalIOCount += 1
                     interfaceIndex = setting.ControllerSetting.DigitalIOCount
@@ -780,7 +780,7 @@ Namespace Manager
               End If
               If Not Integer.TryParse(cellValue.ToString, indoor.ParentID) Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1824)), CObj(rowIndex + 1)))
-              ElseIf (indoor.ModelType = ModelTypes.Builtin AndAlso indoor.ParentID <> 0) Then
+              ElseIf (indoor.ModelType = ModelTypes.DigitalIO AndAlso indoor.ParentID <> 0) Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1824)), CObj(rowIndex + 1)))
               End If
 
@@ -885,23 +885,23 @@ Namespace Manager
         ' Single parents take no children, groups take 1 to 7, and Children units must stay at -1.
         ' A parent marked Children starts at 0, so it always fails.
         Select Case indoorData.GroupType
-          Case Entity.GroupTypes.Single
+          Case GroupTypes.Individual
             If childCount <> 0 Then
               Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
             End If
-          Case Entity.GroupTypes.Group
+          Case GroupTypes.Parent
             If childCount < 1 Then
               Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
             ElseIf 7 < childCount Then
               Throw New ApplicationException(String.Format(messageAddress, Me(246), CObj(startRow + indoorData.No)))
             End If
-          Case Entity.GroupTypes.Children
+          Case GroupTypes.Child
             If -1 < childCount Then
               Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
             End If
         End Select
         '制御DOの重複チェック
-        If indoorData.ModelType = ModelTypes.Builtin Then
+        If indoorData.ModelType = ModelTypes.DigitalIO Then
           ' Each ModelSelect channel also reserves the channels 8 and 4 below it, which no other
           ' function may use. For example, ioGroup 9 reserves channels 1 and 5.
           Dim groupAddress As Integer = (indoorData.CapacityNo - 7) \ 12

@@ -31,16 +31,16 @@ Namespace Manager
             ' Each listed system type maps to exactly one manager class, and every class receives
             ' the same three arguments.
             Select Case systemDefault.SystemType
-                Case SystemTypes.プラットフォーム, SystemTypes.センターマスター, SystemTypes.センター端末
+                Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     result = New TouchScreenExcelManager(message, systemDefault, parameter)
-                Case SystemTypes.デジタル制御標準, SystemTypes.AE_200デジタル制御, SystemTypes.AE_50デジタル制御, SystemTypes.ローカル機能
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     result = New CompliantExcelManager(message, systemDefault, parameter)
                 Case SystemTypes.BACnet
                     result = New BACnetExcelManager(message, systemDefault, parameter)
-                Case SystemTypes.マルチリモコン
+                Case SystemTypes.MultiRemote
                     result = New MultiRemoteExcelManager(message, systemDefault, parameter)
-                Case SystemTypes.固定長IFワイヤレスリモコン, SystemTypes.AIRNETリモコン, SystemTypes.ネットコンバータ, SystemTypes.UTY_VSA
-                Case SystemTypes.マルチリモコンNSB, SystemTypes.固定長IFNSB, SystemTypes.セントラルNSB, SystemTypes.ECSNET_V3
+                Case SystemTypes.BACnetGW, SystemTypes.BACnetIcont, SystemTypes.BACnetAAC, SystemTypes.ChillerRemote
+                Case SystemTypes.LonWorks, SystemTypes.Modbus, SystemTypes.IVuInterface, SystemTypes.WifiControl
                 Case Else
             End Select
 

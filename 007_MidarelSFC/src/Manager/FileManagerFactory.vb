@@ -15,13 +15,13 @@ Namespace Manager
             ' that.
             Select Case systemDefault.SystemType
                 ' Plain, SA and CT variants share one generator.
-                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen_SA, SystemTypes.TouchScreen_CT
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     fileManager = New TouchScreenFileManager(settings, equipmentEntity, templateCollection)
-                Case SystemTypes.CompliantTouchScreen, SystemTypes.CompliantTouchScreen_SA, SystemTypes.CompliantTouchScreen_CT, SystemTypes.CompliantTouchScreen_AS
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     fileManager = New CompliantFileManager(settings, equipmentEntity, templateCollection)
                 Case SystemTypes.WebBased
                     fileManager = New WebBasedFileManager(settings, equipmentEntity, templateCollection)
-                Case SystemTypes.BACnetNetwork
+                Case SystemTypes.BACnet
                     fileManager = New BACnetFileManager(settings, equipmentEntity, templateCollection)
                 Case SystemTypes.ChillerRemote
                     fileManager = New ChillerRemoteFileManager(settings, equipmentEntity, templateCollection)

@@ -282,7 +282,7 @@ Namespace Manager
                 ' Only UnitType F goes to the paired columns 4 and 5; every other unit type fills
                 ' column 2 of the multi list.
                 Select Case indoorCapacity.UnitType
-                    Case UnitTypes.F
+                    Case UnitTypes.DI_SDI
                         Dim outdoorCapacity As Midarel.Entity.OutdoorCapacity = _parameter.EquipmentEntity.GetOutdoorCapacity(indoorCapacity.UnitType, indoorCapacity.OutdoorNo)
                         If outdoorCapacity IsNot Nothing Then
                             _excel.SetValue(CustomTopColumn, _customRow, outdoorCapacity.Name)

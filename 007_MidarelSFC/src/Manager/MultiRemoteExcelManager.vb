@@ -84,7 +84,7 @@ Namespace Manager
             ' both pass, so a failed import keeps the previous settings.
             Try
 
-                SetProgress(Me(MessageKey.ImportTemplate))
+                SetProgress(Me(MessageID.M106))
                 Dim newSettings As New Settings() With {.SystemType = SystemDefault.SystemType,
                                                         .ServerType = SystemDefault.ServerType,
                                                         .SystemModelNo = SystemDefault.ModelNo,
@@ -140,13 +140,13 @@ Namespace Manager
         Private Sub GetCheckBody(ByVal excel As Controller.ExcelController, ByVal setting As Settings, ByVal template As TemplateEntity)
 
             '開始位置や行数を取得
-            Dim templateRange As FormatEntity = template.GetTemplate(FormatAreas.ExcelBody)
+            Dim templateRange As FormatEntity = template.GetTemplate(FormatAreas.Body)
             ' Row and column indexes are zero-based; messages add 1 to show the sheet's one-based
             ' numbers.
             Dim startRowIndex As Integer = Convert.ToInt32(templateRange.SubValue(0))
             Dim startColIndex As Integer = Convert.ToInt32(templateRange.SubValue(1))
 
-            Dim errorOutputFormat As String = Me(MessageKey.ApplicationErrorLine)
+            Dim errorOutputFormat As String = Me(MessageID.M1833)
 
             'テンプレートの列数
             Dim columnCount As Integer = templateRange.Value.Split(","c).Length
@@ -162,7 +162,7 @@ Namespace Manager
 
                 ' One progress step per template row, empty or not, to match the MaxRow steps in
                 ' GetMaxProcess.
-                SetProgress(Me(MessageKey.SettingLine, rowIndex - startRowIndex + 1), True)
+                SetProgress(Me(MessageID.M108, rowIndex - startRowIndex + 1), True)
 
                 'データ存在確認
                 Dim existData As Boolean = False
@@ -186,7 +186,7 @@ Namespace Manager
                     Continue For
 
                 ElseIf emptyLine > 0 Then
-                    Throw New ApplicationException(Me(MessageKey.DataInput, emptyLine + 1))
+                    Throw New ApplicationException(Me(MessageID.M1842, emptyLine + 1))
                 End If
 
                 ' Both objects are created only by the "no" column, so the template must put "no"
@@ -200,7 +200,7 @@ Namespace Manager
                 For colIndex As Integer = 0 To columnCount - 1
 
                     Dim settingValue = excel.GetValue(startColIndex + colIndex, rowIndex)
-                    Dim formatData As FormatEntity = template.GetTemplate(FormatAreas.ExcelColumn, colIndex.ToString())
+                    Dim formatData As FormatEntity = template.GetTemplate(FormatAreas.Field, colIndex.ToString())
 
                     If formatData IsNot Nothing Then
 
@@ -217,7 +217,7 @@ Namespace Manager
                             Case "no"
 
                                 If settingValue Is Nothing Then
-                                    Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                    Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 End If
 
                                 outdoor = New OutdoorSetting()
@@ -231,7 +231,7 @@ Namespace Manager
                                 ' The model number must be 1 to MaxRow (128) and not yet used by
                                 ' an indoor in the zone.
                                 If modelNo < 1 OrElse modelNo > MaxRow OrElse setting.ZoneSetting.GetIndoorSetting(modelNo) IsNot Nothing Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(MessageKey.ModelNo)), rowIndex + 1)) '無効なモデル番号です。
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1806)), rowIndex + 1)) '無効なモデル番号です。
                                 End If
 
                                 ' ModelID keeps the "no" value for good, while ModelNo may be
@@ -260,7 +260,7 @@ Namespace Manager
 
                             Case "unitname"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 Dim unitName As String = settingValue.ToString()
 
                                 Dim messageNo As Integer = 0
@@ -269,10 +269,10 @@ Namespace Manager
                                 ' gets the name.
                                 Select Case subPropertyNames(1).ToLowerInvariant()
                                     Case "outdoor"
-                                        messageNo = FieldNameKey.UnitName
+                                        messageNo = MessageID.M1807
                                         outdoor.UnitName = unitName
                                     Case "indoor"
-                                        messageNo = FieldNameKey.IndoorName
+                                        messageNo = MessageID.M1814
                                         indoor.UnitName = unitName
                                 End Select
 
@@ -282,23 +282,23 @@ Namespace Manager
 
                             Case "combinationmodel"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 outdoor.CombinatedModel = settingValue.ToString()
 
                                 '組合せ型式マスタデータの設定を行います。
-                                If SetOutdoorSetting(outdoor) = False Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.Nothing, outdoor.CombinatedModel), rowIndex + 1)) '室外機番号が見つかりません。
+                                If SetOutdoorSetting(outdoor) = False Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1808, outdoor.CombinatedModel), rowIndex + 1)) '室外機番号が見つかりません。
 
                             Case "modelname"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 indoor.ModelName = settingValue.ToString()
 
                                 Dim capacityNo As Integer = 0
-                                If SetIndoorSetting(indoor, capacityNo) = False Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.ModelNotFound, indoor.ModelName), rowIndex + 1)) '型式が見つかりません。
+                                If SetIndoorSetting(indoor, capacityNo) = False Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1809, indoor.ModelName), rowIndex + 1)) '型式が見つかりません。
 
                                 ' A UnitType or ModelType of 0 from the master data marks a
                                 ' special model, which this sheet rejects.
-                                If indoor.UnitType = 0 OrElse indoor.ModelType = 0 Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.CheckSpecialModel, indoor.ModelName), rowIndex + 1))
+                                If indoor.UnitType = 0 OrElse indoor.ModelType = 0 Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1832, indoor.ModelName), rowIndex + 1))
 
                                 ' Comparing each flag to True checks IsCustom first, then
                                 ' IsGeneric, then IsMulti. Custom and generic indoors need an
@@ -306,11 +306,11 @@ Namespace Manager
                                 Dim blnOtherIsIndoor As Boolean = True
                                 If blnOtherIsIndoor = indoor.IsCustom Then
                                     If Not outdoor.IsCustom OrElse capacityNo <> outdoor.CapacityNo Then
-                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(FieldNameKey.CanNotParent, indoor.ModelName), rowIndex + 1))
+                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1834, indoor.ModelName), rowIndex + 1))
                                     End If
                                 ElseIf blnOtherIsIndoor = indoor.IsGeneric Then
                                     If Not outdoor.IsGeneric OrElse capacityNo <> outdoor.CapacityNo Then
-                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(FieldNameKey.CanNotParent, indoor.ModelName), rowIndex + 1))
+                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1834, indoor.ModelName), rowIndex + 1))
                                     End If
                                 ElseIf blnOtherIsIndoor = indoor.IsMulti Then
                                     Dim capa = Parameter.EquipmentEntity.GetIndoorCapacity(indoor.ModelType, indoor.CapacityNo)
@@ -320,7 +320,7 @@ Namespace Manager
                                     If (capa.UnitType And outdoor.UnitType) <> outdoor.UnitType Then
                                         Dim imodel = Parameter.EquipmentEntity.GetIndoorModel(indoor.ModelType)
                                         Dim omodel = Parameter.EquipmentEntity.GetOutdoorModel(outdoor.UnitType)
-                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.ErrorMultiOutdoorIndoor, If(omodel Is Nothing, outdoor.UnitType.ToString(), omodel.Name), outdoor.ModelName, If(imodel Is Nothing, indoor.ModelType.ToString(), imodel.Name), indoor.ModelName), rowIndex + 1))
+                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M241, If(omodel Is Nothing, outdoor.UnitType.ToString(), omodel.Name), outdoor.ModelName, If(imodel Is Nothing, indoor.ModelType.ToString(), imodel.Name), indoor.ModelName), rowIndex + 1))
                                     End If
                                 End If
 
@@ -333,7 +333,7 @@ Namespace Manager
 
                             Case "interfaceno"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 ' Text that does not parse becomes -1, so the range check below
                                 ' rejects it with the invalid-value message.
                                 If Int32.TryParse(settingValue.ToString(), indoor.InterfaceNo) = False Then
@@ -345,7 +345,7 @@ Namespace Manager
                                 ' Valid numbers run from 1 to the number of slots in
                                 ' TcsNetInterface.
                                 If indoor.InterfaceNo < 1 OrElse indoor.InterfaceNo > maxInterfaceNo Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.BACnetTCI)), rowIndex + 1))
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M273)), rowIndex + 1))
                                 End If
 
                                 ' Registers the interface in the first slot whose InterfaceNo is
@@ -368,7 +368,7 @@ Namespace Manager
                                 ' The count already includes this indoor, so the 65th indoor on
                                 ' one interface fails.
                                 If indoorInterfaceCount > MaxLineIndoorMultiRemote Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.ErrorOver, Me(FieldNameKey.BACnetTCI), MaxLineIndoorMultiRemote), rowIndex + 1)) '行：%1$sの数は%2$d個を超えてはいけません。
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M275, Me(MessageID.M273), MaxLineIndoorMultiRemote), rowIndex + 1)) '行：%1$sの数は%2$d個を超えてはいけません。
                                 End If
 
                             Case "centraladdress"
@@ -376,7 +376,7 @@ Namespace Manager
                                 ' When the sheet has no central address column, the indoor keeps
                                 ' its default central address.
                                 If existCentralAddressColumn Then
-                                    If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                    If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                     If Int32.TryParse(settingValue.ToString(), indoor.CentralAddress) = False Then
                                         indoor.CentralAddress = -1
                                     End If
@@ -384,7 +384,7 @@ Namespace Manager
                                     ' Central address 0 to 64; 0 is allowed but does not set the
                                     ' check flag.
                                     If indoor.CentralAddress < 0 OrElse indoor.CentralAddress > MaxLineIndoorMultiRemote Then
-                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.CentralAddress)), rowIndex + 1)) ' 中央アドレスが間違っています
+                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1830)), rowIndex + 1)) ' 中央アドレスが間違っています
                                     End If
                                     'UIから入ってくる場合Flagを立てます。
                                     If indoor.CentralAddress > 0 Then setting.OptionSetting.CentralAddresCheck = True
@@ -392,7 +392,7 @@ Namespace Manager
 
                             Case "lineaddress"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
                                 If Int32.TryParse(settingValue.ToString(), indoor.LineAddress) = False Then
                                     indoor.LineAddress = -1
                                 End If
@@ -418,7 +418,7 @@ Namespace Manager
                                 End If
 
                                 If indoor.LineAddress < minAddress OrElse indoor.LineAddress > maxAddress Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.LineAddress)), rowIndex + 1)) '無効な行アドレスです
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1811)), rowIndex + 1)) '無効な行アドレスです
                                 End If
 
                                 ' Custom and generic rows stop here and go on to the next column;
@@ -432,8 +432,8 @@ Namespace Manager
                                 ' combination model.
                                 For Each o In setting.OutdoorSettings.GetOutdoorListToInterface(outdoor.Server, outdoor.InterfaceNo)
                                     If o.LineAddress = outdoor.LineAddress Then
-                                        If o.UnitName <> outdoor.UnitName Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.UnitMustDifferentName, Me(FieldNameKey.UnitName)), rowIndex + 1))
-                                        If o.CombinatedModel <> outdoor.CombinatedModel Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.UnitMustDifferentName, Me(FieldNameKey.CombinationModel)), rowIndex + 1))
+                                        If o.UnitName <> outdoor.UnitName Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1812, Me(MessageID.M1807)), rowIndex + 1))
+                                        If o.CombinatedModel <> outdoor.CombinatedModel Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1812, Me(MessageID.M1813)), rowIndex + 1))
                                     End If
                                 Next
 
@@ -469,12 +469,12 @@ Namespace Manager
                                 ' The count includes the outdoor just added, so the 25th outdoor
                                 ' on one interface fails.
                                 If outdoorInterfaceCount > MaxLineOutdoorMultiRemote Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.ErrorOverOutdoor, Me(FieldNameKey.OutdoorInterfaceNo), MaxLineOutdoorMultiRemote), rowIndex + 1)) '行：%1$sの数は%2$d個を超えてはいけません。
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M274, Me(MessageID.M272), MaxLineOutdoorMultiRemote), rowIndex + 1)) '行：%1$sの数は%2$d個を超えてはいけません。
                                 End If
 
                             Case "modelno"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
 
                                 If Int32.TryParse(settingValue.ToString(), indoor.ModelNo) = False Then
                                     indoor.ModelNo = -1
@@ -483,28 +483,28 @@ Namespace Manager
                                 ' The model number must be 1 to 64 and unique among indoors on the
                                 ' same server, interface and line address.
                                 If indoor.ModelNo < 1 OrElse indoor.ModelNo > MaxLineIndoorMultiRemote Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.ModelID)), rowIndex + 1)) '無効なモデルIDです
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1831)), rowIndex + 1)) '無効なモデルIDです
                                 End If
 
                                 For Each i As IndoorSetting In setting.ZoneSetting.GetindoorListToInterface(indoor.Server, indoor.InterfaceNo)
                                     If Not i.Equals(indoor) AndAlso i.LineAddress = indoor.LineAddress AndAlso i.ModelNo = indoor.ModelNo Then
-                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.ErrorModelID), rowIndex + 1)) '行：%1$s室内機の型式IDが既に存在しています。
+                                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M235), rowIndex + 1)) '行：%1$s室内機の型式IDが既に存在しています。
                                     End If
                                 Next i
 
                             Case "parentid"
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
 
                                 ' Only parsing is checked here; the range and the existence of the
                                 ' parent are checked after all rows.
                                 If Int32.TryParse(settingValue.ToString(), indoor.ParentID) = False Then
-                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.ModelParentID)), rowIndex + 1))
+                                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1824)), rowIndex + 1))
                                 End If
 
                             Case Else
 
-                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageKey.CellNoValue, startColIndex + colIndex + 1, rowIndex + 1))
+                                If settingValue Is Nothing Then Throw New ApplicationException(Me(MessageID.M214, startColIndex + colIndex + 1, rowIndex + 1))
 
                                 ' Any other column is written to the indoor property named by the
                                 ' template, after conversion to the template's type.
@@ -516,13 +516,13 @@ Namespace Manager
 
                 ' Checked after all columns so both channels hold their final values; multi
                 ' indoors are exempt.
-                If Not indoor.IsMulti AndAlso indoor.PowerMeterChannel <> outdoor.PowerMeterChannel Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.DoesNotMatchPowerMeterChanelToOutdoor), rowIndex + 1)) ' 行：%1$s室外機と室内機の積算チャンネル数が一致しません。
+                If Not indoor.IsMulti AndAlso indoor.PowerMeterChannel <> outdoor.PowerMeterChannel Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1837), rowIndex + 1)) ' 行：%1$s室外機と室内機の積算チャンネル数が一致しません。
 
             Next rowIndex
 
             ' Parent, child and central address rules span rows, so they can only be checked after
             ' every row has been read.
-            SetProgress(Me(MessageKey.CheckSpecifiedZone), True)
+            SetProgress(Me(MessageID.M109), True)
             Dim list = setting.ZoneSetting.GetIndoorList()
             For Each t In list
 
@@ -538,7 +538,7 @@ Namespace Manager
 
                 ' The range is checked here, not when the cell is read, and 0 passes the range.
                 If t.ParentID < 0 OrElse t.ParentID > MaxRow Then
-                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidValue, Me(FieldNameKey.ModelParentID)), startRowIndex + t.No))
+                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1805, Me(MessageID.M1824)), startRowIndex + t.No))
                 End If
 
                 For Each i In list
@@ -547,7 +547,7 @@ Namespace Manager
                     ' Two parents on the same server and interface may not share a central
                     ' address; 0 is exempt.
                     If t.Server = i.Server AndAlso t.InterfaceNo = i.InterfaceNo AndAlso t.IsParent AndAlso i.IsParent AndAlso t.CentralAddress > 0 AndAlso i.CentralAddress > 0 AndAlso t.CentralAddress = i.CentralAddress Then
-                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.SameCentralAddress), startRowIndex + i.No))
+                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M278), startRowIndex + i.No))
                     End If
 
 
@@ -558,37 +558,37 @@ Namespace Manager
                     If t.IsParent AndAlso t.ModelID = i.ParentID Then
 
                         If Not t.IsMulti Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidParentType), startRowIndex + i.No)) '親機タイプが無効です。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1838), startRowIndex + i.No)) '親機タイプが無効です。
                         End If
 
                         If Not i.IsMulti Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidIndoorMultiType), startRowIndex + i.No)) '室内機のタイプが無効です。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1839), startRowIndex + i.No)) '室内機のタイプが無効です。
                         End If
 
                         groupphcount += 1
 
                         If t.CentralAddress <> i.CentralAddress Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidItem, Me(FieldNameKey.CentralAddress)), startRowIndex + i.No)) '%1$sは信号単位でセッティングしてください。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1825, Me(MessageID.M1830)), startRowIndex + i.No)) '%1$sは信号単位でセッティングしてください。
                         End If
 
                         Dim fieldName As Integer = 0
 
                         If t.FloorNo <> i.FloorNo Then
-                            fieldName = FieldNameKey.FloorNo
+                            fieldName = MessageID.M1815
                         ElseIf t.TenantNo <> i.TenantNo Then
-                            fieldName = FieldNameKey.TenantNo
+                            fieldName = MessageID.M1816
                         ElseIf t.AreaNo <> i.AreaNo Then
-                            fieldName = FieldNameKey.AreaNo
+                            fieldName = MessageID.M1817
                         ElseIf t.DoorLockChannel <> i.DoorLockChannel Then
-                            fieldName = FieldNameKey.DoorLockChannel
+                            fieldName = MessageID.M1818
                         ElseIf t.FireAlarmChannel <> i.FireAlarmChannel Then
-                            fieldName = FieldNameKey.FireAlarmChannel
+                            fieldName = MessageID.M1819
                         ElseIf t.PowerMeterChannel <> i.PowerMeterChannel Then
-                            fieldName = FieldNameKey.PowerMeterChannel
+                            fieldName = MessageID.M1820
                         End If
 
                         If fieldName > 0 Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidItem, Me(fieldName)), startRowIndex + i.No)) '%1$sは信号単位でセッティングしてください。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1825, Me(fieldName)), startRowIndex + i.No)) '%1$sは信号単位でセッティングしてください。
                         End If
 
                     End If
@@ -596,7 +596,7 @@ Namespace Manager
                     ' Any unit naming a non-parent as its parent fails here.
                     If Not t.IsParent AndAlso t.ModelID = i.ParentID Then
 
-                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidIndoorMulti), startRowIndex + i.No)) '行：%1$s室内機のタイプは無効です。
+                        Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1835), startRowIndex + i.No)) '行：%1$s室内機のタイプは無効です。
                     End If
 
                     ' A parent needs no link, since isExistParent starts as IsParent; a child must
@@ -609,27 +609,27 @@ Namespace Manager
                 Next
 
                 If Not isExistParent Then
-                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.NotExistModelID, t.ParentID), startRowIndex + t.No))
+                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1829, t.ParentID), startRowIndex + t.No))
                 End If
 
                 Select Case t.GroupType
 
-                    Case GroupTypes.NonGroup
+                    Case GroupTypes.Individual
                         If groupphcount <> 0 Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.DoesNotMatchUnitType), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1826), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
                         End If
                     Case GroupTypes.Parent
                         If groupphcount < 1 Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.DoesNotMatchUnitType), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1826), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
                         End If
                         ' The parent counts toward the family limit, e.g. a limit of 8 allows 7
                         ' children.
                         If groupphcount + 1 > ConstUtility.GetMaxFamily Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.InvalidFamily), startRowIndex + t.No)) '親機に紐付け可能な子機の台数を超えています。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M246), startRowIndex + t.No)) '親機に紐付け可能な子機の台数を超えています。
                         End If
-                    Case GroupTypes.Children
+                    Case GroupTypes.Child
                         If groupphcount > -1 Then
-                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.DoesNotMatchUnitType), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
+                            Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1826), startRowIndex + t.No)) '行：%1$sユニットタイプが一致しません。
                         End If
                 End Select
 
@@ -649,7 +649,7 @@ Namespace Manager
                     End If
                 Next i
                 If notExist Then
-                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageKey.AExistUnitOnlyHasOutdoor), startRowIndex + indoorList(0).No)) '行：%1$s室内機を持たない室外機は存在しません。
+                    Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M244), startRowIndex + indoorList(0).No)) '行：%1$s室内機を持たない室外機は存在しません。
                 End If
 
             Next
@@ -658,7 +658,7 @@ Namespace Manager
             If setting.OutdoorSettings.Count > MaxOutdoorUnits Then
                 ' Checked only once all rows are read; custom and generic outdoors are never
                 ' counted.
-                Throw New ApplicationException(Me(MessageKey.ErrorUnitsOutdoor, MaxOutdoorUnits)) ' 同一システム内に設定可能な室外機台数は最大%1$d台です。
+                Throw New ApplicationException(Me(MessageID.M1843, MaxOutdoorUnits)) ' 同一システム内に設定可能な室外機台数は最大%1$d台です。
             End If
 
         End Sub

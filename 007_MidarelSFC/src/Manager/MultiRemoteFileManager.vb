@@ -182,7 +182,7 @@ Public Class MultiRemoteFileManager
         ' The template chosen by server type receives {0} the address, {1} the mask prefix length
         ' and {2} the gateway.
         Dim params() As Object = {ipAddress, netMaskLength, defgw}
-        editString = String.Format(template.GetTemplate(FormatAreas.Variables, Settings.ServerType.ToString).Value, params)
+        editString = String.Format(template.GetTemplate(FormatAreas.Line, Settings.ServerType.ToString).Value, params)
 
         ' =====================================================================
         '   ファイル出力処理
@@ -206,13 +206,13 @@ Public Class MultiRemoteFileManager
     Private Sub OutputSystemSettingFile(ByVal filePath As String, ByVal template As TemplateEntity)
 
         ' テンプレート分解
-        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Variables, "-1").Split("{"c)
+        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
         Using sw As New StreamWriter(filePath, False, Me.Encoding)
 
             ' テンプレートの分解品を編集
             For linecount As Integer = 0 To templateDeco.Length - 1
                 Dim formatValue As FormatEntity
-                formatValue = template.GetTemplate(FormatAreas.PartData, linecount.ToString())
+                formatValue = template.GetTemplate(FormatAreas.LineItem, linecount.ToString())
 
                 If formatValue IsNot Nothing Then
                     ' formatValueからreflectionに使用するプロパティ名称を抽出し、その値を丸ごと作成
@@ -225,7 +225,7 @@ Public Class MultiRemoteFileManager
             Dim editString As String
             ' The unsplit template text is the format string, and the slots are only its
             ' arguments.
-            editString = String.Format(template.GetTemplateValue(FormatAreas.Variables, "-1"), templateDeco)
+            editString = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), templateDeco)
             sw.Write(editString)
 
         End Using
@@ -253,7 +253,7 @@ Public Class MultiRemoteFileManager
                 Dim templateDeco() As String = GetOutputOutdoorObjects(outdoor, template, lineNo)
 
                 ' テンプレートデータ出力
-                Dim editString As String = String.Format(template.GetTemplateValue(FormatAreas.Variables, "-1"), templateDeco)
+                Dim editString As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), templateDeco)
                 sw.WriteLine(editString)
 
                 lineNo += 1
@@ -264,7 +264,7 @@ Public Class MultiRemoteFileManager
                 Dim templateDeco() As String = GetOutputIndoorObjects(indoor, template, lineNo)
 
                 ' テンプレートデータ出力
-                Dim editString As String = String.Format(template.GetTemplateValue(FormatAreas.Variables, "-1"), templateDeco)
+                Dim editString As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), templateDeco)
                 sw.WriteLine(editString)
 
                 lineNo += 1
@@ -291,7 +291,7 @@ Public Class MultiRemoteFileManager
         ' =====================================================================
         '   前処理
         ' =====================================================================
-        Dim copyFile As String = Path.Combine(AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Download))
+        Dim copyFile As String = Path.Combine(AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Source))
         If Not System.IO.File.Exists(copyFile) Then
             ' 参照ファイルが存在しない場合、異常終了
             Exit Sub
@@ -311,10 +311,10 @@ Public Class MultiRemoteFileManager
         ' =====================================================================
         '   データ生成
         ' =====================================================================
-        Dim valueString() As String = New String(System.Convert.ToInt32(template.GetTemplateValue(FormatAreas.Variables))) {}
+        Dim valueString() As String = New String(System.Convert.ToInt32(template.GetTemplateValue(FormatAreas.Line))) {}
         For linecount As Integer = 0 To valueString.Length - 1
             Dim formatValue As FormatEntity
-            formatValue = template.GetTemplate(FormatAreas.PartData, linecount.ToString())
+            formatValue = template.GetTemplate(FormatAreas.LineItem, linecount.ToString())
             If formatValue Is Nothing = False Then
                 Dim valAttribute() As String = formatValue.Value.Split(templateSplitChar)
                 Dim attributeCount As Integer = 0
@@ -447,11 +447,11 @@ Public Class MultiRemoteFileManager
     '''-----------------------------------------------------------------------------
     Private Function GetOutputOutdoorObjects(ByVal outdoor As OutdoorSetting, ByVal template As TemplateEntity, ByVal unitCount As Integer) As String()
 
-        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Variables, "-1").Split("{"c)
+        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
         For linecount As Integer = 0 To templateDeco.Length - 1
 
             Dim formatValue As FormatEntity
-            formatValue = template.GetTemplate(FormatAreas.PartData, linecount.ToString())
+            formatValue = template.GetTemplate(FormatAreas.LineItem, linecount.ToString())
 
             If formatValue IsNot Nothing Then
 
@@ -503,11 +503,11 @@ Public Class MultiRemoteFileManager
     ''' <remarks></remarks>
     Private Function GetOutputIndoorObjects(ByVal indoor As IndoorSetting, ByVal template As TemplateEntity, ByVal unitCount As Integer) As String()
 
-        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Variables, "-1").Split("{"c)
+        Dim templateDeco() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
         For linecount As Integer = 0 To templateDeco.Length - 1
 
             Dim formatValue As FormatEntity
-            formatValue = template.GetTemplate(FormatAreas.PartData, linecount.ToString())
+            formatValue = template.GetTemplate(FormatAreas.LineItem, linecount.ToString())
 
             If formatValue IsNot Nothing Then
 
@@ -580,8 +580,8 @@ Public Class MultiRemoteFileManager
         ElseIf outdoor.IsMulti Then
             secondKey = "Multi"
             ' ToSCの設定がない場合(SmartManagerが一つもない場合)は開発順を確認する
-            If (Settings.SystemSetting.TogetherSmartManager = Permissions.None AndAlso _
-                Settings.SystemSetting.TogetherTouchController = Permissions.None AndAlso _
+            If (Settings.SystemSetting.TogetherSmartManager = Permissions.NotAllowed AndAlso _
+                Settings.SystemSetting.TogetherTouchController = Permissions.NotAllowed AndAlso _
                 GetOutdoorDevelopmentNo(outdoor) >= 4) Then
                 ' thirdKey becomes 1 only when neither Together permission is set and the
                 ' development number is 4 or more. The -1 returned for an unmatched model name
@@ -594,7 +594,7 @@ Public Class MultiRemoteFileManager
                 ' at least one.
                 indoor = Settings.ZoneSetting.GetConnectedIndoorList(outdoor, True)(0)
             End If
-            If indoor.ModelType = ModelTypes.Package Then
+            If indoor.ModelType = ModelTypes.EquipmentPackage Then
                 secondKey = "Package"
                 ' Package models get thirdKey 1 or 2 from the model name prefix, and 0 otherwise.
                 If indoor.ModelName.StartsWith("RDA-MAP", StringComparison.InvariantCultureIgnoreCase) Then

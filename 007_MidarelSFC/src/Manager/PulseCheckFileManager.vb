@@ -120,11 +120,11 @@ Namespace Manager
                     WritePulseHistoryHeader(collection)
                 End If
             End If
-            Dim temp As String = _historyFileTemprate.GetTemplateValue(FormatAreas.Items)
+            Dim temp As String = _historyFileTemprate.GetTemplateValue(FormatAreas.Line)
             Dim format() As String = temp.Split("}"c)
             Dim params As New List(Of Object)()
             For index As Integer = 0 To format.Length - 1
-                Dim item As FormatEntity = _historyFileTemprate.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                Dim item As FormatEntity = _historyFileTemprate.Items.GetFormat(FormatAreas.Item, index.ToString())
                 If item Is Nothing Then
                     Continue For
                 End If
@@ -167,11 +167,11 @@ Namespace Manager
                 sw.Write(data.GetTemplateValue(FormatAreas.Header))
 
                 For Each item As PulseCheckEntity In collection
-                    Dim context As String = data.GetTemplateValue(FormatAreas.Items)
+                    Dim context As String = data.GetTemplateValue(FormatAreas.Line)
                     Dim totalParams() As String = context.Split("}"c)
 
                     For index As Integer = 0 To totalParams.Length - 1
-                        Dim format As FormatEntity = data.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                        Dim format As FormatEntity = data.Items.GetFormat(FormatAreas.Item, index.ToString())
                         If format Is Nothing Then
                             Continue For
                         End If

@@ -66,9 +66,9 @@ Namespace Manager
             ' file, and read the summer time file only when the model default asks for summer time
             ' correction.
             Select Case Me.Settings.SystemType
-                Case SystemTypes.NG
+                Case SystemTypes.TouchScreen1Series
                     Select Case Me.Settings.ServerType
-                        Case ServerTypes.JP
+                        Case ServerTypes.MasterServer
                             ReadReportDef(defFolderPath)
                             ReadReportDefMonthly(defFolderPath)
                             ReadSummerTimeDef(defFolderPath)
@@ -77,7 +77,7 @@ Namespace Manager
                             ReadZoneNameDef(defFolderPath, "ReadAreaNameFile", Me.Settings.ZoneNameSetting.AreaNames)
                             ReadZoneNameDef(defFolderPath, "ReadAnbunNameFile", Me.Settings.ZoneNameSetting.MonthlyReportTenants)
                     End Select
-                Case SystemTypes.OG
+                Case SystemTypes.TouchScreen0Series
                     ReadReportDef(defFolderPath)
                     ReadReportDefMonthly(defFolderPath)
                     ReadSummerTimeDef(defFolderPath)
@@ -85,7 +85,7 @@ Namespace Manager
                     ReadZoneNameDef(defFolderPath, "ReadTenantNameFile", Me.Settings.ZoneNameSetting.TenantNames)
                     ReadZoneNameDef(defFolderPath, "ReadAreaNameFile", Me.Settings.ZoneNameSetting.AreaNames)
                     ReadZoneNameDef(defFolderPath, "ReadAnbunNameFile", Me.Settings.ZoneNameSetting.MonthlyReportTenants)
-                Case SystemTypes.PCS, SystemTypes.SPI
+                Case SystemTypes.TouchScreen128, SystemTypes.TouchScreen
                     ReadReportDefBinary(defFolderPath)
                     ReadZoneNameDef(defFolderPath, "ReadFloorNameFile", Me.Settings.ZoneNameSetting.FloorNames)
                     ReadZoneNameDef(defFolderPath, "ReadTenantNameFile", Me.Settings.ZoneNameSetting.TenantNames)
@@ -132,7 +132,7 @@ Namespace Manager
                     ' A line is used only when it has exactly as many fields as the template's
                     ' item line. For example, an item line "a,b,c" accepts only three-field lines;
                     ' any other line is skipped without notice.
-                    If reportTemplate.GetTemplate(FormatAreas.Items).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
+                    If reportTemplate.GetTemplate(FormatAreas.Line).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
                         Continue While
                     End If
 
@@ -140,7 +140,7 @@ Namespace Manager
                         ' Column n is bound to the item format keyed "n", and columns without a
                         ' format are ignored. Every accepted line writes the same settings, so the
                         ' last such line wins.
-                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.Item, index.ToString())
                         If format Is Nothing Then
                             Continue For
                         End If
@@ -196,14 +196,14 @@ Namespace Manager
                         Continue While
                     End If
 
-                    If reportTemplate.GetTemplate(FormatAreas.Items).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
+                    If reportTemplate.GetTemplate(FormatAreas.Line).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
                         Continue While
                     End If
 
                     Dim item As New MonthlyMeterReadingEntity()
 
                     For index As Integer = 0 To temps.Length - 1
-                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.Item, index.ToString())
                         If format Is Nothing Then
                             Continue For
                         End If
@@ -254,12 +254,12 @@ Namespace Manager
                         Continue While
                     End If
 
-                    If reportTemplate.GetTemplate(FormatAreas.Items).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
+                    If reportTemplate.GetTemplate(FormatAreas.Line).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
                         Continue While
                     End If
 
                     For index As Integer = 0 To temps.Length - 1
-                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.Item, index.ToString())
                         If format Is Nothing Then
                             Continue For
                         End If
@@ -307,7 +307,7 @@ Namespace Manager
                         Continue While
                     End If
 
-                    If reportTemplate.GetTemplate(FormatAreas.Items).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
+                    If reportTemplate.GetTemplate(FormatAreas.Line).Value.Split(Convert.ToChar(reportTemplate.Separator)).Length <> temps.Length Then
                         Continue While
                     End If
 
@@ -316,7 +316,7 @@ Namespace Manager
                     ' leaves 0.
                     Dim tempNo As Integer = 0
                     For index As Integer = 0 To temps.Length - 1
-                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.ItemFormats, index.ToString())
+                        Dim format As FormatEntity = reportTemplate.Items.GetFormat(FormatAreas.Item, index.ToString())
                         If format Is Nothing Then
                             Continue For
                         End If
@@ -355,7 +355,7 @@ Namespace Manager
             ' the number of bytes to read, but ReadBytes returns fewer when the file is shorter,
             ' and the indexing below needs at least 51 bytes.
             Using reader As New BinaryReader(New FileStream(filePath, FileMode.OpenOrCreate), reportTemplate.Encoding)
-                datas = reader.ReadBytes(Int32.Parse(reportTemplate.GetTemplate(FormatAreas.Items).Value))
+                datas = reader.ReadBytes(Int32.Parse(reportTemplate.GetTemplate(FormatAreas.Line).Value))
             End Using
 
             ' Bytes 0 and 1 are hour and minute, so 9 and 30 give "9:30". The parsed time carries

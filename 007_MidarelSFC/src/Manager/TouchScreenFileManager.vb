@@ -80,7 +80,7 @@ Namespace Manager
             ElseIf template.SourceType.StartsWith("simplemodeoutdoor", StringComparison.InvariantCultureIgnoreCase) Then
                 ' simplemodeoutdoor writes the normal outdoor file when SimpleSettingMode is Deny,
                 ' and the simple-setting layout otherwise.
-                If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.Deny Then
+                If Me.Settings.SystemSetting.SimpleSettingMode = Permissions.NotAllowed Then
                     Me.OutputDefOutdoorFile(filePath, template)
                 Else
                     Me.OutputSimpleSettingOutdoorFile(filePath, template)
@@ -97,7 +97,7 @@ Namespace Manager
         Private Sub OutputTxtFile(ByVal filePath As String, ByVal template As TemplateEntity)
             ' Text templates reuse the def writers for outdoor, interface and owner data.
             If template.SourceType.StartsWith("apparatus", StringComparison.InvariantCultureIgnoreCase) Then
-                If Me.Settings.SystemType = SystemTypes.Intelligent Then
+                If Me.Settings.SystemType = SystemTypes.TouchScreen0Series Then
                     ' Intelligent systems write one file per gateway, with "(localServerNo)" in
                     ' the name replaced by the gateway number counted from 1. Other systems write
                     ' one file with the name unchanged and server 0.
@@ -111,7 +111,7 @@ Namespace Manager
                     Me.OutputTxtApparatusFile(filePath, template, 0)
                 End If
             ElseIf template.SourceType.StartsWith("epcpackage", StringComparison.InvariantCultureIgnoreCase) Then
-                If Me.Settings.SystemType = SystemTypes.Intelligent Then
+                If Me.Settings.SystemType = SystemTypes.TouchScreen0Series Then
                     For serverNo As Integer = 0 To Me.Settings.SystemSetting.GatewayCount - 1
                         Dim outputPath As String = filePath.Replace("(localServerNo)", (serverNo + 1).ToString())
                         Me.OutputTxtEpcPackage(outputPath, template, serverNo)
@@ -139,7 +139,7 @@ Namespace Manager
                 OutputDefSettingFile(filePath, template)
             ElseIf template.SourceType.StartsWith("FixedFileWithCheck", StringComparison.InvariantCultureIgnoreCase) Then
                 ' Checked fixed XML files are written only for Simple systems.
-                If Me.Settings.SystemType = SystemTypes.Simple Then
+                If Me.Settings.SystemType = SystemTypes.TouchScreen Then
                     Me.OutputFixedFileWithCheckSetting(filePath, template)
                 End If
             ElseIf template.SourceType.StartsWith("ReplaceCopy", StringComparison.InvariantCultureIgnoreCase) Then
@@ -196,24 +196,24 @@ Namespace Manager
                     ' Every earlier CONT_no*.DEF in the output folder is deleted so only the
                     ' current controller's file remains. This runs before the Condition check, so
                     ' when output is not allowed no CONT_no file is left at all.
-                    File.Delete(removeFile)
+                    IO.File.Delete(removeFile)
                 Next
             End If
 
             ' When CheckAllowOutput rejects the Condition area the method ends before the writer
             ' opens, so no file is created.
-            Dim isAllowOutput As Boolean = Me.CheckAllowOutput(template.GetTemplate(FormatAreas.Condition))
+            Dim isAllowOutput As Boolean = Me.CheckAllowOutput(template.GetTemplate(FormatAreas.Value))
             If Not isAllowOutput Then Exit Sub
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 ' Exit Sub inside Using still disposes the writer. With no settings, the file is
                 ' closed holding only Note and Information.
                 If Me.Settings Is Nothing Then Exit Sub
                 '''' Get current system informations.
-                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
                 ' Splitting the Title on "{" gives one more slot than placeholders: "{0},{1}\t"
                 ' yields "", "0}," and "1}\t". Slot i is filled from Body entry i. A slot with no
@@ -364,7 +364,7 @@ Namespace Manager
                             For iServer As Integer = 0 To (outputValue.Length - 2)
                                 outputValue(i + iServer) = String.Empty
                                 If Me.Settings.SystemSetting.GatewayCount >= iServer + 1 Then
-                                    Dim gateway As ServerSetting = Me.Settings.IntelligentServerSettings.Item(iServer)
+                                    Dim gateway As ServerSetting = Me.Settings.IntelligentServerSettings(iServer)
                                     outputValue(i + iServer) = String.Format("{0},{1}{2}", iServer + 1, gateway.IPAddress, vbCrLf)
                                 End If
                             Next
@@ -385,18 +385,18 @@ Namespace Manager
                             ' ipaddress, which falls back to the controller's address.
                             If serverIndex > Me.Settings.SystemSetting.GatewayCount Then
                                 If ((serverIndex = 1) AndAlso inputValue.StartsWith("ipaddress", StringComparison.InvariantCultureIgnoreCase)) Then
-                                    outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.ControllerSetting).ToString()
+                                    outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.ControllerSetting).ToString()
                                 Else
                                     outputValue(i) = String.Empty
                                 End If
                             Else
-                                outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, Settings.IntelligentServerSettings(serverIndex - 1)).ToString()
+                                outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, Settings.IntelligentServerSettings(serverIndex - 1)).ToString()
                             End If
                         ElseIf inputValue.StartsWith("levelsetting", StringComparison.InvariantCultureIgnoreCase) Then
                             ' This test must stay before the "level" test, because "level" also
                             ' matches "levelsetting" and "levelname" keys.
                             inputValue = inputValue.Substring(12)
-                            outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.LevelSetting).ToString()
+                            outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.LevelSetting).ToString()
                         ElseIf inputValue.StartsWith("levelname", StringComparison.InvariantCultureIgnoreCase) Then
                             Dim levelName As String = String.Empty
                             ' Exactly three level names are joined by commas, with no trailing
@@ -415,7 +415,7 @@ Namespace Manager
                             inputValue = inputValue.Substring(5)
                             Dim levelIndex As Integer = Integer.Parse(inputValue.Substring(0, 1))
                             inputValue = inputValue.Substring(1)
-                            outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.LevelSetting.Items(levelIndex)).ToString()
+                            outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, Me.Settings.LevelSetting.Items(levelIndex)).ToString()
                         ElseIf inputValue.StartsWith("system", StringComparison.InvariantCultureIgnoreCase) Then
                             inputValue = inputValue.Substring(6)
                             Dim arrayIndex As Integer = -1
@@ -455,18 +455,18 @@ Namespace Manager
                         ElseIf inputValue.StartsWith("popaddress", StringComparison.InvariantCultureIgnoreCase) Then
                             ' The POP server address and port are written only for
                             ' ByServerSetting; other modes write an empty line.
-                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.ByServerSetting, Me.Settings.MailSetting.Pop3Server.IPAddress, String.Empty)
+                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.PopBeforeSmtp, Me.Settings.MailSetting.Pop3Server.IPAddress, String.Empty)
                             outputValue(i) = String.Format("{0}{1}", tmp, vbCrLf)
                         ElseIf inputValue.StartsWith("popport", StringComparison.InvariantCultureIgnoreCase) Then
-                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.ByServerSetting, Me.Settings.MailSetting.Pop3Server.PortNumber.ToString(), String.Empty)
+                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.PopBeforeSmtp, Me.Settings.MailSetting.Pop3Server.PortNumber.ToString(), String.Empty)
                             outputValue(i) = String.Format("{0}{1}", tmp, vbCrLf)
                         ElseIf inputValue.StartsWith("popuserid", StringComparison.InvariantCultureIgnoreCase) Then
                             ' User ID and password are written for every mode except
                             ' NoAuthentication, so SMTP authentication uses them too.
-                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.NoAuthentication, Me.Settings.MailSetting.Pop3Server.UserID, String.Empty)
+                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.None, Me.Settings.MailSetting.Pop3Server.UserID, String.Empty)
                             outputValue(i) = String.Format("{0}{1}", tmp, vbCrLf)
                         ElseIf inputValue.StartsWith("poppassword", StringComparison.InvariantCultureIgnoreCase) Then
-                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.NoAuthentication, Me.Settings.MailSetting.Pop3Server.Password, String.Empty)
+                            Dim tmp As String = If(Me.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.None, Me.Settings.MailSetting.Pop3Server.Password, String.Empty)
                             outputValue(i) = String.Format("{0}{1}", tmp, vbCrLf)
                         ElseIf inputValue.StartsWith("mailsender", StringComparison.InvariantCultureIgnoreCase) Then
                             outputValue(i) = String.Format("{0}{1}", Me.Settings.MailSetting.Address, vbCrLf)
@@ -478,7 +478,7 @@ Namespace Manager
                             ' SMTP authentication is AuthNone unless the send mode is
                             ' SmtpAuthentication. Unlike popauthentication, the value is written
                             ' with ToString and is not first converted to Integer.
-                            Dim select1 As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.SmtpAuthentication, Me.Settings.MailSetting.SmtpServer.Authentication, SmtpAuthenticationMethod.AuthNone).ToString()
+                            Dim select1 As String = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.SmtpAuthentication, Me.Settings.MailSetting.SmtpServer.Authentication, SmtpAuthenticationMethod.None).ToString()
                             outputValue(i) = String.Format("{0}{1}", select1, vbCrLf)
                         ElseIf inputValue.StartsWith("smtpusesecuritylayer", StringComparison.InvariantCultureIgnoreCase) Then
                             Dim setting As Integer = Convert.ToInt32(Me.Settings.MailSetting.SmtpServer.UseConnectionSecurity)
@@ -486,10 +486,10 @@ Namespace Manager
                         ElseIf inputValue.StartsWith("popauthentication", StringComparison.InvariantCultureIgnoreCase) Then
                             ' POP authentication and the POP security setting write 0 unless the
                             ' mode is ByServerSetting.
-                            Dim select1 As Integer = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.ByServerSetting, CInt(Me.Settings.MailSetting.Pop3Server.Authentication), 0)
+                            Dim select1 As Integer = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.PopBeforeSmtp, CInt(Me.Settings.MailSetting.Pop3Server.Authentication), 0)
                             outputValue(i) = String.Format("{0}{1}", select1.ToString(Globalization.CultureInfo.InvariantCulture), vbCrLf)
                         ElseIf inputValue.StartsWith("popusesecuritylayer", StringComparison.InvariantCultureIgnoreCase) Then
-                            Dim select1 As Integer = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.ByServerSetting, CInt(Me.Settings.MailSetting.Pop3Server.UseConnectionSecurity), 0)
+                            Dim select1 As Integer = If(Me.Settings.MailSetting.SendAuthentication = SendAuthenticationMethod.PopBeforeSmtp, CInt(Me.Settings.MailSetting.Pop3Server.UseConnectionSecurity), 0)
                             outputValue(i) = String.Format("{0}{1}", select1.ToString(Globalization.CultureInfo.InvariantCulture), vbCrLf)
                         End If
                         ' Every slot with a Body entry goes through GlobalizeParameter. With a
@@ -511,7 +511,7 @@ Namespace Manager
                 Dim fileValue As String
                 ' Placeholders are numbered from 0 and must stay below the slot count. A literal
                 ' brace in the Title must be doubled, or String.Format throws.
-                fileValue = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                fileValue = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                 ' This "\t" is a backslash followed by t, because Visual Basic strings have no
                 ' escapes. Templates mark line breaks with it, and each one becomes CR LF.
                 writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Title.
@@ -524,11 +524,11 @@ Namespace Manager
                     Dim template2 As TemplateEntity = Me.TemplateCollection.GetTemplate("OutputReportMonthly")
                     template2.Items.Sort()
                     Dim outputMonthly As String
-                    writer.Write(template2.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                    writer.Write(template2.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
                     For Each monthlyItem As MonthlyMeterReadingEntity In Me.Settings.SystemSetting.MonthlyMeterReadings
                         ' The Title is split again for each reading, so every row starts from
                         ' fresh slots.
-                        outputs = template2.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                        outputs = template2.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                         For i As Integer = 0 To outputs.Length - 1
                             Dim formatInfo As FormatEntity = template2.GetTemplate(FormatAreas.Body, i.ToString())
                             If formatInfo IsNot Nothing Then
@@ -541,7 +541,7 @@ Namespace Manager
                                 End If
                             End If
                         Next
-                        outputMonthly = String.Format(template2.GetTemplateValue(FormatAreas.Title, "-1"), outputs)
+                        outputMonthly = String.Format(template2.GetTemplateValue(FormatAreas.Line, "-1"), outputs)
                         writer.Write(outputMonthly)
                     Next
                 End If
@@ -562,8 +562,8 @@ Namespace Manager
             End If
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
@@ -581,7 +581,7 @@ Namespace Manager
 
                     ' Only units set to Permit are written here, whereas the package files skip
                     ' only Deny.
-                    If indoor.FileWrite <> Permissions.Permit Then
+                    If indoor.FileWrite <> Permissions.Allowed Then
                         Continue For
                     End If
 
@@ -591,7 +591,7 @@ Namespace Manager
                     End If
 
                     ''''  Put out it new file.
-                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                     For i As Integer = 0 To outputValue.Length - 1
                         Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                         If Not formatInfo Is Nothing Then
@@ -616,7 +616,7 @@ Namespace Manager
                                 ' This is a flag, not an ID. It is 1 when the ParentID read from
                                 ' the unit is 0, and 0 otherwise, including when the value is not
                                 ' a number.
-                                If Integer.TryParse(Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString(), parentID) AndAlso parentID = 0 Then
+                                If Integer.TryParse(VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString(), parentID) AndAlso parentID = 0 Then
                                     outputValue(i) = "1"
                                 End If
                             ElseIf inputValue.StartsWith("indoormodel", StringComparison.InvariantCultureIgnoreCase) Then
@@ -674,8 +674,8 @@ Namespace Manager
                                 ' looked up from the channel set for UnitAlarm.
                                 If indoor.IsParent Then
                                     ' 104113 - CY 3156
-                                    Dim multiIOs() As IOFunctions = New IOFunctions() {IOFunctions.UnitAlarm, IOFunctions.FailureStatus}
-                                    outputValue(i) = Me.Settings.GetChannelSerialNoMultiIO(indoor.GetChannelValue(IOFunctions.UnitAlarm), multiIOs).ToString()
+                                    Dim multiIOs() As IOFunctions = New IOFunctions() {IOFunctions.UnitAlarmOutput, IOFunctions.SystemAlarmOutput}
+                                    outputValue(i) = Me.Settings.GetChannelSerialNoMultiIO(indoor.GetChannelValue(IOFunctions.UnitAlarmOutput), multiIOs).ToString()
                                 Else
                                     outputValue(i) = "0"
                                 End If
@@ -727,7 +727,7 @@ Namespace Manager
                                         ' IULogicProcessor2 generic units take PowerConsumption
                                         ' from the capacity table, or 0 when energy monitoring is
                                         ' off; all other units use the calculator.
-                                        If indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.IULogicProcessor2 Then
+                                        If indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.DxIFRA Then
                                             If Me.Settings.SystemSetting.EnergyMonitoring = 0 Then
                                                 outputValue(i) = "0"
                                             Else
@@ -769,11 +769,11 @@ Namespace Manager
                                 ElseIf indoor.IsCustom Then        ' ｺｰﾄﾞ1:一般RTUカスタムユニット(REA等)
                                     outputValue(i) = "1"
                                 ElseIf indoor.IsGeneric Then       ' ｺｰﾄﾞ2:汎用形変換器
-                                    If indoor.ModelType = ModelTypes.GenericModel2 Then
+                                    If indoor.ModelType = ModelTypes.GeneralPurpose Then
                                         outputValue(i) = "2"
-                                    ElseIf indoor.ModelType = ModelTypes.IULogicProcessor2 Then
+                                    ElseIf indoor.ModelType = ModelTypes.DxIFRA Then
                                         outputValue(i) = "1"
-                                    ElseIf indoor.ModelType = ModelTypes.IULogicProcessor3 Then
+                                    ElseIf indoor.ModelType = ModelTypes.DxIF0to10 Then
                                         outputValue(i) = "3"
                                     End If
                                 End If
@@ -801,7 +801,7 @@ Namespace Manager
                                     outputValue(i) = "13"
                                 ElseIf indoor.IsCustom Then        ' ｺｰﾄﾞ1:一般RTUカスタムユニット(REA等)
                                     outputValue(i) = "11"
-                                ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.IULogicProcessor2 Then       ' ｺｰﾄﾞ2:汎用形変換器
+                                ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.DxIFRA Then       ' ｺｰﾄﾞ2:汎用形変換器
                                     outputValue(i) = "11"
                                 Else
                                     outputValue(i) = "0"
@@ -812,7 +812,7 @@ Namespace Manager
                                     outputValue(i) = "4"
                                 ElseIf indoor.IsCustom Then        ' ｺｰﾄﾞ1:一般RTUカスタムユニット(REA等)
                                     outputValue(i) = "4"
-                                ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.IULogicProcessor2 Then       ' ｺｰﾄﾞ2:汎用形変換器
+                                ElseIf indoor.IsGeneric AndAlso indoor.ModelType = ModelTypes.DxIFRA Then       ' ｺｰﾄﾞ2:汎用形変換器
                                     outputValue(i) = "4"
                                 Else
                                     outputValue(i) = "0"
@@ -822,7 +822,7 @@ Namespace Manager
                             Else
                                 ' Any other key is resolved against the indoor setting through
                                 ' ReflectionUtils.GetPropertyValue.
-                                outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString()
+                                outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString()
                             End If
 
                             If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
@@ -839,22 +839,22 @@ Namespace Manager
                                 ' their value.
                                 If splitValue.Length > 2 AndAlso String.Equals(splitValue(2).ToLowerInvariant(), "sp") Then
                                     Select Case indoor.ModelType '2012/06/05 Use IULogicProcessor2 instead of Model17
-                                        Case ModelTypes.ET50, ModelTypes.ET100 ' ETシリーズ
-                                        Case ModelTypes.ECC
+                                        Case ModelTypes.VerticalAHU, ModelTypes.VerticalAHU ' ETシリーズ
+                                        Case ModelTypes.ErvControlIF
                                             ' On CT touch screens the ECC value gets a leading 1,
                                             ' so 5 becomes 15.
                                             If SettingUtility.IsTouchScreenCT(Me.Settings) Then
                                                 outputValue(i) = String.Format("1{0}", outputValue(i))
                                             End If
-                                        Case ModelTypes.IULogicProcessor2
+                                        Case ModelTypes.DxIFRA
                                             ' These fixed model codes replace whatever the earlier
                                             ' steps produced.
                                             outputValue(i) = "5"
-                                        Case ModelTypes.IULogicProcessor3
+                                        Case ModelTypes.DxIF0to10
                                             outputValue(i) = "3"
-                                        Case ModelTypes.Model48 ' 104113 - ModelCode 20 for Central Monitoring Unit
+                                        Case ModelTypes.SuperSlimDuct ' 104113 - ModelCode 20 for Central Monitoring Unit
                                             outputValue(i) = "20"
-                                        Case ModelTypes.Model49 ' 104113 - ModelCode 21 for Ethernet Converter
+                                        Case ModelTypes.Rooftop ' 104113 - ModelCode 21 for Ethernet Converter
                                             outputValue(i) = "21"
                                     End Select
                                 End If
@@ -865,7 +865,7 @@ Namespace Manager
                         End If
                     Next
 
-                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                     writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
 
                 Next
@@ -893,8 +893,8 @@ Namespace Manager
                 Me.Encoding = New UTF8Encoding(False)
             End If
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
@@ -917,7 +917,7 @@ Namespace Manager
                 For Each outdoor As OutdoorSetting In outdoors
 
                     ' Only units set to Permit are written.
-                    If outdoor.FileWrite <> Permissions.Permit Then
+                    If outdoor.FileWrite <> Permissions.Allowed Then
                         Continue For
                     End If
 
@@ -936,7 +936,7 @@ Namespace Manager
                         End If
                     End If
 
-                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                     For i As Integer = 0 To outputValue.Length - 1
                         Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                         If Not formatInfo Is Nothing Then
@@ -994,7 +994,7 @@ Namespace Manager
                                 ' serverno is 1 in the main pass and 0 in the whm_out_map pass.
                                 outputValue(i) = "1"
                             Else
-                                outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, outdoor).ToString()
+                                outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, outdoor).ToString()
                             End If
 
                             If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
@@ -1010,7 +1010,7 @@ Namespace Manager
                         End If
                     Next
 
-                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                     writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
 
                 Next
@@ -1031,7 +1031,7 @@ Namespace Manager
 
                     ' The second pass writes non-multi outdoor units. parentonly is applied again,
                     ' but multionly is not.
-                    If outdoor.FileWrite <> Permissions.Permit Then
+                    If outdoor.FileWrite <> Permissions.Allowed Then
                         Continue For
                     End If
 
@@ -1045,7 +1045,7 @@ Namespace Manager
                         End If
                     End If
 
-                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                     For i As Integer = 0 To outputValue.Length - 1
                         Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                         If Not formatInfo Is Nothing Then
@@ -1125,11 +1125,11 @@ Namespace Manager
                                         If indoor.IsCustom Then        ' ｺｰﾄﾞ1:一般RTUカスタムユニット(REA等)
                                             outputValue(i) = "1"
                                         ElseIf indoor.IsGeneric Then       ' ｺｰﾄﾞ2:汎用形変換器
-                                            If indoor.ModelType = ModelTypes.GenericModel2 Then
+                                            If indoor.ModelType = ModelTypes.GeneralPurpose Then
                                                 outputValue(i) = "2"
-                                            ElseIf indoor.ModelType = ModelTypes.IULogicProcessor2 Then
+                                            ElseIf indoor.ModelType = ModelTypes.DxIFRA Then
                                                 outputValue(i) = "1"
-                                            ElseIf indoor.ModelType = ModelTypes.IULogicProcessor3 Then
+                                            ElseIf indoor.ModelType = ModelTypes.DxIF0to10 Then
                                                 outputValue(i) = "3"
                                             End If
                                         End If
@@ -1137,7 +1137,7 @@ Namespace Manager
                                     End If
                                 Next
                             Else
-                                outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, outdoor).ToString()
+                                outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, outdoor).ToString()
                             End If
 
                             If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
@@ -1154,7 +1154,7 @@ Namespace Manager
 
                     Next
 
-                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                    Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                     writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
 
                 Next
@@ -1179,8 +1179,8 @@ Namespace Manager
             End If
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
 
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
@@ -1204,18 +1204,18 @@ Namespace Manager
                         Case "tscfire"
                             targetIO = IOFunctions.FireAlarm
                         Case "tscfailt"
-                            targetIO = IOFunctions.FailureAlarm
+                            targetIO = IOFunctions.FaultSignal
                         Case "tscpower"
                             targetIO = IOFunctions.PowerMeter
                         Case "tscdemand"
-                            targetIO = IOFunctions.DemandAlarm
+                            targetIO = IOFunctions.Demand
                     End Select
 
                     Select Case targetIO
 
                         ' Lines are gathered in a fixed order: built-in controller IO, then
                         ' controller digital IO interfaces, then IO kits.
-                        Case IOFunctions.FireAlarm, IOFunctions.DoorLock, IOFunctions.FailureAlarm, IOFunctions.DemandAlarm
+                        Case IOFunctions.FireAlarm, IOFunctions.DoorLock, IOFunctions.FaultSignal, IOFunctions.Demand
 
                             '''' (1) Put out controller interface line.
                             For ioIndex As Integer = 0 To Me.Settings.ControllerBuildInSetting.IOInterface.Length - 1
@@ -1354,7 +1354,7 @@ Namespace Manager
                         For Each indoor As IndoorSetting In indoors
 
                             ' include in targetUnits
-                            If indoor.FileWrite <> Permissions.Permit Then
+                            If indoor.FileWrite <> Permissions.Allowed Then
                                 Continue For
                             End If
 
@@ -1405,7 +1405,7 @@ Namespace Manager
                         For Each outdoor As OutdoorSetting In Me.Settings.OutdoorSettings
 
                             ' include in targetUnits
-                            If outdoor.FileWrite <> Permissions.Permit Then
+                            If outdoor.FileWrite <> Permissions.Allowed Then
                                 Continue For
                             End If
 
@@ -1491,8 +1491,8 @@ Namespace Manager
             End If
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
@@ -1510,7 +1510,7 @@ Namespace Manager
                     indoors.Sort()
                     For Each indoor As IndoorSetting In indoors
 
-                        If indoor.FileWrite <> Permissions.Permit Then
+                        If indoor.FileWrite <> Permissions.Allowed Then
                             Continue For
                         End If
 
@@ -1528,7 +1528,7 @@ Namespace Manager
                             Continue For
                         End If
 
-                        Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                        Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                         For i As Integer = 0 To outputValue.Length - 1
                             Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                             If Not formatInfo Is Nothing Then
@@ -1547,7 +1547,7 @@ Namespace Manager
                                     ' unitserialno writes the unit's ModelID.
                                     outputValue(i) = indoor.ModelID.ToString()
                                 Else
-                                    outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString()
+                                    outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, indoor).ToString()
                                 End If
 
                                 If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
@@ -1562,7 +1562,7 @@ Namespace Manager
                                 End If
                             End If
                         Next
-                        Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                        Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                         writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
                     Next
                 Else
@@ -1571,7 +1571,7 @@ Namespace Manager
 
                         ' Demand rows have no const or empty-key handling; every Body key is read
                         ' from the demand by reflection.
-                        Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                        Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                         For i As Integer = 0 To outputValue.Length - 1
                             Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                             If Not formatInfo Is Nothing Then
@@ -1583,7 +1583,7 @@ Namespace Manager
                                     inputValue = splitValue(0)
                                 End If
 
-                                outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, demand).ToString()
+                                outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, demand).ToString()
 
                                 If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
                                     Me.ManufactureParameter(splitValue(1), outputValue(i), formatInfo.SubValue)
@@ -1599,7 +1599,7 @@ Namespace Manager
                             End If
                         Next
 
-                        Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                        Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                         writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
 
                     Next
@@ -1628,12 +1628,12 @@ Namespace Manager
             defNo.Information = DateTime.Now.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
-                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
                 For i As Integer = 0 To outputValue.Length - 1
                     Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
@@ -1650,9 +1650,9 @@ Namespace Manager
                         ElseIf inputValue.StartsWith("const", StringComparison.InvariantCultureIgnoreCase) Then
                             outputValue(i) = inputValue.Substring(5)
                         ElseIf inputValue.StartsWith("no", StringComparison.InvariantCultureIgnoreCase) Then
-                            outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, defNo).ToString()
+                            outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, defNo).ToString()
                         ElseIf inputValue.StartsWith("information", StringComparison.InvariantCultureIgnoreCase) Then
-                            outputValue(i) = Util.ReflectionUtils.GetPropertyValue(inputValue, defNo).ToString()
+                            outputValue(i) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, defNo).ToString()
                         End If
 
                         If Not splitValue Is Nothing AndAlso splitValue.Length > 1 Then ' Parameter values.
@@ -1668,7 +1668,7 @@ Namespace Manager
                     End If
                 Next
 
-                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                 writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
                 writer.Write(template.GetTemplateValue(FormatAreas.Footer, "-1"))   '''' Write Footer.
             End Using
@@ -1701,20 +1701,20 @@ Namespace Manager
             ' Intelligent systems write one file per gateway; other systems use the controller as
             ' the only server.
             Dim serverInfo As ServerSetting
-            If Settings.SystemType = SystemTypes.Intelligent Then
+            If Settings.SystemType = SystemTypes.TouchScreen0Series Then
                 serverInfo = Settings.IntelligentServerSettings(serverNo)
             Else
                 serverInfo = Settings.ControllerSetting
             End If
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
                 ' write data body
-                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
                 For i As Integer = 0 To outputValue.Length - 1
                     Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
@@ -1748,7 +1748,7 @@ Namespace Manager
                         ' interface and one per pulse interface.
                         Dim indoors As List(Of IndoorSetting) = Me.Settings.ZoneSetting.GetIndoorListToServer(serverInfo.No)
                         For Each indoor As IndoorSetting In indoors
-                            If indoor.ModelType = ModelTypes.IULogicProcessor3 Then
+                            If indoor.ModelType = ModelTypes.DxIF0to10 Then
                                 Continue For
                             End If
                             datasMax += 1
@@ -1796,7 +1796,7 @@ Namespace Manager
                         ' Same filter as the write loop below: FileWrite not Deny and model type
                         ' not IULogicProcessor3.
                         For Each target As IndoorSetting In targets
-                            If target.FileWrite <> Permissions.Deny AndAlso target.ModelType <> ModelTypes.IULogicProcessor3 Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.ModelType <> ModelTypes.DxIF0to10 Then
                                 baseNo += 1
                                 If (target.ParentID = 0) Then
                                     ' This pass only predicts the unique number each parent will
@@ -1810,7 +1810,7 @@ Namespace Manager
                         For Each target As IndoorSetting In targets
                             ' ゲートウェイ直下の機器	0x01, 0x00 (not OUModule)
                             Dim isAddFileValue As Boolean = True
-                            If target.FileWrite <> Permissions.Deny AndAlso target.ModelType <> ModelTypes.IULogicProcessor3 Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.ModelType <> ModelTypes.DxIF0to10 Then
                                 ' A parent row starts with 0x0000 in the parent column; a child
                                 ' row starts with the number predicted for its parent. Example:
                                 ' parent No 1 and a child with ParentID 1 give rows starting
@@ -1858,7 +1858,7 @@ Namespace Manager
                         For Each target As OutdoorSetting In outdoorTargets
                             ' Outdoor rows use IsMulti as their filter, and this loop must keep it
                             ' identical to the prediction loop above so the parent numbers match.
-                            If target.FileWrite <> Permissions.Deny AndAlso target.IsMulti Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.IsMulti Then
                                 baseNo += 1
                                 If (target.ParentID = 0) Then
                                     parents.Add(target.No, String.Format("0x{0:X4}", baseNo))
@@ -1868,7 +1868,7 @@ Namespace Manager
                         For Each target As OutdoorSetting In outdoorTargets
                             ' ゲートウェイ直下の機器	0x01, 0x00 (not OUModule)
                             Dim isAddFileValue As Boolean = True
-                            If target.FileWrite <> Permissions.Deny AndAlso target.IsMulti Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.IsMulti Then
                                 If target.ParentID = 0 Then
                                     detailLine = String.Format("{0}0x0000", detailLine)
                                     isAddFileValue = False
@@ -1981,7 +1981,7 @@ Namespace Manager
                     End If
                 Next
 
-                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                 writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
                 writer.Write(template.GetTemplateValue(FormatAreas.Footer, "-1"))   '''' Write Footer.
             End Using
@@ -2007,20 +2007,20 @@ Namespace Manager
             End If
 
             Dim serverInfo As ServerSetting
-            If Settings.SystemType = SystemTypes.Intelligent Then
+            If Settings.SystemType = SystemTypes.TouchScreen0Series Then
                 serverInfo = Settings.IntelligentServerSettings(serverNo)
             Else
                 serverInfo = Settings.ControllerSetting
             End If
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))    '''' Write Note.
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))    '''' Write Information.
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))    '''' Write Note.
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))    '''' Write Information.
 
                 If Me.Settings Is Nothing Then Exit Sub
 
                 ' write data body
-                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                 For i As Integer = 0 To outputValue.Length - 1
                     Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, i.ToString())
                     If Not formatInfo Is Nothing Then
@@ -2052,7 +2052,7 @@ Namespace Manager
                         For Each target As IndoorSetting In targets
                             ' Same unit filter as the apparatus file: FileWrite not Deny and model
                             ' type not IULogicProcessor3.
-                            If target.FileWrite <> Permissions.Deny AndAlso target.ModelType <> ModelTypes.IULogicProcessor3 Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.ModelType <> ModelTypes.DxIF0to10 Then
                                 Dim indoorCapacity As IndoorCapacity = _
                                     Me.EquipmentEntity.GetIndoorCapacity(target.ModelType, target.CapacityNo)
                                 Dim paramNo As Integer = 0
@@ -2099,7 +2099,7 @@ Namespace Manager
                             serverInfo.No, Me.EquipmentEntity, Me.Settings.ZoneSetting)
                         outdoorTargets.Sort()
                         For Each target As OutdoorSetting In outdoorTargets
-                            If target.FileWrite <> Permissions.Deny AndAlso target.IsMulti Then
+                            If target.FileWrite <> Permissions.NotAllowed AndAlso target.IsMulti Then
                                 Dim outdoorCapacity As OutdoorCapacity = Me.EquipmentEntity.GetOutdoorCapacity(target.UnitType, target.CapacityNo)
                                 ' Outdoor tables are de-duplicated in their own list. A management
                                 ' number used by both an indoor and an outdoor unit is therefore
@@ -2137,7 +2137,7 @@ Namespace Manager
                     End If
                 Next
 
-                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                 writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
                 writer.Write(template.GetTemplateValue(FormatAreas.Footer, "-1"))   '''' Write Footer.
             End Using
@@ -2160,13 +2160,13 @@ Namespace Manager
                     Me.Encoding = template.Encoding
 
                     '''' Get template file path.
-                    ndiFile = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Target, "-1"))
+                    ndiFile = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Source, "-1"))
                 Else
                     ' The "(countory)" token is removed from the output name.
                     filePath = filePath.Replace("(countory)", String.Empty)
                     Me.Encoding = template.Encoding
                     '''' Get template file path.
-                    ndiFile = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Target, "-1"))
+                    ndiFile = String.Format("{0}\{1}", VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Source, "-1"))
                     ' フォルダ名、ファイル名が、{}で定義されていれば、言語で置換する。
                     If ndiFile.IndexOf("{"c) >= 0 Then
                         ' A "{0}" in the Target path is replaced by CodeFileLanguage, so one
@@ -2176,14 +2176,14 @@ Namespace Manager
                 End If
 
                 ' A missing source file copies nothing and leaves any existing output untouched.
-                If File.Exists(ndiFile) Then
+                If IO.File.Exists(ndiFile) Then
                     ' Overwrite backup file.
-                    If File.Exists(filePath) Then
+                    If IO.File.Exists(filePath) Then
                         ' File.Copy with overwrite fails on a read-only destination, so the
                         ' attribute is cleared first.
-                        File.SetAttributes(filePath, FileAttributes.Normal)
+                        IO.File.SetAttributes(filePath, FileAttributes.Normal)
                     End If
-                    File.Copy(ndiFile, filePath, True)
+                    IO.File.Copy(ndiFile, filePath, True)
                 End If
             End If
 
@@ -2203,24 +2203,24 @@ Namespace Manager
                 Dim isTile As Boolean = True
                 ' Information holds "SYSTEM,PropertyName". The value of that SystemSetting
                 ' property is the key used to pick the Target entry.
-                Dim parameters() As String = template.GetTemplateValue(FormatAreas.Information).Split(","c)
+                Dim parameters() As String = template.GetTemplateValue(FormatAreas.Type).Split(","c)
 
                 Dim value As String = String.Empty
 
                 Select Case (isTile = parameters(0).Equals("SYSTEM", StringComparison.InvariantCultureIgnoreCase))
                     Case True
-                        value = Util.ReflectionUtils.GetPropertyValue(parameters(1), Me.Settings.SystemSetting).ToString()
+                        value = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(parameters(1), Me.Settings.SystemSetting).ToString()
                 End Select
 
                 ' Unlike OutputDefCopyFile, this path is not joined to the application folder, so
                 ' a relative path resolves against the current directory.
-                Dim ndiFile As String = template.GetTemplateValue(FormatAreas.Target, value)
-                If File.Exists(ndiFile) Then
+                Dim ndiFile As String = template.GetTemplateValue(FormatAreas.Source, value)
+                If IO.File.Exists(ndiFile) Then
                     ' Overwrite backup file.
-                    If File.Exists(filePath) Then
-                        File.SetAttributes(filePath, FileAttributes.Normal)
+                    If IO.File.Exists(filePath) Then
+                        IO.File.SetAttributes(filePath, FileAttributes.Normal)
                     End If
-                    File.Copy(ndiFile, filePath, True)
+                    IO.File.Copy(ndiFile, filePath, True)
                 End If
             End If
 
@@ -2236,7 +2236,7 @@ Namespace Manager
 
             For Each dio As DigitalIOEquipmentSetting In Me.Settings.DigitalIOEquipmentSettings
 
-                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                 For i As Integer = 0 To outputValue.Length - 1
                     ' A Body entry "Ex{n}" overrides entry "{n}" for these rows, so external
                     ' equipment can change chosen columns while sharing the indoor Title.
@@ -2271,10 +2271,10 @@ Namespace Manager
                             outputValue(i) = Me.Settings.GetChannelSerialNo(dio.GetChannelValue(ioFunction), ioFunction).ToString()
                         ElseIf inputValue.StartsWith("UnitAlarmSerialNo", StringComparison.OrdinalIgnoreCase) Then
                             ' 104113 - CY 3156
-                            Dim multiIOs() As IOFunctions = New IOFunctions() {IOFunctions.UnitAlarm, IOFunctions.FailureStatus}
-                            outputValue(i) = Me.Settings.GetChannelSerialNoMultiIO(dio.GetChannelValue(IOFunctions.UnitAlarm), multiIOs).ToString()
+                            Dim multiIOs() As IOFunctions = New IOFunctions() {IOFunctions.UnitAlarmOutput, IOFunctions.SystemAlarmOutput}
+                            outputValue(i) = Me.Settings.GetChannelSerialNoMultiIO(dio.GetChannelValue(IOFunctions.UnitAlarmOutput), multiIOs).ToString()
                         Else
-                            Dim resultValue As Object = Util.ReflectionUtils.GetPropertyValue(inputValue, dio)
+                            Dim resultValue As Object = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(inputValue, dio)
                             outputValue(i) = resultValue.ToString()
                         End If
 
@@ -2292,7 +2292,7 @@ Namespace Manager
                     End If
                 Next
 
-                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                Dim fileValue As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                 writer.Write(fileValue.Replace("\t", vbCrLf))   '''' Write Data.
 
             Next
@@ -2313,8 +2313,8 @@ Namespace Manager
             Dim builder As New StringBuilder()
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))
 
                 If Me.Settings Is Nothing Then
                     Exit Sub
@@ -2327,13 +2327,13 @@ Namespace Manager
 
                 Select Case types(1).ToLowerInvariant()
                     Case "faults"
-                        targetInterfaces = New IOFunctions() {IOFunctions.UnitAlarm, IOFunctions.FailureStatus}
+                        targetInterfaces = New IOFunctions() {IOFunctions.UnitAlarmOutput, IOFunctions.SystemAlarmOutput}
                         Exit Select
                     Case "inputs"
-                        targetInterfaces = New IOFunctions() {IOFunctions.Status, IOFunctions.Operation, IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.DemandAlarm, IOFunctions.OutdoorTemperature, IOFunctions.PulseInput}
+                        targetInterfaces = New IOFunctions() {IOFunctions.Stoppage, IOFunctions.Operation, IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.Demand, IOFunctions.General, IOFunctions.PowerMeter}
                         Exit Select
                     Case "outputs"
-                        targetInterfaces = New IOFunctions() {IOFunctions.UnitAlarm, IOFunctions.FailureStatus, IOFunctions.[Stop], IOFunctions.ReStart, IOFunctions.ReStart2, IOFunctions.FailureStatus2}
+                        targetInterfaces = New IOFunctions() {IOFunctions.UnitAlarmOutput, IOFunctions.SystemAlarmOutput, IOFunctions.DeviceProhibitedHandOutput, IOFunctions.OperationOutput, IOFunctions.DeviceOperationOutput, IOFunctions.RefrigerantLeakageOutput}
                         Exit Select
                     Case Else
                         targetInterfaces = New IOFunctions() {StringUtility.GetMatchEnum(Of IOFunctions)(types(1), True)}
@@ -2375,8 +2375,8 @@ Namespace Manager
             Dim builder As New StringBuilder()
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))
 
                 If Me.Settings Is Nothing Then
                     Exit Sub
@@ -2401,16 +2401,16 @@ Namespace Manager
         ''' </summary>
         ''' <remarks></remarks>
         Private Sub OutputReplaceCopyFile(ByVal filePath As String, ByVal template As TemplateEntity)
-            Dim copyFilePath As String = Path.Combine(VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Target))
+            Dim copyFilePath As String = Path.Combine(VALRIVIA.Framework.Util.AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Source))
             ' The existence check comes before the delete below, so a missing source leaves any
             ' earlier output file in place.
-            If Me.Settings Is Nothing OrElse Not File.Exists(copyFilePath) Then Exit Sub
+            If Me.Settings Is Nothing OrElse Not IO.File.Exists(copyFilePath) Then Exit Sub
 
             ' Overwrite backup file.
-            If File.Exists(filePath) Then
+            If IO.File.Exists(filePath) Then
                 ' The old file is deleted before anything is read. If reading or formatting fails
                 ' below, no output file remains.
-                File.Delete(filePath)
+                IO.File.Delete(filePath)
             End If
 
             Dim copyFileData As String = String.Empty
@@ -2422,7 +2422,7 @@ Namespace Manager
             End Using
 
             ' Convert to data tag collection
-            Dim outputNo As Integer = Convert.ToInt32(template.GetTemplateValue(FormatAreas.Title))
+            Dim outputNo As Integer = Convert.ToInt32(template.GetTemplateValue(FormatAreas.Line))
             ' Visual Basic arrays are declared by upper bound, so a Title of 3 gives four tags,
             ' {0} to {3}. Tags without a Body entry stay Nothing, which String.Format writes as
             ' empty text.
@@ -2438,10 +2438,10 @@ Namespace Manager
 
                 Select Case True
                     Case properties(0).Equals("TCCLINK", StringComparison.InvariantCultureIgnoreCase)
-                        source = Util.ReflectionUtils.GetPropertyValue(properties(1), Me.Settings.TccLinkSetting)
+                        source = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(properties(1), Me.Settings.TccLinkSetting)
 
                     Case properties(0).Equals("SETTING", StringComparison.InvariantCultureIgnoreCase)
-                        source = Util.ReflectionUtils.GetPropertyValue(properties(1), Me.Settings)
+                        source = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(properties(1), Me.Settings)
 
                 End Select
 
@@ -2483,13 +2483,13 @@ Namespace Manager
             Me.SetEncoding(template)
 
             Using writer As New StreamWriter(filePath, False, Me.Encoding)
-                writer.Write(template.GetTemplateValue(FormatAreas.Note, "-1"))
-                writer.Write(template.GetTemplateValue(FormatAreas.Information, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
+                writer.Write(template.GetTemplateValue(FormatAreas.Type, "-1"))
 
                 ' One row is written per entry of the simple-setting indoor list, independent of
                 ' the outdoor settings.
                 For Each indoor As IndoorSetting In Me.GetIndoorListForSimpleSetting()
-                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Title, "-1").Split("{"c)
+                    Dim outputValue() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
                     For outputNo As Integer = 0 To outputValue.Length - 1
                         ' Get simple setting format information
                         Dim formatInfo As FormatEntity = template.GetTemplate(FormatAreas.Body, String.Format("Simple{0}", outputNo))
@@ -2510,11 +2510,11 @@ Namespace Manager
                                 ' GlobalizeParameter step runs in this file.
                                 outputValue(outputNo) = String.Format(formatInfo.SubValue(0), indoor.OutdoorUnitNo)
                             Else
-                                outputValue(outputNo) = Util.ReflectionUtils.GetPropertyValue(propName, indoor).ToString()
+                                outputValue(outputNo) = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(propName, indoor).ToString()
                             End If
                         End If
                     Next
-                    Dim outputString As String = String.Format(template.GetTemplateValue(FormatAreas.Title, "-1"), outputValue)
+                    Dim outputString As String = String.Format(template.GetTemplateValue(FormatAreas.Line, "-1"), outputValue)
                     writer.Write(outputString.Replace("\t", vbCrLf))   '''' Write Data.
                 Next
 
@@ -2585,7 +2585,7 @@ Namespace Manager
             For Each indoor As IndoorSetting In Me.Settings.ZoneSetting.GetIndoorList()
 
                 ' Only permitted non-multi indoor units produce an outdoor entry here.
-                If indoor.FileWrite <> Permissions.Permit OrElse indoor.IsMulti Then
+                If indoor.FileWrite <> Permissions.Allowed OrElse indoor.IsMulti Then
                     Continue For
                 End If
 
@@ -2669,7 +2669,7 @@ Namespace Manager
                 Return line
             End If
 
-            Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(0, 0, (relay.InterfaceNo - 1), IFFunctions.Controller)
+            Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(0, 0, (relay.InterfaceNo - 1), IFFunctions.ControllerIO)
             If faceNo >= 0 Then
                 line = Me.Settings.GetChannelSerialNo(faceNo, targetIOFunction).ToString()
             Else
@@ -2678,7 +2678,7 @@ Namespace Manager
 
             ' The line is the serial number, 20 for FailureAlarm or 10 otherwise, the 0-based
             ' interface index, and then the signal logic when enabled, as in "4,10,0,1".
-            If targetIOFunction = IOFunctions.FailureAlarm Then
+            If targetIOFunction = IOFunctions.FaultSignal Then
                 line = String.Format("{0},20", line)
             Else
                 line = String.Format("{0},10", line)
@@ -2688,7 +2688,7 @@ Namespace Manager
 
 
             Select Case targetIOFunction
-                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.DemandAlarm
+                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.Demand
                     ' SignalLogic is read by reflection, and the column is added only when its
                     ' value is 1.
                     Dim info As Reflection.PropertyInfo = GetType(SystemSetting).GetProperty("SignalLogic")
@@ -2732,7 +2732,7 @@ Namespace Manager
             Dim channel As Integer = counterNo
             ' IO12 kits restart numbering at 0 for channels 8 and above, so channel 9 is written
             ' as 1.
-            If relay.ChannelCountType = IOKitChannelCountTypes.IO12 AndAlso counterNo >= 8 Then
+            If relay.ChannelCountType = IOKitChannelCountTypes.IOKit1 AndAlso counterNo >= 8 Then
                 channel = counterNo - 8
             End If
             line = String.Format("{0},{1}", line, channel)
@@ -2770,7 +2770,7 @@ Namespace Manager
             Dim line As String = String.Empty
 
             ' Returns empty when the generic interface unique number cannot be resolved.
-            Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, interfaceNo, counterNo, IFFunctions.GenericInterface)
+            Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, interfaceNo, counterNo, IFFunctions.DigitalIO)
             If faceNo < 0 Then
                 Return String.Empty
             Else
@@ -2778,7 +2778,7 @@ Namespace Manager
             End If
 
             Dim [interFace] As Integer
-            If Me.Settings.SystemType = SystemTypes.Intelligent Then
+            If Me.Settings.SystemType = SystemTypes.TouchScreen0Series Then
                 ' In intelligent setting, interface number is 100 + 10 * server_no + io_kit_interface_no(1-4).
                 [interFace] = 100 + (serverNo * 10) + relay.InterfaceNo
             Else
@@ -2796,7 +2796,7 @@ Namespace Manager
             line = String.Format("{0},{1}", line, channel)
 
             Select Case targetIOFunction
-                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.DemandAlarm
+                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.Demand
                     Dim info As Reflection.PropertyInfo = GetType(SystemSetting).GetProperty("SignalLogic")
                     If Not info Is Nothing Then
                         If CInt(info.GetValue(Me.Settings.SystemSetting, Nothing)) = 1 Then
@@ -2825,7 +2825,7 @@ Namespace Manager
                 Return line
             End If
 
-            Dim functionType As IFFunctions = If(isBuiltIn, IFFunctions.Controller, IFFunctions.GenericInterface)
+            Dim functionType As IFFunctions = If(isBuiltIn, IFFunctions.ControllerIO, IFFunctions.DigitalIO)
             Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, interfaceNo, counterNo, functionType)
             If faceNo >= 0 Then
                 line = Me.Settings.GetChannelSerialNo(faceNo, targetIOFunction).ToString()
@@ -2841,7 +2841,7 @@ Namespace Manager
             line = String.Format("{0},{1}", line, counterNo)
 
             Select Case targetIOFunction
-                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.DemandAlarm
+                Case IOFunctions.DoorLock, IOFunctions.FireAlarm, IOFunctions.Demand
                     ' Signal logic is always written for these functions, with no SystemSetting
                     ' switch.
                     line = String.Format("{0},{1}", line, CInt(relay.Channels(counterNo).SignalLogic))
@@ -2862,7 +2862,7 @@ Namespace Manager
         Private Function GetEnhancedDioFormattedLine(ByVal detail As InterfaceDetail, ByVal targetIOs As IOFunctions(), ByVal template As TemplateEntity) As String
             ' The Title is split on the template's Separator, not on "{". Slots without a Body
             ' entry keep their fragment.
-            Dim values As String() = template.GetTemplateValue(FormatAreas.Title).Split(New String() {template.Separator}, StringSplitOptions.None)
+            Dim values As String() = template.GetTemplateValue(FormatAreas.Line).Split(New String() {template.Separator}, StringSplitOptions.None)
 
             ' Process all formats
             For iFormat As Integer = 0 To values.Length - 1
@@ -2885,7 +2885,7 @@ Namespace Manager
                     values(iFormat) = Me.Settings.GetChannelSerialNoMultiIO(detail.UniqueNo, targetIOs).ToString()
                 ElseIf propName.StartsWith("SystemAlarmSerialNo", StringComparison.OrdinalIgnoreCase) Then
                     ' The system alarm failure status group(System Alarm + Cell Voltage Warning)
-                    values(iFormat) = Me.Settings.GetChannelSerialNoMultiIO(detail.UniqueNo, New IOFunctions() {IOFunctions.UnitAlarm, IOFunctions.FailureStatus}).ToString()
+                    values(iFormat) = Me.Settings.GetChannelSerialNoMultiIO(detail.UniqueNo, New IOFunctions() {IOFunctions.UnitAlarmOutput, IOFunctions.SystemAlarmOutput}).ToString()
                 ElseIf propName.StartsWith("SerialNo", StringComparison.OrdinalIgnoreCase) Then
                     values(iFormat) = Me.Settings.GetChannelSerialNo(detail.UniqueNo, detail.Channel.IOFunction).ToString()
                 ElseIf propName.StartsWith("DeviceID", StringComparison.OrdinalIgnoreCase) Then
@@ -2909,7 +2909,7 @@ Namespace Manager
             Next
 
             ' The invariant culture keeps placeholder output independent of regional settings.
-            Return String.Format(System.Globalization.CultureInfo.InvariantCulture, template.GetTemplateValue(FormatAreas.Title), values)
+            Return String.Format(System.Globalization.CultureInfo.InvariantCulture, template.GetTemplateValue(FormatAreas.Line), values)
         End Function
 
         ''' <summary>
@@ -2918,7 +2918,7 @@ Namespace Manager
         ''' <param name="relay">The relay to create the line from</param>
         ''' <param name="counterNo">The normal close field number (1-index based)</param>
         ''' <param name="targetIOFunction">The target io function to set</param>
-        ''' <param name="template">The template used to create the formatted line (FormatAreas.Title)</param>
+        ''' <param name="template">The template used to create the formatted line (FormatAreas.Line)</param>
         ''' <returns>Returns the formatted line</returns>
         ''' <remarks></remarks>
         Private Function GetPulseControllerFormattedLine(ByVal relay As RelayInterface, ByVal counterNo As Integer, ByVal targetIOFunction As IOFunctions, ByVal template As TemplateEntity) As String
@@ -2929,7 +2929,7 @@ Namespace Manager
                 Return String.Empty
             End If
 
-            Dim format As String = template.GetTemplateValue(FormatAreas.Title)
+            Dim format As String = template.GetTemplateValue(FormatAreas.Line)
             Dim values As String() = format.Split(New String() {template.Separator}, StringSplitOptions.None)
             For ivalue As Integer = 0 To values.Length - 1
                 Dim fmt As FormatEntity = template.GetTemplate(FormatAreas.Body, ivalue.ToString(System.Globalization.CultureInfo.InvariantCulture))
@@ -2961,7 +2961,7 @@ Namespace Manager
 
             ' The unique number only confirms that the channel is registered; the serial number
             ' comes from the channel itself.
-            If Me.Settings.GetInterfaceUniqueNo(0, interfaceNo, counterNo, IFFunctions.Controller) < 0 Then
+            If Me.Settings.GetInterfaceUniqueNo(0, interfaceNo, counterNo, IFFunctions.ControllerIO) < 0 Then
                 Return line
             End If
 
@@ -2987,11 +2987,11 @@ Namespace Manager
         ''' Gets the formatted setting from template with the built digital IO setting into a csv file line.
         ''' </summary>
         ''' <param name="dioDevice">DigitalIO to convert to csv line</param>
-        ''' <param name="template">Template used to create the formatted line (FormatAreas.Title)</param>
+        ''' <param name="template">Template used to create the formatted line (FormatAreas.Line)</param>
         ''' <returns>Returns the formatted line</returns>
         ''' <remarks></remarks>
         Private Function GetExternalDioSettingFormattedLine(ByVal dioDevice As DigitalIOEquipmentSetting, ByVal template As TemplateEntity) As String
-            Dim format As String = template.GetTemplateValue(FormatAreas.Title)
+            Dim format As String = template.GetTemplateValue(FormatAreas.Line)
             Dim values As String() = format.Split(New String() {template.Separator}, StringSplitOptions.None)
             For ivalue As Integer = 0 To values.Length - 1
                 Dim fmt As FormatEntity = template.GetTemplate(FormatAreas.Body, ivalue.ToString(System.Globalization.CultureInfo.InvariantCulture))
@@ -3030,13 +3030,13 @@ Namespace Manager
                 Return Nothing
             End If
 
-            Dim functionType As IFFunctions = IFFunctions.GenericInterface
+            Dim functionType As IFFunctions = IFFunctions.DigitalIO
             Dim serverNo As Integer = demand.ServerNo
             ' ChannelNo is stored 1-based, and the lookup expects it 0-based.
             Dim channelNo As Integer = demand.ChannelNo - 1
             If serverNo < 0 Then
                 ' The server number is negative when the interface is mapped from controller
-                functionType = IFFunctions.Controller
+                functionType = IFFunctions.ControllerIO
                 ' A negative ServerNo marks an interface on the controller and stores the server
                 ' number plus one, negated. For example, -1 becomes server 0 and -2 becomes server
                 ' 1.
@@ -3048,7 +3048,7 @@ Namespace Manager
 
             Dim faceNo As Integer = Me.Settings.GetInterfaceUniqueNo(serverNo, demand.InterfaceNo, channelNo, functionType)
             If faceNo >= 0 Then
-                demandMode.DemandNo = Me.Settings.GetChannelSerialNo(faceNo, IOFunctions.DemandAlarm)
+                demandMode.DemandNo = Me.Settings.GetChannelSerialNo(faceNo, IOFunctions.Demand)
             Else
                 ' An interface that cannot be resolved drops this alarm instead of writing a row
                 ' with no demand number.
@@ -3081,11 +3081,11 @@ Namespace Manager
         ''' <summary>
         ''' Gets the formatted setting from template with the built digital IO setting into a csv file line.
         ''' </summary>
-        ''' <param name="template">Template used to create the formatted line (FormatAreas.Title) for unset outputs</param>
+        ''' <param name="template">Template used to create the formatted line (FormatAreas.Line) for unset outputs</param>
         ''' <returns>Returns the formatted line</returns>
         ''' <remarks></remarks>
         Private Function GetUnsetOutputFormattedLine(ByVal template As TemplateEntity) As String
-            Dim format As String = template.GetTemplateValue(FormatAreas.Title)
+            Dim format As String = template.GetTemplateValue(FormatAreas.Line)
             Dim values As String() = format.Split(New String() {template.Separator}, StringSplitOptions.None)
             For ivalue As Integer = 0 To values.Length - 1
                 ' Body entries "Unset{n}" give literal values; slots without one keep their Title

@@ -17,7 +17,7 @@ Namespace Manager
     ''' <remarks></remarks>
     Public Class WebBasedFileManager
         Inherits AbstractFileManager
-        Public Sub New(ByVal settings As Entity.Settings, ByVal equipmentEntity As EquipmentEntity, ByVal templateCollection As TemplateCollection)
+        Public Sub New(ByVal settings As Midarel.Entity.Settings, ByVal equipmentEntity As EquipmentEntity, ByVal templateCollection As TemplateCollection)
             MyBase.New(settings, equipmentEntity, templateCollection)
         End Sub
 
@@ -90,7 +90,7 @@ Namespace Manager
                 ' closes the file.
                 sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
 
-                sw.Write(template.GetTemplateValue(FormatAreas.FieldKeys, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Field, "-1"))
 
                 'システムチェック
                 If Settings Is Nothing Then
@@ -107,7 +107,7 @@ Namespace Manager
                     ' yields three slots, and doubled braces add more. Each slot index is looked
                     ' up in Parameters. A slot with no entry keeps its text fragment from the
                     ' split.
-                    Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                    Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                     If Not format Is Nothing Then
                         Dim value As String = format.Value
                         Dim valueFormat() As String = Nothing
@@ -245,7 +245,7 @@ Namespace Manager
             Using sw As New StreamWriter(filePath, False, Encoding)
                 sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
 
-                sw.Write(template.GetTemplateValue(FormatAreas.FieldKeys, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Field, "-1"))
 
                 'システムチェック
                 If Settings Is Nothing Then
@@ -258,15 +258,15 @@ Namespace Manager
                 End If
 
                 ' ファイルのボディ部を作成する
-                Dim indoorList As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList()
+                Dim indoorList As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList()
                 indoorList.Sort()
 
                 ' Rows follow the sort order of IndoorSetting. When SourceType has a comma, its
                 ' second field is tested for a parentonly prefix; without a comma every enabled
                 ' unit is written.
-                For Each indoor As Entity.IndoorSetting In indoorList
+                For Each indoor As Midarel.Entity.IndoorSetting In indoorList
                     ' ファイル出力フラグをチェック
-                    If indoor.FileWrite = Permissions.Enable Then
+                    If indoor.FileWrite = Permissions.Allowed Then
                         ' Parentのみ出力する場合、Parentか判定する
                         '  mode= "parentonly" 
                         '  template.SourceType = "indoor,*,*,mode=parentonly"
@@ -277,7 +277,7 @@ Namespace Manager
 
                             ' 適合しているフォーマット指定を小さいほうから取得する
                             For index As Integer = 0 To args.Length - 1
-                                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                                Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                                 If Not format Is Nothing Then
                                     Dim value As String = format.Value
                                     Dim valueFormat() As String = Nothing
@@ -304,7 +304,7 @@ Namespace Manager
                                         If indoor.IsMulti Then
                                             childCount = 1
                                             For Each child As IndoorSetting In indoorList
-                                                If child.FileWrite = Permissions.Enable AndAlso _
+                                                If child.FileWrite = Permissions.Allowed AndAlso _
                                                     child.Server = indoor.Server AndAlso _
                                                     child.ParentID = indoor.ModelID Then
                                                     childCount += 1
@@ -344,7 +344,7 @@ Namespace Manager
                                     ElseIf value.ToLower().StartsWith("extensionunitno") Then
                                         ' 1.PUR/PUZ/CMS-A連番号
                                         ' 1.PUR/PUZ/CMS-A統合連番号
-                                        If Settings.SystemSetting.IntegrationServer <> Permissions.Disable Then
+                                        If Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                                             ' Server 0 with local serial 5 gives 5 when
                                             ' IntegrationServer is anything other than Disable.
                                             ' With Disable the server is shifted by one and the
@@ -360,21 +360,21 @@ Namespace Manager
                                             ' write 0. Each channel kind is looked up with its own
                                             ' IO function: TCS for the door lock, DI for the fire
                                             ' alarm and Pulse for the power meter.
-                                            args(index) = Settings.GetChannelSerialNo(indoor.DoorLockChannel, IOFunctions.TCS).ToString()
+                                            args(index) = Settings.GetChannelSerialNo(indoor.DoorLockChannel, IOFunctions.DoorLock).ToString()
                                         Else
                                             args(index) = "0"
                                         End If
                                     ElseIf value.ToLower().StartsWith("firealarmchannel") Then
                                         '火災警報器チャンネル番号
                                         If indoor.IsParent Then
-                                            args(index) = Settings.GetChannelSerialNo(indoor.FireAlarmChannel, IOFunctions.DI).ToString()
+                                            args(index) = Settings.GetChannelSerialNo(indoor.FireAlarmChannel, IOFunctions.FireAlarm).ToString()
                                         Else
                                             args(index) = "0"
                                         End If
                                     ElseIf value.ToLower().StartsWith("powermeterchannel") Then
                                         '電力量計チャンネル番号
                                         If indoor.IsParent Then
-                                            args(index) = Settings.GetChannelSerialNo(indoor.PowerMeterChannel, IOFunctions.Pulse).ToString()
+                                            args(index) = Settings.GetChannelSerialNo(indoor.PowerMeterChannel, IOFunctions.PowerMeter).ToString()
                                         Else
                                             args(index) = "0"
                                         End If
@@ -482,7 +482,7 @@ Namespace Manager
             Using sw As New StreamWriter(filePath, False, Encoding)
                 sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
 
-                sw.Write(template.GetTemplateValue(FormatAreas.FieldKeys, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Field, "-1"))
 
                 'システムチェック
                 If Settings Is Nothing Then
@@ -507,7 +507,7 @@ Namespace Manager
 
                 For Each outdoor As OutdoorSetting In outdoorList
                     ' ファイル出力フラグをチェック
-                    If outdoor.FileWrite = Permissions.Enable Then
+                    If outdoor.FileWrite = Permissions.Allowed Then
                         ' 室外機の通し番号を作成する
                         If serversNo.ContainsKey(outdoor.Server) Then
                             serversNo(outdoor.Server) += 1
@@ -525,7 +525,7 @@ Namespace Manager
 
                             ' 適合しているフォーマット指定を小さいほうから取得する
                             For index As Integer = 0 To args.Length - 1
-                                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                                Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                                 If Not format Is Nothing Then
                                     Dim value As String = format.Value
                                     Dim valueFormat() As String = Nothing
@@ -545,7 +545,7 @@ Namespace Manager
                                     ElseIf value.ToLower().StartsWith("extensionunitno") Then
                                         ' 1.PUR/PUZ/CMS-A連番号
                                         ' 1.PUR/PUZ/CMS-A統合連番号
-                                        If Settings.SystemSetting.IntegrationServer <> Permissions.Disable Then
+                                        If Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                                             ' Example: the third enabled unit on server 1 gives
                                             ' 1*256+3 = 259 with an integration server. With
                                             ' IntegrationServer Disable it gives 2*256+3 = 515.
@@ -569,7 +569,7 @@ Namespace Manager
                                         End If
                                     ElseIf value.ToLower().StartsWith("powermeterchannel") Then
                                         '137.室外機組み込み電力量計チャンネル番号
-                                        args(index) = Settings.GetChannelSerialNo(outdoor.PowerMeterChannel, IOFunctions.Pulse).ToString()
+                                        args(index) = Settings.GetChannelSerialNo(outdoor.PowerMeterChannel, IOFunctions.PowerMeter).ToString()
                                     ElseIf value.ToLower().StartsWith("calculate") Then
                                         value = value.Substring(9)
                                         Dim calculater As New CoefficientCalculater(Settings, EquipmentEntity)
@@ -641,7 +641,7 @@ Namespace Manager
             Using sw As New StreamWriter(filePath, False, Encoding)
                 sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
 
-                sw.Write(template.GetTemplateValue(FormatAreas.FieldKeys, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Field, "-1"))
 
                 'システムチェック
                 If Settings Is Nothing Then
@@ -659,9 +659,9 @@ Namespace Manager
                 ' server 0 is skipped and servers 1 to GatewayCount are written; for example,
                 ' GatewayCount 3 gives servers 1, 2 and 3.
                 For serverIndex As Integer = 0 To Settings.ServerSettings.Count - 1
-                    If serverIndex = 0 AndAlso Settings.SystemSetting.IntegrationServer <> Permissions.Disable Then
+                    If serverIndex = 0 AndAlso Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                         Continue For
-                    ElseIf (Settings.SystemSetting.IntegrationServer <> Permissions.Enable AndAlso serverIndex <> 0) OrElse _
+                    ElseIf (Settings.SystemSetting.IntegrationServer <> Permissions.Allowed AndAlso serverIndex <> 0) OrElse _
                         serverIndex > Settings.SystemSetting.GatewayCount Then
                         Exit For
                     End If
@@ -701,7 +701,7 @@ Namespace Manager
                         Dim [interface] As RelayInterface = interfaces(interfaceIndex)
                         For chIndex As Integer = 0 To [interface].Channels.Length - 1
                             Dim targetChannel As Channel = [interface].Channels(chIndex)
-                            If targetChannel.IOFunction <> IOFunctions.NotConnected Then
+                            If targetChannel.IOFunction <> IOFunctions.None Then
                                 ' 特定の機能のみにしぼるか判定する
                                 '  mode= "inout" 
                                 '  template.SourceType = "interface,*,input,*"
@@ -717,7 +717,7 @@ Namespace Manager
 
                                         ' 適合しているフォーマット指定を小さいほうから取得する
                                         For index As Integer = 0 To args.Length - 1
-                                            Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                                            Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                                             If Not format Is Nothing Then
                                                 Dim value As String = format.Value
                                                 Dim valueFormat() As String = Nothing
@@ -746,7 +746,7 @@ Namespace Manager
                                                     ' server 1 with an integration server the extension
                                                     ' number is 256+18 = 274.
                                                     Dim channelIndex As Integer = ([interface].InterfaceNo - 1) * channelLength + chIndex + 1
-                                                    If Settings.SystemSetting.IntegrationServer <> Permissions.Disable Then
+                                                    If Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                                                         args(index) = CStr(serverIndex * 256 + channelIndex)
                                                     Else
                                                         args(index) = CStr((serverIndex + 1) * 256 + channelIndex)
@@ -815,7 +815,7 @@ Namespace Manager
             Using sw As New StreamWriter(filePath, False, Encoding)
                 sw.Write(template.GetTemplateValue(FormatAreas.Header, "-1"))
 
-                sw.Write(template.GetTemplateValue(FormatAreas.FieldKeys, "-1"))
+                sw.Write(template.GetTemplateValue(FormatAreas.Field, "-1"))
 
                 'システムチェック
                 If Settings Is Nothing Then
@@ -829,15 +829,15 @@ Namespace Manager
 
                 ' ファイルのボディ部を作成する
                 If Not conditions Is Nothing AndAlso conditions(1).ToLower().StartsWith("indoor") Then
-                    Dim indoorList As List(Of Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList()
+                    Dim indoorList As List(Of Midarel.Entity.IndoorSetting) = Settings.ZoneSetting.GetIndoorList()
                     indoorList.Sort()
 
                     ' Unlike the indoor file, the parentonly flag here is the third field. With
                     ' fewer than three fields every enabled unit is written, and units with
                     ' DemandNo 0 are always left out.
-                    For Each indoor As Entity.IndoorSetting In indoorList
+                    For Each indoor As Midarel.Entity.IndoorSetting In indoorList
                         ' ファイル出力フラグをチェック
-                        If indoor.FileWrite = Permissions.Enable Then
+                        If indoor.FileWrite = Permissions.Allowed Then
                             ' Parentのみ出力する場合、Parentか判定する
                             '  mode= "parentonly" 
                             '  template.SourceType = "indoor,*,*,mode=parentonly"
@@ -850,7 +850,7 @@ Namespace Manager
 
                                     ' 適合しているフォーマット指定を小さいほうから取得する
                                     For index As Integer = 0 To args.Length - 1
-                                        Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                                        Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                                         If Not format Is Nothing Then
                                             Dim value As String = format.Value
                                             Dim valueFormat() As String = Nothing
@@ -901,7 +901,7 @@ Namespace Manager
 
                         ' 適合しているフォーマット指定を小さいほうから取得する
                         For index As Integer = 0 To args.Length - 1
-                            Dim format As FormatEntity = template.GetTemplate(FormatAreas.Parameters, index.ToString())
+                            Dim format As FormatEntity = template.GetTemplate(FormatAreas.LineItem, index.ToString())
                             If Not format Is Nothing Then
                                 Dim value As String = format.Value
                                 Dim valueFormat() As String = Nothing
@@ -972,17 +972,17 @@ Namespace Manager
                 Encoding = template.Encoding
 
                 ' 参照するファイルには言語コードが含まれているため
-                Dim codeFilePath As String = String.Format("{0}\{1}", AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.CopyReference, "-1"))
+                Dim codeFilePath As String = String.Format("{0}\{1}", AppUtils.GetAppPath(), template.GetTemplateValue(FormatAreas.Source, "-1"))
                 ' The reference path lies under the application folder and may carry the same {0}.
                 If codeFilePath.IndexOf("{"c) >= 0 Then
                     codeFilePath = String.Format(codeFilePath, Settings.SystemSetting.CodeFileLanguage)
                 End If
 
                 ' 参照ファイルが存在する場合、上書きコピーする
-                If File.Exists(codeFilePath) Then
+                If IO.File.Exists(codeFilePath) Then
                     ' When the reference file is missing, nothing is written and no error is
                     ' raised. An existing target is overwritten.
-                    File.Copy(codeFilePath, filePath, True)
+                    IO.File.Copy(codeFilePath, filePath, True)
                 End If
             End If
         End Sub
@@ -1035,7 +1035,7 @@ Namespace Manager
             ' the indoor capacity and the outdoor capacity named by that capacity's OutdoorNo, and
             ' appended after the configured units.
             For Each oIndoor As IndoorSetting In Settings.ZoneSetting.GetIndoorList()
-                If oIndoor.FileWrite = Permissions.Enable AndAlso Not oIndoor.IsMulti Then
+                If oIndoor.FileWrite = Permissions.Allowed AndAlso Not oIndoor.IsMulti Then
                     Dim oIndoorCap As IndoorCapacity = EquipmentEntity.GetIndoorCapacity(oIndoor.ModelType, oIndoor.CapacityNo)
                     Dim oOutdoorCap As OutdoorCapacity = EquipmentEntity.GetOutdoorCapacity(oIndoor.UnitType, oIndoorCap.OutdoorNo)
                     Dim oSetOutdoor As New OutdoorSetting(oIndoor, oIndoorCap, oOutdoorCap)
@@ -1079,11 +1079,11 @@ Namespace Manager
                     setOutdoor.Server = Int32.Parse(key.Substring(0, 1))
                     setOutdoor.InterfaceNo = Int32.Parse(key.Substring(1, 1))
                     setOutdoor.LineAddress = 1
-                    setOutdoor.UnitType = UnitTypes.PUHY
+                    setOutdoor.UnitType = UnitTypes.SMMS
                     setOutdoor.ModelName = "MMY-MAP0501HT8"
                     setOutdoor.CombinatedModel = "Outdoor1"
                     setOutdoor.ModelNo = 1
-                    setOutdoor.FileWrite = Permissions.Enable
+                    setOutdoor.FileWrite = Permissions.Allowed
                     setOutdoor.ParentID = 0
 
                     ' ソートの関係でできる限り Slave室外 の近くに設定する

@@ -397,7 +397,7 @@ Namespace Sheets
       End If
 
       ' The length is checked on the result of IncrementString, not on the string as given.
-      Dim after = StringUtils.IncrementString(checkString)
+      Dim after = Midarel.Common.Util.StringUtils.IncrementString(checkString)
       Return CheckStringLength(column, after)
     End Function
 

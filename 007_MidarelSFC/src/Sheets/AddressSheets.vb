@@ -111,7 +111,7 @@ Public Class AddressSheets
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub New(ByVal sheets As UI.Forms.Control.SettingSheet, _
-                   ByVal settings As Entity.Settings)
+                   ByVal settings As Midarel.Entity.Settings)
         MyBase.New(sheets, settings)
     End Sub
 
@@ -134,16 +134,16 @@ Public Class AddressSheets
             ' A system type with no case leaves every row hidden.
             Select Case Settings.SystemType
                 Case SystemTypes.TouchScreen,
-                    SystemTypes.TouchScreenInk
+                    SystemTypes.TouchScreen1Series
                     ChangeRelayHiddenTouchScreen()
                 Case SystemTypes.TouchScreen128
                     ChangeRelayHiddenTouchScreen128()
                 Case SystemTypes.Compliant,
-                        SystemTypes.COM,
-                        SystemTypes.COMInk,
-                        SystemTypes.Compliant4COM
+                        SystemTypes.Compliant0Series,
+                        SystemTypes.Compliant1Series,
+                        SystemTypes.Compliant
                     ChangeRelayHiddenCompliant()
-                Case SystemTypes.Web
+                Case SystemTypes.WebBased
                     ChangeRelayHiddenWebBased()
                 Case SystemTypes.BACnet
                     ChangeRelayHiddenBACnet(isSecretMode)
@@ -170,7 +170,7 @@ Public Class AddressSheets
             ' Server 0 is hidden when there is no integration server. Servers 1 through
             ' GatewayCount count as hidden when there is one.
             If serverCounter = 0 AndAlso _
-                Settings.SystemSetting.IntegrationServer = Permissions.None Then
+                Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
 
                 '統括サーバー設定をなしにしている場合
                 '統括サーバーは表示をしない
@@ -181,7 +181,7 @@ Public Class AddressSheets
                 isDisplay = False
             End If
 
-            Dim aServerSetteing As Entity.ServerSetting
+            Dim aServerSetteing As Midarel.Entity.ServerSetting
             aServerSetteing = Settings.ServerSettings(serverCounter)
 
             '-----------------------------------------------------
@@ -247,7 +247,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -270,7 +270,7 @@ Public Class AddressSheets
                 For gatewayCount As Integer = 0 To Settings.SystemSetting.GatewayCount - 1
                     ' Gateway g uses a 28-row block starting at 206 + g * 28.
                     ' IntelligentServerSettings needs at least GatewayCount entries.
-                    Dim aServerSetting2 As Entity.ServerSetting = Settings.IntelligentServerSettings(gatewayCount)
+                    Dim aServerSetting2 As Midarel.Entity.ServerSetting = Settings.IntelligentServerSettings(gatewayCount)
 
                     'TCS-net
                     ChangeRelayHiddenRepeatedly(0, 30, BACnetLocalDisplayStartRow + gatewayCount * TouchScreenAddressRowSpan, aServerSetting2.TcsNetCount)
@@ -280,7 +280,7 @@ Public Class AddressSheets
                     ' rows into the next gateway's block. The calls below, and the next gateway's
                     ' own pass, overwrite those rows. Under BACnet_Japan these two calls are
                     ' skipped, so those rows keep whatever the TCS-net call set.
-                    If Settings.CountryType <> CountryTypes.BACnet_Japan Then
+                    If Settings.CountryType <> CountryTypes.Japan Then
                         'デジタルＩＯ
                         ChangeRelayHiddenRepeatedly(0, 3, BACnetLocalDisplayStartRow + gatewayCount * TouchScreenAddressRowSpan + BACnetLocalAddressRowOffset, aServerSetting2.DigitalIOCount)
                         'パルス
@@ -289,7 +289,7 @@ Public Class AddressSheets
                 Next
             ' Rows 144-155 are TCS-net and 195-202 are digital IO. When the count input is hidden,
             ' a count of 0 hides every TCS-net row.
-            Case SystemTypes.TouchScreenInk
+            Case SystemTypes.TouchScreen1Series
                 'タッチスクリーンインク
                 If GetSystemDefault.HideNumberOfRelayInterface Then
                     'リレーの個数の入力が非表示の場合
@@ -314,7 +314,7 @@ Public Class AddressSheets
     Private Sub ChangeRelayHiddenTouchScreen128()
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         'パルス
         ChangeRelayHiddenRepeatedly(0, 30, TouchScreenPulseDisplayStartRow, aServerSetting.PulseCount)
@@ -340,7 +340,7 @@ Public Class AddressSheets
     Private Sub ChangeRelayHiddenCompliant()
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.CompliantSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.CompliantSetting
 
         'Compliantメイン1行目を非表示
         ChangeRelayHiddenRepeatedly(0, 1, CompliantDisplayStartRow, 0)
@@ -363,11 +363,11 @@ Public Class AddressSheets
         Select Case Settings.ServerType
             ' ServerSettings(1) is used, so at least two server entries must exist. TCS-net uses
             ' rows 206-217 and digital IO uses rows 226-229.
-            Case ServerTypes.BACnetLocal
+            Case ServerTypes.Lsv10bn11
 
                 'BACnetで制御するパルス、デジタルＩＯは別で設定をする
                 'ServerSetting = ControllerSetting
-                Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+                Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
                 'TCS-net
                 ChangeRelayHiddenRepeatedly(0, 11, BACnetLocalDisplayStartRow, aServerSetting.TcsNetCount)
@@ -389,7 +389,7 @@ Public Class AddressSheets
                         isDisplay = False
                     End If
 
-                    Dim aServerSetteing As Entity.ServerSetting
+                    Dim aServerSetteing As Midarel.Entity.ServerSetting
                     aServerSetteing = Settings.ServerSettings(serverCounter)
 
                     '-----------------------------------------------------
@@ -421,8 +421,8 @@ Public Class AddressSheets
                         If isDisplay = False AndAlso intCount < aServerSetteing.DigitalIOCount Then
                             hd = False
                         End If
-                        If Settings.ServerType = ServerTypes.BACnetGateway OrElse _
-                            Settings.ServerType = ServerTypes.BACnetGateway_Secret OrElse _
+                        If Settings.ServerType = ServerTypes.Gateway OrElse _
+                            Settings.ServerType = ServerTypes.Lsv10rm12 OrElse _
                             Settings.ServerType = ServerTypes.BACnet Then
                             ' For these server types the digital IO rows stay hidden unless
                             ' isSecretMode is True. Secret mode can only reveal rows that the
@@ -458,7 +458,7 @@ Public Class AddressSheets
     Private Sub ChangeRelayHiddenMultiRemote()
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
         'TCS-net
         ChangeRelayHiddenRepeatedly(0, 11, MultiRemoteDisplayStartRow, aServerSetting.TcsNetCount)
@@ -506,16 +506,16 @@ Public Class AddressSheets
 
             Select Case Settings.SystemType
                 Case SystemTypes.TouchScreen,
-                    SystemTypes.TouchScreenInk
+                    SystemTypes.TouchScreen1Series
                     SetValueTouchScreen()
                 Case SystemTypes.TouchScreen128
                     SetValueTouchScreen128()
                 Case SystemTypes.Compliant,
-                        SystemTypes.COM,
-                        SystemTypes.COMInk,
-                        SystemTypes.Compliant4COM
+                        SystemTypes.Compliant0Series,
+                        SystemTypes.Compliant1Series,
+                        SystemTypes.Compliant
                     SetValueCompliant()
-                Case SystemTypes.Web
+                Case SystemTypes.WebBased
                     SetValueWebBased()
                 Case SystemTypes.BACnet
                     SetValueBACnet()
@@ -534,7 +534,7 @@ Public Class AddressSheets
     ''' <remarks></remarks>
     Private Sub SetValueWebBased()
         For serverCounter As Integer = 0 To Settings.ServerSettings.Count - 1
-            Dim aServerSetteing As Entity.ServerSetting
+            Dim aServerSetteing As Midarel.Entity.ServerSetting
             aServerSetteing = Settings.ServerSettings(serverCounter)
             ' The Web layout uses the same 16-row blocks as ChangeRelayHiddenWebBased: TCS-net at
             ' +0, digital IO at +8 and pulse at +12.
@@ -554,7 +554,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -564,14 +564,14 @@ Public Class AddressSheets
         Dim row As Integer = 156
         ' IO kit rows start at 156 (144 + 12). One row is written per entry in IOKitSettings.
         For intCount As Integer = 0 To Settings.IOKitSettings.Count - 1
-            Dim ioKit As Entity.IOKitInterface = Settings.IOKitSettings(intCount)
+            Dim ioKit As Midarel.Entity.IOKitInterface = Settings.IOKitSettings(intCount)
             Me.Sheets.Rows(row).Tag = ioKit
             Me.Sheets.SetValue(0, row, ioKit.InterfaceNo)
             row = row + 1
         Next
 
         'パルス
-        If Settings.CountryType = CountryTypes.BACnet_Japan Then
+        If Settings.CountryType = CountryTypes.Japan Then
             ' Japan reads pulse numbers from the built-in controller setting. The duplicate check
             ' and numbering use the same source under the Japan condition.
             SetValueRepeatedly(TouchScreenPulseDisplayStartRow, Settings.ControllerBuildInSetting.PulseInterface)
@@ -587,18 +587,18 @@ Public Class AddressSheets
         Select Case Settings.SystemType
             Case SystemTypes.TouchScreen
                 For gatewayCount As Integer = 0 To Settings.IntelligentServerSettings.Length - 1
-                    Dim intelligenceServer As Entity.ServerSetting = Settings.IntelligentServerSettings(gatewayCount)
+                    Dim intelligenceServer As Midarel.Entity.ServerSetting = Settings.IntelligentServerSettings(gatewayCount)
                     ' Gateway blocks are 28 rows from 206. The loop runs over the whole
                     ' IntelligentServerSettings array, not GatewayCount.
                     SetValueRepeatedly(BACnetLocalDisplayStartRow + gatewayCount * TouchScreenAddressRowSpan, intelligenceServer.TcsNetInterface) 'TCS-net
-                    If Settings.CountryType <> CountryTypes.BACnet_Japan Then
+                    If Settings.CountryType <> CountryTypes.Japan Then
                         SetValueRepeatedly(BACnetLocalDisplayStartRow + gatewayCount * TouchScreenAddressRowSpan + BACnetLocalAddressRowOffset, intelligenceServer.DigitalIOInterface) 'デジタルIO
                         SetValueRepeatedly(BACnetLocalDisplayStartRow + gatewayCount * TouchScreenAddressRowSpan + TouchScreenTcsNetRowSpan, intelligenceServer.PulseInterface) 'パルス
                     End If
                 Next
             ' Row 203 follows the digital IO rows 195-202, matching the built-in IO range that the
             ' duplicate check handles.
-            Case SystemTypes.TouchScreenInk
+            Case SystemTypes.TouchScreen1Series
                 'タッチスクリーンインク
                 'TCS-net
                 SetValueRepeatedly(TouchScreenDisplayStartRow, aServerSetting.TcsNetInterface)
@@ -623,7 +623,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -660,7 +660,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.CompliantSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.CompliantSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -687,14 +687,14 @@ Public Class AddressSheets
     Private Sub SetValueBACnet()
 
         Select Case Settings.ServerType
-            Case ServerTypes.BACnetLocal
+            Case ServerTypes.Lsv10bn11
 
                 '-----------------------------------------------------
                 '統括サーバーでのリレーの設定
                 '-----------------------------------------------------
 
                 'タッチスクリーンの表示に合わせるため、ServerSetting=ControllerSetting
-                Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+                Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
                 '上限を設定
                 SetMaxValueRepeatedly(BACnetLocalDisplayStartRow, aServerSetting.TcsNetInterface)
@@ -707,7 +707,7 @@ Public Class AddressSheets
                 SetValueRepeatedly(BACnetLocalDisplayStartRow + BACnetLocalAddressRowOffset, aServerSetting.DigitalIOInterface)
             Case Else
                 For serverCounter As Integer = 0 To Settings.ServerSettings.Count - 1
-                    Dim aServerSetting As Entity.ServerSetting
+                    Dim aServerSetting As Midarel.Entity.ServerSetting
                     aServerSetting = Settings.ServerSettings(serverCounter)
 
                     ' Each BACnet server uses 16 rows. TCS-net starts at +0 and digital IO at +8.
@@ -735,7 +735,7 @@ Public Class AddressSheets
         '-----------------------------------------------------
 
         'タッチスクリーンの表示に合わせるため、ServerSetting=ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
         '上限を設定
         SetMaxValueRepeatedly(MultiRemoteDisplayStartRow, aServerSetting.TcsNetInterface)
@@ -752,11 +752,11 @@ Public Class AddressSheets
     ''' <param name="startRow">開始行</param>
     ''' <param name="condition">検索条件</param>
     ''' <remarks></remarks>
-    Private Sub SetValueRepeatedly(ByVal startRow As Integer, ByVal condition As Entity.RelayInterface())
+    Private Sub SetValueRepeatedly(ByVal startRow As Integer, ByVal condition As Midarel.Entity.RelayInterface())
         ' One row per array element, starting at startRow. The Tag keeps the entity so the row can
         ' be linked back to it, and column 0 gets InterfaceNo. An empty array writes nothing.
         Dim intRow As Integer = startRow
-        For Each ri As Entity.RelayInterface In condition
+        For Each ri As Midarel.Entity.RelayInterface In condition
             Me.Sheets.Rows(intRow).Tag = ri
             Me.Sheets.SetValue(0, intRow, ri.InterfaceNo)
             intRow = intRow + 1
@@ -771,9 +771,9 @@ Public Class AddressSheets
     ''' <param name="startRow">開始行</param>
     ''' <param name="condition">検索条件</param>
     ''' <remarks></remarks>
-    Private Sub SetMaxValueRepeatedly(ByVal startRow As Integer, ByVal condition As Entity.RelayInterface())
+    Private Sub SetMaxValueRepeatedly(ByVal startRow As Integer, ByVal condition As Midarel.Entity.RelayInterface())
         Dim intRow As Integer = startRow
-        For Each ri As Entity.RelayInterface In condition
+        For Each ri As Midarel.Entity.RelayInterface In condition
             Dim col As Integer = 0
             ' The limit is the array length. Example: a 12-element TcsNetInterface gives each of
             ' its 12 rows an upper limit of 12.
@@ -790,9 +790,9 @@ Public Class AddressSheets
     ''' <param name="startRow">開始行</param>
     ''' <param name="condition">検索条件</param>
     ''' <remarks></remarks>
-    Private Sub SetMaxValueRepeatedly(ByVal startRow As Integer, ByVal condition As Entity.RelayInterface(), ByVal maxValue As Integer)
+    Private Sub SetMaxValueRepeatedly(ByVal startRow As Integer, ByVal condition As Midarel.Entity.RelayInterface(), ByVal maxValue As Integer)
         Dim intRow As Integer = startRow
-        For Each ri As Entity.RelayInterface In condition
+        For Each ri As Midarel.Entity.RelayInterface In condition
             Dim col As Integer = 0
             ' Every row gets the same fixed limit, one row per element. TouchScreen128 passes 4
             ' for pulse and digital IO.
@@ -824,7 +824,7 @@ Public Class AddressSheets
             '-------------------------------------------------
             Select Case Settings.SystemType
                 Case SystemTypes.TouchScreen,
-                    SystemTypes.TouchScreenInk
+                    SystemTypes.TouchScreen1Series
                     '-------------------------------------------------
                     'タッチスクリーン他制御（Web、大型->コンパクト）」
                     '-------------------------------------------------
@@ -835,14 +835,14 @@ Public Class AddressSheets
                     '-------------------------------------------------
                     NumberingAddressDataTouchScreen128()
                 Case SystemTypes.Compliant,
-                        SystemTypes.COM,
-                        SystemTypes.COMInk,
-                        SystemTypes.Compliant4COM
+                        SystemTypes.Compliant0Series,
+                        SystemTypes.Compliant1Series,
+                        SystemTypes.Compliant
                     '-------------------------------------------------
                     'Compliant」
                     '-------------------------------------------------
                     NumberingAddressDataCompliant()
-                Case SystemTypes.Web
+                Case SystemTypes.WebBased
                     '-------------------------------------------------
                     'タッチスクリーン他制御（Web、大型->コンパクト）」
                     '-------------------------------------------------
@@ -877,7 +877,7 @@ Public Class AddressSheets
         For serverCounter As Integer = 0 To Settings.SystemSetting.GatewayCount
             ' The row base comes from the server's No, not its position in the list. No must match
             ' its index for the numbers to land on the rows that SetValueWebBased filled.
-            Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(serverCounter)
+            Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(serverCounter)
 
             'TCS-net
             NumberingAddressDataRepeatedly( _
@@ -911,12 +911,12 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
         '-----------------------------------------------------
-        If Settings.SystemType = SystemTypes.TouchScreenInk Then
+        If Settings.SystemType = SystemTypes.TouchScreen1Series Then
             'TCS-net
             NumberingAddressDataRepeatedly(aServerSetting.TcsNetCount, aServerSetting.TcsNetInterface, _
                                            TouchScreenDisplayStartRow)
@@ -950,13 +950,13 @@ Public Class AddressSheets
         Next
 
         'タッチスクリーンインク
-        If Settings.SystemType = SystemTypes.TouchScreenInk Then
+        If Settings.SystemType = SystemTypes.TouchScreen1Series Then
             'デジタルIO
             NumberingAddressDataRepeatedly(aServerSetting.DigitalIOCount, aServerSetting.DigitalIOInterface, _
                                            TouchScreenDigitalIODisplayStartRow)
         End If
         'パルス
-        If Settings.CountryType = CountryTypes.BACnet_Japan Then
+        If Settings.CountryType = CountryTypes.Japan Then
             ' Under BACnet_Japan the built-in pulse array is numbered, but PulseCount is still
             ' read from ControllerSetting.
             NumberingAddressDataRepeatedly(aServerSetting.PulseCount, Settings.ControllerBuildInSetting.PulseInterface, _
@@ -980,7 +980,7 @@ Public Class AddressSheets
                 'TCS-net
                 NumberingAddressDataRepeatedly(aServerSetting.TcsNetCount, aServerSetting.TcsNetInterface, _
                                                BACnetLocalDisplayStartRow + (gatewayCount * TouchScreenAddressRowSpan))
-                If Settings.CountryType <> CountryTypes.BACnet_Japan Then
+                If Settings.CountryType <> CountryTypes.Japan Then
                     'デジタルIO
                     NumberingAddressDataRepeatedly(aServerSetting.DigitalIOCount, aServerSetting.DigitalIOInterface, _
                                                    BACnetLocalDisplayStartRow + (gatewayCount * TouchScreenAddressRowSpan) + BACnetLocalAddressRowOffset)
@@ -1006,7 +1006,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -1034,7 +1034,7 @@ Public Class AddressSheets
     Private Sub NumberingAddressDataCompliant()
 
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
 
         '-----------------------------------------------------
         '統括サーバーでのリレーの設定
@@ -1062,10 +1062,10 @@ Public Class AddressSheets
     Private Sub NumberingAddressDataBACnet()
 
         Select Case Settings.ServerType
-            Case ServerTypes.BACnetLocal
+            Case ServerTypes.Lsv10bn11
                 'タッチスクリーンの表示に合わせるため
                 'ServerSetting = ControllerSetting
-                Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+                Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
                 '-----------------------------------------------------
                 '統括サーバーでのリレーの設定
@@ -1081,7 +1081,7 @@ Public Class AddressSheets
 
             Case Else
                 For serverCounter As Integer = 0 To Settings.SystemSetting.GatewayCount
-                    Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(serverCounter)
+                    Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(serverCounter)
                     ' The base is No * 16, the same 16-row block used by SetValueBACnet.
                     Dim intAboutBaseCount As Integer = aServerSetting.No * BACnetAddressRowSpan
 
@@ -1111,7 +1111,7 @@ Public Class AddressSheets
         '-----------------------------------------------------
 
         'タッチスクリーンの表示に合わせるため、ServerSetting=ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
         'TCS-net
         NumberingAddressDataRepeatedly(aServerSetting.TcsNetCount, aServerSetting.TcsNetInterface, _
@@ -1129,7 +1129,7 @@ Public Class AddressSheets
     ''' <param name="relay"></param>
     ''' <param name="row"></param>
     ''' <remarks></remarks>
-    Private Sub NumberingAddressDataRepeatedly(ByVal count As Integer, ByVal relay As Entity.RelayInterface(), ByVal row As Integer)
+    Private Sub NumberingAddressDataRepeatedly(ByVal count As Integer, ByVal relay As Midarel.Entity.RelayInterface(), ByVal row As Integer)
         'TCS-netの個数まで採番を行う
         '既に設定されているIOKitリレーインターフェースを取得
         Dim selectedValue As New List(Of Integer)
@@ -1173,20 +1173,20 @@ Public Class AddressSheets
         Select Case Settings.SystemType
             Case SystemTypes.TouchScreen,
                         SystemTypes.TouchScreen128,
-                        SystemTypes.TouchScreenInk
+                        SystemTypes.TouchScreen1Series
                 '-------------------------------------------------
                 'タッチスクリーン他制御（Web、大型->コンパクト）」
                 '-------------------------------------------------
                 returnValue = CheckSameAddressTouchScreen(changeRow, address)
             Case SystemTypes.Compliant,
-                        SystemTypes.COM,
-                        SystemTypes.COMInk,
-                        SystemTypes.Compliant4COM
+                        SystemTypes.Compliant0Series,
+                        SystemTypes.Compliant1Series,
+                        SystemTypes.Compliant
                 '-------------------------------------------------
                 'Compliant」
                 '-------------------------------------------------
                 returnValue = CheckSameAddressCompliant(changeRow, address)
-            Case SystemTypes.Web
+            Case SystemTypes.WebBased
                 '-------------------------------------------------
                 'タッチスクリーン他制御（Web、大型->コンパクト）」
                 '-------------------------------------------------
@@ -1219,7 +1219,7 @@ Public Class AddressSheets
         If changeRow >= TouchScreenDisplayStartRow AndAlso changeRow < TouchScreenDisplayStartRowLocal Then
 
             'TCS-net、制御リレー、デジタルIO（128の45-70もここ）
-            Dim aServerSetting As Entity.ServerSetting = Settings.ControllerSetting
+            Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ControllerSetting
             ' rowCounter runs from 0 to 61 here. 0-11 are TCS-net (sheet rows 144-155), 12-19 are
             ' IO kits (156-163), 20-50 are pulse (164-194), 51-58 are digital IO (195-202), and
             ' 59-61 are built-in IO (203-205). The order of the ElseIf tests below does not matter
@@ -1250,7 +1250,7 @@ Public Class AddressSheets
                     ' IO kit rows start 12 rows after TouchScreenDisplayStartRow, so rowCounter -
                     ' 12 is the kit index being edited.
                     If counter <> (rowCounter - 12) AndAlso _
-                        CType(Settings.IOKitSettings(counter), Entity.RelayInterface).InterfaceNo = address Then
+                        CType(Settings.IOKitSettings(counter), Midarel.Entity.RelayInterface).InterfaceNo = address Then
                         returnValue = True
                         Exit For
                     End If
@@ -1309,7 +1309,7 @@ Public Class AddressSheets
             ' Gateway rows start at 206, with 28 rows per gateway. Integer division picks the
             ' gateway and Mod picks the row inside its block. Example: changeRow 250 gives 44 \ 28
             ' = 1 and 44 Mod 28 = 16, which is pulse index 4 of gateway 1.
-            Dim aServerSetting As Entity.ServerSetting = Settings.IntelligentServerSettings((changeRow - TouchScreenDisplayStartRowLocal) \ TouchScreenAddressRowSpan)
+            Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.IntelligentServerSettings((changeRow - TouchScreenDisplayStartRowLocal) \ TouchScreenAddressRowSpan)
             Dim rowCounter As Integer = (changeRow - TouchScreenDisplayStartRowLocal) Mod TouchScreenAddressRowSpan
 
             'タッチスクリーンの場合は、
@@ -1360,7 +1360,7 @@ Public Class AddressSheets
     ''' <remarks></remarks>
     Private Overloads Function CheckSameAddressCompliant(ByVal changeRow As Integer, ByVal address As Integer) As Boolean
         Dim returnValue As Boolean = False
-        Dim aServerSetting As Entity.ServerSetting = Settings.CompliantSetting
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.CompliantSetting
         ' Rows 430-431 (rowCounter 0-1) are never checked. 2-5 are pulse indexes 0-3, and every
         ' row from 6 on is treated as digital IO.
         Dim rowCounter As Integer = changeRow - CompliantDisplayStartRow
@@ -1408,7 +1408,7 @@ Public Class AddressSheets
         '　DIO		24-27
         '　ﾊﾟﾙｽ	    28-31
 
-        Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(changeRow \ WebBasedAddressRowSpan)
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(changeRow \ WebBasedAddressRowSpan)
         ' Example: changeRow 41 gives server 41 \ 16 = 2 and rowCounter 9, which is digital IO
         ' index 1.
         Dim rowCounter As Integer = changeRow Mod WebBasedAddressRowSpan
@@ -1463,7 +1463,7 @@ Public Class AddressSheets
 
         Select Case Settings.ServerType
 
-            Case ServerTypes.BACnetLocal
+            Case ServerTypes.Lsv10bn11
                 '------------------------------------------------
                 'index  機能
                 'TCS-net	0-11
@@ -1472,7 +1472,7 @@ Public Class AddressSheets
 
                 'BACnetで制御するパルス、デジタルＩＯは別で設定をする
                 'ServerSetting = ControllerSetting
-                Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+                Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
                 ' For rows 206 through 411 the Mod leaves changeRow - 206 unchanged, so 206-217
                 ' map to TCS-net indexes 0-11 and 226-229 map to digital IO indexes 0-3. Example:
@@ -1506,7 +1506,7 @@ Public Class AddressSheets
                     Next
                 End If
             Case Else
-                Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(changeRow \ BACnetAddressRowSpan)
+                Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(changeRow \ BACnetAddressRowSpan)
                 Dim rowCounter As Integer = changeRow Mod BACnetAddressRowSpan
 
                 If rowCounter >= 0 AndAlso rowCounter <= 7 Then
@@ -1552,7 +1552,7 @@ Public Class AddressSheets
 
         'BACnetで制御するパルス、デジタルＩＯは別で設定をする
         'ServerSetting = ControllerSetting
-        Dim aServerSetting As Entity.ServerSetting = Settings.ServerSettings(1)
+        Dim aServerSetting As Midarel.Entity.ServerSetting = Settings.ServerSettings(1)
 
         ' Rows are taken in 28-row blocks from 206, and only the first 12 rows of a block
         ' (TCS-net) are compared.

@@ -39,7 +39,7 @@ Public Class BACnetSettingSheets
     ''' <param name="sheets">対象シート</param>
     ''' <param name="settings">隠蔽対象モデル</param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Entity.Settings)
+    Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Midarel.Entity.Settings)
         MyBase.New(sheets, settings)
     End Sub
 
@@ -80,8 +80,8 @@ Public Class BACnetSettingSheets
             ' not call HiddenAll, so rows not listed keep their current state. Server types not
             ' listed change nothing.
             Select Case Settings.ServerType
-                Case Constant.ServerTypes.ServerSR12, Constant.ServerTypes.ServerSBR1416, Constant.ServerTypes.ServerR5 _
-                    , Constant.ServerTypes.ServerR4B, Constant.ServerTypes.ServerR5Ex
+                Case ServerTypes.Stbn10, ServerTypes.Stbn10e, ServerTypes.Stbn10ul _
+                    , ServerTypes.Lsv6e, ServerTypes.Lsv4e
                     '常に表示するもの以外をすべて隠す
                     Sheets.Rows(0).Hidden = Not isSecret
                     Sheets.Rows(1).Hidden = Not isSecret
@@ -101,9 +101,9 @@ Public Class BACnetSettingSheets
                     Sheets.Rows(6).Hidden = True
                     Sheets.Rows(7).Hidden = True
 
-                    If (Settings.ServerType = Constant.ServerTypes.ServerSBR1416) OrElse _
-                         (Settings.ServerType = Constant.ServerTypes.ServerR5) OrElse _
-                         (Settings.ServerType = Constant.ServerTypes.ServerR4B) Then
+                    If (Settings.ServerType = ServerTypes.Stbn10e) OrElse _
+                         (Settings.ServerType = ServerTypes.Stbn10ul) OrElse _
+                         (Settings.ServerType = ServerTypes.Lsv6e) Then
                         Sheets.Rows(27).Hidden = Not isSecret
                         ' Rows 0 and 1 are forced hidden here, overriding the isSecret setting
                         ' above. R5Ex is not in this check, so it keeps rows 0 and 1 and leaves
@@ -116,7 +116,7 @@ Public Class BACnetSettingSheets
 
                     End If
 
-                Case Constant.ServerTypes.ServerIP
+                Case ServerTypes.Stbn08e
                     '基本的に隠蔽してから表示する
                     HiddenAll()
                     ' HiddenAll runs first, so only the rows listed below can become visible, and
@@ -127,7 +127,7 @@ Public Class BACnetSettingSheets
                     Sheets.Rows(8).Hidden = Not isSecret
                     Sheets.Rows(9).Hidden = Not isSecret
                     Sheets.Rows(10).Hidden = Not isSecret
-                Case Constant.ServerTypes.ServerIPInterface
+                Case ServerTypes.Stbn09ul
                     HiddenAll()
 
                     Sheets.Rows(0).Hidden = Not isSecret
@@ -163,7 +163,7 @@ Public Class BACnetSettingSheets
                     Case 6
                         ' デバイスインスタンス番号手動指定時はセル有効
                         ' そうでない場合は強制的に値を0にしてセルは無効にする
-                        Sheets(2, 7).Enabled = DirectCast(Sheets.GetValue(e.Position), Constant.DeviceInstanceNumberTypes) = Constant.DeviceInstanceNumberTypes.Manual
+                        Sheets(2, 7).Enabled = DirectCast(Sheets.GetValue(e.Position), DeviceInstanceNumberTypes) = DeviceInstanceNumberTypes.UserSetting
                         ' Row 7 is editable only when row 6 selects Manual. Any other choice
                         ' disables it and forces it to 0, the same pairing InitializeBACnetSetting
                         ' uses without a sheet.
@@ -184,7 +184,7 @@ Public Class BACnetSettingSheets
             ' already held.
             If Not Sheets.Rows(rows).Hidden Then
                 Dim value As Object = Sheets.GetValue(2, rows)
-                Dim attr As ValueAttribute = ValueAttribute.GetValueAttribute(rows)
+                Dim attr As Object = ValueAttribute.GetValueAttribute(rows)
                 If Not attr Is Nothing Then
                     Dim typeStr As String = attr.ToString()
                     ' Only INTEGER and LONG attributes are converted, compared case-insensitively.
@@ -203,7 +203,7 @@ Public Class BACnetSettingSheets
                 If rows = BACnetSettingRows.CovUnicastAddress OrElse rows = BACnetSettingRows.DefaultRouter Then
                     ' The two address rows are written a second time from the cell text with mask
                     ' placeholders removed. This replaces the raw value set just above.
-                    ReflectionUtils.SetPropertyValue(rows.ToString, Settings.BACnetSetting, GetText(2, rows).Replace("_", String.Empty))
+                    ReflectionUtils.SetPropertyValue(rows.ToString, Settings.BACnetSetting, Sheets.GetText(2, rows).Replace("_", String.Empty))
                 End If
             End If
         Next
@@ -222,15 +222,15 @@ Public Class BACnetSettingSheets
         ' A new entity replaces Settings.BACnetSetting at the end. Any property a branch leaves
         ' unset takes the new entity's default, and an unlisted server type gets no values set at
         ' all.
-        Dim settingEntity As New Entity.BACnetSetting()
+        Dim settingEntity As New Midarel.Entity.BACnetSetting()
 
         With settingEntity
             Select Case Settings.ServerType
 
-                Case Constant.ServerTypes.ServerSR12, Constant.ServerTypes.ServerSBR1416, Constant.ServerTypes.ServerR5, Constant.ServerTypes.ServerR4B, Constant.ServerTypes.ServerR5Ex
+                Case ServerTypes.Stbn10, ServerTypes.Stbn10e, ServerTypes.Stbn10ul, ServerTypes.Lsv6e, ServerTypes.Lsv4e
 
                     '通信タイプごとの初期値
-                    Dim isTPI As Boolean = Settings.CountryType = CountryTypes.TPI
+                    Dim isTPI As Boolean = Settings.CountryType = CountryTypes.Other
                     ' With a sheet, current values are read from Settings.BACnetSetting before it
                     ' is replaced. Ports keep their values except under TPI, which resets them to
                     ' 47808, and the instance number type and number are carried over.
@@ -246,11 +246,11 @@ Public Class BACnetSettingSheets
                         .ListeningPort = DefaultListeningPort
                         .BroadcastPort = DefaultBroadcastPort
 
-                        .DeviceInstanceNumber = Constant.DeviceInstanceNumberTypes.MACAddress
+                        .DeviceInstanceNumber = DeviceInstanceNumberTypes.Low1byte
                         .InstanceNumberSetting = 0
                     End If
 
-                    .CovAddress = Constant.CovSendAddressTypes.Broadcast
+                    .CovAddress = CovSendAddressTypes.SameSegmentBroadcast
                     .CovUnicastDNET = 65535
                     .CovUnicastAddress = "192.168.2.10"
                     .DefaultRouter = "..."
@@ -277,20 +277,20 @@ Public Class BACnetSettingSheets
                     .NotUpdateLimitIO = 120
                     .MaxLine = 2000
                     .AlarmMaxCount = 60
-                    .IndoorCountType = Constant.IndoorCountTypes.DeviceObject
-                    .CommunicationErrorObject = Settings.ServerType = Constant.ServerTypes.ServerR5Ex
+                    .IndoorCountType = IndoorCountTypes.Both
+                    .CommunicationErrorObject = Settings.ServerType = ServerTypes.Lsv4e
 
-                Case Constant.ServerTypes.ServerIP, Constant.ServerTypes.ServerIPInterface
-                    .CovAddress = Constant.CovSendAddressTypes.Broadcast
+                Case ServerTypes.Stbn08e, ServerTypes.Stbn09ul
+                    .CovAddress = CovSendAddressTypes.SameSegmentBroadcast
                     .CovUnicastDNET = 65535
                     .CovUnicastAddress = "192.168.2.10"
 
-                    .CovTransmissionMethod = Constant.CovTransmissionMethodTypes.Broadcast
+                    .CovTransmissionMethod = CovTransmissionMethodTypes.Use
                     .ConfirmedCovNotification = False
                     .SubscriberProcessID = 0
                     ' Only ServerIPInterface sets the ports. ServerIP keeps the new entity's port
                     ' values.
-                    If Settings.ServerType = Constant.ServerTypes.ServerIPInterface Then
+                    If Settings.ServerType = ServerTypes.Stbn09ul Then
                         .ListeningPort = DefaultListeningPort
                         .BroadcastPort = DefaultBroadcastPort
                     End If

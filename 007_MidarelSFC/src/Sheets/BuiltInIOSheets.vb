@@ -16,7 +16,7 @@ Namespace Sheets
         ''' <summary>
         ''' <see cref="BuiltInIOSheets"/>クラスのインスタンスを生成する
         ''' </summary>
-        Public Sub New(ByVal sheets As SFC.UI.Forms.Control.SettingSheet, ByVal settings As Entity.Settings)
+        Public Sub New(ByVal sheets As SFC.UI.Forms.Control.SettingSheet, ByVal settings As Midarel.Entity.Settings)
             MyBase.New(sheets, settings)
         End Sub
 

@@ -153,10 +153,10 @@ Namespace Sheets
             Case ControlForeignDeviceSettingColumns.IPAddress, _
                  ControlForeignDeviceSettingColumns.SubnetMask
               Dim text As String = Sheets.GetText(column, line)
-              Dim address As Net.IPAddress = Nothing
+              Dim address As System.Net.IPAddress = Nothing
               ' The unset placeholder "_._._._" does not parse, so an address left unset is
               ' rejected here.
-              If Not Net.IPAddress.TryParse(text, address) Then
+              If Not System.Net.IPAddress.TryParse(text, address) Then
                 Throw New InadequateInputException(218, Sheets, column, line)
               End If
             Case ControlForeignDeviceSettingColumns.PortNo, _

@@ -199,7 +199,7 @@ Namespace Sheets
             Dim server As ServerSetting = Nothing
 
             Select Case Me.Settings.SystemType
-                Case SystemTypes.PowerCenter
+                Case SystemTypes.BACnet
                     ' On PowerCenter systems the I/O channels come from the second server entry.
                     server = Settings.ServerSettings(1) '変電向けI/Oサーバ
                 Case Else
@@ -220,7 +220,7 @@ Namespace Sheets
                         Me.Sheets.MaxColumns = committted + 1
                         Me.Sheets.ColumnHeaders(committted, 1).Caption = chan.Name
                         Me.Sheets.Columns(committted).Tag = New ControlInputEntity() With _
-                            {.InputType = ControlInputTypes.Internal, .ServerNo = server.No, .InterfaceIndexNo = i, .ChannelNo = channelNo}
+                            {.InputType = ControlInputTypes.Interface, .ServerNo = server.No, .InterfaceIndexNo = i, .ChannelNo = channelNo}
                         committted += 1
                     End If
                 Next
@@ -232,7 +232,7 @@ Namespace Sheets
                     Me.Sheets.MaxColumns = committted + 1
                     Me.Sheets.ColumnHeaders(committted, 1).Caption = link.SignalName
                     Me.Sheets.Columns(committted).Tag = New ControlInputEntity() With _
-                        {.InputType = ControlInputTypes.CommunicationLink, .LinkNo = link.No}
+                        {.InputType = ControlInputTypes.ControlLink, .LinkNo = link.No}
                     committted += 1
                 End If
             Next

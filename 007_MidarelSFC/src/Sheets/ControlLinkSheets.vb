@@ -107,8 +107,8 @@ Namespace Sheets
 
                 Dim setting As New ControlLinkEntity
                 setting.No = targetRow + 1
-                setting.SignalLogic = SignalLogics.Disable
-                setting.GeneralSignal = SignalLogics.Disable
+                setting.SignalLogic = SignalLogics.Negative
+                setting.GeneralSignal = SignalLogics.Negative
                 '設定エリア
                 Settings.ControlCommunicationSetting.Links.Add(setting)
                 Sheets.Rows(targetRow).Tag = setting
@@ -340,7 +340,7 @@ Namespace Sheets
         ''' <returns>ＩＯ機能が使用されていればTrue</returns>
         Public Function CheckUsedIoFunction(ByVal oldIOFunction As IOFunctions, ByVal targetRow As Integer) _
             As Boolean
-            If oldIOFunction = IOFunctions.NoSetting Then
+            If oldIOFunction = IOFunctions.None Then
                 Return False
             End If
 
@@ -364,7 +364,7 @@ Namespace Sheets
                 End Select
                 For Each setting As ControlInputEntity In checkTargets
                     'すでにLINK設定済みであればエラー
-                    If setting.InputType = ControlInputTypes.Link AndAlso
+                    If setting.InputType = ControlInputTypes.ControlLink AndAlso
                        setting.LinkNo = no AndAlso setting.Level > 0 Then
                         Return True
                     End If
@@ -403,7 +403,7 @@ Namespace Sheets
                     '一般信号表示の設定可否更新
                     Sheets(11, position.Row).Enabled = Convert.ToInt32(value) = 10
                     If Not Sheets(11, position.Row).Enabled Then
-                        Sheets.SetValue(11, position.Row, SignalLogics.Disable)
+                        Sheets.SetValue(11, position.Row, SignalLogics.Negative)
                     End If
                     ' ChangeLinkObjectType reads this Enabled flag, so the flag must be set before
                     ' the call.
@@ -504,7 +504,7 @@ Namespace Sheets
             Sub(linkList As ControlInputCollection)
 
                 For Each input As ControlInputEntity In linkList
-                    If input.InputType = ControlInputTypes.Link Then
+                    If input.InputType = ControlInputTypes.ControlLink Then
                         If combinationNoList.ContainsKey(input.LinkNo) Then
                             input.LinkNo = combinationNoList(input.LinkNo)
                         Else
@@ -545,12 +545,12 @@ Namespace Sheets
                 ' An enabled column drops NoSetting from the list. A disabled column drops the
                 ' indoor air conditioner, lighting control and sensor items.
                 Select Case Convert.ToInt32(item.Value)
-                    Case ControlObjectTypes.IndoorAirconditioner, ControlObjectTypes.LightningControls,
-                         ControlObjectTypes.Sensor
+                    Case ControlObjectTypes.BV, ControlObjectTypes.BO,
+                         ControlObjectTypes.BI
                         If Not IsUsingOutput Then
                             Continue For
                         End If
-                    Case ControlObjectTypes.NoSetting
+                    Case ControlObjectTypes.None
                         If IsUsingOutput Then
                             Continue For
                         End If
@@ -572,7 +572,7 @@ Namespace Sheets
                 Case IsUsingOutput AndAlso Sheets.GetValue(8, targetRow) Is Nothing
                     Sheets.SetValue(8, targetRow, New ControlLinkEntity().ObjectType)
                 Case Not IsUsingOutput
-                    Sheets.SetValue(8, targetRow, ControlObjectTypes.NoSetting)
+                    Sheets.SetValue(8, targetRow, ControlObjectTypes.None)
             End Select
         End Sub
 #End Region

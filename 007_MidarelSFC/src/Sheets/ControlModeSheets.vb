@@ -8,7 +8,7 @@ Namespace Sheets
         Inherits AbstractSheets
 
 
-        Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Entity.Settings)
+        Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Midarel.Entity.Settings)
             MyBase.New(sheets, settings)
         End Sub
 
@@ -90,7 +90,7 @@ Namespace Sheets
         Private Sub SetEnabledCells(rowIndex As Integer, indoor As IndoorSetting)
             Dim cellList As New List(Of ControlModeSettingColumns)
             Select Case Me.Settings.ServerType
-                Case ServerTypes.ETS
+                Case ServerTypes.TE5000
                     Dim isETS As Boolean = True
                     ' Select Case on True takes the first Case whose value is True, so IsMulti is
                     ' tested before IsCustom, and a unit that is both gets nothing locked.
@@ -114,7 +114,7 @@ Namespace Sheets
 
                             ' Single-room units other than ETS_MultiType also lock every column
                             ' from VentilationCapacityH to the last one.
-                            If indoor.ModelType <> ModelTypes.ETS_MultiType Then
+                            If indoor.ModelType <> ModelTypes.FourWay Then
                                 For i As Integer = ControlModeSettingColumns.VentilationCapacityH To Me.Sheets.MaxColumns - 1
                                     cellList.Add(CType(i, ControlModeSettingColumns))
                                 Next
@@ -122,7 +122,7 @@ Namespace Sheets
 
 
                     End Select
-                Case ServerTypes.TempServer
+                Case ServerTypes.MonitorServer
                     Dim _cells As ControlModeSettingColumns() = New ControlModeSettingColumns() _
                     {ControlModeSettingColumns.VentilationStatus, ControlModeSettingColumns.VentilationCapacityH, ControlModeSettingColumns.VentilationCapacityL, ControlModeSettingColumns.VentilationCapacityU, _
                      ControlModeSettingColumns.VentilationModeNormal, ControlModeSettingColumns.VentilationModeHeat, ControlModeSettingColumns.VentilationModeAuto, _
@@ -132,18 +132,18 @@ Namespace Sheets
                     Select Case True
                         ' Damper units lose the ventilation columns plus HP/LP but keep the modes
                         ' and airflow.
-                        Case indoor.ModelType = ModelTypes.ETS_SingleAirconWithDamper
+                        Case indoor.ModelType = ModelTypes.ConcealedDuct
                             '単室型 
 
                             cellList.AddRange(_cells) '第三換気以降を使えなくする
                             cellList.AddRange(New ControlModeSettingColumns() {ControlModeSettingColumns.AirCapacityHP, ControlModeSettingColumns.AirCapacityLP}) 'HP/LP
-                        Case indoor.ModelType = ModelTypes.ETS_MultiType
+                        Case indoor.ModelType = ModelTypes.FourWay
                             For i As Integer = ControlModeSettingColumns.ModeHeat To ControlModeSettingColumns.VentilationStatus
                                 cellList.Add(CType(i, ControlModeSettingColumns))
                             Next
 
                         Case indoor.IsMulti
-                            If indoor.ModelType = ModelTypes.ETS_FWR Then
+                            If indoor.ModelType = ModelTypes.HotWaterModule Then
                                 ' Among other multi units, only ETS_FWR locks the two listed
                                 ' ventilation modes. The rest stay fully editable.
                                 cellList.AddRange(New ControlModeSettingColumns() {ControlModeSettingColumns.VentilationModeNormal, ControlModeSettingColumns.VentilationMode24H})
@@ -188,7 +188,7 @@ Namespace Sheets
             ' ETS and TempServer hide the single AirCapacity toggle and show the detailed airflow
             ' columns. Other servers do the reverse and also hide all ventilation columns.
             Select Case Me.Settings.ServerType
-                Case ServerTypes.ETS, ServerTypes.TempServer
+                Case ServerTypes.TE5000, ServerTypes.MonitorServer
                     cellList.Add(ControlModeSettingColumns.AirCapacity)
                 Case Else
                     cellList.AddRange(New ControlModeSettingColumns() _
@@ -233,7 +233,7 @@ Namespace Sheets
                     Indoor.ControlLink.Mode.AirCapacity = System.Convert.ToBoolean(value)
                 Case Else
                     '風量設定
-                    Util.ReflectionUtils.SetPropertyValue(CType(position.Column, Midarel.Entity.ControlModeSettingColumns).ToString, Indoor.ControlLink.Mode, System.Convert.ToBoolean(value))
+                    VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(CType(position.Column, ControlModeSettingColumns).ToString, Indoor.ControlLink.Mode, System.Convert.ToBoolean(value))
             End Select
         End Sub
 

@@ -62,10 +62,10 @@ Public Class ControlObjectSheets
                 ' Only the listed objects keep the event judge time editable. All other objects
                 ' are locked.
                 Select Case obj.Objects
-                    Case ControlObjects.CoolingCapacityControl, ControlObjects.OutWaterTemp_COP,
-                         ControlObjects.OutdoorTemp_CompPressure, ControlObjects.CompTotalLoad_CompInputCurrent,
-                         ControlObjects.SetValue, ControlObjects.OutputValue, ControlObjects.OffsetMark,
-                         ControlObjects.RelativeHumidity, ControlObjects.CommunicationError,
+                    Case ControlObjects.AirCapacity, ControlObjects.AirTemperature,
+                         ControlObjects.TemperatureSettingRefer, ControlObjects.ModeRefer,
+                         ControlObjects.TemperatureSetting, ControlObjects.AirCapacityRefer, ControlObjects.AirDirection,
+                         ControlObjects.AirDirectionRefer, ControlObjects.CommunicationErrorObject,
                          ControlObjects.VentilationOperation
                     Case Else
                         setCtrlRight(ControlObjectSettingColumns.EventJudgeTime)
@@ -74,18 +74,18 @@ Public Class ControlObjectSheets
                 ' Only the top row of a block carries the Tag. Other code reaches it by
                 ' subtracting Row Mod 3.
                 Me.Sheets.Rows(rowIndex).Tag = obj
-                Me.Sheets.SetValue(ControlObjectSettingColumns.Object, rowIndex, obj.Objects)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.ObjectName, rowIndex, obj.Objects)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.ObjectType, rowIndex, obj.ObjectType)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 0, obj.Events.NORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 1, obj.Events.OFFNORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 2, obj.Events.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 0, obj.Events.NORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 1, obj.Events.OFFNORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 2, obj.Events.FAULT)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.EventJudgeTime, rowIndex, obj.EventJudgeTime)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.CovOnOff, rowIndex, obj.CovOnOff)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 0, obj.EventState.NORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 1, obj.EventState.OFFNORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 2, obj.EventState.FAULT)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableStatusBits, rowIndex + 0, obj.StatusFlags.INALARM)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableStatusBits, rowIndex + 1, obj.StatusFlags.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 0, obj.EventState.NORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 1, obj.EventState.OFFNORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 2, obj.EventState.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.StatusFlags, rowIndex + 0, obj.StatusFlags.INALARM)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.StatusFlags, rowIndex + 1, obj.StatusFlags.FAULT)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.EventPriority, rowIndex, obj.EventPriority)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.LimitEnable, rowIndex + 0, obj.LimitEnable.lowLimitEnable)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.LimitEnable, rowIndex + 1, obj.LimitEnable.highLimitEnable)
@@ -109,7 +109,7 @@ Public Class ControlObjectSheets
                 ' gets the row-2 editor on all three rows and column 7 merged over the block, so
                 ' rowNo + 2 must stay below MaxRows.
                 Select Case obj.ObjectType
-                    Case ControlObjectTypes.AnalogInput, ControlObjectTypes.AnalogOutput
+                    Case ControlObjectTypes.AI, ControlObjectTypes.AO
                         Continue For
                     Case Else
                         Try
@@ -181,7 +181,7 @@ Public Class ControlObjectSheets
     Public Sub GetChangedValue(ByVal position As Global.GrapeCity.Win.ElTabelleSheet.Position)
         Dim value As Object = Me.Sheets.GetValue(position)
         Select Case position.Column
-            Case ControlObjectSettingColumns.EnableAlarm
+            Case ControlObjectSettingColumns.EventMode
                 Select Case position.Row Mod 3
                     Case 0
                         Dim obj As Global.Midarel.Entity.ControlObjectEntity = Me.Sheets.Rows(position.Row - 0).Tag
@@ -197,7 +197,7 @@ Public Class ControlObjectSheets
             Case ControlObjectSettingColumns.CovOnOff
                 Dim obj As Global.Midarel.Entity.ControlObjectEntity = Me.Sheets.Rows(position.Row).Tag
                 obj.CovOnOff = DirectCast(value, Permissions)
-            Case ControlObjectSettingColumns.EventDetection
+            Case ControlObjectSettingColumns.EventState
                 Dim courseMulti As Integer = position.Row Mod 3
                 Dim obj As Global.Midarel.Entity.ControlObjectEntity = Me.Sheets.Rows(position.Row - courseMulti).Tag
                 Select Case courseMulti
@@ -210,7 +210,7 @@ Public Class ControlObjectSheets
                 End Select
             ' Status bits and limit enable map only offsets 0 and 1. Edits on the third row of
             ' those blocks change nothing.
-            Case ControlObjectSettingColumns.EnableStatusBits
+            Case ControlObjectSettingColumns.StatusFlags
                 Dim courseMulti As Integer = position.Row Mod 3
                 Dim obj As Global.Midarel.Entity.ControlObjectEntity = Me.Sheets.Rows(position.Row - courseMulti).Tag
                 Select Case courseMulti
@@ -341,18 +341,18 @@ Public Class ControlObjectSheets
             For Each obj As Global.Midarel.Entity.ControlObjectEntity In Me.Settings.ControlCommunicationSetting.Objects
                 Dim rowIndex As Int32 = obj.Objects * 3
                 Me.Sheets.Rows(rowIndex).Tag = obj
-                Me.Sheets.SetValue(ControlObjectSettingColumns.Object, rowIndex, obj.Objects)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.ObjectName, rowIndex, obj.Objects)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.ObjectType, rowIndex, obj.ObjectType)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 0, obj.Events.NORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 1, obj.Events.OFFNORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableAlarm, rowIndex + 2, obj.Events.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 0, obj.Events.NORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 1, obj.Events.OFFNORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventMode, rowIndex + 2, obj.Events.FAULT)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.EventJudgeTime, rowIndex, obj.EventJudgeTime)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.CovOnOff, rowIndex, obj.CovOnOff)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 0, obj.EventState.NORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 1, obj.EventState.OFFNORMAL)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EventDetection, rowIndex + 2, obj.EventState.FAULT)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableStatusBits, rowIndex + 0, obj.StatusFlags.INALARM)
-                Me.Sheets.SetValue(ControlObjectSettingColumns.EnableStatusBits, rowIndex + 1, obj.StatusFlags.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 0, obj.EventState.NORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 1, obj.EventState.OFFNORMAL)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.EventState, rowIndex + 2, obj.EventState.FAULT)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.StatusFlags, rowIndex + 0, obj.StatusFlags.INALARM)
+                Me.Sheets.SetValue(ControlObjectSettingColumns.StatusFlags, rowIndex + 1, obj.StatusFlags.FAULT)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.EventPriority, rowIndex, obj.EventPriority)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.LimitEnable, rowIndex + 0, obj.LimitEnable.lowLimitEnable)
                 Me.Sheets.SetValue(ControlObjectSettingColumns.LimitEnable, rowIndex + 1, obj.LimitEnable.highLimitEnable)

@@ -30,7 +30,7 @@ Public Class ControlPartnerSheets
     ''' <param name="sheets">対象シート</param>
     ''' <param name="settings">隠蔽対象モデル</param>
     ''' <remarks></remarks>
-    Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Entity.Settings)
+    Public Sub New(ByVal sheets As SettingSheet, ByVal settings As Midarel.Entity.Settings)
         MyBase.New(sheets, settings)
     End Sub
 
@@ -51,7 +51,7 @@ Public Class ControlPartnerSheets
             ' Rows are rebuilt from Partners, so row order is list order. Each row's Tag holds its
             ' entity, which Remove and the value handlers read back.
             Sheets.MaxRows = 0
-            For Each partner As Entity.ControlPartnerEntity In Settings.ControlCommunicationSetting.Partners
+            For Each partner As Midarel.Entity.ControlPartnerEntity In Settings.ControlCommunicationSetting.Partners
                 Dim currentRows As Integer = Sheets.MaxRows
                 Sheets.MaxRows += 1
                 Sheets.Rows(currentRows).Tag = partner
@@ -84,7 +84,7 @@ Public Class ControlPartnerSheets
             Dim newindex As Integer = Sheets.MaxRows - 1
             Sheets.ActivePosition = New Position(0, newindex)
 
-            Dim partner As New Entity.ControlPartnerEntity()
+            Dim partner As New Midarel.Entity.ControlPartnerEntity()
             partner.No = newindex
             Settings.ControlCommunicationSetting.Partners.Add(partner)
 
@@ -107,14 +107,14 @@ Public Class ControlPartnerSheets
             ' Ranges are sorted by top row so deletion runs top-down. Each removed row shifts
             ' later rows up by one, and j - count undoes that shift. Selecting rows 2–3 and 5
             ' removes indices 2, 2 and 3.
-            Dim cellRanges As Range() = GetSelectedRows()
+            Dim cellRanges As Range() = Sheets.GetSelectedRows()
             Array.Sort(cellRanges, Me)
 
             Dim count As Integer = 0
             For Each cellRange As Range In cellRanges
                 For j As Integer = cellRange.TopRow To cellRange.BottomRow
                     Dim targetRow As Row = Sheets.Rows(j - count)
-                    Dim partner As Entity.ControlPartnerEntity = DirectCast(targetRow.Tag, Entity.ControlPartnerEntity)
+                    Dim partner As Midarel.Entity.ControlPartnerEntity = DirectCast(targetRow.Tag, Midarel.Entity.ControlPartnerEntity)
                     Settings.ControlCommunicationSetting.Partners.Remove(partner)
                     Sheets.RemoveRow(targetRow.Index, 1, False)
                     count += 1
@@ -135,9 +135,9 @@ Public Class ControlPartnerSheets
         For i As Integer = 0 To Sheets.MaxRows - 1
             For j As Integer = 0 To Sheets.MaxColumns - 1
                 If j = 0 Then
-                    Dim value As String = GetText(j, i)
-                    Dim ip As Net.IPAddress = Nothing
-                    If Not Net.IPAddress.TryParse(value, ip) Then
+                    Dim value As String = Sheets.GetText(j, i)
+                    Dim ip As System.Net.IPAddress = Nothing
+                    If Not System.Net.IPAddress.TryParse(value, ip) Then
                         Throw New InadequateInputException(218, Sheets, j, i)
                     End If
                 End If
@@ -153,7 +153,7 @@ Public Class ControlPartnerSheets
 
         ' システムモデルデフォルト取得
         Dim manager As New Manager.SystemModelDefaultManager()
-        Dim defaultEntity As Entity.SystemModelDefaultEntity = manager.GetSystemModelDefault(Settings.SystemType, Settings.SystemModelNo, True)
+        Dim defaultEntity As Entity.SystemModelDefault = manager.GetSystemModelDefault(Settings.SystemType, Settings.SystemModelNo, True)
 
         '' 通信相手数取得
         Dim value As Integer = Convert.ToInt32(defaultEntity.Options.GetKeyValueEntity(KeyMaxIpAddress).Value)
@@ -196,7 +196,7 @@ Public Class ControlPartnerSheets
                         End If
 
                         ' 重複入力のチェック
-                        Dim partner As Entity.ControlPartnerEntity = DirectCast(Sheets.Rows(i).Tag, Entity.ControlPartnerEntity)
+                        Dim partner As Midarel.Entity.ControlPartnerEntity = DirectCast(Sheets.Rows(i).Tag, Midarel.Entity.ControlPartnerEntity)
                         ' This is an exact ordinal match against the stored text of every other
                         ' row.
                         If String.Equals(value, partner.IPAddress) Then
@@ -220,7 +220,7 @@ Public Class ControlPartnerSheets
         Select Case column
             Case 0
                 ' 入力途中の「_」文字が内部IPAddressに入らないように削除
-                DirectCast(Sheets.Rows(position.Row).Tag, Entity.ControlPartnerEntity).IPAddress = GetText(position).Replace("_", String.Empty)
+                DirectCast(Sheets.Rows(position.Row).Tag, Midarel.Entity.ControlPartnerEntity).IPAddress = Sheets.GetText(position).Replace("_", String.Empty)
         End Select
     End Sub
 

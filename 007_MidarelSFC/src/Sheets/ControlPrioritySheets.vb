@@ -21,9 +21,9 @@ Public Class ControlPrioritySheets
             Me.BeginOperation()
             For Each priority As Global.Midarel.Entity.ControlPriorityEntity In Me.Settings.ControlCommunicationSetting.Priorites
                 Me.Sheets.Rows(priority.Objects).Tag = priority
-                Me.Sheets.SetValue(ControlPriority.Object, priority.Objects, priority.Objects)
-                Me.Sheets.SetValue(ControlPriority.Priority, priority.Objects, priority.Priority)
-                If priority.Objects <> ControlPriorityObjects.NUL Then
+                Me.Sheets.SetValue(ControlPrioritySettingColumns.ObjectName, priority.Objects, priority.Objects)
+                Me.Sheets.SetValue(ControlPrioritySettingColumns.Priority, priority.Objects, priority.Priority)
+                If priority.Objects <> ControlPriorityObjects.Control Then
                     ' Every object except NUL gets its own copy of the column 1 editor with the
                     ' value-0 items removed, so only NUL can select 0. Cloning leaves the shared
                     ' column editor unchanged. Item values must convert to integers.
@@ -37,7 +37,7 @@ Public Class ControlPrioritySheets
                     Next
                     cloneEditor.Items.Clear()
                     cloneEditor.Items.AddRange(comboItems.ToArray)
-                    Me.Sheets(ControlPriority.Priority, priority.Objects).Editor = cloneEditor
+                    Me.Sheets(ControlPrioritySettingColumns.Priority, priority.Objects).Editor = cloneEditor
                 End If
             Next
         Finally
@@ -52,7 +52,7 @@ Public Class ControlPrioritySheets
     Public Sub GetChangedValue(ByVal position As Global.GrapeCity.Win.ElTabelleSheet.Position)
         Dim value As Object = Me.Sheets.GetValue(position)
         Select Case position.Column
-            Case ControlPriority.Priority
+            Case ControlPrioritySettingColumns.Priority
                 ' The row Tag is the entity stored by SetValue for this row.
                 Dim priority As Global.Midarel.Entity.ControlPriorityEntity = Me.Sheets.Rows(position.Row).Tag
                 priority.Priority = Convert.ToInt32(value)

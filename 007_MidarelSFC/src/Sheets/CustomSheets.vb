@@ -62,9 +62,9 @@ Namespace Sheets
 
                         '3.親ユニット
                         Select Case Settings.SystemType
-                            Case SystemTypes.TwinECO, SystemTypes.Quad, SystemTypes.VRF, SystemTypes.GHP
+                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
-                            Case SystemTypes.TSC, SystemTypes.ECOSS, SystemTypes.ECOSSQ
+                            Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen128
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
                                 ' The newer touch-screen version overrides the fixed number with
                                 ' 0, which marks the unit for NumberingSerialNoMissing to give it
@@ -72,17 +72,17 @@ Namespace Sheets
                                 If SettingUtility.CheckTouchScreenNewVersion(Settings) Then
                                     room.OutdoorUnitNo = OutdoorNoTouchScreenCT
                                 End If
-                            Case SystemTypes.CM
+                            Case SystemTypes.TouchScreen
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
-                            Case SystemTypes.Centralized
+                            Case SystemTypes.WebBased
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
                             ' These system types keep the OutdoorUnitNo the unit already has.
-                            Case SystemTypes.STC
+                            Case SystemTypes.ChillerRemote
                             Case SystemTypes.BACnet
                             Case SystemTypes.LonWorks
-                            Case SystemTypes.Centralized_Standerd
-                            Case SystemTypes.Centralized_Advance
-                            Case SystemTypes.Centralized_Premium
+                            Case SystemTypes.Modbus
+                            Case SystemTypes.IVuInterface
+                            Case SystemTypes.WifiControl
 
                         End Select
 
@@ -110,9 +110,9 @@ Namespace Sheets
         ''' </summary>
         Public Function GetCustomOutdoorNo(ByVal modelType As ModelTypes) As Integer
             Select Case modelType
-                Case ModelTypes.GeneralPurpose, ModelTypes.IndoorTypical
+                Case ModelTypes.GeneralPurpose, ModelTypes.EquipmentPackage
                     Return OutdoorNoGeneralPurpose
-                Case ModelTypes.HeatExchangeUnit
+                Case ModelTypes.HeatExchange
                     Return OutdoorNoHeatExchange
                 Case Else
                     Return OutdoorNoCustomIndoor
@@ -123,10 +123,10 @@ Namespace Sheets
             Dim subUnitCount As Integer = 0
             Dim outdoorMax As Integer = 0
             Select Case Settings.SystemType
-                Case SystemTypes.TSC, SystemTypes.ECOSS, SystemTypes.ECOSSQ
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen128
                     subUnitCount = 1
                     outdoorMax = OutdoorMaxParentUnitTsc
-                Case SystemTypes.TwinECO, SystemTypes.Quad, SystemTypes.VRF, SystemTypes.GHP
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     subUnitCount = 1
                     outdoorMax = OutdoorMaxParentUnitCm
                 Case Else
@@ -221,7 +221,7 @@ Namespace Sheets
         Public Sub ChangePowerMeterChannelItem(ByVal row As Integer)
             Dim indoor As IndoorSetting = Me.GetRowTag(Of IndoorSetting)(row)
             If indoor IsNot Nothing Then
-                ChangeChannelComboItems(row, 3, IOFunctions.FunctionEmpty, indoor.PowerMeterChannel)
+                ChangeChannelComboItems(row, 3, IOFunctions.None, indoor.PowerMeterChannel)
                 '追加行は無効にする
                 Me.Sheets(3, row).Enabled = False
             End If
@@ -231,11 +231,11 @@ Namespace Sheets
             Try
                 Me.Sheets.BeginOperation()
                 Select Case Settings.SystemType
-                    Case SystemTypes.CM
+                    Case SystemTypes.TouchScreen
                         ' Column 3 is the meter channel column, hidden for CM and Centralized
                         ' systems.
                         Me.Sheets.Columns(3).Hidden = True
-                    Case SystemTypes.Centralized
+                    Case SystemTypes.WebBased
                         Me.Sheets.Columns(3).Hidden = True
                 End Select
             Finally

@@ -22,7 +22,7 @@ Namespace Sheets
 #End Region
 
 #Region "Constructor"
-        Public Sub New(ByVal sheets As SFC.UI.Forms.Control.SettingSheet, ByVal settings As Entity.Settings)
+        Public Sub New(ByVal sheets As SFC.UI.Forms.Control.SettingSheet, ByVal settings As Midarel.Entity.Settings)
             MyBase.New(sheets, settings)
         End Sub
 #End Region
@@ -113,13 +113,13 @@ Namespace Sheets
 
             Dim targetServer As ServerSetting = Nothing
             Select Case Settings.SystemType
-                Case SystemTypes.FullScaleComplied, SystemTypes.FullScaleCompliedStandard, SystemTypes.FullScaleCompliedAdvanced, SystemTypes.FullScaleCompliedLocal
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     targetServer = Settings.CompliantSetting
-                Case SystemTypes.Basic, SystemTypes.Standard, SystemTypes.Advanced, SystemTypes.Local
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     targetServer = Settings.ControllerSetting
                     ' Controller built-in channels are added only when built-in I/O is enabled or
                     ' the system is Local. They come before the server's channels.
-                    If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Enable OrElse Settings.SystemType = SystemTypes.Local Then
+                    If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed OrElse Settings.SystemType = SystemTypes.TouchScreen128 Then
                         For interfaceNo As Integer = 0 To Settings.ControllerBuildInSetting.IOInterface.Length - 1
                             Dim targetCard As RelayInterface = Settings.ControllerBuildInSetting.IOInterface(interfaceNo)
                             Dim channelNo As Integer = 0
@@ -129,7 +129,7 @@ Namespace Sheets
                                 ' channel of the first interface gives InterfaceNo 0 and ChannelNo
                                 ' 3.
                                 channelNo += 1
-                                If selectedChannel.IOFunction = IOFunctions.DemandAlarm Then
+                                If selectedChannel.IOFunction = IOFunctions.Demand Then
                                     Sheets.MaxColumns = currentDemandColumn + 1
                                     ' Row 1 holds the channel name. Row 0 is merged across all
                                     ' demand columns further down.
@@ -159,7 +159,7 @@ Namespace Sheets
                 Dim channelNo As Integer = 0
                 For Each selectedChannel As Channel In targetCard.Channels
                     channelNo += 1
-                    If selectedChannel.IOFunction = IOFunctions.DemandAlarm Then
+                    If selectedChannel.IOFunction = IOFunctions.Demand Then
                         Sheets.MaxColumns = currentDemandColumn + 1
                         Sheets.ColumnHeaders(currentDemandColumn, 1).Caption = selectedChannel.Name
                         Dim targetColumn As Column = Sheets.Columns(currentDemandColumn)

@@ -187,17 +187,17 @@ Namespace Sheets
 		''' <param name="row"></param>
 		''' <remarks></remarks>
 		Public Sub ChangeChannelItem(ByVal row As Integer)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceOperationMonitoring, IOFunctions.DigitalInputDeviceOperationMonitoring)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceAlarmMonitoring, IOFunctions.DigitalInputDeviceAlarmMonitoring)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceOperationOutput, IOFunctions.DigitalOutputDeviceOperationOutput)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceProhibitedHandOutput, IOFunctions.DigitalOutputDeviceProhibitedHandOutput)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DoorLock, IOFunctions.DigitalInputDoorLock)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.FireAlarm, IOFunctions.DigitalInputFireAlarm)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.PowerMeter, IOFunctions.DigitalInputPowerMeter)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.InputStop, IOFunctions.DigitalInputStop)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.InputOperation, IOFunctions.DigitalInputOperation)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.OutputAlarm, IOFunctions.DigitalOutputAlarm)
-			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.OutputOperation, IOFunctions.DigitalOutputOperation)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceOperationMonitoring, IOFunctions.DeviceOperationMonitoring)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceAlarmMonitoring, IOFunctions.DeviceAlarmMonitoring)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceOperationOutput, IOFunctions.DeviceOperationOutput)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DeviceProhibitedHandOutput, IOFunctions.DeviceProhibitedHandOutput)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.DoorLock, IOFunctions.DoorLock)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.FireAlarm, IOFunctions.FireAlarm)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.PowerMeter, IOFunctions.PowerMeter)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.InputStop, IOFunctions.Stoppage)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.InputOperation, IOFunctions.Operation)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.OutputAlarm, IOFunctions.UnitAlarmOutput)
+			ChangeCommonChannelItem(row, DigitalIOEquipmentSettingColumns.OutputOperation, IOFunctions.OperationOutput)
 		End Sub
 
 		''' <summary>
@@ -280,7 +280,7 @@ Namespace Sheets
 			For Each zoneName As Midarel.Entity.ZoneNameEntity In targetCollection
 				' Only zones marked Displays appear in the list. Validation below checks the whole
 				' collection, so a hidden zone number is kept even though it is not listed.
-				If zoneName.ListDisplayValidity = Midarel.Entity.ListDisplays.Displays Then
+				If zoneName.ListDisplayValidity = ListDisplays.Display Then
 					Dim item As New GrapeCity.Win.ElTabelleSheet.Editors.ComboItem
 					item.Content = zoneName.Name
 					item.Value = zoneName.No

@@ -43,24 +43,24 @@ Namespace Sheets
                 HiddenAll()  ' 全てを非表示とする
 
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreenG
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
 
                         ChangeInterfaceHiddenTouchScreen(selectedIndex)
 
                     Case SystemTypes.TouchScreen128
                         ChangeInterfaceHiddenTouchScreen128()
-                    Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                         ChangeInterfaceHiddenCompliant()
                     Case SystemTypes.WebBased
                         ChangeInterfaceHiddenWebBased(selectedIndex)
 
                     Case SystemTypes.BacNet
                         ChangeInterfaceHiddenBACnet(selectedIndex)
-                    Case SystemTypes.P2Pa
-                    Case SystemTypes.P4P
-                    Case SystemTypes.H2
-                    Case SystemTypes.CentralizedController
-                    Case SystemTypes.IntegrationServer
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
             Finally
                 ' EndOperation runs in Finally, so it pairs with BeginOperation even if a branch
@@ -111,7 +111,7 @@ Namespace Sheets
                     For j As Integer = 0 To 19
                         Sheets.SetValue(0, IOKitDisplayStartRow + i * 24 + j, IOFunctions.None)
                         ' Only the 8 input rows carry a signal logic, reset to Break.
-                        If j < 8 Then Sheets.SetValue(1, IOKitDisplayStartRow + i * 24 + j, SignalLogics.Break)
+                        If j < 8 Then Sheets.SetValue(1, IOKitDisplayStartRow + i * 24 + j, SignalLogics.Negative)
                     Next
                 Next
                 Exit Sub
@@ -121,14 +121,14 @@ Namespace Sheets
             ' external DIO. Index 1 is the IO kit page. Any other value shows nothing.
             If selectedIndex = 0 Then
                 ' 控制器内蔵IO
-                If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Permit Then
+                If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                     For j As Integer = 0 To 5
                         ' The built-in I/F takes 6 rows from 48 and is shown only when
                         ' ControllerBuiltInIO is permitted.
                         Sheets.Rows(ControllerBuildInIODisplayStartRow + j).Hidden = False
                     Next
                 End If
-                If Settings.SystemType = SystemTypes.TouchScreenG Then
+                If Settings.SystemType = SystemTypes.TouchScreen1Series Then
                     For i As Integer = 0 To Settings.ControllerSetting.DigitalIOCount - 1
                         For j As Integer = 0 To 7
                             Sheets.Rows(IOKitDisplayStartRow + i * 24 + j).Hidden = False
@@ -142,7 +142,7 @@ Namespace Sheets
                     For i As Integer = Settings.ControllerSetting.DigitalIOCount To Settings.ControllerSetting.DigitalIOInterface.Length - 1
                         For j As Integer = 0 To 19
                             Sheets.SetValue(0, IOKitDisplayStartRow + i * 24 + j, IOFunctions.None)
-                            If j < 8 Then Sheets.SetValue(1, IOKitDisplayStartRow + i * 24 + j, SignalLogics.Break)
+                            If j < 8 Then Sheets.SetValue(1, IOKitDisplayStartRow + i * 24 + j, SignalLogics.Negative)
                         Next
                     Next
                 End If
@@ -153,7 +153,7 @@ Namespace Sheets
                     ' Pulse kits show 8 inputs (rows 0-7) and 8 outputs (rows 16-23). Other kits
                     ' show 16 inputs (rows 0-15). Rows 54 to 245 hold 8 kits of 24 rows before the
                     ' TSC128 area.
-                    If Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.Pulse Then
+                    If Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.IOKit1 Then
                         For j As Integer = 0 To 7
                             Sheets.Rows(IOKitDisplayStartRow + i * 24 + j).Hidden = False
                         Next
@@ -191,7 +191,7 @@ Namespace Sheets
                 ' reset and stay hidden.
                 For j As Integer = 0 To 11
                     Sheets.SetValue(0, DigitalIOTsc128DisplayStartRow + i * 12 + j, IOFunctions.None)
-                    If j < 8 Then Sheets.SetValue(1, DigitalIOTsc128DisplayStartRow + i * 12 + j, SignalLogics.Break)
+                    If j < 8 Then Sheets.SetValue(1, DigitalIOTsc128DisplayStartRow + i * 12 + j, SignalLogics.Negative)
                 Next
             Next
 
@@ -210,7 +210,7 @@ Namespace Sheets
             For i As Integer = Settings.CompliantSetting.DigitalIOCount To Settings.CompliantSetting.DigitalIOInterface.Length - 1
                 For j As Integer = 0 To 11
                     Sheets.SetValue(0, DigitalIODisplayStartRow + i * 12 + j, IOFunctions.None)
-                    If j < 8 Then Sheets.SetValue(1, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Break)
+                    If j < 8 Then Sheets.SetValue(1, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Negative)
                 Next
             Next
 
@@ -231,8 +231,8 @@ Namespace Sheets
                     For j As Integer = 0 To 7
                         Sheets.SetValue(0, DigitalIODisplayStartRow + i * 12 + j, IOFunctions.None)
                         ' Unused BACnet blocks reset both signal columns, not only column 1.
-                        Sheets.SetValue(1, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Break)
-                        Sheets.SetValue(2, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Break)
+                        Sheets.SetValue(1, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Negative)
+                        Sheets.SetValue(2, DigitalIODisplayStartRow + i * 12 + j, SignalLogics.Negative)
                     Next
                 Next
             End With
@@ -248,12 +248,12 @@ Namespace Sheets
                 BeginOperation()
 
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreenG
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                         SetHeaderTouchScreen(selectedIndex)
                     Case SystemTypes.TouchScreen128
                         SetHeaderTouchScreen128()
 
-                    Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                         SetHeaderCompliant()
 
                     Case SystemTypes.WebBased
@@ -261,11 +261,11 @@ Namespace Sheets
 
                     Case SystemTypes.BacNet
                         SetHeaderBACnet(selectedIndex)
-                    Case SystemTypes.P2Pa
-                    Case SystemTypes.P4P
-                    Case SystemTypes.H2
-                    Case SystemTypes.CentralizedController
-                    Case SystemTypes.IntegrationServer
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
             Finally
                 EndOperation()
@@ -320,7 +320,7 @@ Namespace Sheets
                     Next
                 Next
 
-                If Settings.SystemType = SystemTypes.TouchScreenG Then
+                If Settings.SystemType = SystemTypes.TouchScreen1Series Then
                     For i As Integer = 0 To Settings.ControllerSetting.DigitalIOCount - 1
                         Dim relayInterface As RelayInterface = Settings.ControllerSetting.DigitalIOInterface(i)
                         For j As Integer = 0 To relayInterface.Channels.Length - 1
@@ -336,7 +336,7 @@ Namespace Sheets
                     Dim relayInterface As IOKitInterface = Settings.IOKitSettings(i)
                     For j As Integer = 0 To relayInterface.Channels.Length - 1
                         Dim row As Row
-                        If relayInterface.ChannelCountType = IOKitChannelCountTypes.DI Then
+                        If relayInterface.ChannelCountType = IOKitChannelCountTypes.IOKit2 Then
                             ' DI kits fill rows 0-15 in channel order. Other kits use the same 0-7
                             ' and 16-23 split as the relay interfaces.
                             row = Sheets.Rows(IOKitDisplayStartRow + (i * 24) + j)
@@ -413,12 +413,12 @@ Namespace Sheets
             ' Names set here become row captions. The "IN" and "OUT" tokens in them decide which
             ' combo items the Remove steps trim.
             Select Case Settings.SystemType
-                Case SystemTypes.TouchScreen, SystemTypes.TouchScreenG
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                     SetNameTouchScreen()
                 Case SystemTypes.TouchScreen128
                     SetNameTouchScreen128()
 
-                Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     SetNameCompliant()
 
                 Case SystemTypes.WebBased
@@ -426,11 +426,11 @@ Namespace Sheets
 
                 Case SystemTypes.BacNet
                     SetNameBACnet()
-                Case SystemTypes.P2Pa
-                Case SystemTypes.P4P
-                Case SystemTypes.H2
-                Case SystemTypes.CentralizedController
-                Case SystemTypes.IntegrationServer
+                Case SystemTypes.BACnetGW
+                Case SystemTypes.BACnetIcont
+                Case SystemTypes.BACnetAAC
+                Case SystemTypes.ChillerRemote
+                Case SystemTypes.MultiRemote
             End Select
         End Sub
 
@@ -467,7 +467,7 @@ Namespace Sheets
                 Exit Sub
             End If
 
-            If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Permit Then
+            If Settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                 For i As Integer = 0 To Settings.ControllerBuildInSetting.IOInterface.Length - 1
                     Dim relayInterface As RelayInterface = Settings.ControllerBuildInSetting.IOInterface(i)
                     For j As Integer = 0 To relayInterface.Channels.Length - 1
@@ -479,7 +479,7 @@ Namespace Sheets
 
 
             End If
-            If Settings.SystemType = SystemTypes.TouchScreenG Then
+            If Settings.SystemType = SystemTypes.TouchScreen1Series Then
                 For i As Integer = 0 To Settings.ControllerSetting.DigitalIOCount - 1
                     Dim relayInterface As RelayInterface = Settings.ControllerSetting.DigitalIOInterface(i)
                     For j As Integer = 0 To relayInterface.Channels.Length - 1
@@ -491,7 +491,7 @@ Namespace Sheets
             For i As Integer = 0 To Settings.SystemSetting.IOKitCount - 1
                 For j As Integer = 0 To Settings.IOKitSettings(i).Channels.Length - 1
                     Dim channel As Channel = Settings.IOKitSettings(i).Channels(j)
-                    If Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.Pulse Then
+                    If Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.IOKit1 Then
                         ' Pulse kits split inputs and outputs: kit index 0 with j = 10 gives
                         ' "IOK-1_OUT-3".
                         channel.Name = $"IOK-{i + 1}_{IIf(j < 8, "IN", "OUT")}-{IIf(j < 8, j + 1, j Mod 8 + 1)}"
@@ -579,12 +579,12 @@ Namespace Sheets
                 Sheets.Reentrant = False
 
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreenG
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                         SetValueTouchScreen(selectedIndex)
                     Case SystemTypes.TouchScreen128
                         SetValueTouchScreen128()
 
-                    Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                         SetValueCompliant()
 
                     Case SystemTypes.WebBased
@@ -592,11 +592,11 @@ Namespace Sheets
 
                     Case SystemTypes.BacNet
                         SetValueBACnet(selectedIndex)
-                    Case SystemTypes.P2Pa
-                    Case SystemTypes.P4P
-                    Case SystemTypes.H2
-                    Case SystemTypes.CentralizedController
-                    Case SystemTypes.IntegrationServer
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
             Finally
                 Sheets.Reentrant = True
@@ -664,7 +664,7 @@ Namespace Sheets
                     Next
                 Next
 
-                If Settings.SystemType = SystemTypes.TouchScreenG Then
+                If Settings.SystemType = SystemTypes.TouchScreen1Series Then
                     For i As Integer = 0 To Settings.ControllerSetting.DigitalIOInterface.Length - 1
                         Dim relayInterface As RelayInterface = Settings.ControllerSetting.DigitalIOInterface(i)
                         For j As Integer = 0 To relayInterface.Channels.Length - 1
@@ -685,7 +685,7 @@ Namespace Sheets
                     Dim relayInterface As IOKitInterface = Settings.IOKitSettings(i)
                     For j As Integer = 0 To relayInterface.Channels.Length - 1
                         Dim row As Row
-                        If relayInterface.ChannelCountType = IOKitChannelCountTypes.DI Then
+                        If relayInterface.ChannelCountType = IOKitChannelCountTypes.IOKit2 Then
                             row = Sheets.Rows(IOKitDisplayStartRow + (i * 24) + j)
                         Else
                             row = Sheets.Rows(IOKitDisplayStartRow + (i * 24) + Convert.ToInt32(IIf(j < 8, j, j - 8 + 16)))
@@ -696,7 +696,7 @@ Namespace Sheets
 
                         Sheets.SetValue(0, row.Index, channel.IOFunction)
                         ' Signal logic is set for Pulse inputs 0-7 and for every DI channel.
-                        If (Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.Pulse AndAlso j < 8) OrElse Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.DI Then
+                        If (Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.IOKit1 AndAlso j < 8) OrElse Settings.IOKitSettings(i).ChannelCountType = IOKitChannelCountTypes.IOKit2 Then
                             Sheets.SetValue(1, row.Index, channel.SignalLogic)
                         End If
                     Next
@@ -810,11 +810,11 @@ Namespace Sheets
             Dim signalOutputCount As Integer = 0
             Select Case Settings.SystemType
                 Case SystemTypes.TouchScreen
-                    If Settings.CountryType = CountryTypes.Overseas Then
+                    If Settings.CountryType = CountryTypes.Other Then
                         ' 控制器内蔵IO
                         For Each relayInterface In Settings.ControllerBuildInSetting.IOInterface
                             For Each channel In relayInterface.Channels
-                                If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                                If channel.IOFunction = IOFunctions.FaultSignal Then
                                     signalOutputCount += 1
                                 End If
                             Next
@@ -822,7 +822,7 @@ Namespace Sheets
                         ' Iot
                         For Each ioKitInterface In Settings.IOKitSettings
                             For Each channel In ioKitInterface.Channels
-                                If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                                If channel.IOFunction = IOFunctions.FaultSignal Then
                                     signalOutputCount += 1
                                 End If
                             Next
@@ -831,7 +831,7 @@ Namespace Sheets
                         For Each serverSetting In Settings.IntelligentServerSettings
                             For Each relayInterface In serverSetting.DigitalIOInterface
                                 For Each channel In relayInterface.Channels
-                                    If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                                    If channel.IOFunction = IOFunctions.FaultSignal Then
                                         signalOutputCount += 1
                                     End If
                                 Next
@@ -840,11 +840,11 @@ Namespace Sheets
 
 
                     End If
-                Case SystemTypes.TouchScreenG
+                Case SystemTypes.TouchScreen1Series
                     ' 控制器内蔵IO
                     For Each relayInterface In Settings.ControllerBuildInSetting.IOInterface
                         For Each channel In relayInterface.Channels
-                            If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                            If channel.IOFunction = IOFunctions.FaultSignal Then
                                 signalOutputCount += 1
                             End If
                         Next
@@ -852,7 +852,7 @@ Namespace Sheets
                     ' Iot
                     For Each ioKitInterface In Settings.IOKitSettings
                         For Each channel In ioKitInterface.Channels
-                            If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                            If channel.IOFunction = IOFunctions.FaultSignal Then
                                 signalOutputCount += 1
                             End If
                         Next
@@ -860,18 +860,18 @@ Namespace Sheets
                     ' 外部IF
                     For Each relayInterface In Settings.ControllerSetting.DigitalIOInterface
                         For Each channel In relayInterface.Channels
-                            If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                            If channel.IOFunction = IOFunctions.FaultSignal Then
                                 signalOutputCount += 1
                             End If
                         Next
                     Next
-                Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
 
                     ' Only the first DigitalIOCount Compliant interfaces are counted. The fixed
                     ' interfaces beyond them, reset to None when shown, are skipped.
                     For i As Integer = 0 To Settings.CompliantSetting.DigitalIOCount - 1
                         For Each channel In Settings.CompliantSetting.DigitalIOInterface(i).Channels
-                            If channel.IOFunction = IOFunctions.FaultSignalOutput Then
+                            If channel.IOFunction = IOFunctions.FaultSignal Then
                                 signalOutputCount += 1
                             End If
                         Next
@@ -969,7 +969,7 @@ Namespace Sheets
                         tagetChannelNo = j + 1
                         ' The third argument is InterfaceNo - 1, not the channel index. Both
                         ' channels of one built-in interface therefore pass identical arguments.
-                        tagetUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relayInterface.InterfaceNo - 1, IFFunctions.ControllerBuiltInIO)
+                        tagetUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relayInterface.InterfaceNo - 1, IFFunctions.ControllerIO)
                         Exit For
                     End If
                 Next
@@ -1007,28 +1007,28 @@ Namespace Sheets
                         serverList.Add(Settings.ControllerSetting)
                         ' Overseas TouchScreen searches only the controller. Other countries add
                         ' the intelligent servers.
-                        If Settings.CountryType <> CountryTypes.Overseas Then
+                        If Settings.CountryType <> CountryTypes.Other Then
                             serverList.AddRange(Settings.IntelligentServerSettings)
                         End If
-                    Case SystemTypes.TouchScreenG, SystemTypes.TouchScreen128
+                    Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         serverList.Add(Settings.ControllerSetting)
-                    Case SystemTypes.CompliantP3, SystemTypes.CompliantP5, SystemTypes.CompliantP4P, SystemTypes.CompliantP4Pa
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                         serverList.Add(Settings.CompliantSetting)
                     Case SystemTypes.WebBased
                         ' Web-based searches the web server when IntegrationServer is denied, and
                         ' the gateway servers otherwise.
-                        If Settings.SystemSetting.IntegrationServer = Permissions.Deny Then
+                        If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
                             serverList.Add(Settings.WebServerSetting)
                         Else
                             serverList.AddRange(Settings.GatawayServerSettings)
                         End If
                     Case SystemTypes.BacNet
                         serverList.AddRange(Settings.GatawayServerSettings)
-                    Case SystemTypes.P2Pa
-                    Case SystemTypes.P4P
-                    Case SystemTypes.H2
-                    Case SystemTypes.CentralizedController
-                    Case SystemTypes.IntegrationServer
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
 
                 For i As Integer = 0 To serverList.Count - 1
@@ -1051,7 +1051,7 @@ Namespace Sheets
                                         ' serverSetting.No.
                                         tagetUniqueNo = (i * 4 + j) * 8 + k + 1
                                     Case Else
-                                        tagetUniqueNo = Settings.GetInterfaceUniqueNo(i, j, k, IFFunctions.ControllerExternalDIO)
+                                        tagetUniqueNo = Settings.GetInterfaceUniqueNo(i, j, k, IFFunctions.DigitalIO)
                                 End Select
                                 Exit For
                             End If
@@ -1068,7 +1068,7 @@ Namespace Sheets
 
             Select Case ioFunction
 
-                Case IOFunctions.FireAlarmInput
+                Case IOFunctions.FireAlarm
                     '火災信号 ZoneSetting.FireAlarmChannel
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         If indoorSetting.FireAlarmChannel = tagetUniqueNo Then
@@ -1076,7 +1076,7 @@ Namespace Sheets
                             Return True
                         End If
                         For Each controlInput As ControlInputEntity In indoorSetting.ControlLink.FireAlarm
-                            If controlInput.InputType = ControlInputTypes.DigitalInput Then
+                            If controlInput.InputType = ControlInputTypes.Interface Then
                                 If controlInput.ServerNo = tagetServerNo AndAlso controlInput.InterfaceIndexNo = tagetInterfaceIndexNo AndAlso controlInput.ChannelNo = tagetChannelNo Then
                                     ' Only a digital-input link whose server, interface index and
                                     ' channel all match counts, and only when its Level is above
@@ -1090,7 +1090,7 @@ Namespace Sheets
                         Next
                     Next
 
-                Case IOFunctions.DoorLockSwitchInput
+                Case IOFunctions.DoorLock
                     '施錠検知 ZoneSetting.DoorLockChannel
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         ' Door lock use is decided by the unique number alone, with no
@@ -1101,7 +1101,7 @@ Namespace Sheets
                         End If
                     Next
 
-                Case IOFunctions.DemandAlarmAFkWhValue
+                Case IOFunctions.Demand
                     ' デマンド警報 Configuration.DemandAlarm
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         For Each demandAlarm As DemandAlarmEntity In indoorSetting.DemandAlarmSetting
@@ -1110,9 +1110,9 @@ Namespace Sheets
                             ' is keyed by InterfaceNo alone. Otherwise ChannelNo is taken as
                             ' 1-based, hence the - 1.
                             If demandAlarm.ServerNo < 0 Then
-                                channelUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, demandAlarm.InterfaceNo, IFFunctions.ControllerBuiltInIO)
+                                channelUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, demandAlarm.InterfaceNo, IFFunctions.ControllerIO)
                             Else
-                                channelUniqueNo = Settings.GetInterfaceUniqueNo(demandAlarm.ServerNo, demandAlarm.InterfaceNo, demandAlarm.ChannelNo - 1, IFFunctions.ControllerExternalDIO)
+                                channelUniqueNo = Settings.GetInterfaceUniqueNo(demandAlarm.ServerNo, demandAlarm.InterfaceNo, demandAlarm.ChannelNo - 1, IFFunctions.DigitalIO)
                             End If
                             ' A DemandAlarm of -1 counts as not set, so that entry is not a use of
                             ' this channel.
@@ -1127,9 +1127,9 @@ Namespace Sheets
                         For Each demandAlarm As DemandAlarmEntity In relayInterface.DemandAlarmSetting
                             Dim channelUniqueNo As Integer
                             If demandAlarm.ServerNo < 0 Then
-                                channelUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, demandAlarm.InterfaceNo, IFFunctions.ControllerBuiltInIO)
+                                channelUniqueNo = Settings.GetInterfaceUniqueNo(0, 0, demandAlarm.InterfaceNo, IFFunctions.ControllerIO)
                             Else
-                                channelUniqueNo = Settings.GetInterfaceUniqueNo(demandAlarm.ServerNo, demandAlarm.InterfaceNo, demandAlarm.ChannelNo - 1, IFFunctions.ControllerExternalDIO)
+                                channelUniqueNo = Settings.GetInterfaceUniqueNo(demandAlarm.ServerNo, demandAlarm.InterfaceNo, demandAlarm.ChannelNo - 1, IFFunctions.DigitalIO)
                             End If
                             If channelUniqueNo = tagetUniqueNo AndAlso demandAlarm.DemandAlarm <> -1 Then
                                 ' 選択したＩＯ機能の制御リンク設定は、用済みです。
@@ -1138,22 +1138,22 @@ Namespace Sheets
                         Next
                     Next
 
-                Case IOFunctions.DioInput
+                Case IOFunctions.ExternalDevice
                     ' DIO入力
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         ' For PAC indoor units, CapacityNo is compared with the channel's unique
                         ' number.
-                        If indoorSetting.ModelType = ModelTypes.PAC AndAlso indoorSetting.CapacityNo = tagetUniqueNo Then
+                        If indoorSetting.ModelType = ModelTypes.DigitalIO AndAlso indoorSetting.CapacityNo = tagetUniqueNo Then
                             ' 選択したＩＯ機能の制御リンク設定は、用済みです。
                             Return True
                         End If
                     Next
 
-                Case IOFunctions.PowerOutageNoVoltage
+                Case IOFunctions.PowerOutage
                     '停電信号 指定位置が数字の場合
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         For Each controlInput As ControlInputEntity In indoorSetting.ControlLink.PowerOutage
-                            If controlInput.InputType = ControlInputTypes.DigitalInput Then
+                            If controlInput.InputType = ControlInputTypes.Interface Then
                                 If controlInput.ServerNo = tagetServerNo AndAlso controlInput.InterfaceIndexNo = tagetInterfaceIndexNo AndAlso controlInput.ChannelNo = tagetChannelNo Then
                                     If controlInput.Level > 0 Then
                                         ' 選択したＩＯ機能の制御リンク設定は、用済みです。
@@ -1164,11 +1164,11 @@ Namespace Sheets
                         Next
                     Next
 
-                Case IOFunctions.SecurityInput
+                Case IOFunctions.Security
                     'セキュリティー
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         For Each controlInput As ControlInputEntity In indoorSetting.ControlLink.Security
-                            If controlInput.InputType = ControlInputTypes.DigitalInput Then
+                            If controlInput.InputType = ControlInputTypes.Interface Then
                                 If controlInput.ServerNo = tagetServerNo AndAlso controlInput.InterfaceIndexNo = tagetInterfaceIndexNo AndAlso controlInput.ChannelNo = tagetChannelNo Then
                                     If controlInput.Level > 0 Then
                                         ' 選択したＩＯ機能の制御リンク設定は、用済みです。
@@ -1179,11 +1179,11 @@ Namespace Sheets
                         Next
                     Next
 
-                Case IOFunctions.PrivatePowerGenerationInput
+                Case IOFunctions.PrivatePowerGeneration
                     '自家発電
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         For Each controlInput As ControlInputEntity In indoorSetting.ControlLink.PrivatePowerGeneration
-                            If controlInput.InputType = ControlInputTypes.DigitalInput Then
+                            If controlInput.InputType = ControlInputTypes.Interface Then
                                 If controlInput.ServerNo = tagetServerNo AndAlso controlInput.InterfaceIndexNo = tagetInterfaceIndexNo AndAlso controlInput.ChannelNo = tagetChannelNo Then
                                     If controlInput.Level > 0 Then
                                         ' 選択したＩＯ機能の制御リンク設定は、用済みです。
@@ -1198,7 +1198,7 @@ Namespace Sheets
                     '統合制御
                     For Each indoorSetting As IndoorSetting In Settings.ZoneSetting.GetIndoorList
                         For Each controlInput As ControlInputEntity In indoorSetting.ControlLink.General
-                            If controlInput.InputType = ControlInputTypes.DigitalInput Then
+                            If controlInput.InputType = ControlInputTypes.Interface Then
                                 If controlInput.ServerNo = tagetServerNo AndAlso controlInput.InterfaceIndexNo = tagetInterfaceIndexNo AndAlso controlInput.ChannelNo = tagetChannelNo Then
                                     If controlInput.Level > 0 Then
                                         ' 選択したＩＯ機能の制御リンク設定は、用済みです。
@@ -1225,16 +1225,16 @@ Namespace Sheets
             ' Every Remove step reads row captions and skips hidden rows. This must run after
             ' ChangeInterfaceHidden and after captions are set, or rows shown later keep every
             ' item.
-            If Settings.CountryType = CountryTypes.Chinese Then
+            If Settings.CountryType = CountryTypes.Other Then
                 '火災報警を削除
                 RemoveFireAlarmItem()
             End If
 
             Select Case Settings.SystemType
-                Case SystemTypes.TouchScreenG
+                Case SystemTypes.TouchScreen1Series
                     ' TouchScreenG loses demand alarm only with a Controller server type outside
                     ' Overseas. It always loses the linkage items.
-                    If Settings.ServerType = ServerTypes.Controller AndAlso Settings.CountryType <> CountryTypes.Overseas Then
+                    If Settings.ServerType = ServerTypes.CommonController AndAlso Settings.CountryType <> CountryTypes.Other Then
                         '需要警報を削除
                         RemoveDemandItem()
                     End If
@@ -1243,8 +1243,8 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen128
                     '連動機能削除
                     RemoveLinkageItem()
-                Case SystemTypes.CompliantP3
-                    If Settings.CountryType <> CountryTypes.Overseas Then
+                Case SystemTypes.Compliant
+                    If Settings.CountryType <> CountryTypes.Other Then
                         '需要警報を削除
                         RemoveDemandItem()
                     End If
@@ -1330,7 +1330,7 @@ Namespace Sheets
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
                         Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.FireAlarmInput Then
+                        If volt <> IOFunctions.FireAlarm Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1352,7 +1352,7 @@ Namespace Sheets
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
                         Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.DoorLockSwitchInput Then
+                        If volt <> IOFunctions.DoorLock Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1377,7 +1377,7 @@ Namespace Sheets
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
                         Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.DemandAlarmAFkWhValue Then
+                        If volt <> IOFunctions.Demand Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1405,11 +1405,11 @@ Namespace Sheets
                     For Each item As Editors.ComboItem In combo.Items
                         Dim volt As Integer = Convert.ToInt32(item.Value)
                         Select Case volt
-                            Case IOFunctions.PowerOutageNoVoltage
+                            Case IOFunctions.PowerOutage
 
-                            Case IOFunctions.SecurityInput
+                            Case IOFunctions.Security
 
-                            Case IOFunctions.PrivatePowerGenerationInput
+                            Case IOFunctions.PrivatePowerGeneration
 
                             Case IOFunctions.General
 
@@ -1443,7 +1443,7 @@ Namespace Sheets
                         Dim newItems As New List(Of Editors.ComboItem)
                         For Each item As Editors.ComboItem In combo.Items
                             Dim volt As Integer = Convert.ToInt32(item.Value)
-                            If volt <> IOFunctions.DioInput Then
+                            If volt <> IOFunctions.ExternalDevice Then
                                 newItems.Add(item)
                             End If
                         Next
@@ -1467,7 +1467,7 @@ Namespace Sheets
         Public Function CheckCombineExternalDevice(ByVal row As Integer) As Boolean
             ' 扉開閉、火災、需要は外部機器の固定出力を使っている場合使用済み
             Dim useIoFunctions As New List(Of IOFunctions) From {
-                IOFunctions.FireAlarmInput, IOFunctions.DoorLockSwitchInput, IOFunctions.DemandAlarmAFkWhValue}
+                IOFunctions.FireAlarm, IOFunctions.DoorLock, IOFunctions.Demand}
 
             ' Any one of the two rows using any of the three functions makes the device count as
             ' used.
@@ -1552,9 +1552,9 @@ Namespace Sheets
                         ' and put back, so only the clones keep the original captions.
                         signalOriginals.Add(item.Clone)
                         Select Case Convert.ToInt32(item.Value)
-                            Case SignalLogics.Make
+                            Case SignalLogics.Positive
                                 item.Content = GetMessage(MessageID.M016)
-                            Case SignalLogics.Break
+                            Case SignalLogics.Negative
                                 item.Content = GetMessage(MessageID.M017)
                         End Select
 
@@ -1580,8 +1580,8 @@ Namespace Sheets
                 ' to Break in both the channel and the cell.
                 Sheets(2, row).Enabled = newFunction = IOFunctions.General
                 If Not Sheets(2, row).Enabled Then
-                    channel.GeneralSignal = SignalLogics.Break
-                    Sheets.SetValue(2, row, SignalLogics.Break)
+                    channel.GeneralSignal = SignalLogics.Negative
+                    Sheets.SetValue(2, row, SignalLogics.Negative)
                 End If
             Finally
                 Sheets.Reentrant = True

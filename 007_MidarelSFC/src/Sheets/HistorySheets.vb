@@ -56,7 +56,7 @@ Namespace Sheets
                 ' The sheet is rebuilt from scratch on every call.
                 Me.Sheets.MaxRows = 0
 
-                Dim manager As New Manager.BmsManager
+                Dim manager As New Midarel.Manager.BmsManager
                 Dim entity As Global.Midarel.Entity.BmsEntity
 
                 For i As Integer = 0 To Me._parameter.ProjectEntity.HistoryCollection.Count - 1

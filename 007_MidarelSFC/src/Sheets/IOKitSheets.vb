@@ -25,8 +25,8 @@ Namespace Sheets
             Try
                 ' Only the RCS and TMM types are handled, and other types leave the sheet
                 ' unchanged.
-                If Me.Settings.SystemType <> SystemTypes.RCS Then
-                    If Me.Settings.SystemType <> SystemTypes.TMM Then
+                If Me.Settings.SystemType <> SystemTypes.TouchScreen1Series Then
+                    If Me.Settings.SystemType <> SystemTypes.TouchScreen128 Then
                         Return
                     End If
                 End If
@@ -34,7 +34,7 @@ Namespace Sheets
                 ' HiddenAll runs first because the touch-screen step below only sets rows up to
                 ' the board list count.
                 Me.HiddenAll()
-                If Me.Settings.SystemType = SystemTypes.RCS OrElse Me.Settings.SystemType = SystemTypes.TMM Then
+                If Me.Settings.SystemType = SystemTypes.TouchScreen1Series OrElse Me.Settings.SystemType = SystemTypes.TouchScreen128 Then
                     Me.ChangeChannelHiddenTouchScreen()
                 End If
             Finally
@@ -46,7 +46,7 @@ Namespace Sheets
         ''' 设置标头（IOKIT的IP地址）
         ''' </summary>
         Public Sub SetHeader()
-            If Me.Settings.SystemType = SystemTypes.RCS OrElse Me.Settings.SystemType = SystemTypes.TMM Then
+            If Me.Settings.SystemType = SystemTypes.TouchScreen1Series OrElse Me.Settings.SystemType = SystemTypes.TouchScreen128 Then
                 ' Only the first board's addresses go into the headers of rows 1 to 3, so
                 ' IOKitSettings needs at least one entry.
                 Me.Sheets.RowHeaders(1, 0).Caption = Me.Settings.IOKitSettings(0).IPAddress
@@ -60,7 +60,7 @@ Namespace Sheets
         ''' </summary>
         Public Overrides Sub SetValue()
             Try
-                If Me.Settings.SystemType <> SystemTypes.RCS AndAlso Me.Settings.SystemType <> SystemTypes.TMM Then
+                If Me.Settings.SystemType <> SystemTypes.TouchScreen1Series AndAlso Me.Settings.SystemType <> SystemTypes.TouchScreen128 Then
                     Return
                 End If
                 Me.Sheets.BeginOperation()

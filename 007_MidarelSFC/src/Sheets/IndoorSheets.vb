@@ -93,8 +93,8 @@ Namespace Sheets
         Select Case Settings.SystemType
           ' For 12-series, Server is 0 without an integration server and 1 when exactly one
           ' gateway exists; otherwise the cell is left empty.
-          Case SystemTypes.TouchScreen12Series
-            If Settings.SystemSetting.IntegrationServer <> Permissions.Valid Then
+          Case SystemTypes.TouchScreen128
+            If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
               'Serverの初期値
               Me.Sheets.SetValue(0, targetRow, 0)
             ElseIf Settings.SystemSetting.GatewayCount = 1 Then
@@ -109,7 +109,7 @@ Namespace Sheets
             ElseIf Settings.SystemType = SystemTypes.BACnet AndAlso Settings.SystemSetting.GatewayCount = 1 Then
               'Serverの初期値
               Me.Sheets.SetValue(0, targetRow, 1)
-            ElseIf Settings.SystemType = SystemTypes.Other Then
+            ElseIf Settings.SystemType = SystemTypes.MultiRemote Then
               'Serverの初期値
               Me.Sheets.SetValue(0, targetRow, 1)
             Else
@@ -168,7 +168,7 @@ Namespace Sheets
         ' The unit name is incremented only when it ends in a digit; the empty check guards
         ' Substring.
         If Not String.IsNullOrEmpty(oldIndoor.UnitName) AndAlso NumberUtils.IsNumeric(oldIndoor.UnitName.Substring(oldIndoor.UnitName.Length - 1, 1)) Then
-          Me.Sheets.SetValue(8, targetPos.Row, StringUtils.IncrementString(oldIndoor.UnitName))
+          Me.Sheets.SetValue(8, targetPos.Row, Midarel.Common.Util.StringUtils.IncrementString(oldIndoor.UnitName))
         End If
 
         'ModelNoの設定
@@ -185,7 +185,7 @@ Namespace Sheets
 
         ' A DIO unit is bound to a DIO channel through CapacityNo, so its copy falls back to the
         ' default model type, line address and name with ModelNo 0.
-        If setting.ModelType = ModelTypes.IndoorDio Then
+        If setting.ModelType = ModelTypes.DigitalIO Then
 
           Dim indoor As New IndoorSetting
           setting.ModelType = indoor.ModelType
@@ -200,15 +200,15 @@ Namespace Sheets
         ' The cursor lands on the first usable column. NF_CS6000 also hides column 1, so the first
         ' visible column is looked up.
         Select Case Settings.SystemType
-          Case SystemTypes.Controller, SystemTypes.Controller4, SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             Me.Sheets.ActivePosition = New Position(1, targetPos.Row)
           Case SystemTypes.BACnet
-            If Settings.ServerType = ServerTypes.NF_CS6000 Then
+            If Settings.ServerType = ServerTypes.CommonController Then
               MoveToFirstVisibleColumn(targetPos.Row)
             Else
               Me.Sheets.ActivePosition = New Position(1, targetPos.Row)
             End If
-          Case SystemTypes.Other
+          Case SystemTypes.MultiRemote
             Me.Sheets.ActivePosition = New Position(1, targetPos.Row)
           Case Else
             Me.Sheets.ActivePosition = New Position(0, targetPos.Row)
@@ -248,7 +248,7 @@ Namespace Sheets
         ' Zone names and ModelIDs, plus serials for 12-series, are redone once after all copies.
         ChangeZoneNameItem()
         NumberingModelID()
-        If Settings.SystemType = SystemTypes.TouchScreen12Series Then
+        If Settings.SystemType = SystemTypes.TouchScreen128 Then
           NumberingSerialNo()
         End If
 
@@ -323,7 +323,7 @@ Namespace Sheets
         Next
 
         ' Only 12-series renumbers local serials after deletion.
-        If Settings.SystemType = SystemTypes.TouchScreen12Series Then
+        If Settings.SystemType = SystemTypes.TouchScreen128 Then
           NumberingSerialNo()
         End If
 
@@ -367,8 +367,8 @@ Namespace Sheets
         Me.Sheets.Rows(insIndex).Tag = indoor
         'ComboItemの作成
         Select Case Settings.SystemType
-          Case SystemTypes.TouchScreen12Series
-            If Settings.SystemSetting.IntegrationServer <> Permissions.Valid Then
+          Case SystemTypes.TouchScreen128
+            If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
               'Serverの初期値
               Me.Sheets.SetValue(0, insIndex, 0)
             ElseIf Settings.SystemSetting.GatewayCount = 1 Then
@@ -382,7 +382,7 @@ Namespace Sheets
             ElseIf Settings.SystemType = SystemTypes.BACnet AndAlso Settings.SystemSetting.GatewayCount = 1 Then
               'Serverの初期値
               Me.Sheets.SetValue(0, insIndex, 1)
-            ElseIf Settings.SystemType = SystemTypes.Other Then
+            ElseIf Settings.SystemType = SystemTypes.MultiRemote Then
               'Serverの初期値
               Me.Sheets.SetValue(0, insIndex, 1)
             Else
@@ -634,11 +634,11 @@ Namespace Sheets
         ' Interface choices are rebuilt here only for Controller, Controller4 and the MultiRemote
         ' types.
         Select Case Settings.SystemType
-          Case SystemTypes.Controller
+          Case SystemTypes.TouchScreen1Series
             ChangeInterfaceItem(row)
-          Case SystemTypes.Controller4
+          Case SystemTypes.TouchScreen0Series
             ChangeInterfaceItem(row)
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             ChangeInterfaceItem(row)
         End Select
         Try
@@ -747,18 +747,18 @@ Namespace Sheets
       Dim errMsg As String = String.Empty
 
       Select Case Settings.SystemType
-        Case SystemTypes.TouchScreen, SystemTypes.Controller, SystemTypes.Controller4
+        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           currentCount = Me.Sheets.MaxRows
           errMsg = Me.GetMessage(MessageID.M273)
-        Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           currentCount = Me.Sheets.MaxRows
           errMsg = Me.GetMessage(MessageID.M272)
         Case SystemTypes.BACnet
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           errMsg = Me.GetMessage(MessageID.M273)
-          If Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.Trunk Then
+          If Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.ParentOnly Then
             currentCount = SettingUtility.GetIndoorCount(Me.Settings, Me.Settings.ZoneSetting.GetIndoorList())
           Else
             currentCount = Me.Sheets.MaxRows
@@ -769,7 +769,7 @@ Namespace Sheets
           If Me.Sheets.MaxRows >= ConstUtility.GetMaxIndoor(Me.Settings, True) Then
             Throw New ApplicationException(Me.GetMessage(MessageID.M282))
           End If
-        Case SystemTypes.Other
+        Case SystemTypes.MultiRemote
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           currentCount = Me.Sheets.MaxRows
           errMsg = Me.GetMessage(MessageID.M273)
@@ -785,7 +785,7 @@ Namespace Sheets
 
       ' Under BACnet trunk counting, the total is checked per row below, and only parent rows
       ' being copied add to it.
-      If Me.Settings.SystemType = SystemTypes.BACnet AndAlso Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.Trunk Then
+      If Me.Settings.SystemType = SystemTypes.BACnet AndAlso Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.ParentOnly Then
       Else
         If currentCount + addCount > maxCount Then
           Throw New ApplicationException(Me.GetMessage(MessageID.M282))
@@ -800,7 +800,7 @@ Namespace Sheets
 
         If indoor.IsParent Then parentCount += 1
 
-        If Me.Settings.SystemType = SystemTypes.BACnet AndAlso Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.Trunk Then
+        If Me.Settings.SystemType = SystemTypes.BACnet AndAlso Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.ParentOnly Then
           ' Example: limit 10 and current 9; the second selected parent makes 11 and fails.
           If currentCount + parentCount > maxCount Then
             Throw New ApplicationException(Me.GetMessage(MessageID.M282))
@@ -865,15 +865,15 @@ Namespace Sheets
     ''' <remarks></remarks>
     Public Sub ChangeServerItem()
       Select Case Settings.SystemType
-        Case SystemTypes.TouchScreen, SystemTypes.Controller, SystemTypes.Controller4
+        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
           ChangeServerItemTouchScreen()
-        Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
           ChangeServerItemCompliant()
-        Case SystemTypes.TouchScreen12Series
+        Case SystemTypes.TouchScreen128
           ChangeServerItemWebBased()
         Case SystemTypes.BACnet
           ChangeServerItemBACnet()
-        Case SystemTypes.Other
+        Case SystemTypes.MultiRemote
           ChangeServerItemMultiRemote()
       End Select
     End Sub
@@ -897,22 +897,22 @@ Namespace Sheets
             ' IntelligentServerSettings is indexed from 0, while TouchScreen Server values start
             ' at 1.
             server = Settings.IntelligentServerSettings(indoor.Server - 1)
-          Case SystemTypes.Controller, SystemTypes.Controller4
+          Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
             server = Settings.ControllerSetting
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             server = Settings.CompliantSetting
-          Case SystemTypes.TouchScreen12Series
+          Case SystemTypes.TouchScreen128
             ' ServerSettings is indexed by Server directly.
             server = Settings.ServerSettings(indoor.Server)
           Case SystemTypes.BACnet
             server = Settings.ServerSettings(indoor.Server)
-          Case SystemTypes.Other
+          Case SystemTypes.MultiRemote
             server = Settings.ServerSettings(indoor.Server)
         End Select
         Dim targetColumn As Column = Me.Sheets.Columns(1)
         Dim interfaceItem As Editors.SuperiorComboEditor = Me.Sheets.CloneEditor(targetColumn)
 
-        If indoor.ModelType = ModelTypes.IndoorDio Then
+        If indoor.ModelType = ModelTypes.DigitalIO Then
           ' A DIO unit gets one fixed choice: 65 (DioInterfaceNoBase) plus that DIO's InterfaceNo
           ' minus 1, and the cell is locked. Example: CapacityNo 19 gives dioIndex (19 - 7) \ 12 =
           ' 1; if that DIO's InterfaceNo is 2, the value is 66.
@@ -964,7 +964,7 @@ Namespace Sheets
               Dim isEnabled As Boolean = False
 
               Select Case Settings.SystemType
-                Case SystemTypes.TouchScreen, SystemTypes.Controller
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                   isEnabled = True
                 Case Else
                   isEnabled = False
@@ -1034,7 +1034,7 @@ Namespace Sheets
     Public Sub ChangeChannelItem(ByVal row As Integer)
       ' Controller4 builds door lock and fire alarm through the common path; other types use the
       ' dedicated builders below.
-      If Settings.SystemType = SystemTypes.Controller4 Then
+      If Settings.SystemType = SystemTypes.TouchScreen0Series Then
         ChangeCommonChannelItem(row, IndoorSettingColumns.FireAlarmChannel, IOFunctions.FireAlarm)
         ChangeCommonChannelItem(row, IndoorSettingColumns.DoorLockChannel, IOFunctions.DoorLock)
       Else
@@ -1043,12 +1043,12 @@ Namespace Sheets
 
       End If
 
-      ChangeCommonChannelItem(row, IndoorSettingColumns.PowerMeterChannel, IOFunctions.ElectricMeter)
-      ChangeCommonChannelItem(row, IndoorSettingColumns.InputStopChannel, IOFunctions.FrontInputStop)
-      ChangeCommonChannelItem(row, IndoorSettingColumns.InputOperationChannel, IOFunctions.FrontInputError)
-      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputAlarmChannel, IOFunctions.OutputAlarm)
-      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputOperationChannel, IOFunctions.OutputOperation)
-      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputRefrigerantLeakChannel, IOFunctions.OutputRefrigerantLeak)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.PowerMeterChannel, IOFunctions.PowerMeter)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.InputStopChannel, IOFunctions.Stoppage)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.InputOperationChannel, IOFunctions.Operation)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputAlarmChannel, IOFunctions.UnitAlarmOutput)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputOperationChannel, IOFunctions.OperationOutput)
+      ChangeCommonChannelItem(row, IndoorSettingColumns.OutputRefrigerantLeakChannel, IOFunctions.RefrigerantLeakageOutput)
     End Sub
 #End Region
 
@@ -1068,15 +1068,15 @@ Namespace Sheets
           Case SystemTypes.TouchScreen
             targetServers.Add(Settings.ControllerSetting)
             ' Outside Japan, TouchScreen also offers the intelligent servers' channels.
-            If Settings.CountryType <> CountryTypes.Jpn Then
+            If Settings.CountryType <> CountryTypes.Japan Then
               targetServers.AddRange(Settings.IntelligentServerSettings)
             End If
-          Case SystemTypes.Controller
+          Case SystemTypes.TouchScreen1Series
             targetServers.Add(Settings.ControllerSetting)
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             targetServers.Add(Settings.CompliantSetting)
-          Case SystemTypes.TouchScreen12Series
-            If Settings.SystemSetting.IntegrationServer = Permissions.Invalid Then
+          Case SystemTypes.TouchScreen128
+            If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
               targetServers.Add(Settings.WebServerSetting)
             Else
               targetServers.AddRange(Settings.GatawayServerSettings)
@@ -1095,14 +1095,14 @@ Namespace Sheets
               Dim channel As Channel = setting.DigitalIOInterface(dioIndex).Channels(i)
               If channel.IOFunction = IOFunctions.DoorLock Then
                 Dim uniqueNo As Integer
-                If Settings.SystemType = SystemTypes.TouchScreen12Series Then
+                If Settings.SystemType = SystemTypes.TouchScreen128 Then
                   ' 12-series numbering gives each server 32 slots and each DIO 8, counted from 1.
                   ' Example: server index 1, DIO 2, channel 3 gives 32 + 16 + 3 + 1 = 52. The
                   ' values stay distinct only while a server has at most 4 DIOs of at most 8
                   ' channels each.
                   uniqueNo = index * 4 * 8 + dioIndex * 8 + i + 1
                 Else
-                  uniqueNo = Settings.GetInterfaceUniqueNo(index, dioIndex, i, IFFunctions.DO)
+                  uniqueNo = Settings.GetInterfaceUniqueNo(index, dioIndex, i, IFFunctions.DigitalIO)
                 End If
 
                 Dim item As New Editors.ComboItem
@@ -1117,7 +1117,7 @@ Namespace Sheets
           Next
         Next
 
-        If Settings.SystemType = SystemTypes.TouchScreen OrElse Settings.SystemType = SystemTypes.Controller Then
+        If Settings.SystemType = SystemTypes.TouchScreen OrElse Settings.SystemType = SystemTypes.TouchScreen1Series Then
           '20100222 コントローラの内部回路なので条件文から外す。
           For i As Integer = 0 To Settings.ControllerBuildInSetting.IOInterface.Length - 1
             Dim relay As RelayInterface = Settings.ControllerBuildInSetting.IOInterface(i)
@@ -1127,10 +1127,10 @@ Namespace Sheets
               If channel.IOFunction = IOFunctions.DoorLock Then
                 Dim uniqueNo As Integer
 
-                If Settings.SystemType = SystemTypes.Controller4 Then
-                  uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, index, IFFunctions.LowSpeedDO)
+                If Settings.SystemType = SystemTypes.TouchScreen0Series Then
+                  uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, index, IFFunctions.ControllerIO)
                 Else
-                  uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relay.InterfaceNo - 1, IFFunctions.LowSpeedDO)
+                  uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relay.InterfaceNo - 1, IFFunctions.ControllerIO)
                 End If
 
                 Dim item As New Editors.ComboItem
@@ -1149,7 +1149,7 @@ Namespace Sheets
             For index As Integer = 0 To relay.Channels.Length - 1
               Dim channel As Channel = relay.Channels(index)
               If channel.IOFunction = IOFunctions.DoorLock Then
-                Dim uniqueNo As Integer = Settings.GetInterfaceUniqueNo(i, 0, index, IFFunctions.IODO)
+                Dim uniqueNo As Integer = Settings.GetInterfaceUniqueNo(i, 0, index, IFFunctions.IOKit)
                 Dim item As New Editors.ComboItem
                 item.Content = channel.Name
                 item.Value = uniqueNo
@@ -1187,15 +1187,15 @@ Namespace Sheets
         Select Case Settings.SystemType
           Case SystemTypes.TouchScreen
             targetServers.Add(Settings.ControllerSetting)
-            If Settings.CountryType <> CountryTypes.Jpn Then
+            If Settings.CountryType <> CountryTypes.Japan Then
               targetServers.AddRange(Settings.IntelligentServerSettings)
             End If
-          Case SystemTypes.Controller
+          Case SystemTypes.TouchScreen1Series
             targetServers.Add(Settings.ControllerSetting)
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             targetServers.Add(Settings.CompliantSetting)
-          Case SystemTypes.TouchScreen12Series
-            If Settings.SystemSetting.IntegrationServer = Permissions.Invalid Then
+          Case SystemTypes.TouchScreen128
+            If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
               targetServers.Add(Settings.WebServerSetting)
             Else
               targetServers.AddRange(Settings.GatawayServerSettings)
@@ -1219,10 +1219,10 @@ Namespace Sheets
                 Dim uniqueNo As Integer
                 Select Case Settings.SystemType
                   ' BACnet numbers gateway DIO channels the same way as 12-series.
-                  Case SystemTypes.TouchScreen12Series, SystemTypes.BACnet
+                  Case SystemTypes.TouchScreen128, SystemTypes.BACnet
                     uniqueNo = index * 4 * 8 + dioIndex * 8 + i + 1
                   Case Else
-                    uniqueNo = Settings.GetInterfaceUniqueNo(index, dioIndex, i, IFFunctions.DO)
+                    uniqueNo = Settings.GetInterfaceUniqueNo(index, dioIndex, i, IFFunctions.DigitalIO)
                 End Select
 
 
@@ -1240,8 +1240,8 @@ Namespace Sheets
         Next
 
         Select Case Settings.SystemType
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
-            If Settings.SystemSetting.ControllerBuiltInIO <> Permissions.Invalid AndAlso Settings.SystemSetting.ControllerBuiltInIO <> Permissions.Valid Then
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+            If Settings.SystemSetting.ControllerBuiltInIO <> Permissions.NotAllowed AndAlso Settings.SystemSetting.ControllerBuiltInIO <> Permissions.Allowed Then
               For i As Integer = 0 To Settings.CompliantSetting.BuiltInIOInterface.Length - 1
                 Dim relay As RelayInterface = Settings.CompliantSetting.BuiltInIOInterface(i)
                 For index As Integer = 0 To relay.Channels.Length - 1
@@ -1263,7 +1263,7 @@ Namespace Sheets
                 Next
               Next
             End If
-          Case SystemTypes.TouchScreen, SystemTypes.Controller
+          Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
             '20100222 コントローラの内部回路なので条件文から外す。
             For i As Integer = 0 To Settings.ControllerBuildInSetting.IOInterface.Length - 1
               Dim relay As RelayInterface = Settings.ControllerBuildInSetting.IOInterface(i)
@@ -1272,10 +1272,10 @@ Namespace Sheets
                 If channel.IOFunction = IOFunctions.FireAlarm Then
 
                   Dim uniqueNo As Integer
-                  If Settings.SystemType = SystemTypes.Controller4 Then
-                    uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, index, IFFunctions.LowSpeedDO)
+                  If Settings.SystemType = SystemTypes.TouchScreen0Series Then
+                    uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, index, IFFunctions.ControllerIO)
                   Else
-                    uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relay.InterfaceNo - 1, IFFunctions.LowSpeedDO)
+                    uniqueNo = Settings.GetInterfaceUniqueNo(0, 0, relay.InterfaceNo - 1, IFFunctions.ControllerIO)
                   End If
 
                   Dim item As New Editors.ComboItem
@@ -1295,10 +1295,10 @@ Namespace Sheets
                 Dim channel As Channel = relay.Channels(index)
                 If channel.IOFunction = IOFunctions.FireAlarm Then
                   Dim uniqueNo As Integer
-                  If Settings.SystemType = SystemTypes.TouchScreen12Series Then
+                  If Settings.SystemType = SystemTypes.TouchScreen128 Then
                     uniqueNo = (i * 4 + i) * 8 + index + 1
                   Else
-                    uniqueNo = Settings.GetInterfaceUniqueNo(i, 0, index, IFFunctions.IODO)
+                    uniqueNo = Settings.GetInterfaceUniqueNo(i, 0, index, IFFunctions.IOKit)
                   End If
 
                   Dim item As New Editors.ComboItem
@@ -1383,7 +1383,7 @@ Namespace Sheets
 
         For Each zoneName As ZoneNameEntity In name
           ' Only names flagged for list display become choices.
-          If zoneName.ListDisplayValidity = ListDisplays.Yes Then
+          If zoneName.ListDisplayValidity = ListDisplays.Display Then
             Dim item As New Editors.ComboItem
             item.Content = zoneName.Name
             item.Value = zoneName.No
@@ -1482,7 +1482,7 @@ Namespace Sheets
         Me.Sheets.Columns(17).Hidden = True
         Me.Sheets.Columns(18).Hidden = True
         Select Case Settings.SystemType
-          Case SystemTypes.TouchScreen12Series '12系
+          Case SystemTypes.TouchScreen128 '12系
             Me.Sheets.Columns(9).Hidden = True
             Me.Sheets.Columns(10).Hidden = True
             Me.Sheets.Columns(11).Hidden = True
@@ -1500,10 +1500,10 @@ Namespace Sheets
             Me.Sheets.Columns(21).Hidden = True
             Me.Sheets.Columns(22).Hidden = True
             Me.Sheets.Columns(24).Enabled = False
-            If Me.Settings.ServerType = ServerTypes.NF_CS6000 Then
+            If Me.Settings.ServerType = ServerTypes.CommonController Then
               Me.Sheets.Columns(1).Hidden = True
             End If
-          Case SystemTypes.Other
+          Case SystemTypes.MultiRemote
             Me.Sheets.Columns(0).Hidden = True
             Me.Sheets.Columns(9).Hidden = True
             Me.Sheets.Columns(10).Hidden = True
@@ -1514,9 +1514,9 @@ Namespace Sheets
             Me.Sheets.Columns(21).Hidden = True
             Me.Sheets.Columns(22).Hidden = True
             Me.Sheets.Columns(24).Enabled = False
-          Case SystemTypes.Controller
+          Case SystemTypes.TouchScreen1Series
             Me.Sheets.Columns(0).Hidden = True
-          Case SystemTypes.Controller4
+          Case SystemTypes.TouchScreen0Series
             Me.Sheets.Columns(0).Hidden = True
             Me.Sheets.Columns(14).Hidden = False
             Me.Sheets.Columns(15).Hidden = False
@@ -1709,7 +1709,7 @@ Namespace Sheets
     Private Sub ChangeLocalSerialNoEnabled(ByVal row As Integer)
       ' BACnet and Other are left alone; ChangeIndoorHidden disables column 24 for them as a
       ' whole.
-      If Settings.SystemType <> SystemTypes.BACnet AndAlso Settings.SystemType <> SystemTypes.Other AndAlso TypeOf (Me.Sheets.Rows(row).Tag) Is IndoorSetting Then
+      If Settings.SystemType <> SystemTypes.BACnet AndAlso Settings.SystemType <> SystemTypes.MultiRemote AndAlso TypeOf (Me.Sheets.Rows(row).Tag) Is IndoorSetting Then
         If DirectCast(Me.Sheets.Rows(row).Tag, IndoorSetting).IsParent Then
           Me.Sheets(24, row).Enabled = True
         Else
@@ -1758,11 +1758,11 @@ Namespace Sheets
         Select Case Settings.SystemType
           Case SystemTypes.TouchScreen
             server = Settings.IntelligentServerSettings(indoor.Server - 1)
-          Case SystemTypes.Controller, SystemTypes.Controller4
+          Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
             server = Settings.ControllerSetting
-          Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
             server = Settings.CompliantSetting
-          Case SystemTypes.TouchScreen12Series
+          Case SystemTypes.TouchScreen128
             server = Settings.WebServerSetting
             If Settings.SystemSetting.GatewayCount > 0 Then
               server = Settings.ServerSettings(indoor.Server)
@@ -1790,8 +1790,8 @@ Namespace Sheets
         If indoor.IsCustom OrElse indoor.IsGeneric Then
           '20100727 Monthly4000を考慮して
           Select Case Settings.SystemType
-            Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11,
-                 SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+            Case SystemTypes.Compliant, SystemTypes.Compliant0Series,
+                 SystemTypes.Compliant1Series, SystemTypes.Compliant
               ' MultiRemote types take the custom outdoor number from a CustomSheets built without
               ' sheet or zone; other types reuse the row's current OutdoorUnitNo.
               Dim customSheets As New CustomSheets(Nothing, Me.Settings, Nothing)
@@ -1852,11 +1852,11 @@ Namespace Sheets
             ' LocalSerialNo follows the parent except under BACnet with server types not in this
             ' list.
             If (Settings.SystemType <> SystemTypes.BACnet OrElse
-                Settings.ServerType = ServerTypes.TesshoWebServer3 OrElse
-                Settings.ServerType = ServerTypes.CSC_TMONNET OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER OrElse
-                Settings.ServerType = ServerTypes.NF_CS6000 OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER2) Then
+                Settings.ServerType = ServerTypes.WebServer OrElse
+                Settings.ServerType = ServerTypes.CTServer OrElse
+                Settings.ServerType = ServerTypes.MonitorServer OrElse
+                Settings.ServerType = ServerTypes.CommonController OrElse
+                Settings.ServerType = ServerTypes.CTDatabase) Then
               indoor.LocalSerialNo = setting.LocalSerialNo
             End If
             ' Under BACnet the child's ControlLink is replaced by a fresh one.
@@ -1878,11 +1878,11 @@ Namespace Sheets
             setting.OutputOperationChannel = indoor.OutputOperationChannel
             setting.OutputRefrigerantLeakChannel = indoor.OutputRefrigerantLeakChannel
             If (Settings.SystemType <> SystemTypes.BACnet OrElse
-                Settings.ServerType = ServerTypes.TesshoWebServer3 OrElse
-                Settings.ServerType = ServerTypes.CSC_TMONNET OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER OrElse
-                Settings.ServerType = ServerTypes.NF_CS6000 OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER2) Then
+                Settings.ServerType = ServerTypes.WebServer OrElse
+                Settings.ServerType = ServerTypes.CTServer OrElse
+                Settings.ServerType = ServerTypes.MonitorServer OrElse
+                Settings.ServerType = ServerTypes.CommonController OrElse
+                Settings.ServerType = ServerTypes.CTDatabase) Then
               setting.LocalSerialNo = indoor.LocalSerialNo
             End If
             If Settings.SystemType = SystemTypes.BACnet Then
@@ -1933,7 +1933,7 @@ Namespace Sheets
     ''' <remarks></remarks>
     Public Sub ChangeInputRange(ByVal rowIndex As Integer)
       ' 12-series keeps the editor's own range.
-      If Settings.SystemType <> SystemTypes.TouchScreen12Series Then
+      If Settings.SystemType <> SystemTypes.TouchScreen128 Then
         Dim indoor As IndoorSetting = DirectCast(Me.Sheets.Rows(rowIndex).Tag, IndoorSetting)
         Dim min As Integer = 0
         Dim max As Integer = 0
@@ -1946,7 +1946,7 @@ Namespace Sheets
         ElseIf indoor.IsCustom Then
           min = CustomLineAddressMinimum
           max = CustomLineAddressMaximum
-        ElseIf indoor.ModelType = ModelTypes.IndoorDio Then
+        ElseIf indoor.ModelType = ModelTypes.DigitalIO Then
           min = 1
           max = 1
         ElseIf indoor.IsGeneric Then
@@ -2023,7 +2023,7 @@ Namespace Sheets
         Dim indoors As List(Of IndoorSetting) = Me.Settings.ZoneSetting.GetIndoorList
         Dim sortedIndoors As New List(Of IndoorSetting)
 
-        If Me.Settings.SystemType = SystemTypes.TouchScreen12Series Then
+        If Me.Settings.SystemType = SystemTypes.TouchScreen128 Then
           'すべての屋内機をServer系統の小さい順（Server系統が異なる場合）に並べる
           '上記以外は行順に並ぶ
 
@@ -2177,25 +2177,25 @@ Namespace Sheets
       ' changeFlag selects per-interface numbering, which only MultiRemote types and the types
       ' under Case Else keep. controllerFlag limits numbering to parent units.
       Select Case Settings.SystemType
-        Case SystemTypes.TouchScreen, SystemTypes.Controller, SystemTypes.Controller4
+        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
           'Server数は1
           maxServerCount = 1
           changeFlag = False
-        Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
           'Server数は1
           maxServerCount = 1
         Case SystemTypes.BACnet
           maxServerCount = Me.Settings.ServerSettings.Count
           changeFlag = False
           ' For BACnet server types outside this list, child units are numbered too.
-          If Settings.ServerType <> ServerTypes.TesshoWebServer3 AndAlso
-             Settings.ServerType <> ServerTypes.CSC_TMONNET AndAlso
-             Settings.ServerType <> ServerTypes.NF_MONNET_SERVER AndAlso
-             Settings.ServerType <> ServerTypes.NF_CS6000 AndAlso
-             Settings.ServerType <> ServerTypes.NF_MONNET_SERVER2 Then
+          If Settings.ServerType <> ServerTypes.WebServer AndAlso
+             Settings.ServerType <> ServerTypes.CTServer AndAlso
+             Settings.ServerType <> ServerTypes.MonitorServer AndAlso
+             Settings.ServerType <> ServerTypes.CommonController AndAlso
+             Settings.ServerType <> ServerTypes.CTDatabase Then
             controllerFlag = False
           End If
-        Case SystemTypes.Other
+        Case SystemTypes.MultiRemote
           maxServerCount = Me.Settings.ServerSettings.Count
           changeFlag = False
         Case Else
@@ -2272,10 +2272,10 @@ Namespace Sheets
 
       'ソート
       Select Case Settings.SystemType
-        Case SystemTypes.MultiRemote10, SystemTypes.MultiRemote11, SystemTypes.MultiRemote12, SystemTypes.MultiRemote13
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
           Dim comp As New CompareLocalSerialNo
           sortedIndoors.Sort(comp)
-        Case SystemTypes.TouchScreen, SystemTypes.Controller, SystemTypes.Controller4, SystemTypes.BACnet, SystemTypes.Other
+        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.BACnet, SystemTypes.MultiRemote
           Dim comp As New CompareNo
           sortedIndoors.Sort(comp)
       End Select
@@ -2512,7 +2512,7 @@ Namespace Sheets
       serverItem.Items.Clear()
       ' Without an integration server there is one choice, value 0; every unit is moved to server
       ' 0 and the column is locked.
-      If Settings.SystemSetting.IntegrationServer <> Permissions.Valid Then
+      If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
 
         Dim item As New Editors.ComboItem
         item.Content = Settings.WebServerSetting.MasterName
@@ -2759,11 +2759,11 @@ Namespace Sheets
              Not indoor.IsCustom AndAlso Not indoor.IsGeneric Then
             indoor.ParentID = 0
             If (Settings.SystemType <> SystemTypes.BACnet OrElse
-                Settings.ServerType = ServerTypes.TesshoWebServer3 OrElse
-                Settings.ServerType = ServerTypes.CSC_TMONNET OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER OrElse
-                Settings.ServerType = ServerTypes.NF_CS6000 OrElse
-                Settings.ServerType = ServerTypes.NF_MONNET_SERVER2) Then
+                Settings.ServerType = ServerTypes.WebServer OrElse
+                Settings.ServerType = ServerTypes.CTServer OrElse
+                Settings.ServerType = ServerTypes.MonitorServer OrElse
+                Settings.ServerType = ServerTypes.CommonController OrElse
+                Settings.ServerType = ServerTypes.CTDatabase) Then
               indoor.LocalSerialNo = 0
             End If
             If Settings.SystemType = SystemTypes.BACnet Then
@@ -2852,7 +2852,7 @@ Namespace Sheets
     Public Sub ChangeDioAddress(ByVal relay As RelayInterface)
       ' Only DIOs with a DioIndoor channel matter. Units whose CapacityNo equals such a channel's
       ' unique number are renamed after that channel and get their interface choice rebuilt.
-      If relay.GetChannelList(IOFunctions.DioIndoor).Length = 0 Then
+      If relay.GetChannelList(IOFunctions.ExternalDevice).Length = 0 Then
         Exit Sub
       End If
 
@@ -2860,8 +2860,8 @@ Namespace Sheets
 
       Dim newUnitType As New Dictionary(Of Integer, String)
       For i As Integer = 0 To relay.Channels.Length - 1
-        If relay.Channels(i).IOFunction = IOFunctions.DioIndoor Then
-          newUnitType.Add(Settings.GetInterfaceUniqueNo(0, dioNo, i, IFFunctions.DO), relay.Channels(i).Name)
+        If relay.Channels(i).IOFunction = IOFunctions.ExternalDevice Then
+          newUnitType.Add(Settings.GetInterfaceUniqueNo(0, dioNo, i, IFFunctions.DigitalIO), relay.Channels(i).Name)
         End If
       Next
 
@@ -2894,7 +2894,7 @@ Namespace Sheets
     ''' <remarks></remarks>
     Public Sub ChangeDioIndoorSetting(ByVal row As Integer)
       Dim setting As IndoorSetting = DirectCast(Me.Sheets.Rows(row).Tag, IndoorSetting)
-      Dim isDio As Boolean = setting.ModelType = ModelTypes.IndoorDio
+      Dim isDio As Boolean = setting.ModelType = ModelTypes.DigitalIO
 
       '機種がDIOの場合は台数を固定する
       If isDio Then
@@ -2925,12 +2925,12 @@ Namespace Sheets
         End If
       Next
 
-      Dim uniqueNo As Integer = Settings.GetInterfaceUniqueNo(0, dioNo, chNo, IFFunctions.DO)
+      Dim uniqueNo As Integer = Settings.GetInterfaceUniqueNo(0, dioNo, chNo, IFFunctions.DigitalIO)
 
       '見つかった番号に該当するDIOハードを室内設定に持っているかを検索する
       Dim blankDio As IndoorSetting = Nothing
       For Each indoor As IndoorSetting In Settings.ZoneSetting.GetIndoorList()
-        If indoor.ModelType = ModelTypes.IndoorDio AndAlso indoor.CapacityNo = uniqueNo Then
+        If indoor.ModelType = ModelTypes.DigitalIO AndAlso indoor.CapacityNo = uniqueNo Then
           Dim setting As New IndoorSetting
           indoor.InterfaceNo = setting.InterfaceNo
           indoor.LineAddress = setting.LineAddress

@@ -77,10 +77,10 @@ Namespace Sheets
                         ' Touch screen limits scale with the interface count at 24 per interface.
                         ' Example: 2 interfaces give 48.
                         Return OutdoorMaxParentUnitTsc * Settings.IntelligentServerSettings(serverIndex).TcsNetCount
-                    Case SystemTypes.TouchScreenSeries4, SystemTypes.Centralized
+                    Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         Return OutdoorMaxParentUnitTsc * Settings.ControllerSetting.TcsNetCount
-                    Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                         SystemTypes.CompliantHRHI
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                         SystemTypes.Compliant
                         Return OutdoorMaxParentUnit
                     Case SystemTypes.Bacnet
                         Return OutdoorMaxParentUnitBac
@@ -100,7 +100,7 @@ Namespace Sheets
         Public ReadOnly Property MaxSerialNo(Optional ByVal systemDefault As SFC.Entity.SystemModelDefault = Nothing) As Integer
             Get
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreenSeries4
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                         ' The newer touch screen allows 192 serial numbers (64 * 3); the older one
                         ' allows 512.
                         If SettingUtility.CheckTouchScreenNewVersion(Settings) Then
@@ -108,10 +108,10 @@ Namespace Sheets
                         Else
                             Return OutdoorMaxSerialNoTsc
                         End If
-                    Case SystemTypes.Centralized
+                    Case SystemTypes.TouchScreen128
                         Return OutdoorMaxSerialNoCm
-                    Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                         SystemTypes.CompliantHRHI
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                         SystemTypes.Compliant
                         Return OutdoorMaxSerialNoCm
                     Case SystemTypes.Bacnet
                         Return OutdoorMaxSerialNoBac
@@ -153,11 +153,11 @@ Namespace Sheets
 
                     Select Case Settings.SystemType
                         ' ＩＰセントラル
-                        Case SystemTypes.IPCentralized
+                        Case SystemTypes.WebBased
                             ' IP centralized: server 0 when the integration server is not enabled,
                             ' and 1 with a single gateway. Otherwise the server cell is left for
                             ' the user to choose.
-                            If Settings.SystemSetting.IntegrationServer <> Permissions.Enable Then
+                            If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
                                 Me.Sheets.SetValue(0, row, 0)
                             ElseIf Settings.SystemSetting.GatewayCount = 1 Then
                                 Me.Sheets.SetValue(0, row, 1)
@@ -179,7 +179,7 @@ Namespace Sheets
 
                     Me.ChangePowerMeterChannelItem(row)
                     Me.NumberingModelID()
-                    If Settings.SystemType = SystemTypes.IPCentralized Then
+                    If Settings.SystemType = SystemTypes.WebBased Then
                         Me.NumberingSerialNo()
                     End If
                 End With
@@ -231,8 +231,8 @@ Namespace Sheets
                     Dim lineAddress As Integer = outdoor.LineAddress + 1
                     Me.Sheets.SetValue(2, position.Row, lineAddress)
                     Select Case Settings.SystemType
-                        Case SystemTypes.IPCentralized, SystemTypes.CompliantWater, SystemTypes.CompliantHRHI, _
-                        SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.Bacnet, SystemTypes.MultiRemote
+                        Case SystemTypes.WebBased, SystemTypes.Compliant1Series, SystemTypes.Compliant, _
+                        SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Bacnet, SystemTypes.MultiRemote
                             If lineAddress >= 29 Then
                                 lineAddress = 28
                                 Me.Sheets.SetValue(2, position.Row, lineAddress)
@@ -254,12 +254,12 @@ Namespace Sheets
                     ' ChangeOutdoorHidden hides column 0 for all of them except TouchScreen.
                     Select Case Settings.SystemType
                         Case SystemTypes.TouchScreen, _
-                             SystemTypes.TouchScreenSeries4
+                             SystemTypes.TouchScreen1Series
                             .ActivePosition = New Position(1, position.Row)
-                        Case SystemTypes.Centralized
+                        Case SystemTypes.TouchScreen128
                             .ActivePosition = New Position(1, position.Row)
                         Case SystemTypes.Bacnet
-                            If Settings.ServerType = ServerTypes.Touch Then
+                            If Settings.ServerType = ServerTypes.TouchScreenTypeCT Then
                                 MoveToFirstVisibleColumn(position.Row)
                             Else
                                 .ActivePosition = New Position(1, position.Row)
@@ -300,7 +300,7 @@ Namespace Sheets
                 ' Numbering runs once here because Copy holds _isRun, and the numbering methods
                 ' return while it is set.
                 NumberingModelID()
-                If Settings.SystemType = SystemTypes.IPCentralized Then
+                If Settings.SystemType = SystemTypes.WebBased Then
                     NumberingSerialNo()
                 End If
             Finally
@@ -373,10 +373,10 @@ Namespace Sheets
             'メッセージ取得
             Dim maxParentMessage As String = String.Empty
             Select Case Settings.SystemType
-                Case SystemTypes.TouchScreen, SystemTypes.TouchScreenSeries4
-                Case SystemTypes.Centralized
-                Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                     SystemTypes.CompliantHRHI
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
+                Case SystemTypes.TouchScreen128
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                     SystemTypes.Compliant
                 Case SystemTypes.Bacnet
                 Case SystemTypes.MultiRemote
                     maxParentMessage = GetMessage(MessageID.M273)
@@ -406,7 +406,7 @@ endSub:
                         Throw New ApplicationException(GetMessage(MessageID.M288, maxOutdoor))
                     End If
                     Dim outdoor As OutdoorSetting = CType(Me.Sheets.Rows(row).Tag, OutdoorSetting)
-                    If Not CheckIncrementStringLength(GetSelectedColumns(5), outdoor.UnitName) Then
+                    If Not CheckIncrementStringLength(5, outdoor.UnitName) Then
                         Throw New ApplicationException(GetMessage(MessageID.M231))
                     End If
                     ' The key is "server,interface" and is split back apart below.
@@ -471,7 +471,7 @@ endSub:
                     Next
                 Next
                 NumberingModelID()
-                If Settings.SystemType = SystemTypes.IPCentralized Then
+                If Settings.SystemType = SystemTypes.WebBased Then
                     NumberingSerialNo()
                 End If
             Finally
@@ -505,8 +505,8 @@ endSub:
 
                     Select Case Settings.SystemType
                         ' ＩＰセントラル
-                        Case SystemTypes.IPCentralized
-                            If Settings.SystemSetting.IntegrationServer <> Permissions.Enable Then
+                        Case SystemTypes.WebBased
+                            If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
                                 Me.Sheets.SetValue(0, row, 0)
                             ElseIf Settings.SystemSetting.GatewayCount = 1 Then
                                 Me.Sheets.SetValue(0, row, 1)
@@ -528,7 +528,7 @@ endSub:
 
                     Me.ChangePowerMeterChannelItem(row)
                     Me.NumberingModelID()
-                    If Settings.SystemType = SystemTypes.IPCentralized Then
+                    If Settings.SystemType = SystemTypes.WebBased Then
                         Me.NumberingSerialNo()
                     End If
                 End With
@@ -572,7 +572,7 @@ endSub:
                 _isRun = False
 
                 NumberingModelID()
-                If Settings.SystemType = SystemTypes.IPCentralized Then
+                If Settings.SystemType = SystemTypes.WebBased Then
                     NumberingSerialNo()
                 End If
             Finally
@@ -618,17 +618,17 @@ endSub:
             Try
                 BeginOperation()
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreenSeries4
+                    Case SystemTypes.TouchScreen1Series
                         Me.Sheets.Columns(0).Hidden = True
-                        If Settings.ServerType = ServerTypes.Compliant Then
+                        If Settings.ServerType = ServerTypes.CT Then
                             Me.Sheets.Columns(5).Hidden = True
                         End If
 
-                    Case SystemTypes.Centralized
+                    Case SystemTypes.TouchScreen128
                         Me.Sheets.Columns(0).Hidden = True
 
-                    Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater, _
-                         SystemTypes.CompliantHRHI
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, _
+                         SystemTypes.Compliant
                         Me.Sheets.Columns(0).Hidden = True
 
                     Case SystemTypes.Bacnet
@@ -636,7 +636,7 @@ endSub:
                         ' Column 7 is hidden for the types where ChangePowerMeterChannelItem lists
                         ' no servers.
                         Me.Sheets.Columns(7).Hidden = True
-                        If Settings.ServerType = ServerTypes.Touch Then
+                        If Settings.ServerType = ServerTypes.TouchScreenTypeCT Then
                             Me.Sheets.Columns(1).Hidden = True
                         End If
                     Case SystemTypes.MultiRemote
@@ -657,7 +657,7 @@ endSub:
                 BeginOperation()
                 Dim rowDic As New Dictionary(Of Integer, List(Of Row))
                 Select Case Settings.SystemType
-                    Case SystemTypes.IPCentralized
+                    Case SystemTypes.WebBased
                         'ServerIndexとグループに分割
                         For i As Integer = 0 To Me.Sheets.MaxRows - 1
                             Dim checkRow As Row = Me.Sheets.Rows(i)
@@ -730,8 +730,8 @@ endSub:
                 ' count: 1, 2, 3.
                 If dict.ContainsKey(server) Then
                     Select Case Settings.SystemType
-                        Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                            SystemTypes.CompliantHRHI
+                        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                            SystemTypes.Compliant
                             ' Tag is OutdoorSetting ではない時は結合室外
                             If TypeOf Me.Sheets.Rows(row).Tag Is OutdoorSetting Then
                                 dict(server) += 1
@@ -757,11 +757,11 @@ endSub:
                 Dim maxSerialNo As Integer = Me.MaxSerialNo()
                 Select Case Settings.SystemType
                     Case SystemTypes.TouchScreen, _
-                         SystemTypes.TouchScreenSeries4
+                         SystemTypes.TouchScreen1Series
                         existMaxServer = 1
-                    Case SystemTypes.Centralized, _
-                         SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                         SystemTypes.CompliantHRHI
+                    Case SystemTypes.TouchScreen128, _
+                         SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                         SystemTypes.Compliant
                         existMaxServer = 1
                     Case SystemTypes.Bacnet
                         ' These types keep one last-used number per server setting. The
@@ -833,8 +833,8 @@ endSub:
                     ' row has column 9 set to 0, so it is picked up here.
                     If serialNo = 0 Then
                         Select Case Settings.SystemType
-                            Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                                SystemTypes.CompliantHRHI
+                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                                SystemTypes.Compliant
                                 ' 結合室外
                                 If Me.Sheets.Rows(row).Tag Is Nothing Then
                                     ' Rows without a Tag are combined-model child rows. They are
@@ -892,8 +892,8 @@ endSub:
                 Select Case Settings.SystemType
                     Case SystemTypes.TouchScreen
                         existMaxServer = 1
-                    Case SystemTypes.TouchScreenSeries4, _
-                        SystemTypes.Centralized
+                    Case SystemTypes.TouchScreen1Series, _
+                        SystemTypes.TouchScreen128
                         existMaxServer = 1
 
                         ' 記憶をリセットしない様にする
@@ -1058,7 +1058,7 @@ endSub:
                 End If
 
                 NumberingModelID()
-                If Settings.SystemType = SystemTypes.IPCentralized Then
+                If Settings.SystemType = SystemTypes.WebBased Then
                     NumberingSerialNo()
                 End If
 
@@ -1146,12 +1146,12 @@ endSub:
 
         Public Sub ChangeServerItems()
             Select Case Settings.SystemType
-                Case SystemTypes.TouchScreen, SystemTypes.TouchScreenSeries4, SystemTypes.Centralized
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     ChangeServerItemsTouchScreen()
-                Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                         SystemTypes.CompliantHRHI
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                         SystemTypes.Compliant
                     ChangeServerItemsCompliant()
-                Case SystemTypes.IPCentralized
+                Case SystemTypes.WebBased
                     ChangeServerItemsWebBased()
                 Case SystemTypes.Bacnet
                     ChangeServerItemsBACnet()
@@ -1177,12 +1177,12 @@ endSub:
                             ' On TouchScreen the server number is 1-based, so 1 is subtracted to
                             ' get the index.
                             server = Settings.IntelligentServerSettings(outdoor.Server - 1)
-                        Case SystemTypes.TouchScreenSeries4, SystemTypes.Centralized
+                        Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                             server = Settings.ControllerSetting
-                        Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                             SystemTypes.CompliantHRHI
+                        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                             SystemTypes.Compliant
                             server = Settings.CompliantSetting
-                        Case SystemTypes.IPCentralized
+                        Case SystemTypes.WebBased
                             server = Settings.WebServerSetting
 
                             If Settings.SystemSetting.GatewayCount > 0 Then
@@ -1203,7 +1203,7 @@ endSub:
                     Dim hasExist As Boolean = False
                     For i As Integer = 0 To server.TcsNetCount - 1
                         Dim item = New ComboItem
-                        item.Content = server.TcsNetInterface(i).InterfaceNo
+                        item.Content = server.TcsNetInterface(i).InterfaceNo.ToString()
                         item.Value = server.TcsNetInterface(i).InterfaceNo
                         editor.Items.Add(item)
                         format += server.TcsNetInterface(i).InterfaceNo.ToString() & "|"
@@ -1229,7 +1229,7 @@ endSub:
                             Me.Sheets.SetValue(1, row, server.TcsNetInterface(0).InterfaceNo)
                             Dim isReadOnly As Boolean = False
                             Select Case Settings.SystemType
-                                Case SystemTypes.TouchScreen, SystemTypes.TouchScreenSeries4
+                                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                                     isReadOnly = True
                             End Select
                             Me.Sheets(1, row).Enabled = isReadOnly
@@ -1303,19 +1303,19 @@ endSub:
                         ' In the United States only the controller is listed for TouchScreen. For
                         ' TouchScreen and Series4 there, pulse interfaces come from the built-in
                         ' controller setting instead of from the server.
-                        If Settings.CountryType = CountryTypes.UnitedStates Then
+                        If Settings.CountryType = CountryTypes.NorthAmerica Then
                             serverList.Add(Settings.ControllerSetting)
                         Else
                             serverList.Add(Settings.ControllerSetting)
                             serverList.AddRange(Settings.IntelligentServerSettings)
                         End If
-                    Case SystemTypes.TouchScreenSeries4, SystemTypes.Centralized
+                    Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         serverList.Add(Settings.ControllerSetting)
-                    Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                         SystemTypes.CompliantHRHI
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                         SystemTypes.Compliant
                         serverList.Add(Settings.CompliantSetting)
-                    Case SystemTypes.IPCentralized
-                        If Settings.SystemSetting.IntegrationServer = Permissions.Disable Then
+                    Case SystemTypes.WebBased
+                        If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
                             serverList.Add(Settings.WebServerSetting)
                         Else
                             serverList.AddRange(Settings.GatawayServerSettings)
@@ -1333,9 +1333,9 @@ endSub:
                     Dim server As ServerSetting = serverList(s)
                     For modelI As Integer = 0 To server.PulseCount - 1
                         Dim io As RelayInterface
-                        If Settings.CountryType = CountryTypes.UnitedStates Then
+                        If Settings.CountryType = CountryTypes.NorthAmerica Then
                             If Settings.SystemType = SystemTypes.TouchScreen OrElse _
-                               Settings.SystemType = SystemTypes.TouchScreenSeries4 Then
+                               Settings.SystemType = SystemTypes.TouchScreen1Series Then
                                 io = Settings.ControllerBuildInSetting.PulseInterface(modelI)
                             Else
                                 io = server.PulseInterface(modelI)
@@ -1347,7 +1347,7 @@ endSub:
                             Dim channel As Channel = io.Channels(inI)
                             If channel.IOFunction = IOFunctions.PowerMeter Then
                                 Dim value As Integer
-                                If Settings.SystemType = SystemTypes.IPCentralized Then
+                                If Settings.SystemType = SystemTypes.WebBased Then
                                     ' Gateway channel number: 32 per server, 8 per interface, and
                                     ' a 1-based channel. Example: server 1, interface 2, channel
                                     ' index 3 gives 32 + 16 + 4 = 52. Values stay distinct only
@@ -1355,7 +1355,7 @@ endSub:
                                     ' has at most 8 channels.
                                     value = (8 * 4 * s) + (8 * modelI) + (inI + 1)
                                 Else
-                                    value = Settings.GetInterfaceUniqueNo(s, modelI, inI, IFFunctions.DigitalIn)
+                                    value = Settings.GetInterfaceUniqueNo(s, modelI, inI, IFFunctions.DigitalIO)
                                 End If
                                 Dim item As New ComboItem
                                 item.Content = channel.Name
@@ -1369,7 +1369,7 @@ endSub:
                         Next
                     Next
                 Next
-                If Settings.SystemType = SystemTypes.Centralized Then
+                If Settings.SystemType = SystemTypes.TouchScreen128 Then
                     For modelI As Integer = 0 To Settings.ControllerBuildInSetting.IOInterfacePulse.Length - 1
                         Dim io As RelayInterface = Settings.ControllerBuildInSetting.IOInterfacePulse(modelI)
                         For inI As Integer = 0 To io.Channels.Length - 1
@@ -1418,7 +1418,7 @@ endSub:
             editor.Items.Clear()
             ' Without an integration server there is a single choice, value 0. It is forced on
             ' every row and the column is locked.
-            If Settings.SystemSetting.IntegrationServer <> Permissions.Enable Then
+            If Settings.SystemSetting.IntegrationServer <> Permissions.Allowed Then
                 Dim item As New ComboItem
                 item.Content = Settings.WebServerSetting.MasterName
                 item.Value = 0
@@ -1581,10 +1581,10 @@ endSub:
             Select Case Settings.SystemType
                 Case SystemTypes.TouchScreen
                     maxMessage = GetMessage(MessageID.M273)
-                Case SystemTypes.TouchScreenSeries4, SystemTypes.Centralized
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     maxMessage = GetMessage(MessageID.M273)
-                Case SystemTypes.CompliantVRF, SystemTypes.CompliantEHP, SystemTypes.CompliantWater,
-                     SystemTypes.CompliantHRHI
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series,
+                     SystemTypes.Compliant
                     maxMessage = GetMessage(MessageID.M272)
                 Case SystemTypes.Bacnet
                     maxMessage = GetMessage(MessageID.M273)

@@ -51,10 +51,10 @@ Namespace Sheets
 					Next
 				Next
 
-				ChangeDisplayFormat(PulseDataSheetColumns.MagnificationCsvValue)
-				ChangeDisplayFormat(PulseDataSheetColumns.PrevCouenterCsvValue)
-				ChangeDisplayFormat(PulseDataSheetColumns.PresentCouenterCsvValue)
-				ChangeDisplayFormat(PulseDataSheetColumns.AbnormalityCsvValue)
+				ChangeDisplayFormat(PulseDataSheetColumns.ConstantPulse)
+				ChangeDisplayFormat(PulseDataSheetColumns.PowerStartValue)
+				ChangeDisplayFormat(PulseDataSheetColumns.PowerPresentValue)
+				ChangeDisplayFormat(PulseDataSheetColumns.PowerCountValue)
 			Finally
 				EndOperation()
 			End Try

@@ -95,21 +95,21 @@ Namespace Sheets
                 ' system types with an empty Case leave the whole sheet hidden.
                 HiddenAll()
                 Select Case Settings.SystemType
-                    Case Midarel.Entity.SystemTypes.TouchScreen, Midarel.Entity.SystemTypes.TouchScreenPlus
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                         ChangeInterfaceHiddenTouchScreen(selectedIndex)
-                    Case Midarel.Entity.SystemTypes.TouchScreen128
+                    Case SystemTypes.TouchScreen128
                         ChangeInterfaceHiddenTouchScreen128()
-                    Case Midarel.Entity.SystemTypes.Compliant4, Midarel.Entity.SystemTypes.Compliant8, _
-                         Midarel.Entity.SystemTypes.Compliant16, Midarel.Entity.SystemTypes.Compliant31
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
+                         SystemTypes.Compliant1Series, SystemTypes.Compliant
                         ChangeInterfaceHiddenCompliant()
-                    Case Midarel.Entity.SystemTypes.OnboardWebBased
+                    Case SystemTypes.WebBased
                         ChangeInterfaceHiddenWebBased(selectedIndex)
-                    Case Midarel.Entity.SystemTypes.PURY
-                    Case Midarel.Entity.SystemTypes.STC
-                    Case Midarel.Entity.SystemTypes.EnvironmentalController
-                    Case Midarel.Entity.SystemTypes.VantiveI
-                    Case Midarel.Entity.SystemTypes.VantiveII
-                    Case Midarel.Entity.SystemTypes.VAM
+                    Case SystemTypes.BACnet
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
             Finally
                 EndOperation()
@@ -124,21 +124,21 @@ Namespace Sheets
             Try
                 BeginOperation()
                 Select Case Settings.SystemType
-                    Case Midarel.Entity.SystemTypes.TouchScreenPlus, Midarel.Entity.SystemTypes.TouchScreen
+                    Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen
                         SetHeaderTouchScreen(selectedIndex)
-                    Case Midarel.Entity.SystemTypes.TouchScreen128
+                    Case SystemTypes.TouchScreen128
                         SetHeaderTouchScreen128()
-                    Case Midarel.Entity.SystemTypes.Compliant4, Midarel.Entity.SystemTypes.Compliant8, _
-                    Midarel.Entity.SystemTypes.Compliant16, Midarel.Entity.SystemTypes.Compliant31
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
+                    SystemTypes.Compliant1Series, SystemTypes.Compliant
                         SetHeaderCompliant()
-                    Case Midarel.Entity.SystemTypes.OnboardWebBased
+                    Case SystemTypes.WebBased
                         SetHeaderWebBased(selectedIndex)
-                    Case Midarel.Entity.SystemTypes.PURY
-                    Case Midarel.Entity.SystemTypes.STC
-                    Case Midarel.Entity.SystemTypes.EnvironmentalController
-                    Case Midarel.Entity.SystemTypes.VantiveI
-                    Case Midarel.Entity.SystemTypes.VantiveII
-                    Case Midarel.Entity.SystemTypes.VAM
+                    Case SystemTypes.BACnet
+                    Case SystemTypes.BACnetGW
+                    Case SystemTypes.BACnetIcont
+                    Case SystemTypes.BACnetAAC
+                    Case SystemTypes.ChillerRemote
+                    Case SystemTypes.MultiRemote
                 End Select
             Finally
                 EndOperation()
@@ -150,21 +150,21 @@ Namespace Sheets
         Public Sub SetName()
 
             Select Case Settings.SystemType
-                Case Midarel.Entity.SystemTypes.TouchScreen, Midarel.Entity.SystemTypes.TouchScreenPlus
+                Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
                     SetNameTouchScreen()
-                Case Midarel.Entity.SystemTypes.TouchScreen128
+                Case SystemTypes.TouchScreen128
                     SetNameTouchScreen128()
-                Case Midarel.Entity.SystemTypes.Compliant4, Midarel.Entity.SystemTypes.Compliant8, _
-                Midarel.Entity.SystemTypes.Compliant16, Midarel.Entity.SystemTypes.Compliant31
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
+                SystemTypes.Compliant1Series, SystemTypes.Compliant
                     SetNameCompliant()
-                Case Midarel.Entity.SystemTypes.OnboardWebBased
+                Case SystemTypes.WebBased
                     SetNameWebBased()
-                Case Midarel.Entity.SystemTypes.PURY
-                Case Midarel.Entity.SystemTypes.STC
-                Case Midarel.Entity.SystemTypes.EnvironmentalController
-                Case Midarel.Entity.SystemTypes.VantiveI
-                Case Midarel.Entity.SystemTypes.VantiveII
-                Case Midarel.Entity.SystemTypes.VAM
+                Case SystemTypes.BACnet
+                Case SystemTypes.BACnetGW
+                Case SystemTypes.BACnetIcont
+                Case SystemTypes.BACnetAAC
+                Case SystemTypes.ChillerRemote
+                Case SystemTypes.MultiRemote
             End Select
         End Sub
         ''' <summary>
@@ -184,7 +184,7 @@ Namespace Sheets
             Try
                 BeginOperation()
                 Select Case Settings.SystemType
-                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreenPlus
+                    Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series
 
                         SetValueTouchScreen(selectedIndex)
 
@@ -192,26 +192,26 @@ Namespace Sheets
 
                         SetValueTouchScreen128()
 
-                    Case SystemTypes.Compliant4, SystemTypes.Compliant8, SystemTypes.Compliant16, _
-                        SystemTypes.Compliant31
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, _
+                        SystemTypes.Compliant
 
                         SetValueCompliant()
 
-                    Case SystemTypes.OnboardWebBased
+                    Case SystemTypes.WebBased
 
                         SetValueWebBased(selectedIndex)
 
-                    Case SystemTypes.PURY
+                    Case SystemTypes.BACnet
 
-                    Case SystemTypes.STC
+                    Case SystemTypes.BACnetGW
 
-                    Case SystemTypes.EnvironmentalController
+                    Case SystemTypes.BACnetIcont
 
-                    Case SystemTypes.VantiveI
+                    Case SystemTypes.BACnetAAC
 
-                    Case SystemTypes.VantiveII
+                    Case SystemTypes.ChillerRemote
 
-                    Case SystemTypes.VAM
+                    Case SystemTypes.MultiRemote
 
                 End Select
             Finally
@@ -235,7 +235,7 @@ Namespace Sheets
             ChangeInterfaceHiddenRepeatedly(setting)
         End Sub
         Private Sub ChangeInterfaceHiddenTouchScreen(ByVal selectedIndex As Integer)
-            If Settings.CountryType = CountryTypes.Control AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
+            If Settings.CountryType = CountryTypes.Other AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
                 Dim setting As ServerSetting = Settings.IntelligentServerSettings(selectedIndex)
                 ChangeInterfaceHiddenRepeatedly(setting)
             Else
@@ -271,7 +271,7 @@ Namespace Sheets
             ' cells are cleared here; the channel objects themselves are not touched.
             For interfaceIndex As Integer = setting.PulseCount To setting.PulseInterface.Length - 1
                 For channelIndex As Integer = 0 To 7
-                    Me.Sheets.SetValue(0, interfaceIndex * 8 + channelIndex, IOFunctions.Empty)
+                    Me.Sheets.SetValue(0, interfaceIndex * 8 + channelIndex, IOFunctions.None)
                     Me.Sheets.SetValue(1, interfaceIndex * 8 + channelIndex, 0)
                     Me.Sheets.SetValue(2, interfaceIndex * 8 + channelIndex, "")
                     Me.Sheets.SetValue(3, interfaceIndex * 8 + channelIndex, 0)
@@ -299,7 +299,7 @@ Namespace Sheets
             ' from PulseCount up to 3 are cleared.
             For interfaceIndex = setting.PulseCount To 3
                 For channelIndex As Integer = 0 To 7
-                    Me.Sheets.SetValue(0, iRow + interfaceIndex * 8 + channelIndex, IOFunctions.Empty)
+                    Me.Sheets.SetValue(0, iRow + interfaceIndex * 8 + channelIndex, IOFunctions.None)
                     Me.Sheets.SetValue(1, iRow + interfaceIndex * 8 + channelIndex, 0)
                     Me.Sheets.SetValue(2, iRow + interfaceIndex * 8 + channelIndex, "")
                     Me.Sheets.SetValue(3, iRow + interfaceIndex * 8 + channelIndex, 0)
@@ -362,8 +362,8 @@ Namespace Sheets
                     ' unitPos 35 becomes interface 3.
                     unitPos -= BuildInIOUnitPosition + 1
                 End If
-                If Settings.CountryType = ComboCtlListItem.CTRTYPE_IVS Then
-                    If Settings.SystemType = SystemTypes.TouchScreen OrElse Settings.SystemType = SystemTypes.TouchScreenPlus Then
+                If Settings.CountryType = CountryTypes.Japan Then
+                    If Settings.SystemType = SystemTypes.TouchScreen OrElse Settings.SystemType = SystemTypes.TouchScreen1Series Then
                         ' For this country type on TouchScreen systems, channels come from the
                         ' built-in settings rather than from the setting passed in.
                         Return Settings.ControllerBuildInSetting.PulseInterface(unitPos).Channels(chPos)
@@ -385,13 +385,13 @@ Namespace Sheets
         ''' 見出しをセットします(Web同時相互タイプ以外)
         ''' </summary>
         Public Sub SetHeaderTouchScreen(ByVal selectedIndex As Integer)
-            If Settings.CountryType = CountryTypes.Control AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
+            If Settings.CountryType = CountryTypes.Other AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
                 Dim setting As ServerSetting = Settings.IntelligentServerSettings(selectedIndex)
                 SetHeaderRepeatedly(setting, False)
             Else
                 If selectedIndex <> 1 Then
                     Dim setting As ServerSetting = Settings.ControllerSetting
-                    SetHeaderRepeatedly(setting, Settings.CountryType = ComboCtlListItem.CTRTYPE_IVS)
+                    SetHeaderRepeatedly(setting, Settings.CountryType = CountryTypes.Japan)
                 End If
             End If
         End Sub
@@ -474,7 +474,7 @@ Namespace Sheets
         '''     名前をセットします(Web同時相互タイプ以外)
         ''' </summary>
         Private Sub SetNameTouchScreen()
-            If Settings.CountryType = CountryTypes.Control AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
+            If Settings.CountryType = CountryTypes.Other AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
                 ' The loop count comes from GatewayCount rather than from the size of
                 ' IntelligentServerSettings.
                 For serverIndex As Integer = 0 To Settings.SystemSetting.GatewayCount - 1
@@ -496,7 +496,7 @@ Namespace Sheets
 
                     Dim [interface] As RelayInterface = New RelayInterface
 
-                    If Settings.CountryType = ComboCtlListItem.CTRTYPE_IVS Then
+                    If Settings.CountryType = CountryTypes.Japan Then
                         [interface] = Settings.ControllerBuildInSetting.PulseInterface(interfaceIndex)
                     Else
                         [interface] = Settings.ControllerSetting.PulseInterface(interfaceIndex)
@@ -571,12 +571,12 @@ Namespace Sheets
         ''' 値をセットします(Web同時相互タイプ以外)
         ''' </summary>
         Private Sub SetValueTouchScreen(ByVal selectedIndex As Integer)
-            If Settings.CountryType = CountryTypes.Control AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
+            If Settings.CountryType = CountryTypes.Other AndAlso Settings.SystemType = SystemTypes.TouchScreen Then
                 Dim setting As ServerSetting = Settings.IntelligentServerSettings(selectedIndex)
                 SetValueRepeatedly(setting, False)
             Else
                 Dim setting As ServerSetting = Settings.ControllerSetting
-                SetValueRepeatedly(setting, Settings.CountryType = ComboCtlListItem.CTRTYPE_IVS)
+                SetValueRepeatedly(setting, Settings.CountryType = CountryTypes.Japan)
             End If
         End Sub
         ''' <summary>
@@ -702,7 +702,7 @@ Namespace Sheets
 
 
                             Dim channelNo = 0
-                            If Settings.SystemType = SystemTypes.OnboardWebBased Then
+                            If Settings.SystemType = SystemTypes.WebBased Then
                                 ' The number assumes four interfaces per server and eight channels
                                 ' per interface, 1-based. For example, server 1, interface 2,
                                 ' channel 3 gives (1*4+2)*8+3+1 = 52.
@@ -735,7 +735,7 @@ Namespace Sheets
             Select Case ioFunction
 
                 ' Only InstantaneousPower is checked. Every other function returns False.
-                Case IOFunctions.InstantaneousPower
+                Case IOFunctions.PowerMeter
 
                     For Each indoor In Settings.ZoneSetting.GetIndoorList
                         If indoor.PowerMeterChannel = iInterfaceUniqueNo Then
@@ -779,7 +779,7 @@ Namespace Sheets
         Public Sub NumberingPowerMeterNo()
 
             Dim targetChannels As IEnumerable(Of InterfaceDetail) = _
-                SettingUtility.GetTargetInterfaces(Me.Settings, IOFunctions.InstantaneousPower)
+                SettingUtility.GetTargetInterfaces(Me.Settings, IOFunctions.PowerMeter)
 
             For Each target In targetChannels
                 ' Only channels with serial number 0 get a number; existing numbers are kept.

@@ -60,7 +60,7 @@ Namespace Sheets
         ''' </summary>
         ''' <param name="sheets">シート</param>
         ''' <param name="settings">設定</param>
-        Public Sub New(sheets As SettingSheet, settings As Entity.Settings)
+        Public Sub New(sheets As SettingSheet, settings As Midarel.Entity.Settings)
             MyBase.New(sheets, settings)
         End Sub
 
@@ -95,10 +95,10 @@ Namespace Sheets
 
                 Select Case Me.Settings.SystemType
                     'タッチスクリーン
-                    Case SystemTypes.SSystem, SystemTypes.FCSystem, SystemTypes.FCRepairService
+                    Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         Call Me.ChangeSettingHiddenTouchScreen()
                     'CT Tool
-                    Case SystemTypes.Compliant, SystemTypes.CompliantS, SystemTypes.CompliantFC, SystemTypes.CompliantFCRepairService
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                         Call Me.ChangeSettingHiddenCompliant()
                     'WebBased特殊処理
                     Case SystemTypes.WebBased
@@ -123,7 +123,7 @@ Namespace Sheets
         Public Sub SetName()
 
             Select Case Me.Settings.SystemType
-                Case SystemTypes.SSystem
+                Case SystemTypes.TouchScreen0Series
                     'タッチスクリーン
                     Me.Settings.ControllerSetting.MasterName = Me.Sheets.RowHeaders(0, TouchScreenDisplayRow).Caption
                     For count As Integer = 0 To Me.Settings.IntelligentServerSettings.Length - 1
@@ -131,10 +131,10 @@ Namespace Sheets
                         ' below the touch-screen row.
                         Me.Settings.IntelligentServerSettings(count).MasterName = Me.Sheets.RowHeaders(0, TouchScreenDisplayRow + count + 1).Caption
                     Next
-                Case SystemTypes.FCSystem, SystemTypes.FCRepairService
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     'タッチスクリーン
                     Me.Settings.ControllerSetting.MasterName = Me.Sheets.RowHeaders(0, TouchScreenDisplayRow).Caption
-                Case SystemTypes.Compliant, SystemTypes.CompliantS, SystemTypes.CompliantFC, SystemTypes.CompliantFCRepairService
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     'CT Tool
                     Me.Settings.CompliantSetting.MasterName = Me.Sheets.RowHeaders(0, CompliantDisplayRow).Caption
                 Case SystemTypes.WebBased
@@ -204,7 +204,7 @@ Namespace Sheets
                         Dim sheetRow As Row = .Rows(rowCount)
                         ' The row minus the start row gives the settings index, e.g. touch-screen
                         ' row 9 reads ServerSettings(0).
-                        Dim serverSetting As Entity.ServerSetting = Me.Settings.ServerSettings(rowCount - Me.GetStartRowPosition)
+                        Dim serverSetting As Midarel.Entity.ServerSetting = Me.Settings.ServerSettings(rowCount - Me.GetStartRowPosition)
 
                         'タグに対応する設定を紐づける
                         sheetRow.Tag = serverSetting
@@ -223,10 +223,10 @@ Namespace Sheets
 
                         Select Case Me.Settings.SystemType
                             'タッチスクリーン
-                            Case SystemTypes.FCSystem, SystemTypes.FCRepairService
+                            Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                                 'タッチスクリーンの場合、リレースレーブボード
                                 '接点入出力基板、パルス入力基板数は固定値
-                                If Me.Settings.SystemType = SystemTypes.FCRepairService Then
+                                If Me.Settings.SystemType = SystemTypes.TouchScreen128 Then
                                     '２固定
                                     Me.Sheets.SetValue(4, rowCount, 2)
                                     ' FCRepairService writes 2 to column 4 no matter what
@@ -239,11 +239,11 @@ Namespace Sheets
                                 End If
                                 ' The lower bound of 1 applies to both FC branches.
                                 Me.SetMinValue(4, rowCount, 1)
-                            Case SystemTypes.Compliant, SystemTypes.CompliantS, SystemTypes.CompliantFC, SystemTypes.CompliantFCRepairService
+                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                                 ' Compliant types always show 2, ignoring the stored TcsNetCount.
                                 Me.Sheets.SetValue(4, rowCount, 2)
                             Case SystemTypes.BACnet
-                                If Me.Settings.ServerType = ServerTypes.BPlus Then
+                                If Me.Settings.ServerType = ServerTypes.Lsv6e Then
                                     ' B-Plus limits column 4 to 1 to 12 in a two-digit format.
                                     ' Other BACnet servers get only the lower bound.
                                     Me.SetMaxValue(4, rowCount, 12)
@@ -289,7 +289,7 @@ Namespace Sheets
             Dim flag As Boolean = True
 
             '入力不可
-            If Me.Settings.SystemSetting.IntegrationServer <> Permissions.NONE Then
+            If Me.Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                 'WEBサーバー設定不可
                 flag = False
                 Me.Sheets.Reentrant = False
@@ -322,7 +322,7 @@ Namespace Sheets
 
                 '入力不可
                 If count - 1 < Me.Settings.SystemSetting.GatewayCount _
-                 AndAlso Me.Settings.SystemSetting.IntegrationServer <> Permissions.NONE Then
+                 AndAlso Me.Settings.SystemSetting.IntegrationServer <> Permissions.NotAllowed Then
                     'ゲートウェイー
                     flag = False
                 End If
@@ -342,7 +342,7 @@ Namespace Sheets
             'タッチスクリーン表示
             Me.Sheets.Rows(TouchScreenDisplayRow).Hidden = False
             ' Only SSystem shows the local-server rows, one per gateway starting at row 10.
-            If Me.Settings.SystemType = SystemTypes.SSystem Then
+            If Me.Settings.SystemType = SystemTypes.TouchScreen0Series Then
                 'タッチスクリーンCT表示
                 For count As Integer = 0 To Me.Settings.SystemSetting.GatewayCount - 1
                     Me.Sheets.Rows(count + LocalServerDisplayStartRow).Hidden = False
@@ -350,7 +350,7 @@ Namespace Sheets
 
                 ' TW hides column 5 and disables only column 4 on the touch-screen row. Other
                 ' countries enable columns 5 and 6 on rows 10 to 13 and disable 4 to 6 on row 9.
-                If Me.Settings.CountryType = CountryTypes.TW Then
+                If Me.Settings.CountryType = CountryTypes.Other Then
                     '旧バージョンの下位互換
                     Me.Sheets.Columns(TouchScreen0SeriesHiddenCol).Hidden = True
                     '選択不可
@@ -374,7 +374,7 @@ Namespace Sheets
             Me.Sheets.Columns(TouchScreenHiddenCol).Hidden = True
 
             '特殊処理
-            If (Me.Settings.CountryType = CountryTypes.TW AndAlso Me.Settings.SystemType = SystemTypes.SSystem) Then
+            If (Me.Settings.CountryType = CountryTypes.Other AndAlso Me.Settings.SystemType = SystemTypes.TouchScreen0Series) Then
                 'タッチ0系の制約の考慮
                 Me.SetMaxValue(6, 9, 31)
             End If
@@ -427,12 +427,12 @@ Namespace Sheets
             Next
             Me.Sheets.Columns(BACnetHiddenCol1).Hidden = True
             Me.Sheets.Columns(BACnetHiddenCol2).Hidden = True
-            If Me.Settings.CountryType <> CountryTypes.TW Then
+            If Me.Settings.CountryType <> CountryTypes.Other Then
                 ' Column 5 stays visible for BACnet only in TW.
                 Me.Sheets.Columns(BACnetHiddenCol3).Hidden = True
             End If
             ' Server type B also hides column 4.
-            If Me.Settings.ServerType = ServerTypes.B Then
+            If Me.Settings.ServerType = ServerTypes.Lsv4e Then
                 Me.Sheets.Columns(CompliantHiddenCol2).Hidden = True
             End If
         End Sub
@@ -469,10 +469,10 @@ Namespace Sheets
             ' Touch screens start at row 9 and Compliant types at row 14; every other type,
             ' including unlisted ones, starts at row 0.
             Select Case Me.Settings.SystemType
-                Case SystemTypes.FCSystem, SystemTypes.FCRepairService, SystemTypes.SSystem
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128, SystemTypes.TouchScreen0Series
                     'タッチスクリーン
                     startRowPosition = TouchScreenDisplayRow
-                Case SystemTypes.Compliant, SystemTypes.CompliantS, SystemTypes.CompliantFC, SystemTypes.CompliantFCRepairService
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     'CT Tool
                     startRowPosition = CompliantDisplayRow
                 Case SystemTypes.WebBased

@@ -220,17 +220,17 @@ Namespace Sheets
                 ' HiddenAll leaves. System types not listed get no rows shown here.
                 HiddenAll()
                 Select Case Settings.SystemType
-                    Case SystemTypes.COM, SystemTypes.Plus, SystemTypes.Lite
+                    Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         ChangeSettingHiddenTouchScreen(isSecretMode)
-                    Case SystemTypes.CC_CT, SystemTypes.CC_RS, SystemTypes.CT, SystemTypes.CR
+                    Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         ChangeSettingHiddenCompliant(isSecretMode)
-                    Case SystemTypes.Web
+                    Case SystemTypes.WebBased
                         ChangeSettingHiddenWebBased()
                     Case SystemTypes.BACnet
                         ChangeSettingHiddenBACnet(isSecretMode)
                     Case SystemTypes.ChillerRemote
                         ChangeSettingHiddenChillerRemote()
-                    Case SystemTypes.MR
+                    Case SystemTypes.MultiRemote
                         ChangeSettingHiddenMultiRemote()
                 End Select
             Finally
@@ -246,11 +246,11 @@ Namespace Sheets
         Private Sub ChangeSettingHiddenTouchScreen(ByVal isSecretMode As Boolean)
             With Sheets
                 Select Case Settings.SystemType
-                    Case SystemTypes.COM
+                    Case SystemTypes.TouchScreen0Series
                         .Rows(0).Hidden = False
                         .Rows(1).Hidden = False
                         .Rows(3).Hidden = False
-                        If (Settings.CountryType = CountryTypes.CN) Then
+                        If (Settings.CountryType = CountryTypes.Other) Then
                             .Rows(4).Hidden = False
                             .Rows(5).Hidden = False
                         End If
@@ -269,10 +269,10 @@ Namespace Sheets
                         .Rows(23).Hidden = False
                         .Rows(24).Hidden = False
                         .Rows(25).Hidden = False
-                        If (Settings.CountryType = CountryTypes.CN) Then
+                        If (Settings.CountryType = CountryTypes.Other) Then
                             .Rows(34).Hidden = False
                         End If
-                    Case SystemTypes.Plus, SystemTypes.Lite
+                    Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         If SettingUtility.IsTouchScreenCT(Settings) Then
                             .Rows(0).Hidden = False
                             .Rows(6).Hidden = False
@@ -291,7 +291,7 @@ Namespace Sheets
                             For i As Integer = 76 To 85
                                 .Rows(i).Hidden = False
                             Next i
-                            If Settings.CountryType <> CountryTypes.CN Then
+                            If Settings.CountryType <> CountryTypes.Other Then
                                 .Rows(10).Hidden = False
                                 .Rows(11).Hidden = False
                             End If
@@ -346,12 +346,12 @@ Namespace Sheets
         Private Sub ChangeSettingHiddenCompliant(ByVal isSecretMode As Boolean)
             With Sheets
                 Select Case Settings.SystemType
-                    Case SystemTypes.CC_CT, SystemTypes.CC_RS
+                    Case SystemTypes.Compliant, SystemTypes.Compliant
                         .Rows(0).Hidden = False
                         .Rows(6).Hidden = False
                         .Rows(7).Hidden = False
                         .Rows(8).Hidden = False
-                        If Settings.CountryType = CountryTypes.CN Then
+                        If Settings.CountryType = CountryTypes.Other Then
                             .Rows(9).Hidden = False
                         End If
                         .Rows(16).Hidden = False
@@ -362,9 +362,9 @@ Namespace Sheets
                         For i As Integer = 76 To 85
                             .Rows(i).Hidden = False
                         Next i
-                    Case SystemTypes.CT
+                    Case SystemTypes.Compliant0Series
                         .Rows(0).Hidden = False
-                        If Settings.CountryType <> CountryTypes.ME_PGEC_ESMA Then
+                        If Settings.CountryType <> CountryTypes.Other Then
                             .Rows(4).Hidden = False
                         End If
                         .Rows(6).Hidden = False
@@ -381,14 +381,14 @@ Namespace Sheets
                         For i As Integer = 76 To 85
                             .Rows(i).Hidden = False
                         Next i
-                    Case SystemTypes.CR
+                    Case SystemTypes.Compliant1Series
                         .Rows(0).Hidden = False
                         .Rows(4).Hidden = False
                         .Rows(6).Hidden = False
                         .Rows(7).Hidden = False
                         .Rows(8).Hidden = False
                         .Rows(9).Hidden = False
-                        If Settings.CountryType = CountryTypes.AP_CYDENIX_BN Then
+                        If Settings.CountryType = CountryTypes.Other Then
                             .Rows(10).Hidden = False
                             .Rows(11).Hidden = False
                         End If
@@ -447,7 +447,7 @@ Namespace Sheets
                 .Rows(45).Hidden = False
 
                 Select Case Settings.ServerType
-                    Case ServerTypes.iTCCT, ServerTypes.BMS
+                    Case ServerTypes.TouchScreenTypeCT, ServerTypes.TouchScreenTypeCT128
                         .Rows(35).Hidden = False
                         .Rows(36).Hidden = False
                         .Rows(37).Hidden = False
@@ -466,7 +466,7 @@ Namespace Sheets
                         .Rows(55).Hidden = False
                         .Rows(65).Hidden = False
                         .Rows(66).Hidden = False
-                    Case ServerTypes.Air, ServerTypes.Lon
+                    Case ServerTypes.Chiller, ServerTypes.CommonController
                         .Rows(44).Hidden = False
                         .Rows(63).Hidden = False
                         .Rows(64).Hidden = False
@@ -489,11 +489,11 @@ Namespace Sheets
                         .Rows(53).Hidden = Not isSecretMode
                         .Rows(54).Hidden = Not isSecretMode
                         .Rows(55).Hidden = Not isSecretMode
-                    Case ServerTypes.Non
+                    Case ServerTypes.None
                         ' With no server, rows 30 and 31 stay visible but cannot be edited.
                         .Rows(30).Enabled = False
                         .Rows(31).Enabled = False
-                    Case ServerTypes.BACnetQUANOTO
+                    Case ServerTypes.BACnet
                         .Rows(44).Hidden = False
                         .Rows(46).Hidden = False
                         .Rows(63).Hidden = False
@@ -570,7 +570,7 @@ Namespace Sheets
             If comboItems.Count = 0 Then
                 Return
             End If
-            If Settings.SystemType = SystemTypes.Web Then
+            If Settings.SystemType = SystemTypes.WebBased Then
                 Return
             End If
             ' CellEditor reflects the current cell, so the current cell is moved to row 17 first.
@@ -658,9 +658,9 @@ Namespace Sheets
 
             SetMinValue(0, 6, 1)
             Select Case Settings.SystemType
-                Case SystemTypes.CC_CT, SystemTypes.CC_RS, SystemTypes.CT, SystemTypes.CR
+                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     SetMaxValue(0, 6, 128)
-                Case SystemTypes.BACnet, SystemTypes.MR
+                Case SystemTypes.BACnet, SystemTypes.MultiRemote
                     ' For BACnet and MR, the indoor maximum comes from ConstUtility and depends on
                     ' the current settings.
                     SetMaxValue(0, 6, ConstUtility.GetMaxIndoor(Settings))

@@ -74,17 +74,17 @@ Namespace Sheets
             ' TSC and TSC_II allow 512 of each kind, TSC_CT128 allows 128 of each, and the CTA
             ' types and all others allow 32 floors, rooms and tenants and 64 areas.
             Select Case Me.Settings.SystemType
-                Case SystemTypes.TSC, SystemTypes.TSC_II
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
                     _maxNameCount(ZoneNameItems.Floor) = FloorMaxNamesTsc
                     _maxNameCount(ZoneNameItems.Tenant) = TenantMaxNamesTsc
                     _maxNameCount(ZoneNameItems.Area) = AreaMaxNamesTsc
                     _maxNameCount(ZoneNameItems.MonthlyReportTenant) = MonthlyTenantMaxNamesTsc
-                Case SystemTypes.TSC_CT128
+                Case SystemTypes.TouchScreen128
                     _maxNameCount(ZoneNameItems.Floor) = MaxNamesTscCT128
                     _maxNameCount(ZoneNameItems.Tenant) = MaxNamesTscCT128
                     _maxNameCount(ZoneNameItems.Area) = MaxNamesTscCT128
                     _maxNameCount(ZoneNameItems.MonthlyReportTenant) = MaxNamesTscCT128
-                Case SystemTypes.CTA5, SystemTypes.CTA7, SystemTypes.CTA9, SystemTypes.CTA10
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     _maxNameCount(ZoneNameItems.Floor) = FloorMaxNamesCm
                     _maxNameCount(ZoneNameItems.Tenant) = TenantMaxNamesCm
                     _maxNameCount(ZoneNameItems.Area) = AreaMaxNamesCm
@@ -137,13 +137,13 @@ Namespace Sheets
                     ChangeMonthlyReportTenantItem()
 
                     '追加した行に初期値をセットする
-                    .SetValue(SpreadCol.ZoneNames.ListDisplayValidity, r, entity.ListDisplayValidity)
-                    .SetValue(SpreadCol.ZoneNames.TallyClassification, r, entity.TallyClassification)
-                    .SetValue(SpreadCol.ZoneNames.MonthlyReportTenantNo, r, entity.MonthlyReportTenantNo)
+                    .SetValue(ZoneNameSettingColumns.ListDisplayValidity, r, entity.ListDisplayValidity)
+                    .SetValue(ZoneNameSettingColumns.TallyClassification, r, entity.TallyClassification)
+                    .SetValue(ZoneNameSettingColumns.MonthlyReportTenantNo, r, entity.MonthlyReportTenantNo)
                     '行ヘッダーに登録ナンバーをセット
                     .RowHeaders(0, r).Caption = entity.No.ToString
                     '登録ナンバーセル更新
-                    .SetValue(SpreadCol.ZoneNames.No, r, entity.No)
+                    .SetValue(ZoneNameSettingColumns.No, r, entity.No)
                 End With
 
             Finally
@@ -194,8 +194,8 @@ Namespace Sheets
 
                     '行ヘッダーに登録ナンバーをセット
                     .RowHeaders(0, copyTo.Row).Caption = z.No.ToString
-                    .SetValue(SpreadCol.ZoneNames.No, copyTo.Row, z.No)
-                    .SetValue(SpreadCol.ZoneNames.Name, copyTo.Row, zoneName)
+                    .SetValue(ZoneNameSettingColumns.No, copyTo.Row, z.No)
+                    .SetValue(ZoneNameSettingColumns.Name, copyTo.Row, zoneName)
 
                     '追加行に「アクティブ・セル」を移動
                     .ActivePosition = New Position(0, copyTo.Row)
@@ -348,12 +348,12 @@ Namespace Sheets
                 ChangeMonthlyReportTenantItem()
 
                 '挿入した行に初期値をセットする
-                Me.Sheets.SetValue(SpreadCol.ZoneNames.ListDisplayValidity, row, entity.ListDisplayValidity)
-                Me.Sheets.SetValue(SpreadCol.ZoneNames.TallyClassification, row, entity.TallyClassification)
-                Me.Sheets.SetValue(SpreadCol.ZoneNames.MonthlyReportTenantNo, row, entity.MonthlyReportTenantNo)
+                Me.Sheets.SetValue(ZoneNameSettingColumns.ListDisplayValidity, row, entity.ListDisplayValidity)
+                Me.Sheets.SetValue(ZoneNameSettingColumns.TallyClassification, row, entity.TallyClassification)
+                Me.Sheets.SetValue(ZoneNameSettingColumns.MonthlyReportTenantNo, row, entity.MonthlyReportTenantNo)
                 '行ヘッダーに登録ナンバーをセット
                 Me.Sheets.RowHeaders(0, row).Caption = entity.No.ToString
-                Me.Sheets.SetValue(SpreadCol.ZoneNames.No, row, entity.No)
+                Me.Sheets.SetValue(ZoneNameSettingColumns.No, row, entity.No)
             Finally
                 EndOperation()
             End Try
@@ -487,7 +487,7 @@ Namespace Sheets
 
                     ' The name length limit is applied to the column editor before any rows are
                     ' filled.
-                    ChangeInputLimit(SpreadCol.ZoneNames.Name)
+                    ChangeInputLimit(ZoneNameSettingColumns.Name)
 
                     For row As Integer = 0 To zoneNames.Count - 1
                         With Me.Sheets
@@ -506,21 +506,21 @@ Namespace Sheets
                     Select Case _zoneNameItem
                         Case ZoneNameItems.Floor, ZoneNameItems.Area
                             'フロア、エリアの場合、「月報テナント」列「タリー区分」列は非表示
-                            .Columns(SpreadCol.ZoneNames.MonthlyReportTenantNo).Hidden = True
-                            .Columns(SpreadCol.ZoneNames.TallyClassification).Hidden = True
+                            .Columns(ZoneNameSettingColumns.MonthlyReportTenantNo).Hidden = True
+                            .Columns(ZoneNameSettingColumns.TallyClassification).Hidden = True
                         Case ZoneNameItems.MonthlyReportTenant
-                            .Columns(SpreadCol.ZoneNames.MonthlyReportTenantNo).Hidden = True
-                            .Columns(SpreadCol.ZoneNames.TallyClassification).Hidden = False
+                            .Columns(ZoneNameSettingColumns.MonthlyReportTenantNo).Hidden = True
+                            .Columns(ZoneNameSettingColumns.TallyClassification).Hidden = False
                         Case ZoneNameItems.Tenant
                             '部屋の場合、「月報テナント」列は表示
                             'タリー区分は非表示
-                            .Columns(SpreadCol.ZoneNames.MonthlyReportTenantNo).Hidden = False
-                            .Columns(SpreadCol.ZoneNames.TallyClassification).Hidden = True
+                            .Columns(ZoneNameSettingColumns.MonthlyReportTenantNo).Hidden = False
+                            .Columns(ZoneNameSettingColumns.TallyClassification).Hidden = True
                     End Select
 
                     'データ表示後, 1行目の名称へフォーカス設定
                     If .MaxRows > 0 Then
-                        .ActivePosition = New Position(SpreadCol.ZoneNames.Name, 0)
+                        .ActivePosition = New Position(ZoneNameSettingColumns.Name, 0)
                     End If
 
                 End With
@@ -543,13 +543,13 @@ Namespace Sheets
                 .Rows(row).Tag = zoneName
 
                 .RowHeaders(0, row).Caption = zoneName.No.ToString
-                .SetValue(SpreadCol.ZoneNames.No, row, zoneName.No)
-                .SetValue(SpreadCol.ZoneNames.Name, row, zoneName.Name)
-                .SetValue(SpreadCol.ZoneNames.MonthlyReportTenantNo, _
+                .SetValue(ZoneNameSettingColumns.No, row, zoneName.No)
+                .SetValue(ZoneNameSettingColumns.Name, row, zoneName.Name)
+                .SetValue(ZoneNameSettingColumns.MonthlyReportTenantNo, _
                           row, zoneName.MonthlyReportTenantNo)
-                .SetValue(SpreadCol.ZoneNames.TallyClassification, _
+                .SetValue(ZoneNameSettingColumns.TallyClassification, _
                           row, zoneName.TallyClassification)
-                .SetValue(SpreadCol.ZoneNames.ListDisplayValidity, _
+                .SetValue(ZoneNameSettingColumns.ListDisplayValidity, _
                           row, zoneName.ListDisplayValidity)
             End With
         End Sub
@@ -603,7 +603,7 @@ Namespace Sheets
         Public Sub ChangeMonthlyReportTenantItem()
             ' Only the room sheet has a monthly-report tenant column to fill.
             If _zoneNameItem = ZoneNameItems.Tenant Then
-                Dim tenantColumn As Column = Me.Sheets.Columns(SpreadCol.ZoneNames.MonthlyReportTenantNo)
+                Dim tenantColumn As Column = Me.Sheets.Columns(ZoneNameSettingColumns.MonthlyReportTenantNo)
                 Dim comboEditor As GrapeCity.Win.ElTabelleSheet.Editors.SuperiorComboEditor = _
                     CType(Me.Sheets.CloneEditor(tenantColumn), GrapeCity.Win.ElTabelleSheet.Editors.SuperiorComboEditor)
                 ' With ValueAsIndex off, the cell value is the tenant No rather than its position
@@ -616,7 +616,7 @@ Namespace Sheets
 
                 For Each zoneName As ZoneNameEntity In Me.Settings.ZoneNameSetting.MonthlyReportTenants
                     ' Tenants whose list display is Non are left out of the choices.
-                    If zoneName.ListDisplayValidity <> ListDisplays.Non Then
+                    If zoneName.ListDisplayValidity <> ListDisplays.NotDisplay Then
                         Dim item As New GrapeCity.Win.ElTabelleSheet.Editors.ComboItem
                         item.Content = zoneName.Name
                         item.Value = zoneName.No
@@ -626,7 +626,7 @@ Namespace Sheets
 
                 comboEditor.Items.Clear()
                 comboEditor.Items.AddRange(items.ToArray())
-                Me.Sheets.Columns(SpreadCol.ZoneNames.MonthlyReportTenantNo).Editor = comboEditor
+                Me.Sheets.Columns(ZoneNameSettingColumns.MonthlyReportTenantNo).Editor = comboEditor
 
                 ' Every row's value is written again so the cells pick up the rebuilt list. Every
                 ' row needs a ZoneNameEntity Tag at this point.
@@ -766,7 +766,7 @@ Namespace Sheets
                     ' count, or 0 when the sheet is empty.
                     zn.No = row + 1
                     Me.Sheets.RowHeaders(0, row).Caption = zn.No.ToString
-                    Me.Sheets.SetValue(SpreadCol.ZoneNames.No, row, zn.No)
+                    Me.Sheets.SetValue(ZoneNameSettingColumns.No, row, zn.No)
                     lastNumber = zn.No
                 Next
 
@@ -802,9 +802,9 @@ Namespace Sheets
             ' Each incremented name is checked against the byte limit before any copy is made, so
             ' a copy cannot fail partway on length.
             For row As Integer = topRow To bottomRow
-                Dim name As String = Me.Sheets.GetText(SpreadCol.ZoneNames.Name, row)
+                Dim name As String = Me.Sheets.GetText(ZoneNameSettingColumns.Name, row)
                 name = Me.GetIncrementZoneName(name)
-                If Not Me.CheckStringLength(SpreadCol.ZoneNames.Name, name) Then
+                If Not Me.CheckStringLength(ZoneNameSettingColumns.Name, name) Then
                     Throw New System.ApplicationException(Me.GetMessage(MessageID.M231, New Object() {}))
                 End If
             Next

@@ -32,14 +32,14 @@ Public Class ConstUtility
         Dim maxIndoor As Integer = 0
 
         Select Case settings.SystemType
-            Case SystemTypes.GrandMultiTsc, SystemTypes.GrandMultiTscS
+            Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series
                 maxIndoor = IndoorMaxUnitToServerTsc
-            Case SystemTypes.CentralManager
+            Case SystemTypes.TouchScreen128
                 maxIndoor = IndoorMaxUnitToServerCm
-            Case SystemTypes.MultiRemote, SystemTypes.MultiRemote3way, SystemTypes.MultiRemote4way, SystemTypes.MultiRemote5way
+            Case SystemTypes.MultiRemote, SystemTypes.MultiRemote, SystemTypes.MultiRemote, SystemTypes.MultiRemote
                 maxIndoor = IndoorMaxUnitToServerMultiRemote
-            Case SystemTypes.BACnetGateway
-                If settings.ServerType = ServerTypes.BacnetIf Then
+            Case SystemTypes.BACnet
+                If settings.ServerType = ServerTypes.Ifbn640tl Then
                     maxIndoor = IndoorMaxUnitToServerBacIF
                 Else
                     maxIndoor = IndoorMaxUnitToServerBac
@@ -47,11 +47,11 @@ Public Class ConstUtility
                 ' Only with isALL and the eight-count type is the BACnet limit multiplied by the
                 ' family size: 128 × 8 = 1024, or 64 × 8 = 512 for the BACnet interface server.
                 If isALL = True Then
-                    If settings.BACnetSetting.IndoorCountType = IndoorCountTypes.Eight Then
+                    If settings.BACnetSetting.IndoorCountType = IndoorCountTypes.Both Then
                         maxIndoor = maxIndoor * IndoorMaxFamily
                     End If
                 End If
-            Case SystemTypes.GMSA
+            Case SystemTypes.Compliant
                 maxIndoor = IndoorMaxUnitToServerCm
             Case Else
                 maxIndoor = IndoorMaxUnitToServer
@@ -69,9 +69,9 @@ Public Class ConstUtility
     ''' </summary>
     Public Shared Function GetMaxInterfacePowerMeter(ByVal settings As Settings) As Integer
         Select Case settings.SystemType
-            Case SystemTypes.GrandMultiTsc, SystemTypes.GrandMultiTscS
+            Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series
                 Return InterfaceMaxPowerMeterTsc
-            Case SystemTypes.CentralManager
+            Case SystemTypes.TouchScreen128
                 Return InterfaceMaxPowerMeterTsc128
             Case Else
                 Return InterfaceMaxPowerMeter

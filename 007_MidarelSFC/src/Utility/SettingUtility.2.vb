@@ -10,7 +10,7 @@ Namespace Utility
 #Region " Digital IO Relay Setting関連 "
 
         ''' <summary>すべてのDigitalInputのI/F一覧を返します。</summary>
-        Public Shared Iterator Function TakeAllDIInterfaces(ByVal setting As SystemBasicSetting) As IEnumerable(Of RelayInterface())
+        Public Shared Iterator Function TakeAllDIInterfaces(ByVal setting As Settings) As IEnumerable(Of RelayInterface())
 
             ' Because this is an Iterator function, nothing below runs until the result is
             ' enumerated, so an unsupported system type throws on the first MoveNext, not at the
@@ -18,15 +18,15 @@ Namespace Utility
             Select Case setting.SystemType
 
                 ' All four compliant relay variants share one setting and yield a single group.
-                Case SystemTypes.CompliantRelay, SystemTypes.CompliantRelaySingle, SystemTypes.CompliantRelayDual, SystemTypes.CompliantRelayQuad
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
                     'CR単独システムの場合
                     Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.DigitalIOInterface, setting.CompliantSetting.DigitalIOCount)
 
                 ' With the integration server enabled, one group is yielded per gateway; otherwise
                 ' the web server supplies the only group.
-                Case SystemTypes.IntegratedSystem
+                Case SystemTypes.WebBased
                     '統合システムの場合
-                    If setting.SystemSetting.IntegrationServer = Permissions.Enabled Then
+                    If setting.SystemSetting.IntegrationServer = Permissions.Allowed Then
 
                         'GW
                         For Each gw In setting.GatawayServerSettings
@@ -41,11 +41,11 @@ Namespace Utility
 
                 ' USA systems use built-in I/O and IO kits; other countries yield one group per
                 ' intelligent server.
-                Case SystemTypes.IntelligentServer
+                Case SystemTypes.TouchScreen0Series
 
-                    If setting.CountryType = CountryTypes.USA Then
+                    If setting.CountryType = CountryTypes.NorthAmerica Then
 
-                        If setting.SystemSetting.ControllerBuiltInIO = Permissions.Enabled Then
+                        If setting.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                             Yield New RelayInterface() {MergeBuildInDigitalIO(setting)}
                         End If
 
@@ -61,11 +61,11 @@ Namespace Utility
 
                     End If
 
-                Case SystemTypes.Controller
+                Case SystemTypes.TouchScreen1Series
 
                     ' When enabled, built-in I/O is merged into one interface and yielded as its
                     ' own one-element group, ahead of the IO kit group and the controller group.
-                    If setting.SystemSetting.ControllerBuiltInIO = Permissions.Enabled Then
+                    If setting.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                         Yield New RelayInterface() {MergeBuildInDigitalIO(setting)}
                     End If
 
@@ -77,7 +77,7 @@ Namespace Utility
                 ' ServerSettings(0) is skipped, and entries 1 through GatewayCount are read.
                 ' GetRange throws ArgumentException if the list has fewer than GatewayCount + 1
                 ' entries, e.g. GatewayCount 3 needs at least 4.
-                Case SystemTypes.GatewayStandalone
+                Case SystemTypes.BACnet
                     'GW単独システムの場合
                     For Each gw In setting.ServerSettings.GetRange(1, setting.SystemSetting.GatewayCount)
                         Yield ArrayTake(Of RelayInterface)(gw.DigitalIOInterface, gw.DigitalIOCount)
@@ -100,13 +100,13 @@ Namespace Utility
         ''' <param name="setting">システム基本設定</param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Shared Iterator Function TakeAllPulseInterfaces(ByVal setting As SystemBasicSetting) As IEnumerable(Of RelayInterface())
+        Public Shared Iterator Function TakeAllPulseInterfaces(ByVal setting As Settings) As IEnumerable(Of RelayInterface())
 
             Select Case setting.SystemType
 
-                Case SystemTypes.IntegratedSystem
+                Case SystemTypes.WebBased
 
-                    If setting.SystemSetting.IntegrationServer = Permissions.Enabled Then
+                    If setting.SystemSetting.IntegrationServer = Permissions.Allowed Then
 
                         For Each relay In setting.GatawayServerSettings
                             Yield ArrayTake(Of RelayInterface)(relay.PulseInterface, relay.PulseCount)
@@ -118,11 +118,11 @@ Namespace Utility
 
                     End If
 
-                Case SystemTypes.IntelligentServer, SystemTypes.Controller
+                Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series
 
                     For Each svr As ServerSetting In setting.ServerSettings
 
-                        If setting.CountryType = CountryTypes.USA Then
+                        If setting.CountryType = CountryTypes.NorthAmerica Then
                             ' Under USA, every server yields interfaces from the built-in
                             ' controller setting; only the count comes from each server.
                             Yield ArrayTake(Of RelayInterface)(setting.ControllerBuildInSetting.PulseInterface, svr.PulseCount)
@@ -132,13 +132,13 @@ Namespace Utility
 
                     Next
 
-                Case SystemTypes.CompliantRelay, SystemTypes.CompliantRelaySingle, SystemTypes.CompliantRelayDual, SystemTypes.CompliantRelayQuad
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
 
                     Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.PulseInterface, setting.CompliantSetting.PulseCount)
 
                 ' Same range rule as the digital I/O case: index 0 is skipped, so the list needs
                 ' GatewayCount + 1 entries.
-                Case SystemTypes.GatewayStandalone
+                Case SystemTypes.BACnet
 
                     'ServerSettings(1)以降をループ処理
                     For Each svr In setting.ServerSettings.GetRange(1, setting.SystemSetting.GatewayCount)

@@ -30,31 +30,31 @@ Namespace Utility
         Public Shared Sub InitializeSystemSetting(ByVal settings As Settings)
             ' System types not listed, such as AH, get no system defaults.
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH_REMOTE
+                Case SystemTypes.TouchScreen0Series
                     settings.SystemSetting.IndoorUnitCount = 1
-                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.ON
-                    settings.SystemSetting.DivideType = DivideTypes.DOT
-                    If settings.CountryType = CountryTypes.JPN Then
+                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
+                    settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
+                    If settings.CountryType = CountryTypes.Japan Then
                         settings.SystemSetting.CodeFileLanguage = "ja"
                     Else
                         settings.SystemSetting.CodeFileLanguage = "en"
                     End If
-                Case SystemTypes.TOUCH, SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     settings.SystemSetting.IndoorUnitCount = 1
-                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.ON
-                    settings.SystemSetting.DivideType = DivideTypes.DOT
-                    If settings.CountryType = CountryTypes.JPN Then
+                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
+                    settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
+                    If settings.CountryType = CountryTypes.Japan Then
                         settings.SystemSetting.CodeFileLanguage = "ja"
                     Else
                         settings.SystemSetting.CodeFileLanguage = "en"
                     End If
 
                     If IsTouchScreenCT(settings) = True Then
-                        If settings.CountryType <> CountryTypes.JPN Then
-                            settings.SystemSetting.DateTimeFormat = DateTimeFormats.MM_DD
+                        If settings.CountryType <> CountryTypes.Japan Then
+                            settings.SystemSetting.DateTimeFormat = DateTimeFormats.Pattern2
                             settings.SystemSetting.FirstDayOfWeek = FirstDayOfWeeks.Sunday
                         End If
-                        If settings.CountryType = CountryTypes.USA Then
+                        If settings.CountryType = CountryTypes.NorthAmerica Then
                             settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
                         Else
                             settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
@@ -65,7 +65,7 @@ Namespace Utility
                         ' range depends on the unit.
                         settings.SystemSetting.TemperatureGraphDisplayMinimum = TemperatureUtility.GetGraphDisplayMinimum(settings.SystemSetting.TemperatureUnit, defaultModel)
                         settings.SystemSetting.TemperatureGraphDisplayMaximum = TemperatureUtility.GetGraphDisplayMaximum(settings.SystemSetting.TemperatureUnit, defaultModel)
-                        If settings.CountryType = CountryTypes.JPN Then
+                        If settings.CountryType = CountryTypes.Japan Then
                             settings.SystemSetting.DisplayLanguage = "ja-JP"
                         Else
                             settings.SystemSetting.DisplayLanguage = "en-US"
@@ -87,59 +87,59 @@ Namespace Utility
                     ' does not.
                     InitializeTccLinkSettingEntity(settings)
                     Return
-                Case SystemTypes.AHC_REMOTE, SystemTypes.WebServer
+                Case SystemTypes.Compliant, SystemTypes.Compliant
                     settings.SystemSetting.IndoorUnitCount = 1
-                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.ON
-                    settings.SystemSetting.DivideType = DivideTypes.DOT
-                    If settings.CountryType = CountryTypes.JPN Then
+                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
+                    settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
+                    If settings.CountryType = CountryTypes.Japan Then
                         settings.SystemSetting.CodeFileLanguage = "ja"
                     Else
                         settings.SystemSetting.CodeFileLanguage = "en"
                     End If
                     settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
-                Case SystemTypes.PM_Device_Setting
+                Case SystemTypes.Compliant0Series
                     settings.SystemSetting.IndoorUnitCount = 1
-                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.ON
+                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
                     ' PM_Device_Setting always uses MM_DD, Sunday and English codes, whatever the
                     ' country.
-                    settings.SystemSetting.DateTimeFormat = DateTimeFormats.MM_DD
+                    settings.SystemSetting.DateTimeFormat = DateTimeFormats.Pattern2
                     settings.SystemSetting.FirstDayOfWeek = FirstDayOfWeeks.Sunday
-                    settings.SystemSetting.DivideType = DivideTypes.DOT
+                    settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
                     settings.SystemSetting.CodeFileLanguage = "en"
 
-                    If settings.CountryType = CountryTypes.USA Then
+                    If settings.CountryType = CountryTypes.NorthAmerica Then
                         settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
                     Else
                         settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
                     End If
-                Case SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant1Series
                     settings.SystemSetting.IndoorUnitCount = 1
-                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.ON
-                    settings.SystemSetting.DivideType = DivideTypes.DOT
-                    If settings.CountryType = CountryTypes.JPN Then
+                    settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
+                    settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
+                    If settings.CountryType = CountryTypes.Japan Then
                         settings.SystemSetting.CodeFileLanguage = "ja"
                     Else
                         settings.SystemSetting.CodeFileLanguage = "en"
                     End If
                     settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
                     ' For WC_REMOTE, only ASIA switches to MM_DD and Sunday.
-                    If settings.CountryType = CountryTypes.ASIA Then
-                        settings.SystemSetting.DateTimeFormat = DateTimeFormats.MM_DD
+                    If settings.CountryType = CountryTypes.Other Then
+                        settings.SystemSetting.DateTimeFormat = DateTimeFormats.Pattern2
                         settings.SystemSetting.FirstDayOfWeek = FirstDayOfWeeks.Sunday
                     End If
                 Case SystemTypes.BACnet
                     settings.SystemSetting.IndoorUnitCount = 1
-                    ' For BACnet, USA uses Unification and every other country uses Fahrenheit.
-                    If settings.CountryType = CountryTypes.USA Then
-                        settings.SystemSetting.TemperatureUnit = TemperatureUnits.Unification
-                    Else
+                    ' For BACnet, North America uses Fahrenheit and every other country uses Celsius.
+                    If settings.CountryType = CountryTypes.NorthAmerica Then
                         settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
+                    Else
+                        settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
                     End If
                     Dim manager As New Sheets.BACnetSettingSheets(Nothing, settings)
                     manager.InitializeBACnetSetting()
 
                     Select Case settings.ServerType
-                        Case ServerTypes.繋ぎ元設定, ServerTypes.繋ぎ先設定_手動登録, ServerTypes.繋ぎ先設定_詳細設定_USA, ServerTypes.繋ぎ先設定_詳細設定, ServerTypes.繋ぎ先設定_自動登録
+                        Case ServerTypes.Stbn10, ServerTypes.Stbn10e, ServerTypes.Stbn10ul, ServerTypes.Lsv6e, ServerTypes.Lsv4e
                             ' One object entry is built for each ControlObjects member. Each
                             ' member's ValueAttribute must hold a ControlObjectTypes value for the
                             ' DirectCast to succeed.
@@ -156,31 +156,31 @@ Namespace Utility
                                 item.EventJudgeTime = 0
 
                                 Select Case objectSerial
-                                    Case ControlObjects.リレー出力1__2, ControlObjects.逆サイクル運転デマンド, ControlObjects.外部電力デマンド, ControlObjects.表示制限入力, ControlObjects.空調機制御入力, ControlObjects.外部デマンドブロックコール信号
+                                    Case ControlObjects.Alarm, ControlObjects.CommunicationErrorDIO, ControlObjects.NightLowNoiseRefer, ControlObjects.CommunicationErrorObject, ControlObjects.FilterSign, ControlObjects.ManeuveringState
                                         item.Events = New ControlObjectEventEntity With {.NORMAL = True, .OFFNORMAL = True}
                                         item.EventJudgeTime = 120
-                                    Case ControlObjects.休止中の室内機有り, ControlObjects.圧縮機動作, ControlObjects.室内試運転中
+                                    Case ControlObjects.VentilationOperationRefer, ControlObjects.Maneuvering, ControlObjects.FilterSignReset
                                         item.Events = New ControlObjectEventEntity With {.NORMAL = True, .OFFNORMAL = True}
 
-                                    Case ControlObjects.温度設定温度, ControlObjects.吸込温度
+                                    Case ControlObjects.TemperatureSettingRefer, ControlObjects.AirTemperature
                                         item.Events = New ControlObjectEventEntity With {.NORMAL = True, .OFFNORMAL = True}
                                         ' The 120 judge time for these two objects applies only to
                                         ' automatic registration and detailed settings. Other
                                         ' server types keep 0.
-                                        If settings.ServerType = ServerTypes.繋ぎ先設定_自動登録 OrElse settings.ServerType = ServerTypes.繋ぎ先設定_詳細設定 Then
+                                        If settings.ServerType = ServerTypes.Lsv4e OrElse settings.ServerType = ServerTypes.Lsv6e Then
                                             item.EventJudgeTime = 120
                                         End If
 
-                                    Case ControlObjects.設定温度変更
+                                    Case ControlObjects.TemperatureSetting
                                         item.LimitEnable = New ControlObjectLimitEntity With {.lowLimitEnable = True, .highLimitEnable = True}
-                                        item.CovOnOff = Permissions.はい
+                                        item.CovOnOff = Permissions.Allowed
 
-                                    Case ControlObjects.アナログ出力
+                                    Case ControlObjects.VentilationCapacity
 
                                         item.Events = New ControlObjectEventEntity With {.NORMAL = True, .OFFNORMAL = True}
                                         item.LimitEnable = New ControlObjectLimitEntity With {.lowLimitEnable = True, .highLimitEnable = True}
 
-                                    Case ControlObjects.電流制御
+                                    Case ControlObjects.AirCapacity
                                         item.LimitEnable = New ControlObjectLimitEntity With {.lowLimitEnable = True, .highLimitEnable = True}
 
                                 End Select
@@ -191,21 +191,21 @@ Namespace Utility
                                 ' ControlPriorityObjects members not listed below get priority 0.
                                 Dim item As Integer = 0
                                 Select Case objectSerial
-                                    Case ControlPriorityObjects.運転状態
+                                    Case ControlPriorityObjects.Control
                                         item = 0
-                                    Case ControlPriorityObjects.運転モード
+                                    Case ControlPriorityObjects.Scheduler
                                         item = 8
-                                    Case ControlPriorityObjects.ファン速度
+                                    Case ControlPriorityObjects.FireAlarm
                                         item = 2
-                                    Case ControlPriorityObjects.風向設定
+                                    Case ControlPriorityObjects.PowerOutage
                                         item = 5
-                                    Case ControlPriorityObjects.換気換気設定
+                                    Case ControlPriorityObjects.PrivatePowerGeneration
                                         item = 5
-                                    Case ControlPriorityObjects.積算許可
+                                    Case ControlPriorityObjects.Security
                                         item = 8
-                                    Case ControlPriorityObjects.外部デマンド
+                                    Case ControlPriorityObjects.Demand
                                         item = 8
-                                    Case ControlPriorityObjects.温度設定
+                                    Case ControlPriorityObjects.General
                                         item = 7
                                 End Select
                                 settings.ControlCommunicationSetting.Priorites.Add(New ControlPriorityEntity With {.Objects = objectSerial, .Priority = item})
@@ -213,42 +213,42 @@ Namespace Utility
                             ' These server types turn the optional BACnet services off. Detailed
                             ' settings also switches the start mode to BIBTTM, while the other two
                             ' keep the current mode.
-                            If settings.ServerType = ServerTypes.繋ぎ先設定_手動登録 OrElse settings.ServerType = ServerTypes.繋ぎ先設定_詳細設定_USA OrElse settings.ServerType = ServerTypes.繋ぎ先設定_詳細設定 Then
-                                settings.SystemSetting.AllowedSchedule = Permissions.いいえ
-                                settings.SystemSetting.AllowedCalendar = Permissions.いいえ
-                                settings.SystemSetting.AllowedTrendLogReadRange = Permissions.いいえ
-                                settings.SystemSetting.AllowedAccumulator = Permissions.いいえ
-                                settings.SystemSetting.AllowedSubscribeCOV = Permissions.いいえ
+                            If settings.ServerType = ServerTypes.Stbn10e OrElse settings.ServerType = ServerTypes.Stbn10ul OrElse settings.ServerType = ServerTypes.Lsv6e Then
+                                settings.SystemSetting.AllowedSchedule = Permissions.NotAllowed
+                                settings.SystemSetting.AllowedCalendar = Permissions.NotAllowed
+                                settings.SystemSetting.AllowedTrendLogReadRange = Permissions.NotAllowed
+                                settings.SystemSetting.AllowedAccumulator = Permissions.NotAllowed
+                                settings.SystemSetting.AllowedSubscribeCOV = Permissions.NotAllowed
                                 settings.SystemSetting.DefaultPresentValue = False
-                                settings.SystemSetting.SwitchStartMode = If(settings.ServerType = ServerTypes.繋ぎ先設定_詳細設定, StartModeTypes.BIBTTM, settings.SystemSetting.SwitchStartMode)
+                                settings.SystemSetting.SwitchStartMode = If(settings.ServerType = ServerTypes.Lsv6e, StartModeTypes.Warm, settings.SystemSetting.SwitchStartMode)
                             End If
                             ' Automatic registration keeps the Allowed flags as they are, but
                             ' clears DefaultPresentValue.
-                            If settings.ServerType = ServerTypes.繋ぎ先設定_自動登録 Then
+                            If settings.ServerType = ServerTypes.Lsv4e Then
                                 settings.SystemSetting.DefaultPresentValue = False
                             End If
                             Return
                         ' The notification server types only restrict services. They add no
                         ' objects or priorities.
-                        Case ServerTypes.繋ぎ替え時通知設定, ServerTypes.繋ぎ替え時通知設定_USA
-                            settings.SystemSetting.AllowedSchedule = Permissions.いいえ
-                            settings.SystemSetting.AllowedCalendar = Permissions.いいえ
-                            settings.SystemSetting.AllowedTrendLogReadRange = Permissions.いいえ
-                            settings.SystemSetting.AllowedAccumulator = Permissions.いいえ
-                            settings.SystemSetting.AllowedSubscribeCOV = Permissions.いいえ
+                        Case ServerTypes.Stbn08e, ServerTypes.Stbn09ul
+                            settings.SystemSetting.AllowedSchedule = Permissions.NotAllowed
+                            settings.SystemSetting.AllowedCalendar = Permissions.NotAllowed
+                            settings.SystemSetting.AllowedTrendLogReadRange = Permissions.NotAllowed
+                            settings.SystemSetting.AllowedAccumulator = Permissions.NotAllowed
+                            settings.SystemSetting.AllowedSubscribeCOV = Permissions.NotAllowed
                             Return
                     End Select
                     ' Other BACnet server types get nothing beyond InitializeBACnetSetting.
                     Return
                 ' LM sets only LocalID from the model default and leaves IndoorUnitCount
                 ' unchanged.
-                Case SystemTypes.LM
+                Case SystemTypes.ChillerRemote
                     Dim manager As New SystemModelDefaultManager
                     Dim defaultModel As SystemModelDefault = manager.GetSystemModelDefault(settings.SystemType, settings.SystemModelNo, True)
                     settings.SystemSetting.LocalID = defaultModel.DefaultLocalID
 
                     Return
-                Case SystemTypes.PACIII
+                Case SystemTypes.MultiRemote
                     settings.SystemSetting.IndoorUnitCount = 1
                     Dim manager As New SystemModelDefaultManager
                     Dim defaultModel As SystemModelDefault = manager.GetSystemModelDefault(settings.SystemType, settings.SystemModelNo, True)
@@ -264,7 +264,7 @@ Namespace Utility
         ''' <remarks></remarks>
         Public Shared Sub InitializeServerSetting(ByVal settings As Settings)
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH_REMOTE, SystemTypes.TOUCH, SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     For i As Integer = 0 To 5 - 1
                         ' Entries are appended and then read back by index i. ServerSettings must
                         ' be empty on entry, or ServerSettings(i) points at an older entry. The
@@ -278,7 +278,7 @@ Namespace Utility
                     ' Eight kits are always created, whatever IOKitCount is. The digital I/O
                     ' listing takes only the first IOKitCount of them.
                     For i As Integer = 0 To 8 - 1
-                        Dim ioInterface As New IOKitInterface(16, SignalLogics.NORMAL)
+                        Dim ioInterface As New IOKitInterface(16, SignalLogics.Positive)
                         settings.IOKitSettings.Add(ioInterface)
                     Next
 
@@ -292,9 +292,9 @@ Namespace Utility
                         settings.ControllerSetting.SubnetMask = bms.DefaultNetMask
                         settings.ControllerSetting.DefaultGateway = bms.DefaultGateway
                     End If
-                Case SystemTypes.AHC_REMOTE, SystemTypes.WebServer, SystemTypes.PM_Device_Setting, SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     settings.ServerSettings.Add(New ServerSetting(0, settings.SystemType))
-                Case SystemTypes.AH
+                Case SystemTypes.WebBased
                     For i As Integer = 0 To 9 - 1
                         settings.ServerSettings.Add(New ServerSetting(i, settings.SystemType))
                     Next
@@ -306,13 +306,13 @@ Namespace Utility
                         serverSetting.TcsNetInterface(0).InterfaceNo = 1
                         For interfaceNo As Integer = 0 To serverSetting.DigitalIOInterface.Length - 1
                             For channelNo As Integer = 0 To serverSetting.DigitalIOInterface(interfaceNo).Channels.Length - 1
-                                serverSetting.DigitalIOInterface(interfaceNo).Channels(channelNo).SignalLogic = SignalLogics.NORMAL
+                                serverSetting.DigitalIOInterface(interfaceNo).Channels(channelNo).SignalLogic = SignalLogics.Positive
                             Next
                         Next
                         ' Automatic registration works with 12 TCS-NET interfaces. The list is
                         ' padded with empty interfaces, and any existing entries beyond 12 are
                         ' kept.
-                        If settings.ServerType = ServerTypes.繋ぎ先設定_自動登録 Then
+                        If settings.ServerType = ServerTypes.Lsv4e Then
                             Dim tcsNetList As New List(Of RelayInterface)(serverSetting.TcsNetInterface)
                             Do While (tcsNetList.Count < 12)
                                 tcsNetList.Add(New RelayInterface)
@@ -331,7 +331,7 @@ Namespace Utility
                     settings.ServerSettings(1).SubnetMask = bms.DefaultNetMask
                     settings.ServerSettings(1).DefaultGateway = bms.DefaultGateway
 
-                Case SystemTypes.LM
+                Case SystemTypes.ChillerRemote
                     For i As Integer = 0 To 1
                         settings.ServerSettings.Add(New ServerSetting(0, settings.SystemType))
                     Next
@@ -341,7 +341,7 @@ Namespace Utility
                     settings.ServerSettings(1).SubnetMask = bms.DefaultNetMask
                     settings.ServerSettings(1).DefaultGateway = bms.DefaultGateway
 
-                Case SystemTypes.PACIII
+                Case SystemTypes.MultiRemote
                     For i As Integer = 0 To 1
                         Dim serverSetting As New ServerSetting(i, settings.SystemType)
                         serverSetting.TcsNetCount = 1
@@ -372,7 +372,7 @@ Namespace Utility
             Select Case settings.SystemType
                 Case SystemTypes.BACnet
                     Select Case settings.ServerType
-                        Case ServerTypes.繋ぎ先設定_自動登録
+                        Case ServerTypes.Lsv4e
                             ' Settings loaded for automatic registration are padded to 12 TCS-NET
                             ' interfaces, just as InitializeServerSetting pads new ones.
                             For Each serverSetting As ServerSetting In settings.ServerSettings
@@ -397,10 +397,10 @@ Namespace Utility
             Dim retValue As New Dictionary(Of Integer, IndoorCapacity)
 
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH, SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     Dim modelNoList As New List(Of Integer)
                     For Each indoorSetting As IndoorSetting In settings.ZoneSetting.GetIndoorList
-                        If indoorSetting.ModelType = ModelTypes.PMV Then
+                        If indoorSetting.ModelType = ModelTypes.DigitalIO Then
                             modelNoList.Add(indoorSetting.CapacityNo)
                         End If
                     Next
@@ -412,9 +412,9 @@ Namespace Utility
                         Dim digitalIOInterface As RelayInterface = settings.ControllerSetting.DigitalIOInterface(interfaceNo)
                         For channelNo As Integer = 0 To digitalIOInterface.Channels.Length - 1
                             Dim channel As Channel = digitalIOInterface.Channels(channelNo)
-                            If channel.IOFunction = IOFunctions.PMV出力 Then
+                            If channel.IOFunction = IOFunctions.ExternalDevice Then
                                 Dim info As New IndoorCapacity
-                                info.No = settings.GetInterfaceUniqueNo(0, interfaceNo, channelNo, IFFunctions.Digital)
+                                info.No = settings.GetInterfaceUniqueNo(0, interfaceNo, channelNo, IFFunctions.DigitalIO)
                                 info.Name = channel.Name
                                 ' Convert.ToInt32(Boolean) stores 1 when a PMV indoor unit has a
                                 ' CapacityNo equal to this channel's unique number, and 0
@@ -490,7 +490,7 @@ Namespace Utility
             Dim retValue As New ControlModeEntity()
 
             Select Case serverType
-                Case ServerTypes.繋ぎ元設定, ServerTypes.繋ぎ先設定_手動登録, ServerTypes.繋ぎ先設定_詳細設定_USA
+                Case ServerTypes.Stbn10, ServerTypes.Stbn10e, ServerTypes.Stbn10ul
                     ' Select Case True takes the first matching case. A multi or custom unit whose
                     ' model is 全熱交換器 therefore gets the multi/custom flags, not the ventilation
                     ' ones.
@@ -503,20 +503,20 @@ Namespace Utility
                             retValue.ModeAuto = True
                             retValue.AirCapacity = True
 
-                            ' Only Fahrenheit and Unification set a range. Celsius leaves
+                            ' Only Celsius and Fahrenheit set a range. Other units leave
                             ' TemperatureMIN and TemperatureMAX at the ControlModeEntity defaults.
                             Select Case temperature
-                                Case TemperatureUnits.Fahrenheit
+                                Case TemperatureUnits.Celsius
                                     retValue.TemperatureMIN = 18
                                     retValue.TemperatureMAX = 29
-                                Case TemperatureUnits.Unification
+                                Case TemperatureUnits.Fahrenheit
                                     retValue.TemperatureMIN = 64
                                     retValue.TemperatureMAX = 84
                             End Select
                     End Select
 
 
-                Case ServerTypes.繋ぎ先設定_詳細設定
+                Case ServerTypes.Lsv6e
                     Select Case True
                         Case indoorSetting.IsMulti, indoorSetting.IsCustom
                             retValue.ModeHeat = True
@@ -530,21 +530,21 @@ Namespace Utility
                             retValue.AirCapacityL = True
                             retValue.VentilationStatus = True
                             Select Case temperature
-                                Case TemperatureUnits.Fahrenheit
+                                Case TemperatureUnits.Celsius
                                     retValue.TemperatureMIN = 18
                                     retValue.TemperatureMAX = 29
-                                Case TemperatureUnits.Unification
+                                Case TemperatureUnits.Fahrenheit
                                     retValue.TemperatureMIN = 64
                                     retValue.TemperatureMAX = 84
                             End Select
-                        Case indoorSetting.ModelType = ModelTypes.全熱交換器
+                        Case indoorSetting.ModelType = ModelTypes.HeatExchange
                             retValue.VentilationCapacityH = True
                             retValue.VentilationCapacityL = True
                             retValue.VentilationModeNormal = True
                             retValue.VentilationModeHeat = True
                             retValue.VentilationModeAuto = True
                     End Select
-                Case ServerTypes.繋ぎ先設定_自動登録
+                Case ServerTypes.Lsv4e
                     Select Case True
                         Case indoorSetting.IsMulti, indoorSetting.IsCustom
                             retValue.ModeHeat = True
@@ -553,16 +553,16 @@ Namespace Utility
                             retValue.ModeFan = True
                             retValue.ModeAuto = True
                             Select Case temperature
-                                Case TemperatureUnits.Fahrenheit
+                                Case TemperatureUnits.Celsius
                                     retValue.TemperatureMIN = 18
                                     retValue.TemperatureMAX = 29
-                                Case TemperatureUnits.Unification
+                                Case TemperatureUnits.Fahrenheit
                                     retValue.TemperatureMIN = 64
                                     retValue.TemperatureMAX = 84
                             End Select
                             ' The EVK24 ventilation flags need IsMulti. IsCustom alone is not
                             ' enough.
-                            If indoorSetting.IsMulti AndAlso indoorSetting.ModelType = ModelTypes.EVK24 Then
+                            If indoorSetting.IsMulti AndAlso indoorSetting.ModelType = ModelTypes.DirectExpansion Then
                                 retValue.VentilationStatus = True
                                 retValue.VentilationModeHeat = True
                                 retValue.VentilationModeAuto = True
@@ -571,14 +571,14 @@ Namespace Utility
                             End If
                             ' This runs after the common mode flags, so for PWFY it overrides
                             ' them: Auto and Dry off, Heat, Cool and Fan on.
-                            If (indoorSetting.ModelType = ModelTypes.PWFY) Then
+                            If (indoorSetting.ModelType = ModelTypes.HotWaterModule) Then
                                 retValue.ModeAuto = False
                                 retValue.ModeHeat = True
                                 retValue.ModeCool = True
                                 retValue.ModeDry = False
                                 retValue.ModeFan = True
                             End If
-                        Case indoorSetting.ModelType = ModelTypes.全熱交換器
+                        Case indoorSetting.ModelType = ModelTypes.HeatExchange
                             retValue.VentilationModeNormal = True
                             retValue.VentilationModeHeat = True
                             retValue.VentilationModeAuto = True
@@ -633,11 +633,11 @@ Namespace Utility
         ''' <remarks></remarks>
         Public Shared Sub ChangeControlMode(ByVal indoorSetting As IndoorSetting, ByVal outdoorSetting As OutdoorSetting, ByVal serverType As ServerTypes)
             Select Case serverType
-                Case ServerTypes.繋ぎ先設定_自動登録
+                Case ServerTypes.Lsv4e
                     ' Only automatic registration is adjusted. A multi or custom ASP unit loses
                     ' Dry whether or not an outdoor unit is connected.
                     If True = indoorSetting.IsMulti OrElse True = indoorSetting.IsCustom Then
-                        If indoorSetting.ModelType = ModelTypes.ASP Then
+                        If indoorSetting.ModelType = ModelTypes.VerticalDuct Then
                             indoorSetting.ControlLink.Mode.ModeDry = False
                         End If
                     End If
@@ -645,9 +645,9 @@ Namespace Utility
                         If (indoorSetting.IsMulti = True) Then
                             ' Outdoor unit types not listed leave ModeAuto as it was.
                             Select Case outdoorSetting.UnitType
-                                Case UnitTypes.電算形_CMB_VR2, UnitTypes.電算形_CMB_WV
+                                Case UnitTypes.SHRM, UnitTypes.SHRMI
                                     indoorSetting.ControlLink.Mode.ModeAuto = False
-                                Case UnitTypes.電算形_ECA, UnitTypes.電算形_ChillerSystem
+                                Case UnitTypes.Ice, UnitTypes.Other
                                     indoorSetting.ControlLink.Mode.ModeAuto = True
                             End Select
                         End If
@@ -691,7 +691,7 @@ Namespace Utility
                 Case SystemTypes.BACnet
                     ' RC_Group counts only parent units. Six units in two remote-controller groups
                     ' count as 2, while other count types count all 6.
-                    If settings.BACnetSetting.IndoorCountType = IndoorCountTypes.RC_Group Then
+                    If settings.BACnetSetting.IndoorCountType = IndoorCountTypes.ParentOnly Then
                         For Each item As IndoorSetting In indoorList
                             If item.IsParent = True Then
                                 count += 1
@@ -720,21 +720,21 @@ Namespace Utility
             Dim serverType As ServerTypes = CType(0, ServerTypes)
 
             Select Case bms.CountryType
-                Case CountryTypes.JPN
-                    serverType = ServerTypes.繋ぎ元設定
-                Case CountryTypes.ASIA
+                Case CountryTypes.Japan
+                    serverType = ServerTypes.Stbn10
+                Case CountryTypes.Other
                     ' Menu index 1 selects the notification setting. Any other index selects the
                     ' connection target setting.
                     If menuIndex = 1 Then
-                        serverType = ServerTypes.繋ぎ替え時通知設定
+                        serverType = ServerTypes.Stbn08e
                     Else
-                        serverType = ServerTypes.繋ぎ先設定_手動登録
+                        serverType = ServerTypes.Stbn10e
                     End If
-                Case CountryTypes.USA
+                Case CountryTypes.NorthAmerica
                     If menuIndex = 1 Then
-                        serverType = ServerTypes.繋ぎ替え時通知設定_USA
+                        serverType = ServerTypes.Stbn09ul
                     Else
-                        serverType = ServerTypes.繋ぎ先設定_詳細設定_USA
+                        serverType = ServerTypes.Stbn10ul
                     End If
             End Select
 
@@ -790,7 +790,7 @@ Namespace Utility
                 ' Array.TrueForAll returns True for an empty array. An interface with no channels
                 ' therefore counts the same as one whose channels are all 未設定. One such interface
                 ' is enough to return True.
-                If Array.TrueForAll(relayInterface.Channels, Function(channel As Channel) channel.IOFunction = IOFunctions.未設定) Then
+                If Array.TrueForAll(relayInterface.Channels, Function(channel As Channel) channel.IOFunction = IOFunctions.None) Then
                     Return True
                 End If
             Next
@@ -843,23 +843,23 @@ Namespace Utility
             Dim systemName As String = String.Empty
             ' System types not listed return String.Empty. TOUCH_REMOTE and TOUCH share message 7.
             Select Case systemType
-                Case SystemTypes.TOUCH_REMOTE, SystemTypes.TOUCH
+                Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series
                     systemName = messageManager.GetMessage(7)
-                Case SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen128
                     systemName = messageManager.GetMessage(25)
-                Case SystemTypes.AHC_REMOTE
+                Case SystemTypes.Compliant
                     systemName = messageManager.GetMessage(8)
-                Case SystemTypes.PM_Device_Setting
+                Case SystemTypes.Compliant0Series
                     systemName = messageManager.GetMessage(9)
-                Case SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant1Series
                     systemName = messageManager.GetMessage(10)
-                Case SystemTypes.AH
+                Case SystemTypes.WebBased
                     systemName = messageManager.GetMessage(11)
                 Case SystemTypes.BACnet
                     systemName = messageManager.GetMessage(15)
-                Case SystemTypes.LM
+                Case SystemTypes.ChillerRemote
                     systemName = messageManager.GetMessage(20)
-                Case SystemTypes.PACIII
+                Case SystemTypes.MultiRemote
                     systemName = messageManager.GetMessage(22)
             End Select
 
@@ -869,26 +869,26 @@ Namespace Utility
         Public Shared Function GetServerSettings(ByVal settings As Settings) As ServerSetting()
             Dim list As New List(Of ServerSetting)
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH_REMOTE
+                Case SystemTypes.TouchScreen0Series
                     list.Add(settings.ControllerSetting)
                     ' Outside Japan, intelligent servers follow the controller, so they get server
                     ' numbers from 1 up.
-                    If settings.CountryType <> CountryTypes.JPN Then
+                    If settings.CountryType <> CountryTypes.Japan Then
                         list.AddRange(settings.IntelligentServerSettings)
                     End If
-                Case SystemTypes.TOUCH, SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     list.Add(settings.ControllerSetting)
-                Case SystemTypes.AHC_REMOTE, SystemTypes.WebServer, SystemTypes.PM_Device_Setting, SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     list.Add(settings.CompliantSetting)
-                Case SystemTypes.AH
+                Case SystemTypes.WebBased
                     ' This choice matches the one in GetUsingDigitalIOInterfaces and
                     ' GetUsingPulseInterfaces, so that server numbers line up.
-                    If settings.SystemSetting.IntegrationServer = Permissions.いいえ Then
+                    If settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
                         list.Add(settings.WebServerSetting)
                     Else
                         list.AddRange(settings.GatawayServerSettings)
                     End If
-                Case SystemTypes.BACnet, SystemTypes.LM, SystemTypes.PACIII
+                Case SystemTypes.BACnet, SystemTypes.ChillerRemote, SystemTypes.MultiRemote
                     list.Add(settings.ServerSettings(1))
                 Case Else
                     Throw New InvalidOperationException("対応しないシステム種別が指定されました。")
@@ -918,18 +918,18 @@ Namespace Utility
             For Each item As VALRIVIA.Framework.Globalization.Localizer.ResourceItem In itemList
                 ' WC_REMOTE and touch screen CT drop values 3, 21 and 22. CMB_P_REMOTE drops only
                 ' 3. Every other system type drops 1, 2, 3, 21 and 22.
-                If settings.SystemType = SystemTypes.WC_REMOTE Then
+                If settings.SystemType = SystemTypes.Compliant1Series Then
                     '言語・項目表示のWCリモコンの処理
                     Select Case Convert.ToInt32(item.Value)
                         Case 3, 21, 22
                             Continue For
                     End Select
-                ElseIf settings.SystemType = SystemTypes.TOUCH AndAlso settings.ServerType = ServerTypes.CT設定 Then
+                ElseIf settings.SystemType = SystemTypes.TouchScreen1Series AndAlso settings.ServerType = ServerTypes.TouchScreenTypeCT Then
                     Select Case Convert.ToInt32(item.Value)
                         Case 3, 21, 22
                             Continue For
                     End Select
-                ElseIf settings.SystemType = SystemTypes.CMB_P_REMOTE Then
+                ElseIf settings.SystemType = SystemTypes.TouchScreen128 Then
                     Select Case Convert.ToInt32(item.Value)
                         Case 3
                             Continue For
@@ -956,8 +956,8 @@ Namespace Utility
         Public Shared Function IsTouchScreenCT(ByVal settings As Settings) As Boolean
             ' Any CMB_P_REMOTE counts as a touch screen CT. TOUCH counts only with the CT設定 server
             ' type.
-            If (settings.SystemType = SystemTypes.TOUCH AndAlso settings.ServerType = ServerTypes.CT設定) _
-            OrElse (settings.SystemType = SystemTypes.CMB_P_REMOTE) Then
+            If (settings.SystemType = SystemTypes.TouchScreen1Series AndAlso settings.ServerType = ServerTypes.TouchScreenTypeCT) _
+            OrElse (settings.SystemType = SystemTypes.TouchScreen128) Then
                 Return True
             End If
             Return False
@@ -970,8 +970,8 @@ Namespace Utility
         ''' <remarks></remarks>
         Public Shared Function IsTouchScreen1SeriesOrLater(ByVal settings As Settings) As Boolean
             If True = IsTouchScreen(settings) _
-            AndAlso settings.SystemType <> SystemTypes.MONITER_REMOTE _
-            AndAlso settings.SystemType <> SystemTypes.TOUCH_REMOTE Then
+            AndAlso settings.SystemType <> SystemTypes.TouchScreen _
+            AndAlso settings.SystemType <> SystemTypes.TouchScreen0Series Then
                 Return True
             End If
             Return False
@@ -983,10 +983,10 @@ Namespace Utility
         ''' <returns>対象の場合はTrueを返す</returns>
         ''' <remarks></remarks>
         Public Shared Function IsTouchScreen(ByVal settings As Settings) As Boolean
-            If settings.SystemType = SystemTypes.MONITER_REMOTE _
-            OrElse settings.SystemType = SystemTypes.TOUCH_REMOTE _
-            OrElse settings.SystemType = SystemTypes.TOUCH _
-            OrElse settings.SystemType = SystemTypes.CMB_P_REMOTE Then
+            If settings.SystemType = SystemTypes.TouchScreen _
+            OrElse settings.SystemType = SystemTypes.TouchScreen0Series _
+            OrElse settings.SystemType = SystemTypes.TouchScreen1Series _
+            OrElse settings.SystemType = SystemTypes.TouchScreen128 Then
                 Return True
             End If
             Return False
@@ -999,9 +999,9 @@ Namespace Utility
         ''' <remarks></remarks>
         Public Shared Function IsTouchScreenJapan(ByVal settings As Settings) As Boolean
             ' CMB_P_REMOTE never counts, even in Japan.
-            If settings.SystemType = SystemTypes.TOUCH_REMOTE _
-            OrElse settings.SystemType = SystemTypes.TOUCH Then
-                If settings.CountryType = CountryTypes.JPN Then Return True
+            If settings.SystemType = SystemTypes.TouchScreen0Series _
+            OrElse settings.SystemType = SystemTypes.TouchScreen1Series Then
+                If settings.CountryType = CountryTypes.Japan Then Return True
             End If
             Return False
         End Function
@@ -1128,15 +1128,15 @@ Namespace Utility
             ' Built-in interfaces of CMB_P_REMOTE come first. They are numbered as server 0 with
             ' type BuildIn, so their unique numbers are kept apart from the Digital and Pulse
             ' numbers that follow.
-            If settings.SystemType = SystemTypes.CMB_P_REMOTE Then
+            If settings.SystemType = SystemTypes.TouchScreen128 Then
                 Dim buildInInterfaces As IEnumerable(Of InterfaceDetail)
-                If targetIO = IOFunctions.パルス出力 Then
+                If targetIO = IOFunctions.PowerMeter Then
                     buildInInterfaces = GetTargetInterfaces(settings.ControllerBuildInSetting.IOInterfacePulse, settings.ControllerBuildInSetting.IOInterfacePulse.Length, targetIO)
                 Else
                     buildInInterfaces = GetTargetInterfaces(settings.ControllerBuildInSetting.IOInterface, settings.ControllerBuildInSetting.IOInterface.Length, targetIO)
                 End If
                 For Each interfaceDetail As InterfaceDetail In buildInInterfaces
-                    interfaceDetail.Type = IFFunctions.BuildIn
+                    interfaceDetail.Type = IFFunctions.ControllerIO
                     interfaceDetail.UniqueNo = settings.GetInterfaceUniqueNo(0, interfaceDetail.InterfaceNo, interfaceDetail.ChannelNo, interfaceDetail.Type)
                     ' Each enumeration builds new InterfaceDetail objects, so setting Type and
                     ' UniqueNo here does not carry over between enumerations.
@@ -1151,9 +1151,9 @@ Namespace Utility
             For serverNo As Integer = 0 To serverSettings.Length - 1
                 Dim serverSetting As ServerSetting = serverSettings(serverNo)
                 Dim targetInterfaces As IEnumerable(Of InterfaceDetail)
-                If targetIO = IOFunctions.パルス出力 Then
-                    If settings.CountryType = CountryTypes.JPN Then
-                        If settings.SystemType = SystemTypes.TOUCH_REMOTE OrElse settings.SystemType = SystemTypes.TOUCH Then
+                If targetIO = IOFunctions.PowerMeter Then
+                    If settings.CountryType = CountryTypes.Japan Then
+                        If settings.SystemType = SystemTypes.TouchScreen0Series OrElse settings.SystemType = SystemTypes.TouchScreen1Series Then
                             ' For Japanese TOUCH_REMOTE and TOUCH, pulse channels come from the
                             ' built-in setting, but the count comes from the server entry.
                             ' GetServerSettings returns only ControllerSetting in these cases, so
@@ -1170,12 +1170,12 @@ Namespace Utility
                 End If
                 ' Pulse and digital channels are numbered in separate spaces, so the type must
                 ' match the interface family searched above.
-                Dim type As IFFunctions = If(targetIO = IOFunctions.パルス出力, IFFunctions.Pulse, IFFunctions.Digital)
+                Dim type As IFFunctions = If(targetIO = IOFunctions.PowerMeter, IFFunctions.Pulse, IFFunctions.DigitalIO)
 
                 For Each interfaceDetail As InterfaceDetail In targetInterfaces
                     interfaceDetail.ServerNo = serverNo
                     interfaceDetail.Type = type
-                    If settings.SystemType = SystemTypes.AH Then
+                    If settings.SystemType = SystemTypes.WebBased Then
                         ' AH numbers its channels from 1, with 4 interfaces per server and 8
                         ' channels per interface. Server 1, interface 2, channel 3 gives (1 * 4 +
                         ' 2) * 8 + 3 + 1 = 52. The numbers stay distinct only while InterfaceNo is
@@ -1219,9 +1219,9 @@ Namespace Utility
         ''' <remarks></remarks>
         Private Shared Iterator Function GetUsingDigitalIOInterfaces(ByVal settings As Settings) As IEnumerable(Of RelayInterface())
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH_REMOTE
-                    If settings.CountryType = CountryTypes.JPN Then
-                        If settings.SystemSetting.ControllerBuiltInIO = Permissions.はい Then
+                Case SystemTypes.TouchScreen0Series
+                    If settings.CountryType = CountryTypes.Japan Then
+                        If settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                             ' Digital interfaces are listed in this order: merged built-in I/O
                             ' first, then the I/O kits in use, then the controller's own DIO.
                             Yield New RelayInterface() {MergeBuildInDigitalIO(settings)}
@@ -1234,16 +1234,16 @@ Namespace Utility
                             Yield ArrayTake(serverSetting.DigitalIOInterface, serverSetting.DigitalIOCount)
                         Next
                     End If
-                Case SystemTypes.TOUCH, SystemTypes.CMB_P_REMOTE
-                    If settings.SystemSetting.ControllerBuiltInIO = Permissions.はい Then
+                Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
+                    If settings.SystemSetting.ControllerBuiltInIO = Permissions.Allowed Then
                         Yield New RelayInterface() {MergeBuildInDigitalIO(settings)}
                     End If
                     Yield settings.IOKitSettings.GetRange(0, settings.SystemSetting.IOKitCount).ConvertAll(Of RelayInterface)(Function(ioKid As IOKitInterface) CType(ioKid, RelayInterface)).ToArray
                     Yield ArrayTake(settings.ControllerSetting.DigitalIOInterface, settings.ControllerSetting.DigitalIOCount)
-                Case SystemTypes.AHC_REMOTE, SystemTypes.WebServer, SystemTypes.PM_Device_Setting, SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     Yield ArrayTake(settings.CompliantSetting.DigitalIOInterface, settings.CompliantSetting.DigitalIOCount)
-                Case SystemTypes.AH
-                    If settings.SystemSetting.IntegrationServer = Permissions.はい Then
+                Case SystemTypes.WebBased
+                    If settings.SystemSetting.IntegrationServer = Permissions.Allowed Then
                         For Each serverSetting As ServerSetting In settings.GatawayServerSettings
                             Yield ArrayTake(serverSetting.DigitalIOInterface, serverSetting.DigitalIOCount)
                         Next
@@ -1270,9 +1270,9 @@ Namespace Utility
         ''' <remarks></remarks>
         Private Shared Iterator Function GetUsingPulseInterfaces(ByVal settings As Settings) As IEnumerable(Of RelayInterface())
             Select Case settings.SystemType
-                Case SystemTypes.TOUCH_REMOTE, SystemTypes.TOUCH
+                Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series
                     For Each serverSetting As ServerSetting In settings.ServerSettings
-                        If settings.CountryType = CountryTypes.JPN Then
+                        If settings.CountryType = CountryTypes.Japan Then
                             ' For Japan, the built-in pulse interfaces are yielded once per
                             ' ServerSettings entry, each time cut to that entry's PulseCount.
                             Yield ArrayTake(settings.ControllerBuildInSetting.PulseInterface, serverSetting.PulseCount)
@@ -1280,14 +1280,14 @@ Namespace Utility
                             Yield ArrayTake(serverSetting.PulseInterface, serverSetting.PulseCount)
                         End If
                     Next
-                Case SystemTypes.CMB_P_REMOTE
+                Case SystemTypes.TouchScreen128
                     For Each serverSetting As ServerSetting In settings.ServerSettings
                         Yield ArrayTake(serverSetting.PulseInterface, serverSetting.PulseCount)
                     Next
-                Case SystemTypes.AHC_REMOTE, SystemTypes.WebServer, SystemTypes.PM_Device_Setting, SystemTypes.WC_REMOTE
+                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     Yield ArrayTake(settings.CompliantSetting.PulseInterface, settings.CompliantSetting.PulseCount)
-                Case SystemTypes.AH
-                    If settings.SystemSetting.IntegrationServer = Permissions.はい Then
+                Case SystemTypes.WebBased
+                    If settings.SystemSetting.IntegrationServer = Permissions.Allowed Then
                         For Each serverSetting As ServerSetting In settings.GatawayServerSettings
                             Yield ArrayTake(serverSetting.PulseInterface, serverSetting.PulseCount)
                         Next

@@ -27,10 +27,10 @@ Public Class StringUtility
     ''' <remarks></remarks>
     Public Shared Function HasExclusionCharacter(exclusionString As String, value As String, system As SystemTypes) As Boolean
         Select Case system
-            Case SystemTypes.Bacnet, SystemTypes.ControlIOKit, SystemTypes.DigitalIo, SystemTypes.Pulse
+            Case SystemTypes.Bacnet, SystemTypes.BACnetGW, SystemTypes.BACnetIcont, SystemTypes.BACnetAAC
                 '半角・全角スペース、改行コードor改行コード（"\n"）および確認を除外する文字列が含まれていたら
                 Return Midarel.Common.Util.StringUtils.HasExclusionCharacter(exclusionString, value) OrElse value.Contains(CheckNewLineString)
-            Case SystemTypes.Common, SystemTypes.CollectConduct, SystemTypes.GraphingConduct, SystemTypes.GroupManage
+            Case SystemTypes.Common, SystemTypes.TouchScreen, SystemTypes.Compliant, SystemTypes.WebBased
                 '半角・全角スペース、改行コード、タブ、フィード、水平タブ、改行、リターン、
                 '垂直タブ、割り当てられていない文字および確認を除外する文字列が含まれていたら
                 If Midarel.Common.Util.StringUtils.HasExclusionCharacter(exclusionString, value) Then
@@ -190,7 +190,7 @@ Public Class StringUtility
 
         ' TryParse only checks that the text is an address; the range rule below is applied
         ' separately.
-        If Net.IPAddress.TryParse(value, Nothing) = False Then
+        If System.Net.IPAddress.TryParse(value, Nothing) = False Then
             Return False
         End If
         '1.0.0.1 ～ 223.255.255.254
@@ -219,7 +219,7 @@ Public Class StringUtility
     Public Shared Function CheckValidSubnetMask(subnetMask As String) As Boolean
         Dim value As String = subnetMask
 
-        If Net.IPAddress.TryParse(value, Nothing) = False Then
+        If System.Net.IPAddress.TryParse(value, Nothing) = False Then
             Return False
         End If
         Dim subnetMaskValue As String() = FixAddressString(subnetMask).Split(AddressSplitChar)
@@ -246,7 +246,7 @@ Public Class StringUtility
 
         ' The address and mask are checked too, so an invalid address or mask makes any gateway
         ' fail.
-        If Net.IPAddress.TryParse(value, Nothing) = False OrElse
+        If System.Net.IPAddress.TryParse(value, Nothing) = False OrElse
             CheckValidIpAddress(address) = False OrElse
             CheckValidSubnetMask(subnetMask) = False Then
 

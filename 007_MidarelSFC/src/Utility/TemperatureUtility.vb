@@ -56,12 +56,11 @@ Public Module TemperatureUtility
 
         'グラフ表示上単位の変換はない。比較に適した単位を取り出す。
         Dim unitForComparison As TemperatureUnits
-        ' Only SettingsCelcius and SettingsFahrenheit are accepted; passing Celcius or Fahrenheit
-        ' directly throws ArgumentException.
+        ' Only Celsius and Fahrenheit are accepted; any other unit throws ArgumentException.
         unitForComparison = ToComparisonUnit(temperatureUnit)
 
         Select Case unitForComparison
-            Case TemperatureUnits.Celcius
+            Case TemperatureUnits.Celsius
                 ' A Nothing systemDefault, or one without HasGraphDisplayTemperature, falls back
                 ' to the constants.
                 If systemDefault IsNot Nothing AndAlso systemDefault.HasGraphDisplayTemperature Then
@@ -102,7 +101,7 @@ Public Module TemperatureUtility
         unitForComparison = ToComparisonUnit(temperatureUnit)
 
         Select Case unitForComparison
-            Case TemperatureUnits.Celcius
+            Case TemperatureUnits.Celsius
                 If systemDefault IsNot Nothing AndAlso systemDefault.HasGraphDisplayTemperature Then
                     Return systemDefault.CelciusGraphDisplayMaximum
                 Else
@@ -129,9 +128,9 @@ Public Module TemperatureUtility
         ' Each settings unit maps one-to-one onto the unit the graph limits are kept in; any other
         ' value throws.
         Select Case settingsUnit
-            Case TemperatureUnits.SettingsCelcius
-                Return TemperatureUnits.Celcius
-            Case TemperatureUnits.SettingsFahrenheit
+            Case TemperatureUnits.Celsius
+                Return TemperatureUnits.Celsius
+            Case TemperatureUnits.Fahrenheit
                 Return TemperatureUnits.Fahrenheit
             Case Else
                 Throw New ArgumentException("比較に対応していない温度単位です。", "settingsUnit")

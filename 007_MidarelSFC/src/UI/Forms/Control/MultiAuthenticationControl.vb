@@ -22,7 +22,7 @@ Public Class MultiAuthenticationControl
                     SendAuthenticationMethod)
 
             UserAuthenticationGroupBox.Enabled = _
-                (sendAuth <> SendAuthenticationMethod.NoAuthentication)
+                (sendAuth <> SendAuthenticationMethod.None)
 
             'POP before SMTP の場合はPOPサーバタブを有効にする
             If sendAuth = SendAuthenticationMethod.PopBeforeSmtp Then
@@ -123,21 +123,21 @@ Public Class MultiAuthenticationControl
     ''' </summary>
     Public Overrides Sub Initialize()
 
-        SendAuthenticationComboBox.SelectedValue = Convert.ToInt32(SFC.Settings.MailSetting.SendAuthentication)
+        SendAuthenticationComboBox.SelectedValue = Convert.ToInt32(Me.Settings.MailSetting.SendAuthentication)
 
-        PopUserIdTextBox.Text = SFC.Settings.MailSetting.Pop3Server.UserID
-        PopPasswordTextBox.Text = SFC.Settings.MailSetting.Pop3Server.Password
-        PopIpAddressTextBox.Text = SFC.Settings.MailSetting.Pop3Server.IPAddress
+        PopUserIdTextBox.Text = Me.Settings.MailSetting.Pop3Server.UserID
+        PopPasswordTextBox.Text = Me.Settings.MailSetting.Pop3Server.Password
+        PopIpAddressTextBox.Text = Me.Settings.MailSetting.Pop3Server.IPAddress
         ' The port is loaded before the check box because the check box handler may overwrite it.
         ' Setting Value outside 0 to 65535 throws ArgumentOutOfRangeException.
-        PopPortNumberNumericUpDown.Value = SFC.Settings.MailSetting.Pop3Server.PortNumber
+        PopPortNumberNumericUpDown.Value = Me.Settings.MailSetting.Pop3Server.PortNumber
 
-        PopPortNumberCheckBox.Checked = SFC.Settings.MailSetting.Pop3Server.PortNumberCustomize
+        PopPortNumberCheckBox.Checked = Me.Settings.MailSetting.Pop3Server.PortNumberCustomize
         ' Any method other than Apop shows as unchecked, and Execute then saves it as Pop.
-        ApopCheckBox.Checked = SFC.Settings.MailSetting.Pop3Server.Authentication = PopAuthenticationMethod.Apop
+        ApopCheckBox.Checked = Me.Settings.MailSetting.Pop3Server.Authentication = PopAuthenticationMethod.Apop
 
-        PopConnectionSecurityComboBox.SelectedValue = Convert.ToInt32(SFC.Settings.MailSetting.Pop3Server.UseConnectionSecurity)
-        SmtpAuthenticationComboBox.SelectedValue = Convert.ToInt32(SFC.Settings.MailSetting.SmtpServer.Authentication)
+        PopConnectionSecurityComboBox.SelectedValue = Convert.ToInt32(Me.Settings.MailSetting.Pop3Server.UseConnectionSecurity)
+        SmtpAuthenticationComboBox.SelectedValue = Convert.ToInt32(Me.Settings.MailSetting.SmtpServer.Authentication)
 
         ' This repeats the CheckedChanged handler, because that event does not fire when Checked
         ' already holds the loaded value.
@@ -163,7 +163,7 @@ Public Class MultiAuthenticationControl
                 Throw New ApplicationException(MessageManager.GetMessage(702))
             End If
             'ユーザIDの禁止文字チェック
-            If SFC.Utility.StringUtility.HasExclusionCharacter(SFC.SystemDefault.ExclusionString, PopUserIdTextBox.Text, SFC.Settings.SystemType) Then
+            If SFC.Utility.StringUtility.HasExclusionCharacter(Me.SystemDefault.ExclusionString, PopUserIdTextBox.Text, Me.Settings.SystemType) Then
                 PopUserIdTextBox.Focus()
                 Throw New ApplicationException(MessageManager.GetMessage(711))
             End If
@@ -173,7 +173,7 @@ Public Class MultiAuthenticationControl
                 Throw New ApplicationException(MessageManager.GetMessage(703))
             End If
             'パスワードの禁止文字チェック
-            If SFC.Utility.StringUtility.HasExclusionCharacter(SFC.SystemDefault.ExclusionString, PopPasswordTextBox.Text, SFC.Settings.SystemType) Then
+            If SFC.Utility.StringUtility.HasExclusionCharacter(Me.SystemDefault.ExclusionString, PopPasswordTextBox.Text, Me.Settings.SystemType) Then
                 PopPasswordTextBox.Focus()
                 Throw New ApplicationException(MessageManager.GetMessage(711))
             End If
@@ -182,10 +182,10 @@ Public Class MultiAuthenticationControl
         'POPサーバIPアドレスのチェック
         If PopBeforeSmtpTabPage.Enabled Then
             Dim popIpAddress As String = PopIpAddressTextBox.Text
-            Dim validation As Net.IPAddress = Nothing
+            Dim validation As System.Net.IPAddress = Nothing
             ' TryParse also accepts IPv6 text and shortened forms, so this confirms the text
             ' parses, not that it has four dotted fields.
-            If Net.IPAddress.TryParse(popIpAddress, validation) = False Then
+            If System.Net.IPAddress.TryParse(popIpAddress, validation) = False Then
                 PopIpAddressTextBox.Focus()
                 Throw New ApplicationException(MessageManager.GetMessage(701))
             End If
@@ -197,33 +197,33 @@ Public Class MultiAuthenticationControl
     ''' </summary>
     Public Overrides Sub Execute()
 
-        SFC.Settings.MailSetting.SendAuthentication = _
+        Me.Settings.MailSetting.SendAuthentication = _
             CType(CInt(SendAuthenticationComboBox.SelectedValue),  _
                 SendAuthenticationMethod)
 
         ' With no authentication, the stored user ID and password are left as they were.
-        If SFC.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.NoAuthentication Then
-            SFC.Settings.MailSetting.Pop3Server.UserID = PopUserIdTextBox.Text
-            SFC.Settings.MailSetting.Pop3Server.Password = PopPasswordTextBox.Text
+        If Me.Settings.MailSetting.SendAuthentication <> SendAuthenticationMethod.None Then
+            Me.Settings.MailSetting.Pop3Server.UserID = PopUserIdTextBox.Text
+            Me.Settings.MailSetting.Pop3Server.Password = PopPasswordTextBox.Text
         End If
 
         ' Only the selected method's server settings are written. The other method keeps its
         ' stored values.
-        Select Case SFC.Settings.MailSetting.SendAuthentication
+        Select Case Me.Settings.MailSetting.SendAuthentication
 
             Case SendAuthenticationMethod.PopBeforeSmtp
-                SFC.Settings.MailSetting.Pop3Server.IPAddress = PopIpAddressTextBox.Text
+                Me.Settings.MailSetting.Pop3Server.IPAddress = PopIpAddressTextBox.Text
                 ' The range of the numeric control is 0 to 65535, so the conversion to Int32
                 ' cannot overflow.
-                SFC.Settings.MailSetting.Pop3Server.PortNumber = CType(PopPortNumberNumericUpDown.Value, Int32)
-                SFC.Settings.MailSetting.Pop3Server.PortNumberCustomize = PopPortNumberCheckBox.Checked
-                SFC.Settings.MailSetting.Pop3Server.Authentication = _
-                    If(ApopCheckBox.Checked, PopAuthenticationMethod.Apop, PopAuthenticationMethod.Pop)
-                SFC.Settings.MailSetting.Pop3Server.UseConnectionSecurity = _
+                Me.Settings.MailSetting.Pop3Server.PortNumber = CType(PopPortNumberNumericUpDown.Value, Int32)
+                Me.Settings.MailSetting.Pop3Server.PortNumberCustomize = PopPortNumberCheckBox.Checked
+                Me.Settings.MailSetting.Pop3Server.Authentication = _
+                    If(ApopCheckBox.Checked, PopAuthenticationMethod.Apop, PopAuthenticationMethod.None)
+                Me.Settings.MailSetting.Pop3Server.UseConnectionSecurity = _
                     DirectCast(PopConnectionSecurityComboBox.SelectedValue, MailServerConnectionSecurity)
 
             Case SendAuthenticationMethod.SmtpAuthentication
-                SFC.Settings.MailSetting.SmtpServer.Authentication = _
+                Me.Settings.MailSetting.SmtpServer.Authentication = _
                     CType(Me.SmtpAuthenticationComboBox.SelectedValue, SmtpAuthenticationMethod)
         End Select
     End Sub
