@@ -76,7 +76,7 @@ Namespace Sheets
             Me.Sheets.MaxRows = 0
 
             For i As Integer = 0 To Settings.ZoneSetting.GetIndoorList.Count - 1
-                Dim indoor As IndoorSetting = Settings.ZoneSetting.GetIndoorList(i)
+                Dim indoor As IndoorSetting = Settings.ZoneSetting.GetIndoorList()(i)
 
                 ' Only units with ParentID 0 get a row. Columns 0 to 4 hold unit data, and control
                 ' inputs start at column 5.

@@ -17,7 +17,7 @@ Namespace Entity
 
         ''' <summary>オブジェクト設定</summary>
         <XmlArray("Objects"), XmlArrayItem("Object", GetType(ControlObjectEntity))> _
-        Public ReadOnly Property Objects() As New ControlObjectCollection
+        Public Property Objects() As New ControlObjectCollection
 
         ''' <summary>通信相手設定</summary>
         <XmlArray("Partners"), XmlArrayItem("Partner", GetType(ControlPartnerEntity))> _
