@@ -223,8 +223,8 @@ Namespace Manager
             End If
             Dim systemNames() As String = value.ToString().Split(","c)
             ' 外気処理対応
-            If Array.BinarySearch(systemNames, CInt(_systemDefault.SystemType).ToString()) < 0 Then
-                If Array.BinarySearch(systemNames, SettingUtility.GetSystemServerType(_systemDefault.SystemType, _systemDefault.ServerType).ToString()) < 0 Then
+            If Array.IndexOf(systemNames, CInt(_systemDefault.SystemType).ToString()) < 0 Then
+                If Array.IndexOf(systemNames, SettingUtility.GetSystemServerType(_systemDefault.SystemType, _systemDefault.ServerType).ToString()) < 0 Then
                     Throw New ApplicationException([GetMessage](1801))
                 End If
             End If

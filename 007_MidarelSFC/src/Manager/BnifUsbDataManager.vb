@@ -255,7 +255,9 @@ Public Class BnifUsbDataManager
 
         Using archive As New ZipStream(zipFilePath, ZipFilePass)
             For Each targetFile As String In targetFiles
-                archive.Write(New ArchiveFileEntry(Path.Combine(_workDirectory, targetFile), New FileStream(Path.Combine(_workDirectory, targetFile), FileMode.OpenOrCreate)))
+                Using targetStream As New FileStream(Path.Combine(_workDirectory, targetFile), FileMode.OpenOrCreate)
+                    archive.Write(New ArchiveFileEntry(Path.Combine(_workDirectory, targetFile), targetStream))
+                End Using
             Next
         End Using
 

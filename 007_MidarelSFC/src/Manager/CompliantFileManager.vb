@@ -1337,7 +1337,7 @@ Namespace Manager
 
 
       'ファイル書き込み
-      Using bw As New IO.BinaryWriter(New IO.FileStream(filePath, IO.FileMode.OpenOrCreate))
+      Using bw As New IO.BinaryWriter(New IO.FileStream(filePath, IO.FileMode.Create))
         bw.Write(values)
       End Using
     End Sub

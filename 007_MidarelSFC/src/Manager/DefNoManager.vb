@@ -99,15 +99,16 @@ Namespace Manager
                         Dim keys As String() = cur.Value.Split(","c)
                         Dim curKey As String = keys(0)
                         Dim curFormat As String = String.Empty
+                        Dim objVal As Object = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(curKey, record)
+                        If objVal IsNot Nothing Then
+                            curFormat = objVal.ToString()
+                        Else
+                            curFormat = String.Empty
+                        End If
                         If (keys.Length > 1) Then
                             curFormat = Me.ManufactureValue(keys(1), curFormat, cur.SubValue, False)
                         End If
-                        Dim objVal As Object = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(curKey, record)
-                        If objVal IsNot Nothing Then
-                            format2(i) = objVal.ToString()
-                        Else
-                            format2(i) = String.Empty
-                        End If
+                        format2(i) = curFormat
                     Next
                     ' The item template is used as a composite format string. Splitting it on '}'
                     ' gives one slot per placeholder, plus one. For example, "{0},{1}" splits into

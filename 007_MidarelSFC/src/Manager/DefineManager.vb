@@ -89,7 +89,7 @@ Namespace Manager
             Dim fileName As String = String.Format(AppUtils.GetAppSetting("GroupName"), settings.SystemSetting.CodeFileLanguage.ToUpperInvariant())
             Dim filePath As String = String.Format("{0}\{1}", AppUtils.GetAppPath(), fileName)
             Dim GroupNames As String() = GetParameter(filePath)
-            For i = 0 To Math.Min(settings.SystemSetting.Contacts.Length, GroupNames.Length) - 1
+            For i = 0 To Math.Min(settings.LevelSetting.Levels.Length, GroupNames.Length) - 1
                 Dim levelEntity As Midarel.Entity.LevelEntity = settings.LevelSetting.Items(i)
                 ' Without update, names that already hold text are kept.
                 If update OrElse String.IsNullOrEmpty(levelEntity.Name) Then
@@ -149,7 +149,7 @@ Namespace Manager
             Dim fileName As String = String.Format(AppUtils.GetAppSetting("GroupName"), settings.SystemSetting.CodeFileLanguage.ToUpperInvariant())
             Dim filePath As String = String.Format("{0}\{1}", AppUtils.GetAppPath(), fileName)
             Dim GroupNames As String() = GetParameter(filePath)
-            For i = 0 To Math.Min(settings.SystemSetting.Contacts.Length, GroupNames.Length) - 1
+            For i = 0 To Math.Min(settings.LevelSetting.Levels.Length, GroupNames.Length) - 1
                 Dim levelEntity As Midarel.Entity.LevelEntity = settings.LevelSetting.Items(i)
                 If levelEntity.Name <> GroupNames(i) Then Return False
             Next

@@ -351,10 +351,10 @@ Namespace Manager
 
             Dim filePath As String = Path.Combine(defFolderPath, reportTemplate.FileName)
             Dim datas() As Byte
-            ' OpenOrCreate creates an empty file when none exists. The template's Items value is
+            ' A missing file throws FileNotFoundException. The template's Items value is
             ' the number of bytes to read, but ReadBytes returns fewer when the file is shorter,
             ' and the indexing below needs at least 51 bytes.
-            Using reader As New BinaryReader(New FileStream(filePath, FileMode.OpenOrCreate), reportTemplate.Encoding)
+            Using reader As New BinaryReader(New FileStream(filePath, FileMode.Open, FileAccess.Read), reportTemplate.Encoding)
                 datas = reader.ReadBytes(Int32.Parse(reportTemplate.GetTemplate(FormatAreas.Line).Value))
             End Using
 

@@ -333,7 +333,7 @@ Namespace Utility
 
                 Case SystemTypes.ChillerRemote
                     For i As Integer = 0 To 1
-                        settings.ServerSettings.Add(New ServerSetting(0, settings.SystemType))
+                        settings.ServerSettings.Add(New ServerSetting(i, settings.SystemType))
                     Next
                     Dim bms As BmsEntity = New Midarel.Manager.BmsManager().GetBmsEntity(settings.SystemType, settings.ServerType)
                     settings.ServerSettings(0).IPAddress = bms.DefaultAddress(0)

@@ -91,8 +91,8 @@ Public Class ZoneTreeView
                 Me._currentOverNode = newOverNode
             End If
         Else
-            '前回同様ノードの場合は移動可能
-            drgevent.Effect = DragDropEffects.Copy
+            '前回同様ノードの場合は移動可能（選択状態のノードは不可のまま）
+            drgevent.Effect = If(Me._currentOverNode IsNot Nothing AndAlso Me._currentOverNode.IsSelected, DragDropEffects.None, DragDropEffects.Copy)
         End If
     End Sub
 
