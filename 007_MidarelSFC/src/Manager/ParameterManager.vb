@@ -20,7 +20,7 @@ Namespace Manager
             'build the file path
             Dim filePath As String = String.Format("{0}\{1}", AppUtils.GetAppPath(), fileName)
             Dim serializer As New XmlFileSerializer(Of Midarel.SFC.Entity.ProjectEntity)()
-            Dim entity = serializer.Deserialize(filePath)
+            Dim entity = If(IO.File.Exists(filePath), serializer.Deserialize(filePath), Nothing)
             ' When no entity comes back, a new one is made. A non-numeric "Frequency" value makes
             ' TryParse write 0 into Frequency.
             If entity Is Nothing Then
