@@ -1,0 +1,96 @@
+Imports Midarel.Entity
+Imports Midarel.SFC.Entity
+Imports Midarel.SFC.Manager
+
+Namespace SFC
+
+    ''' <summary>
+    ''' The controller text files of 007 that use the templates of Data/en-US/Templates.xml: the
+    ''' DefNo history, the pulse-check result and history, and the definition files read back.
+    ''' </summary>
+    Public Class SfcFileTests
+        Implements IDisposable
+
+        Private ReadOnly _data As New SfcTestData()
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _data.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub DefNoFileIsWrittenFromTheTemplateAndReadBack()
+            Dim collection As New DefNoCollection()
+            collection.Add(New DefNoEntity(3, "serial 3"))
+            collection.Add(New DefNoEntity(4, "serial 4"))
+            Dim path As String = _data.WorkPath("defno.txt")
+
+            Dim manager As New DefNoManager()
+            manager.Load(SfcTestData.DataPath("Templates.xml"))
+            manager.Write(path, collection)
+
+            Assert.Equal(";No,Information" & vbCrLf & "3,serial 3" & vbCrLf & "4,serial 4" & vbCrLf, IO.File.ReadAllText(path))
+            Dim read As DefNoCollection = manager.Read(path)
+            Assert.Equal(2, read.Count)
+            Assert.Equal(New DefNoEntity(4, "serial 4"), read(1))
+            Assert.Empty(manager.Read(_data.WorkPath("missing.txt")))
+        End Sub
+
+        <Fact>
+        Public Sub PulseCheckWritesTheResultAndAHistoryBesideIt()
+            Dim first As New PulseCheckEntity() With {.DeviceID = 21, .ChannelNo = 2, .ConstantPulse = 0.1, .PulseStartValue = 1000, .PulsePresentValue = 1000}
+            Dim readings As New List(Of PulseCheckEntity) From {first}
+            Dim start As New DateTime(2024, 5, 6, 7, 8, 0)
+            Dim resultPath As String = _data.WorkPath("pulse.csv")
+
+            Dim manager As New PulseCheckFileManager(resultPath, False, start)
+            manager.Load(SfcTestData.DataPath("Templates.xml"))
+            manager.WritePulseHistory(readings)
+            first.PulsePresentValue = 1250
+            manager.WritePulseHistory(readings)
+            manager.Close()
+            manager.WritePulseResult(readings)
+
+            Assert.Equal("Unit,Channel,Constant,Pulses,Power" & vbCrLf & "1,2,0.1,250,25.0" & vbCrLf, IO.File.ReadAllText(resultPath))
+            Dim history As String() = IO.File.ReadAllLines(_data.WorkPath("202405060708.csv"))
+            Assert.Equal({"Channel" & vbTab & "1-2", "Constant" & vbTab & "0.1"}, history.Take(2).ToArray())
+            Assert.Equal(4, history.Length)
+            Assert.EndsWith(vbTab & "1000", history(2))
+            Assert.EndsWith(vbTab & "1250", history(3))
+        End Sub
+
+        <Fact>
+        Public Sub DefinitionFilesAreReadBackIntoTheSettings()
+            Dim folder As String = _data.WorkPath("def")
+            Directory.CreateDirectory(folder)
+            Dim report(50) As Byte
+            report(0) = 9 : report(1) = 30 : report(2) = 25
+            ' March 2024: the year is stored low byte first at 11 and 12, the two days at 13 and 14.
+            report(11) = 2024 Mod 256 : report(12) = 2024 \ 256 : report(13) = 10 : report(14) = 20
+            IO.File.WriteAllBytes(IO.Path.Combine(folder, "report.dat"), report)
+            IO.File.WriteAllLines(IO.Path.Combine(folder, "floor.def"), {";No,Name", "1,Lobby", "2,Office", "9,Unknown"})
+            For Each name In {"tenant.def", "area.def", "anbun.def"}
+                IO.File.WriteAllText(IO.Path.Combine(folder, name), ";No,Name" & vbCrLf)
+            Next
+            Dim settings As New Settings(SystemTypes.TouchScreen) With {.SystemModelNo = 1}
+            settings.ZoneNameSetting.FloorNames.Add(New ZoneNameEntity(1))
+            settings.ZoneNameSetting.FloorNames.Add(New ZoneNameEntity(2))
+
+            Dim manager As New ReadDefFileManager(settings)
+            manager.ReadDefFileSetting(folder)
+
+            Assert.Equal(New TimeSpan(9, 30, 0), settings.SystemSetting.DailyReport.TimeOfDay)
+            Assert.Equal(25, settings.SystemSetting.MonthlyReport)
+            Dim reading As MonthlyMeterReadingEntity = settings.SystemSetting.MonthlyMeterReadings.Single()
+            Assert.Equal(New DateTime(2024, 3, 1), reading.YearMonth)
+            Assert.Equal(10, reading.FirstDay)
+            Assert.Equal(20, reading.SecondDay)
+            Assert.Equal({"Lobby", "Office"}, settings.ZoneNameSetting.FloorNames.Select(Function(z) z.Name).ToArray())
+            ' A report file that is not there stops the reading.
+            IO.File.Delete(IO.Path.Combine(folder, "report.dat"))
+            Assert.Throws(Of FileNotFoundException)(Sub() manager.ReadDefFileSetting(folder))
+            Assert.False(IO.File.Exists(IO.Path.Combine(folder, "report.dat")))
+        End Sub
+
+    End Class
+
+End Namespace
