@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports Midarel.Entity
 Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Manager
@@ -89,6 +90,40 @@ Namespace SFC
             IO.File.Delete(IO.Path.Combine(folder, "report.dat"))
             Assert.Throws(Of FileNotFoundException)(Sub() manager.ReadDefFileSetting(folder))
             Assert.False(IO.File.Exists(IO.Path.Combine(folder, "report.dat")))
+        End Sub
+
+        <Fact>
+        Public Sub CultureSwitchRewritesTheCultureSegmentOfTheProgramsConfig()
+            Dim folder As String = _data.WorkPath("app")
+            Directory.CreateDirectory(folder)
+            IO.File.Copy(GetType(AppConfigManager).Assembly.Location, IO.Path.Combine(folder, "Midarel.SFC.dll"))
+            Dim exe As String = IO.Path.Combine(folder, "Tool.exe")
+            Dim options As New CodeDom.Compiler.CompilerParameters({"System.dll", IO.Path.Combine(folder, "Midarel.SFC.dll")}, exe) With {.GenerateExecutable = True}
+            Dim compiled = New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(options,
+                "static class P { static int Main(string[] a) { var m = new Midarel.SFC.Manager.AppConfigManager(a[0]);" &
+                " if (m.CheckCultureName(a[1])) return 1; m.ChangeAppConfig(); return 0; } }")
+            Assert.Empty(compiled.Errors)
+            IO.File.WriteAllText(exe & ".config",
+                "<?xml version=""1.0"" encoding=""utf-8""?><configuration><appSettings>" &
+                "<add key=""Culture"" value=""Data\en-US\culture"" /><add key=""Model"" value=""Data\en-US\Model.xml"" />" &
+                "<add key=""Template"" value=""Data\en-US\Templates.xml"" /><add key=""Short"" value=""Model.xml"" /></appSettings></configuration>")
+
+            ' The manager edits the configuration of the running program, so the small program made
+            ' here runs it in a process of its own, with the runtime that runs the tests.
+            Dim start As New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, """" & exe & """ en-US ja-JP") With {.UseShellExecute = False}
+            If Type.GetType("Mono.Runtime") Is Nothing Then start = New ProcessStartInfo(exe, "en-US ja-JP") With {.UseShellExecute = False}
+            Using tool As Process = Process.Start(start)
+                Assert.True(tool.WaitForExit(60000))
+                Assert.Equal(0, tool.ExitCode)
+            End Using
+
+            Dim config As String = IO.File.ReadAllText(exe & ".config")
+            Assert.Contains("value=""Data\ja-JP\culture""", config)
+            Assert.Contains("value=""Data\ja-JP\Model.xml""", config)
+            ' Keys the switch does not know keep their value.
+            Assert.Contains("value=""Data\en-US\Templates.xml""", config)
+            Assert.False(New AppConfigManager("en-US").CheckCultureName(CObj(Nothing)))
+            Assert.True(New AppConfigManager("ja-JP").CheckCultureName(CObj("ja-JP")))
         End Sub
 
     End Class
