@@ -1,3 +1,4 @@
+Imports System.Xml.Linq
 Imports Midarel.SFC.Entity
 
 Namespace SFC
@@ -24,17 +25,43 @@ Namespace SFC
             Return Path.Combine(WorkDirectory, Path.Combine(names))
         End Function
 
-        ''' <summary>Model defaults of one system, as the correspondence and BMS files would give them.</summary>
-        Public Shared Function ModelDefault(ByVal system As SystemTypes, ByVal server As ServerTypes, ByVal templateFile As String) As SystemModelDefault
-            Dim model As New CorrespondenceModel() With {.SystemType = system, .No = 1, .TargetServerType = server, .ModelName = system.ToString()}
-            model.DefaultSetting.TemplateFilePath = DataPath(templateFile)
-            Dim bms As New Midarel.Entity.BmsEntity() With {.SystemType = system, .ServerType = server, .CountryType = CountryTypes.Japan}
-            bms.DefaultAddress.Add("192.168.1.1")
-            bms.DefaultAddress.Add("192.168.1.2")
-            bms.DefaultNetMask = "255.255.255.0"
-            bms.DefaultGateway = "192.168.1.254"
-            Return New SystemModelDefault(model, bms)
+        ''' <summary>The model defaults of the shipped correspondence and BMS files.</summary>
+        Public Shared Function ModelDefault(ByVal system As SystemTypes) As SystemModelDefault
+            Return New Midarel.SFC.Manager.SystemModelDefaultManager(DataPath("CorrespondenceModel.xml"), DataPath("System.xml")).GetSystemModelDefault(system, 1)
         End Function
+
+        ''' <summary>
+        ''' Runs a job in a domain of its own whose "System" key (the BMS file, which the 008 tests
+        ''' read from the shared configuration) points at a copy of that file with the BMS entries
+        ''' of 007's systems added. The job finds the scratch folder in the domain data "folder".
+        ''' </summary>
+        Public Sub RunWithSystemFile(ByVal job As CrossAppDomainDelegate)
+            Dim baseDirectory As String = AppDomain.CurrentDomain.BaseDirectory
+            Dim configFile As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+            Dim config As XDocument = XDocument.Load(configFile)
+            Dim systemKey As XElement = config.Root.Element("appSettings").Elements("add").Single(Function(e) e.Attribute("key").Value = "System")
+            Dim merged As XDocument = XDocument.Load(IO.Path.Combine(baseDirectory, systemKey.Attribute("value").Value))
+            Dim items As XElement = merged.Root.Element("Items")
+            Dim known = items.Elements("BmsEntity").Select(Function(e) e.Element("SystemType").Value).ToList()
+            For Each entry In XDocument.Load(DataPath("System.xml")).Root.Element("Items").Elements("BmsEntity")
+                If Not known.Contains(entry.Element("SystemType").Value) Then items.Add(entry)
+            Next
+            ' Templates named relative to the program folder keep working from the copy.
+            For Each template In items.Descendants("TemplateFilePath")
+                template.Value = IO.Path.Combine(baseDirectory, template.Value)
+            Next
+            merged.Save(WorkPath("System.xml"))
+            systemKey.SetAttributeValue("value", WorkPath("System.xml"))
+            config.Save(WorkPath("domain.config"))
+
+            Dim domain As AppDomain = AppDomain.CreateDomain("sfc", Nothing, New AppDomainSetup() With {.ApplicationBase = baseDirectory, .ConfigurationFile = WorkPath("domain.config")})
+            Try
+                domain.SetData("folder", WorkDirectory)
+                domain.DoCallBack(job)
+            Finally
+                AppDomain.Unload(domain)
+            End Try
+        End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
             If Directory.Exists(WorkDirectory) Then Directory.Delete(WorkDirectory, True)

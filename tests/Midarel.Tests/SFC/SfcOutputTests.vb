@@ -1,0 +1,152 @@
+Imports Midarel.Entity
+Imports Midarel.SFC.Entity
+Imports Midarel.SFC.Manager
+Imports Midarel.SFC.Utility
+
+Namespace SFC
+
+    ''' <summary>
+    ''' The defaults of a new settings object and the controller setting files that the file
+    ''' managers write from the per-system templates of Data/en-US.
+    ''' </summary>
+    Public Class SfcOutputTests
+        Implements IDisposable
+
+        Private ReadOnly _data As New SfcTestData()
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _data.Dispose()
+        End Sub
+
+        ''' <summary>Writes the files of the settings' system into a folder of the scratch folder.</summary>
+        Private Shared Function Output(ByVal settings As Settings) As String
+            Dim folder As String = IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData("folder")), settings.SystemType.ToString())
+            Directory.CreateDirectory(folder)
+            Dim manager As AbstractFileManager = New FileManagerFactory().GetFileManager(SfcTestData.ModelDefault(settings.SystemType), settings, Nothing)
+            manager.OutputFiles(folder)
+            Return folder
+        End Function
+
+        <Fact>
+        Public Sub NewBACnetSettingsTakeTheBACnetObjectAndPriorityDefaults()
+            Dim settings As New Settings(SystemTypes.BACnet) With {.ServerType = ServerTypes.Lsv4e, .CountryType = CountryTypes.NorthAmerica}
+            SettingUtility.InitializeSystemSetting(settings)
+
+            Assert.Equal(TemperatureUnits.Fahrenheit, settings.SystemSetting.TemperatureUnit)
+            Assert.Equal(47808, settings.BACnetSetting.ListeningPort)
+            Assert.False(settings.SystemSetting.DefaultPresentValue)
+            Dim objects = settings.ControlCommunicationSetting.Objects
+            Assert.Equal([Enum].GetValues(GetType(ControlObjects)).Length, objects.Count)
+            Dim setPoint = objects.Find(Function(o) o.Objects = ControlObjects.TemperatureSetting)
+            Assert.Equal(ControlObjectTypes.AO, setPoint.ObjectType)
+            Assert.Equal(Permissions.Allowed, setPoint.CovOnOff)
+            ' Automatic registration (Lsv4e) judges the temperature objects after 120 seconds.
+            Assert.Equal(120, objects.Find(Function(o) o.Objects = ControlObjects.AirTemperature).EventJudgeTime)
+            Assert.Equal(8, settings.ControlCommunicationSetting.Priorites.Find(Function(p) p.Objects = ControlPriorityObjects.Scheduler).Priority)
+
+            ' Outside North America BACnet works in Celsius, and multi units take the matching range.
+            Dim japan As New Settings(SystemTypes.BACnet) With {.ServerType = ServerTypes.Stbn10, .CountryType = CountryTypes.Japan}
+            SettingUtility.InitializeSystemSetting(japan)
+            Assert.Equal(TemperatureUnits.Celsius, japan.SystemSetting.TemperatureUnit)
+            Dim multi As New IndoorSetting() With {.UnitType = UnitTypes.SMMS}
+            Assert.Equal(18, SettingUtility.InitializeControlModeEntity(multi, TemperatureUnits.Celsius, ServerTypes.Stbn10).TemperatureMIN)
+            Assert.Equal(84, SettingUtility.InitializeControlModeEntity(multi, TemperatureUnits.Fahrenheit, ServerTypes.Stbn10).TemperatureMAX)
+
+            Dim compliant As New Settings(SystemTypes.Compliant)
+            SettingUtility.InitializeSystemSetting(compliant)
+            SettingUtility.InitializeServerSetting(compliant)
+            Assert.Equal(EnergyMonitorings.VoidWithCapacityDemand, compliant.SystemSetting.EnergyMonitoring)
+            Assert.Equal(1, compliant.ServerSettings.Count)
+        End Sub
+
+
+        <Fact>
+        Public Sub TouchScreenSettingFileTakesSystemValuesAndZoneNames()
+            Dim settings As New Settings(SystemTypes.TouchScreen) With {.SystemModelNo = 1}
+            settings.SystemSetting.BuildingName = "North"
+            settings.SystemSetting.ControllerNo = ControllerNoTypes.No3
+            settings.ZoneNameSetting.FloorNames.Add(New ZoneNameEntity(1) With {.Name = "Lobby"})
+
+            AppDomain.CurrentDomain.SetData("folder", _data.WorkDirectory)
+            Dim folder As String = Output(settings)
+
+            Assert.Equal(";touch screen setting" & vbCrLf & "BUILDING=North" & vbCrLf & "CONTROLLER=3" & vbCrLf & "1,Lobby,2" & vbCrLf,
+                         IO.File.ReadAllText(IO.Path.Combine(folder, "SETTING.DEF")))
+        End Sub
+
+        <Fact>
+        Public Sub CompliantSettingFileTakesTheGraphRangeOfTheTemperatureUnit()
+            Dim settings As New Settings(SystemTypes.Compliant) With {.SystemModelNo = 1}
+            settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
+            settings.ZoneNameSetting.FloorNames.Add(New ZoneNameEntity(1) With {.Name = "Lobby"})
+
+            AppDomain.CurrentDomain.SetData("folder", _data.WorkDirectory)
+            Dim folder As String = Output(settings)
+
+            Assert.Equal(";compliant setting" & vbCrLf & "1,Lobby,1" & vbCrLf & "GRAPH=10,110" & vbCrLf,
+                         IO.File.ReadAllText(IO.Path.Combine(folder, "SETTING.DEF")))
+        End Sub
+
+        <Fact>
+        Public Sub WebBasedSettingFileIsACsvOfSystemAndServerValues()
+            Dim settings As New Settings(SystemTypes.WebBased) With {.SystemModelNo = 1}
+            SettingUtility.InitializeServerSetting(settings)
+            settings.SystemSetting.BuildingName = "North"
+            settings.SystemSetting.GatewayCount = 1
+            settings.ServerSettings(1).IPAddress = "10.0.0.5"
+
+            AppDomain.CurrentDomain.SetData("folder", _data.WorkDirectory)
+            Dim folder As String = Output(settings)
+
+            Assert.Equal("#web based setting" & vbCrLf & "Building,Address" & vbCrLf & "North,10.0.0.5" & vbCrLf,
+                         IO.File.ReadAllText(IO.Path.Combine(folder, "setting.csv")))
+        End Sub
+
+        <Fact>
+        Public Sub BACnetTemperatureFileTakesSystemSettingProperties()
+            _data.RunWithSystemFile(AddressOf WriteBACnetFiles)
+
+            Assert.Equal("[temperature]" & vbCrLf & "unit=Celsius" & vbCrLf & "building=North" & vbCrLf,
+                         IO.File.ReadAllText(_data.WorkPath("BACnet", "temperature.txt")))
+        End Sub
+
+        Private Shared Sub WriteBACnetFiles()
+            Dim settings As New Settings(SystemTypes.BACnet) With {.SystemModelNo = 1, .ServerType = ServerTypes.Stbn10}
+            settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
+            settings.SystemSetting.BuildingName = "North"
+            Output(settings)
+        End Sub
+
+        <Fact>
+        Public Sub ChillerRemoteNetworkFileTakesTheSecondServerWithTheModelsDefaults()
+            _data.RunWithSystemFile(AddressOf WriteChillerRemoteFiles)
+
+            ' The empty mask and gateway of the server come from the BMS defaults.
+            Assert.Equal("Address=10.1.2.3/24" & vbLf & "Gateway=192.168.1.254" & vbLf, IO.File.ReadAllText(_data.WorkPath("ChillerRemote", "eth0.network")))
+        End Sub
+
+        <Fact>
+        Public Sub MultiRemoteNetworkFileTakesTheSecondServerWithTheModelsDefaults()
+            _data.RunWithSystemFile(AddressOf WriteMultiRemoteFiles)
+
+            Assert.Equal("Address=10.1.2.3/24" & vbLf & "Gateway=192.168.1.254" & vbLf, IO.File.ReadAllText(_data.WorkPath("MultiRemote", "eth0.network")))
+        End Sub
+
+        Private Shared Sub WriteChillerRemoteFiles()
+            Output(RemoteSettings(SystemTypes.ChillerRemote))
+        End Sub
+
+        Private Shared Sub WriteMultiRemoteFiles()
+            Output(RemoteSettings(SystemTypes.MultiRemote))
+        End Sub
+
+        Private Shared Function RemoteSettings(ByVal system As SystemTypes) As Settings
+            Dim settings As New Settings(system) With {.SystemModelNo = 1, .ServerType = ServerTypes.WebServer}
+            settings.ServerSettings.Add(New ServerSetting(0, system))
+            settings.ServerSettings.Add(New ServerSetting(1, system) With {.IPAddress = "10.1.2.3"})
+            Return settings
+        End Function
+
+    End Class
+
+End Namespace
