@@ -147,6 +147,58 @@ Namespace SFC
             Return settings
         End Function
 
+        <Fact>
+        Public Sub BnifUsbUploadIsAPasswordZipOfTheBACnetFilesTheSettingsAndAnIndex()
+            _data.RunWithSystemFile(AddressOf WriteBnifUsbFiles)
+
+            Dim zipPath As String = _data.WorkPath("usb-out", "usb", "bnif.zip")
+            Assert.True(IO.File.Exists(zipPath))
+            Using archive As New Midarel.File.ZipStream(zipPath, "<ZIP_PASSWORD>")
+                Assert.True(archive.Exists("zip/bacnet/temperature.txt") OrElse archive.Exists("bacnet/temperature.txt"))
+                Dim indexName As String = If(archive.Exists("zip/index.txt"), "zip/index.txt", "index.txt")
+                archive.Read(indexName)
+                Dim index As String = New StreamReader(archive.BaseStream).ReadToEnd()
+                Assert.StartsWith("FUJI-SS", index)
+                Assert.Contains("bacnet/temperature.txt,True", index)
+                Assert.Contains("settings/", index)
+            End Using
+        End Sub
+
+        Private Shared Sub WriteBnifUsbFiles()
+            Dim settings As New Settings(SystemTypes.BACnet) With {.SystemModelNo = 1, .ServerType = ServerTypes.Stbn10}
+            settings.SystemSetting.BuildingName = "North"
+            Dim folder As String = IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData("folder")), "usb-out")
+            Call New BnifUsbDataManager(settings, Nothing).OutputUploadFiles(folder, Midarel.SFC.UsbOutputTypes.Usually)
+        End Sub
+
+        <Fact>
+        Public Sub SettingsFileIsConvertedToAnotherModelAndEnteredInTheHistory()
+            Dim models As SystemModelNameEntity = New CorrespondenceModelManager(SfcTestData.DataPath("CorrespondenceModel.xml")).Read()
+            Dim source As CorrespondenceModel = models.GetCorrespondenceModel(SystemTypes.TouchScreen, 1)
+            Dim destination As CorrespondenceModel = models.GetCorrespondenceModel(SystemTypes.TouchScreen, 2)
+            Dim settings As New Settings(SystemTypes.TouchScreen) With {.SystemModelNo = 1, .ServerType = ServerTypes.WebServer}
+            settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
+            Dim sourcePath As String = _data.WorkPath("model1.xml")
+            Dim destinationPath As String = _data.WorkPath("model2.xml")
+            Call New SettingManager().Write(sourcePath, settings)
+            Dim parameter As New Parameter() With {.ProjectEntity = New ProjectEntity()}
+
+            Dim controller As New Midarel.SFC.Controller.ConvertController(parameter)
+            controller.Convert(sourcePath, source, destinationPath, destination)
+
+            Dim converted As Settings = New SettingManager().Read(destinationPath)
+            Assert.Equal(2, converted.SystemModelNo)
+            Assert.Equal(10, converted.SystemSetting.TemperatureGraphDisplayMinimum)
+            Assert.Equal(110, converted.SystemSetting.TemperatureGraphDisplayMaximum)
+            Assert.Equal(SettingUtility.WebRebootDefaultTime, converted.SystemSetting.WebRebootTime)
+            Assert.Equal(destinationPath, parameter.ProjectEntity.HistoryCollection.Single().FilePath)
+            ' A model that cannot be a conversion target is refused, and so is the source as target.
+            Dim closed As CorrespondenceModel = destination.Clone()
+            closed.DefaultSetting.Convertion = Midarel.SFC.ConvertionUses.Source
+            Assert.Throws(Of ArgumentException)(Sub() controller.Convert(sourcePath, source, _data.WorkPath("model3.xml"), closed))
+            Assert.Throws(Of ArgumentException)(Sub() controller.Convert(sourcePath, source, sourcePath, destination))
+        End Sub
+
     End Class
 
 End Namespace
