@@ -1,0 +1,60 @@
+Imports Midarel.Entity
+Imports Midarel.SFC.Checker
+Imports Midarel.SFC.Sheets
+Imports Midarel.SFC.UI.Forms.Control
+
+Namespace SFC
+
+    ''' <summary>
+    ''' The input rules that the checkers of 007 apply to the settings shown on a SettingSheet.
+    ''' </summary>
+    Public Class SfcCheckerTests
+        Implements IDisposable
+
+        Private ReadOnly _data As New SfcTestData()
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _data.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub DigitalIOEquipmentCheckerNamesTheFirstFaultyCell()
+            ' The checker looks up the model defaults through the BMS file, so it runs where the
+            ' BMS entries of 007's systems are known.
+            _data.RunWithSystemFile(AddressOf CheckDigitalIOEquipment)
+        End Sub
+
+        Private Shared Sub CheckDigitalIOEquipment()
+            Dim settings As New Settings(SystemTypes.TouchScreen128) With {.SystemModelNo = 1}
+            Dim first As New DigitalIOEquipmentSetting() With {.DeviceOperationMonitoringChannel = 5, .EquipmentName = "Fan", .FloorNo = 1, .TenantNo = 1, .AreaNo = 1}
+            Dim second As New DigitalIOEquipmentSetting() With {.DeviceAlarmMonitoringChannel = 6, .EquipmentName = "Pump", .FloorNo = 1, .TenantNo = 1, .AreaNo = 1}
+            settings.DigitalIOEquipmentSettings.Add(first)
+            settings.DigitalIOEquipmentSettings.Add(second)
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                sheet.MaxColumns = 17
+                Dim checker As New DigitalIOEquipmentChecker(sheet, settings)
+                checker.InputCheck()
+
+                ' Two equipments on the same monitoring channel: the first of them is marked.
+                second.DeviceOperationMonitoringChannel = 5
+                Dim duplicate = Assert.Throws(Of InadequateInputException)(Sub() checker.InputCheck())
+                Assert.Equal(2008, duplicate.MessageID)
+                Assert.Equal(CInt(Midarel.SFC.DigitalIOEquipmentSettingColumns.DeviceOperationMonitoring), duplicate.Column)
+                Assert.Equal(0, duplicate.Row)
+
+                ' An equipment without a channel, and one without a floor.
+                second.DeviceOperationMonitoringChannel = 0
+                second.DeviceAlarmMonitoringChannel = 0
+                Dim noChannel = Assert.Throws(Of InadequateInputException)(Sub() checker.InputCheck())
+                Assert.Equal(2009, noChannel.MessageID)
+                Assert.Equal(1, noChannel.Row)
+                second.DeviceAlarmMonitoringChannel = 6
+                second.FloorNo = 0
+                Dim noFloor = Assert.Throws(Of InadequateInputException)(Sub() checker.InputCheck())
+                Assert.Equal(CInt(Midarel.SFC.DigitalIOEquipmentSettingColumns.Floor), noFloor.Column)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
