@@ -48,7 +48,7 @@ Namespace SFC
             Assert.Equal(IO.Path.Combine(VALRIVIA.Framework.Util.AppUtils.GetAppPath(), "Data/en-US/Templates.xml"), model.GetTemplateFullPath())
             Assert.Equal(1, manager.GetDefaultWithUpdateNo(SystemTypes.TouchScreen, ServerTypes.WebServer, 1).ModelNo)
             Assert.Null(manager.GetSystemModelDefault(SystemTypes.TouchScreen, 9, False))
-            Assert.Throws(Of ArgumentException)(Function() manager.GetSystemModelDefault(SystemTypes.BACnet, 1))
+            Assert.Throws(Of ArgumentException)(Function() manager.GetSystemModelDefault(SystemTypes.Modbus, 1))
             ' The correspondence file alone, through the App.config key.
             Assert.Equal(CountryTypes.Japan, New CorrespondenceModelManager().Read().CountryType)
         End Sub
