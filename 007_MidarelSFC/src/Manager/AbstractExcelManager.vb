@@ -223,8 +223,8 @@ Namespace Manager
             End If
             Dim systemNames() As String = value.ToString().Split(","c)
             ' 外気処理対応
-            If Array.BinarySearch(systemNames, CInt(_systemDefault.SystemType).ToString()) < 0 Then
-                If Array.BinarySearch(systemNames, SettingUtility.GetSystemServerType(_systemDefault.SystemType, _systemDefault.ServerType).ToString()) < 0 Then
+            If Array.IndexOf(systemNames, CInt(_systemDefault.SystemType).ToString()) < 0 Then
+                If Array.IndexOf(systemNames, SettingUtility.GetSystemServerType(_systemDefault.SystemType, _systemDefault.ServerType).ToString()) < 0 Then
                     Throw New ApplicationException([GetMessage](1801))
                 End If
             End If
@@ -332,7 +332,7 @@ Namespace Manager
             For i As Integer = 0 To maxColumn - 1
                 ' This scans the Central template entries keyed "0" to maxColumn - 1 for the one
                 ' whose value is "centraladdress". Its Column is an offset added to startColumn.
-                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Central, i.ToString)
+                Dim format As FormatEntity = template.GetTemplate(FormatAreas.Item, i.ToString)
                 If format.Value.ToLowerInvariant() = "centraladdress" Then
                     ' On a non-numeric Column, TryParse sets centralColumn to 0 rather than
                     ' leaving -1, so the first column is checked.

@@ -62,7 +62,7 @@ Namespace Manager
                 For i As Integer = 0 To values.Length - 1
                     ' The column index, as a string, selects the field mapping. Columns with no
                     ' mapping are ignored.
-                    Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.Item200, i.ToString())
+                    Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.LineItem, i.ToString())
                     If cur Is Nothing Then Continue For
                     VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(cur.Value, record, Me.ConvertValue(values(i), cur.Type))
                 Next
@@ -94,20 +94,21 @@ Namespace Manager
                     Dim format1 As String = template.GetTemplateValue(FormatAreas.Item)
                     Dim format2 As String() = format1.Split("}"c)
                     For i As Integer = 0 To format2.Length - 1
-                        Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.Item200, i.ToString())
+                        Dim cur As MidarelEntity.FormatEntity = template.Items.GetFormat(FormatAreas.LineItem, i.ToString())
                         If (cur Is Nothing) Then Continue For
                         Dim keys As String() = cur.Value.Split(","c)
                         Dim curKey As String = keys(0)
                         Dim curFormat As String = String.Empty
+                        Dim objVal As Object = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(curKey, record)
+                        If objVal IsNot Nothing Then
+                            curFormat = objVal.ToString()
+                        Else
+                            curFormat = String.Empty
+                        End If
                         If (keys.Length > 1) Then
                             curFormat = Me.ManufactureValue(keys(1), curFormat, cur.SubValue, False)
                         End If
-                        Dim objVal As Object = VALRIVIA.Framework.Util.ReflectionUtils.GetPropertyValue(curKey, record)
-                        If objVal IsNot Nothing Then
-                            format2(i) = objVal.ToString()
-                        Else
-                            format2(i) = String.Empty
-                        End If
+                        format2(i) = curFormat
                     Next
                     ' The item template is used as a composite format string. Splitting it on '}'
                     ' gives one slot per placeholder, plus one. For example, "{0},{1}" splits into
