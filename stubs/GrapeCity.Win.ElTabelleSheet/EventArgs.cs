@@ -240,12 +240,13 @@ namespace GrapeCity.Win.ElTabelleSheet
 
 	/// <summary>
 	/// A cell value is about to change through the user interface;
-	/// <see cref="CancelEventArgs.Cancel"/> keeps the old value.
+	/// <see cref="CancelEventArgs.Cancel"/> keeps the old value, a handler that sets
+	/// <see cref="Value"/> changes what the cell takes.
 	/// </summary>
 	public class ValueChangingEventArgs : CancelEventArgs
 	{
 		private readonly Position _position;
-		private readonly object _value;
+		private object _value;
 		private readonly object _oldValue;
 
 		internal ValueChangingEventArgs(Position position, object value, object oldValue)
@@ -261,10 +262,11 @@ namespace GrapeCity.Win.ElTabelleSheet
 			get { return _position; }
 		}
 
-		/// <summary>New value.</summary>
+		/// <summary>New value; the cell takes the value a handler sets here.</summary>
 		public object Value
 		{
 			get { return _value; }
+			set { _value = value; }
 		}
 
 		/// <summary>Current value.</summary>

@@ -128,13 +128,13 @@ namespace GrapeCity.Win.ElTabelleSheet
 		}
 
 		/// <summary>Header cell at header column/row (<paramref name="column"/>, <paramref name="row"/>).</summary>
-		public HeaderCell this[int column, int row]
+		public Header this[int column, int row]
 		{
 			get
 			{
 				if (column < 0 || row < 0 || column >= MaxColumns || row >= MaxRows)
 					throw new ArgumentOutOfRangeException(column < 0 || column >= MaxColumns ? "column" : "row");
-				return new HeaderCell(this, column, row);
+				return new Header(this, column, row);
 			}
 		}
 
@@ -142,7 +142,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// Header cell of sheet column <paramref name="index"/> in header row 0 (column headers), or
 		/// of sheet row <paramref name="index"/> in header column 0 (row headers).
 		/// </summary>
-		public HeaderCell this[int index]
+		public Header this[int index]
 		{
 			get { return _kind == Kind.Row ? this[0, index] : this[index, 0]; }
 		}
@@ -337,13 +337,13 @@ namespace GrapeCity.Win.ElTabelleSheet
 	/// <summary>
 	/// One header cell.
 	/// </summary>
-	public class HeaderCell
+	public class Header
 	{
 		private readonly HeaderArea _area;
 		private readonly int _column;
 		private readonly int _row;
 
-		internal HeaderCell(HeaderArea area, int column, int row)
+		internal Header(HeaderArea area, int column, int row)
 		{
 			_area = area;
 			_column = column;

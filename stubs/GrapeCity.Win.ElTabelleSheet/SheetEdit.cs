@@ -176,7 +176,8 @@ namespace GrapeCity.Win.ElTabelleSheet
 
 		/// <summary>
 		/// Sets a value as the user's change: raises <see cref="ValueChanging"/> (which can keep the
-		/// old value) and <see cref="ValueChanged"/>; nothing happens when the value is the same.
+		/// old value or set another) and <see cref="ValueChanged"/>; nothing happens when the value
+		/// is the same.
 		/// </summary>
 		private bool UISetValue(int column, int row, object value)
 		{
@@ -191,7 +192,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 				Repaint();
 				return false;
 			}
-			CellDataAt(column, row, true).Value = value;
+			CellDataAt(column, row, true).Value = changing.Value;
 			Repaint();
 			OnValueChanged(new ValueChangedEventArgs(position));
 			return true;

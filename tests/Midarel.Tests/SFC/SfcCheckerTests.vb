@@ -55,6 +55,34 @@ Namespace SFC
             End Using
         End Sub
 
+        <Fact>
+        Public Sub SystemSheetsMovesATypedBACnetPortIntoItsRanges()
+            Dim settings As New Settings(SystemTypes.BACnet)
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                Dim row As Integer = CInt(Midarel.SFC.SystemSettingRows.ListeningPort)
+                sheet.MaxColumns = 1
+                sheet.MaxRows = row + 1
+                sheet(0, row).Editor = New GrapeCity.Win.ElTabelleSheet.Editors.NumberEditor()
+                Dim system As New SystemSheets(sheet, settings)
+                AddHandler sheet.ValueChanging, Sub(sender, e) system.CheckInputRange(e)
+
+                ' Ports lie in 47808-47823 or 49152-65535; a port in the gap goes to the nearer end.
+                Assert.Equal(47808, TypeIn(sheet, row, "100"))
+                Assert.Equal(47823, TypeIn(sheet, row, "48000"))
+                Assert.Equal(49152, TypeIn(sheet, row, "49000"))
+                Assert.Equal(50000, TypeIn(sheet, row, "50000"))
+            End Using
+        End Sub
+
+        ''' <summary>Types a text into a cell as the user does and gives back the value the cell keeps.</summary>
+        Private Shared Function TypeIn(ByVal sheet As SettingSheet, ByVal row As Integer, ByVal text As String) As Integer
+            sheet.ActivePosition = New GrapeCity.Win.ElTabelleSheet.Position(0, row)
+            sheet.EditState = True
+            sheet.Controls.OfType(Of Windows.Forms.TextBox)().Single().Text = text
+            sheet.EditState = False
+            Return Convert.ToInt32(sheet.GetValue(0, row))
+        End Function
+
     End Class
 
 End Namespace
