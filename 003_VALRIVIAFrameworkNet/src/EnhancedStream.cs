@@ -203,7 +203,8 @@ namespace VALRIVIA.Framework.Net
 		/// <param name="resetPosition"><b>true</b> to reset the start position of the data to be read; <b>false</b> otherwise.</param>
 		public void WriteTo(Stream destination, bool resetPosition) // supporting nested streams
 		{
-			long position = Position;
+			// Only a seekable stream has a position to restore; the others throw on Position.
+			long position = CanSeek ? Position : 0;
 
 			// reset for consistency
 			if (resetPosition && CanSeek && destination.CanSeek)

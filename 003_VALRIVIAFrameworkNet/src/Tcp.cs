@@ -408,6 +408,30 @@ namespace VALRIVIA.Framework.Net
             }
         }
         /// <summary>
+        /// Occurs when a connect started by BeginConnect has ended.
+        /// </summary>
+        public event ConnectEventHandler EndConnect
+        {
+            add { this._connect += value; }
+            remove { this._connect -= value; }
+        }
+        /// <summary>
+        /// Occurs when a send started by BeginSend has ended.
+        /// </summary>
+        public event SegmentEventHandler EndSend
+        {
+            add { this._send += value; }
+            remove { this._send -= value; }
+        }
+        /// <summary>
+        /// Occurs when a receive started by BeginReceive, or by automatic receiving, has ended.
+        /// </summary>
+        public event SegmentEventHandler EndReceive
+        {
+            add { this._receive += value; }
+            remove { this._receive -= value; }
+        }
+        /// <summary>
         /// 初始化Tcp类的新实例
         /// </summary>
         public Tcp()
@@ -576,12 +600,12 @@ namespace VALRIVIA.Framework.Net
                     this.ReuseAddress = this._reuseAddress;
                     this.SendBufferSize = this._sendBufferSize;
                     this.SendTimeout = this._sendTimeout;
-                    // A non-zero port with a null address ends up calling IPEndPoint(null, port).
+                    // A non-zero port with no local address binds that port on any address.
                     if (address != null || clientPortMax != 0)
                     {
                         try
                         {
-                            this._socket.Bind(new IPEndPoint(address, port));
+                            this._socket.Bind(new IPEndPoint(address ?? IPAddress.Any, port));
                         }
                         catch (SocketException)
                         {

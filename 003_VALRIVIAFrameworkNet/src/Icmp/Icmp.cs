@@ -581,8 +581,8 @@ namespace VALRIVIA.Framework.Net.Icmp
 			index += count;
 			count = 0;
 
-			// ICMP checksum must be OK
-			if( CalculateChecksum() != 0 )
+			// ICMP checksum must be OK; the sum below leaves the field out, so it must equal it
+			if( CalculateChecksum() != Checksum )
 				throw new IcmpException( "The echo message checksum is invalid." );
 		}
 

@@ -71,9 +71,9 @@ namespace VALRIVIA.Framework.Net.InternetTime
 
 					byte[] responseData = new byte[256];
 					
-					// Sends a zero-length datagram, which prompts a UDP daytime server to reply.
-					// The buffer is reused for the reply.
-					soc.Send(responseData, 0, SocketFlags.None);
+					// Sends a one-byte datagram, which prompts a UDP daytime server to reply (Mono
+					// sends nothing for a zero-length one). The buffer is reused for the reply.
+					soc.Send(responseData, 1, SocketFlags.None);
 					int responseLength = soc.Receive(responseData, 
 						responseData.Length, SocketFlags.None);
 

@@ -53,9 +53,9 @@ namespace VALRIVIA.Framework.Net.InternetTime
 					so.Connect( addr, ServerPort );
 					// ダミーデータを送信します。
 					byte[] buffer = new byte[ 4 ];
-					// Sends zero bytes: the server answers any datagram, so the four-byte buffer
-					// is sent empty and reused to receive the reply.
-					so.Send( buffer, 0, SocketFlags.None );
+					// Sends one zero byte: the server answers any datagram (Mono sends nothing for
+					// a zero-length one), and the four-byte buffer is reused to receive the reply.
+					so.Send( buffer, 1, SocketFlags.None );
 					int len = so.Receive( buffer, buffer.Length, SocketFlags.None );
 					// The reply must hold a full 32-bit seconds count; fewer bytes cannot be
 					// decoded.

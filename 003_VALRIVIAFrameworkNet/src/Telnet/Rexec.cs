@@ -99,8 +99,8 @@ namespace VALRIVIA.Framework.Net.Telnet
 
 		public Segment Execute(string server, string username, string password, string command, int serverPort)
 		{
-			// A port of -1 leaves the choice of default port to the base connect.
-			base.Connect(server, serverPort, null, 0, 0);
+			// A port of -1 means the standard rexec port, 512.
+			base.Connect(server, serverPort == -1 ? 512 : serverPort, null, 0, 0);
 
 			// The request starts with a NUL byte, then user name, password and command, each
 			// ending in NUL. For example, user "a", password "b" and command "ls" encode as

@@ -169,37 +169,11 @@ namespace VALRIVIA.Framework.Net.Telnet
 			AutoReceive = false;
 
 			// Binds the local end to a port from 512 to 1023, a reserved range.
-			base.Connect(server, serverPort, null, 512, 1023);
+			base.Connect(server, serverPort == -1 ? 513 : serverPort, null, 512, 1023);
 
 			List<byte> buffer = new List<byte>();
 			byte[] tmp = new byte[] { 31 };
 
-			// An out-of-band 0x80 byte from the server asks for the window size. The reply is a
-			// 4-byte marker, then rows, columns, pixel width and pixel height, each as a
-			// big-endian 16-bit value. For example, 24 rows encode as 0,24.
-			if (Socket.Receive(tmp, 0, 1, SocketFlags.OutOfBand) == 1 && tmp[0] == 0x80) {
-				buffer.AddRange(new byte[] { 255, 255, 115, 115 });
-
-				// Add the row/height
-				buffer.Add(Convert.ToByte(this._displayCharacters.Height >> 8));
-				buffer.Add(Convert.ToByte(this._displayCharacters.Height & 255));
-
-				// Add the column/width
-				buffer.Add(Convert.ToByte(this._displayCharacters.Width >> 8));
-				buffer.Add(Convert.ToByte(this._displayCharacters.Width & 255));
-
-				// Add the pixel width
-				buffer.Add(Convert.ToByte(this._displayPixels.Width >> 8));
-				buffer.Add(Convert.ToByte(this._displayPixels.Width & 255));
-
-				// Add the pixel height
-				buffer.Add(Convert.ToByte(this._displayPixels.Height >> 8));
-				buffer.Add(Convert.ToByte(this._displayPixels.Height & 255));
-
-				Stream.Write(buffer.ToArray());
-			}
-
-			buffer = new List<byte>();
 			// The login record is a NUL byte, then client user, server user and terminal
 			// type/speed, each ending in NUL.
 			buffer.Add(0);
@@ -220,6 +194,35 @@ namespace VALRIVIA.Framework.Net.Telnet
 
 			if (tmp[0] == 1) {
 				throw new ProtocolException(Receive().ToString());
+			}
+
+			// Once the login is accepted, an out-of-band 0x80 byte that the server sends before its
+			// first output asks for the window size; without one the out-of-band read just fails.
+			// The reply is a 4-byte marker, then rows, columns, pixel width and pixel height, each
+			// as a big-endian 16-bit value. For example, 24 rows encode as 0,24.
+			SocketError error;
+			Socket.Poll(ReceiveTimeout * 1000, SelectMode.SelectRead);
+			if (Socket.Receive(tmp, 0, 1, SocketFlags.OutOfBand, out error) == 1 && tmp[0] == 0x80) {
+				buffer = new List<byte>();
+				buffer.AddRange(new byte[] { 255, 255, 115, 115 });
+
+				// Add the row/height
+				buffer.Add(Convert.ToByte(this._displayCharacters.Height >> 8));
+				buffer.Add(Convert.ToByte(this._displayCharacters.Height & 255));
+
+				// Add the column/width
+				buffer.Add(Convert.ToByte(this._displayCharacters.Width >> 8));
+				buffer.Add(Convert.ToByte(this._displayCharacters.Width & 255));
+
+				// Add the pixel width
+				buffer.Add(Convert.ToByte(this._displayPixels.Width >> 8));
+				buffer.Add(Convert.ToByte(this._displayPixels.Width & 255));
+
+				// Add the pixel height
+				buffer.Add(Convert.ToByte(this._displayPixels.Height >> 8));
+				buffer.Add(Convert.ToByte(this._displayPixels.Height & 255));
+
+				Stream.Write(buffer.ToArray());
 			}
 
 			AutoReceive = receiveState;

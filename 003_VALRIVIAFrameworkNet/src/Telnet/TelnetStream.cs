@@ -576,7 +576,7 @@ namespace VALRIVIA.Framework.Net.Telnet
           {
             if(offset==length || data[offset]!=10)
             {
-              stream.Write(new byte[2]{ 0, 13 });
+              stream.Write(new byte[2]{ 13, 0 });
             }
             else
             {

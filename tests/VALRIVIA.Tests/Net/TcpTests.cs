@@ -1,0 +1,53 @@
+using System;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using VALRIVIA.Framework.Net;
+using Xunit;
+
+namespace VALRIVIA.Tests.Net
+{
+	/// <summary>
+	/// The asynchronous connect, send and receive of <see cref="Tcp"/> against a plain TCP listener
+	/// that echoes what it gets.
+	/// </summary>
+	public class TcpTests
+	{
+		[Fact]
+		public void ConnectSendAndReceiveEndThroughTheirEvents()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Tcp tcp = new Tcp();
+			AutoResetEvent done = new AutoResetEvent(false);
+			SegmentEventArgs sent = null, received = null;
+			tcp.EndConnect += (sender, e) => done.Set();
+			tcp.EndSend += (sender, e) => { sent = e; done.Set(); };
+			tcp.EndReceive += (sender, e) => { received = e; done.Set(); };
+			try
+			{
+				tcp.BeginConnect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+				Assert.True(done.WaitOne(5000));
+				Assert.True(tcp.Connected);
+				using (Socket server = listener.AcceptSocket())
+				{
+					tcp.BeginSend(tcp.Stream.Encoding.GetBytes("ping"), 0, 4, SocketFlags.None, "state");
+					Assert.True(done.WaitOne(5000));
+					Assert.Equal("ping", sent.Segment.ToString());
+					Assert.Equal("state", sent.State);
+
+					byte[] buffer = new byte[16];
+					server.Send(buffer, server.Receive(buffer), SocketFlags.None);
+					tcp.BeginReceive(new byte[16]);
+					Assert.True(done.WaitOne(5000));
+					Assert.Equal("ping", received.Segment.ToString());
+				}
+			}
+			finally
+			{
+				tcp.Close();
+				listener.Stop();
+			}
+		}
+	}
+}

@@ -1,0 +1,33 @@
+using System.Collections.Generic;
+using VALRIVIA.Framework.Net.Telnet;
+using Xunit;
+
+namespace VALRIVIA.Tests.Net
+{
+	[Collection(InetdCollection.Name)]
+	public class TelnetTests
+	{
+		[Fact]
+		public void LoginNegotiatesTheOptionsAndRunsACommand()
+		{
+			Telnet telnet = new Telnet { ReceiveTimeout = 10000 };
+			List<string> events = new List<string>();
+			telnet.ServerOptionChanged += (sender, e) => events.Add("server " + e.Option.Code);
+			telnet.ClientOptionChanged += (sender, e) => events.Add("client " + e.Option.Code);
+			telnet.CommandReceived += (sender, e) => events.Add(e.Command + " " + e.OptionCode);
+			try
+			{
+				telnet.Login(InetdFixture.Server, InetdFixture.User, InetdFixture.Password, "$ ");
+				telnet.Send("echo $((6*7))\r\n");
+				Assert.Contains("42", telnet.WaitFor("$ "));
+				Assert.Equal(OptionState.On, telnet.Echo);
+				Assert.Contains("Do TerminalType", events);
+				Assert.Contains("client Echo", events);
+			}
+			finally
+			{
+				telnet.Close();
+			}
+		}
+	}
+}
