@@ -14,11 +14,12 @@ Imports Midarel.Common
 Imports Midarel.Controller
 Imports Midarel.Entity
 Imports Midarel.File
-Imports Midarel.IT.Connects
-Imports Midarel.IT.Entity
+Imports Midarel.SFC.Connects
+Imports Midarel.SFC.Entity
 Imports Midarel.IT.Manager
 Imports Midarel.Manager
 Imports Midarel.Net.Scripts
+Imports Midarel.SELRINIA.Manager
 
 Namespace Controller
     ''' <summary>
@@ -203,17 +204,17 @@ Namespace Controller
             If entry IsNot Nothing Then
                 Dim timeStamp As Date = Date.Now
                 Select Case server.SystemType
-                    Case SystemTypes.TSC128
+                    Case SystemTypes.TouchScreen128
                         ' TSC128 listings are Unix ls style: recent entries read like "Mar 5
                         ' 14:20" with no year, older ones like "Mar 5 yyyy". With no year in the
                         ' text, ParseExact fills in the current year.
                         Dim format As String = If(entry(0).TimeStamp.Contains(":"), "MMM d HH:mm", "MMM d yyyy")
-                        DateTime.TryParseExact(entry(0).TimeStamp, format, System.Globalization.DateTimeFormatInfo.InvariantInfo, Globalization.DateTimeStyles.None, timeStamp)
+                        DateTime.TryParseExact(entry(0).TimeStamp, format, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None, timeStamp)
                     Case Else
                         ' Other systems use DOS-style stamps such as "03-05-19 02:20PM". A failed
                         ' parse stores DateTime.MinValue, not the current time, because
                         ' TryParseExact overwrites the Date.Now default.
-                        DateTime.TryParseExact(entry(0).TimeStamp, "MM-dd-yy hh:mmtt", System.Globalization.DateTimeFormatInfo.InvariantInfo, Globalization.DateTimeStyles.None, timeStamp)
+                        DateTime.TryParseExact(entry(0).TimeStamp, "MM-dd-yy hh:mmtt", System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None, timeStamp)
                 End Select
                 ' The key "<args(4)>_Release" is the same name tcs_ct_version reads back as a
                 ' release date.
@@ -234,7 +235,7 @@ Namespace Controller
             server.SetRomInformation(content)
             ' The ROM version just parsed must appear in the patch list exactly. The exception
             ' carries no message, so only its type shows in logs.
-            Dim manager As New PatchManager()
+            Dim manager As New SFC.Manager.PatchManager()
             manager.Load()
             If Not manager.Contains(server.Version) Then
                 Throw New ApplicationException()
@@ -478,13 +479,13 @@ Namespace Controller
             ConfirmCancel(server, Nothing)
             For Each arg In args
                 If TypeOf arg Is FtpFile() Then
-                    For Each file In CType(arg, FtpFile())
+                    For Each file As FtpFile In CType(arg, FtpFile())
                         ConfirmCancel(server, Nothing)
                         files.Add(file)
                         Dim mapping As FileMappingEntity = mappings.GetFileMapping(file.RemoteFileName)
                         ' Only files whose mapping has the Download flag add to the traffic total
                         ' and raise an action, but every collected file is passed to Backup.
-                        If mapping IsNot Nothing AndAlso ((mapping.FileOperation And FileOperations.Download) = FileOperations.Download) Then
+                        If mapping IsNot Nothing AndAlso ((mapping.FileOperation And FileOperation.Download) = FileOperation.Download) Then
                             total += file.Count
                             MyBase.OnActionExecution(server, New ActionEntity With {.Request = file.RemoteFileName}, Nothing)
                         End If
@@ -504,7 +505,7 @@ Namespace Controller
             ' previous backup. Any other value keeps _workDirectory.
             If String.Equals(zipDirectory, "?AVOIDANCE", StringComparison.InvariantCultureIgnoreCase) Then
                 Dim targetDir As New Text.StringBuilder()
-                targetDir.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath())
+                targetDir.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath())
                 targetDir.Append(server.Name)
                 targetDir.Append("\")
                 targetDir.Append(DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -592,7 +593,7 @@ Namespace Controller
                 Select Case server.SystemType
                     ' For these types an empty entry is not uploaded. A blank FtpFile is used so
                     ' the traffic sum still has a Count to add.
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     ' These types upload to an absolute path. All others pass archive.FullName
@@ -623,9 +624,9 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                ' The Nothing member is excluded explicitly because (x And 0) = 0 is always true.
+                ' The None member is excluded explicitly because (x And 0) = 0 is always true.
                 ' Combined enum members also match when all their bits are set.
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     RestoreManufacture(New Object() {args(0), args(1), args(2), args(3), identifier})
                 End If
@@ -645,7 +646,7 @@ Namespace Controller
             Dim deviceEntity As DeviceEntity = _command.GetDevice(server.SystemType, server.ServerType)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -664,7 +665,7 @@ Namespace Controller
                         ' TCS and TSC list with the "*" filter. TSC128_AFC and TSC128_RTI change
                         ' into the folder first and list with an empty filter.
                         Select Case server.SystemType
-                            Case SystemTypes.TCS, SystemTypes.TSC
+                            Case SystemTypes.TCS, SystemTypes.TouchScreen
                                 filter = "*"
                             Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI
                                 client.SetDirectory(target)
@@ -686,7 +687,7 @@ Namespace Controller
                         ' The mapping key is built from the path as the server reports it, so
                         ' mapping entries must use the same form.
                         Dim mapping As FileMappingEntity = GetMappingCollection(identifier).GetFileMapping(String.Format("{0}/{1}", (entry.Path), (entry.Name)))
-                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperations.Delete) <> FileOperations.Delete) Then
+                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperation.Delete) <> FileOperation.Delete) Then
                             Continue For
                         End If
 
@@ -727,7 +728,7 @@ Namespace Controller
                                 client.Invoke(FtpCommand.RemoveDir, contents & entry.Name)
                         End Select
                         Dim action As New ActionEntity
-                        action.Service = Service.Delete
+                        action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                         action.Request = entry.Name
                         MyBase.OnActionExecution(server, action, Nothing)
                     Next entry
@@ -814,7 +815,7 @@ Namespace Controller
                     ' error occurs.
                     If useExceptionSkip AndAlso String.Equals("SKIP", contents(6), StringComparison.OrdinalIgnoreCase) Then
                         log.Add(New LogEntity() With {.FileName = remotes(index)})
-                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", remotes(index), exp.Message)})
+                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", remotes(index), exp.Message)}, Nothing)
                         Continue For
                     Else
                         Throw
@@ -823,12 +824,12 @@ Namespace Controller
 
                 Dim action As ActionEntity = currentOwner.Clone
                 action.Request = String.Format("{0} {1}", remotes(index), patterns(index))
-                OnActionExecution(server, action)
+                OnActionExecution(server, action, Nothing)
             Next index
 
             BackupManufacture(list.ToArray)
             ' サーバ毎の圧縮には, バックアップ対象にしたディレクトリ情報をスキップログに記録
-            Dim manager As New ManufactureManager With {.WorkDirectory = _workDirectory, .ZipFileName = String.Format("{0}.zip", Date.Now.ToString(contents(3).Split("/"c)(0))), .Password = contents(3).Split("/"c)(1), .Server = server}
+            Dim manager As New ManufactureManager With {.WorkDirectory = IO.Path.GetDirectoryName(_recentFileName), .ZipFileName = IO.Path.GetFileName(_recentFileName), .Password = contents(3).Split("/"c)(1), .Server = server}
             manager.AddSkipTxt(log)
             manager.AddEmptyDirectory(noFileDirectories)
         End Sub
@@ -876,7 +877,7 @@ Namespace Controller
                 Dim file As FtpFile = Nothing
                 Select Case server.SystemType
                     ' TSC128 is included here, so its empty entries are not uploaded either.
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI, SystemTypes.BACnet, SystemTypes.Chiller, SystemTypes.TEW
@@ -931,7 +932,7 @@ Namespace Controller
                 End If
                 Dim file As FtpFile = Nothing
                 Select Case server.SystemType
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         file = If(archive.Length > 0, client.Put(archive.Stream, archive.FullName), _
                                   New FtpFile(Nothing, Nothing))
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI, SystemTypes.BACnet, SystemTypes.Chiller, SystemTypes.TEW
@@ -957,7 +958,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     RestoreManufactureFix(New Object() {args(0), args(1), args(2), args(3), identifier, args(4)})
                 End If
@@ -1004,7 +1005,7 @@ Namespace Controller
                     makeDirectoryHistory = archive.DirectoryName
                 End If
                 Select Case server.SystemType
-                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TSC, SystemTypes.TSC128
+                    Case SystemTypes.ROM, SystemTypes.TCS, SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                         If archive.Length > 0 Then
                             client.Put(archive.Stream, archive.FullName)
                         Else
@@ -1034,7 +1035,7 @@ Namespace Controller
             Dim deviceEntity As DeviceEntity = _command.GetDevice(server.SystemType, server.ServerType)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -1049,7 +1050,7 @@ Namespace Controller
                         End If
                         Dim filter As String = String.Empty
                         Select Case server.SystemType
-                            Case SystemTypes.TCS, SystemTypes.TSC
+                            Case SystemTypes.TCS, SystemTypes.TouchScreen
                                 Select Case server.ServerType
                                     Case ServerTypes.CTServer
                                         filter = "*"
@@ -1082,7 +1083,7 @@ Namespace Controller
                     Dim total As Decimal = 0
                     For Each entry As ListEntry In deleteEntries
                         Dim mapping As FileMappingEntity = GetMappingCollection(identifier).GetFileMapping(String.Format("{0}/{1}", entry.Path, entry.Name))
-                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperations.Delete) <> FileOperations.Delete) Then
+                        If mapping Is Nothing OrElse ((mapping.FileOperation And FileOperation.Delete) <> FileOperation.Delete) Then
                             Continue For
                         End If
 
@@ -1103,7 +1104,7 @@ Namespace Controller
                             Case EntryType.Directory
                                 total = total + RemoveAllSubDirectory(server, client, String.Format("{0}{1}", contents, entry.Name))
                         End Select
-                        Dim action As New ActionEntity With {.Service = Service.Delete, .Request = entry.Name}
+                        Dim action As New ActionEntity With {.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete, .Request = entry.Name}
                         MyBase.OnActionExecution(server, action, Nothing)
                     Next entry
                     server.SetParameter("traffic", total)
@@ -1123,7 +1124,7 @@ Namespace Controller
             Dim total As Decimal = 0
             Dim filter As String = String.Empty
             Select Case server.SystemType
-                Case SystemTypes.TCS, SystemTypes.TSC
+                Case SystemTypes.TCS, SystemTypes.TouchScreen
                     Select Case server.ServerType
                         Case ServerTypes.CTServer
                             filter = "*"
@@ -1140,13 +1141,13 @@ Namespace Controller
                             Dim deleteFile As FtpFile = ftp.Delete(targetPathWithSeparator, entry.Name)
                             total = total + deleteFile.Count
                             Dim action As New ActionEntity
-                            action.Service = Service.Delete
+                            action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                             action.Request = entry.Name
                             MyBase.OnActionExecution(server, action, Nothing)
                         Case EntryType.Directory
                             total = total + RemoveAllSubDirectory(server, ftp, String.Format("{0}{1}", targetPathWithSeparator, entry.Name))
                             Dim action As New ActionEntity
-                            action.Service = Service.Delete
+                            action.Service = VALRIVIA.Framework.Net.Scripts.Service.Delete
                             action.Request = entry.Name
                             MyBase.OnActionExecution(server, action, Nothing)
                     End Select
@@ -1280,7 +1281,7 @@ Namespace Controller
         End Sub
 
         ''' <summary>
-        ''' Runs only when the TrendData flag is set and RestoreDirectory\trend.txt exists. Each
+        ''' Runs only when the Trend flag is set and RestoreDirectory\trend.txt exists. Each
         ''' logged file is uploaded to "/" plus its logged path.
         ''' </summary>
         <Invoke("restore_trend_data")>
@@ -1288,7 +1289,7 @@ Namespace Controller
             Dim server As ServerEntity = CType(args(0), ServerEntity)
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
-            If (server.TruncateGroup And TruncateGroup.TrendData) <> TruncateGroup.TrendData Then
+            If (server.TruncateGroup And TruncateGroup.Trend) <> TruncateGroup.Trend Then
                 Return
             End If
 
@@ -1347,7 +1348,7 @@ Namespace Controller
                 ConfirmCancel(server, Nothing)
                 Dim filter As String = String.Empty
                 Select Case server.SystemType
-                    Case SystemTypes.TCS, SystemTypes.TSC
+                    Case SystemTypes.TCS, SystemTypes.TouchScreen
                         filter = "*"
                     Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI
                         client.SetDirectory(sourceDirectory)
@@ -1359,7 +1360,7 @@ Namespace Controller
                         ' listing.
                         Dim relativeFilePath As String = String.Format("{0}/{1}", (sourceDirectory), (entry.Name))
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(relativeFilePath)
-                        If fileMapping Is Nothing OrElse ((fileMapping.FileOperation And FileOperations.Download) <> FileOperations.Download) Then
+                        If fileMapping Is Nothing OrElse ((fileMapping.FileOperation And FileOperation.Download) <> FileOperation.Download) Then
                             Continue For
                         End If
                         size += entry.Size
@@ -1385,7 +1386,7 @@ Namespace Controller
             Dim deleteEntries As New List(Of ListEntry)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     Dim truncateEntity As TruncateEntity = deviceEntity.TruncateCollection.GetEntity(truncate)
                     If truncateEntity Is Nothing Then
@@ -1457,7 +1458,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     ' zipファイルの場所を解決する
                     GetRestoreSize(New Object() {args(0), args(1), args(2), args(3), identifier})
@@ -1537,7 +1538,7 @@ Namespace Controller
                 ConfirmCancel(server, Nothing)
                 If entry.Type = EntryType.File Then
                     Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(String.Format("{0}/{1}", (listFilter), (entry.Name)))
-                    If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.BackupTraceData) = FileOperations.BackupTraceData) Then
+                    If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.BackupTraceData) = FileOperation.BackupTraceData) Then
                         total = total + entry.Size
                     End If
                 ElseIf entry.Type = EntryType.Directory AndAlso Not String.IsNullOrEmpty(entry.Name.Replace(".", String.Empty)) Then
@@ -1552,7 +1553,7 @@ Namespace Controller
                         MyBase.OnActionExecution(server, action, Nothing)
                         ConfirmCancel(server, Nothing)
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(String.Format("{0}/{1}", (remotePath), (file.Name)))
-                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.BackupTraceData) = FileOperations.BackupTraceData) Then
+                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.BackupTraceData) = FileOperation.BackupTraceData) Then
                             total = total + file.Size
                         End If
                     Next file
@@ -1572,7 +1573,7 @@ Namespace Controller
             End If
             Dim filter As String = String.Empty
             Select Case server.SystemType
-                Case SystemTypes.TCS, SystemTypes.TSC
+                Case SystemTypes.TCS, SystemTypes.TouchScreen
                     Select Case server.ServerType
                         Case ServerTypes.CTServer
                             filter = "*"
@@ -1631,7 +1632,7 @@ Namespace Controller
                     listing = client.List(filter, sourceDirectory, True)
                 Catch exp As ProtocolException
                     If useExceptionSkip AndAlso String.Equals("SKIP", option2, StringComparison.OrdinalIgnoreCase) Then
-                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", sourceDirectory, exp.Message)})
+                        OnActionExecution(server, New ActionEntity With {.Request = String.Format("SKIP DIRECTORY : {0} [{1}]", sourceDirectory, exp.Message)}, Nothing)
                         Continue For
                     Else
                         Throw
@@ -1644,7 +1645,7 @@ Namespace Controller
                         Dim fileMapping As FileMappingEntity = mapping.GetFileMapping(relativeFilePath)
                         ' Only files that have a mapping lacking the Download flag are excluded;
                         ' files with no mapping entry are counted.
-                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperations.Download) <> FileOperations.Download) Then
+                        If fileMapping IsNot Nothing AndAlso ((fileMapping.FileOperation And FileOperation.Download) <> FileOperation.Download) Then
                             Continue For
                         End If
                         size += entry.Size
@@ -1689,7 +1690,7 @@ Namespace Controller
             Dim client As IFtpClient = CType(args(1), IFtpClient)
 
             For Each truncate As TruncateGroup In System.Enum.GetValues(GetType(TruncateGroup))
-                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.Nothing Then
+                If (server.TruncateGroup And truncate) = truncate AndAlso truncate <> TruncateGroup.None Then
                     Dim identifier As String = ValueAttribute.GetValueAttribute(truncate).ToString()
                     GetRestoreSizeFix(New Object() {args(0), args(1), args(2), args(3), identifier})
                 End If
@@ -2129,7 +2130,7 @@ Namespace Controller
             Using file As New ZipStream(Path.Combine(directory, String.Concat(fileName, ".zip")), password)
                 If file.Read("upgrade.txt") > 0 Then
                     Select Case server.SystemType
-                        Case SystemTypes.TSC, SystemTypes.TSC128
+                        Case SystemTypes.TouchScreen, SystemTypes.TouchScreen128
                             manager = New UpgradeManager().GetTscCtVersion(file.BaseStream)
                         Case SystemTypes.BACnet
                             manager = New UpgradeManager().GetBacVersion(server.ServerType, file.BaseStream)
@@ -2165,12 +2166,12 @@ Namespace Controller
                                                     End If
                                                 End Sub
             Select Case server.SystemType
-                Case SystemTypes.TSC
+                Case SystemTypes.TouchScreen
                     register(upgradeManager.GetAmtcServiceKey)
                     register(upgradeManager.GetAmtcUiKey)
                     register(upgradeManager.GetAmtcWebBaseKey)
                     register(upgradeManager.GetAmtcEnergyMonitorKey)
-                Case SystemTypes.TSC128
+                Case SystemTypes.TouchScreen128
                     register(upgradeManager.GetAmtcServiceKey)
                     register(upgradeManager.GetAmtcUiKey)
                 Case SystemTypes.Chiller, SystemTypes.TEW
@@ -2271,7 +2272,7 @@ Namespace Controller
                     With actions(index)
                         ''次のcommandまですべてのaction information項目を消去する
                         .Identifier = String.Empty
-                        .Service = Service.Nothing
+                        .Service = VALRIVIA.Framework.Net.Scripts.Service.Nothing
                     End With
                 End If
             Next index
@@ -2304,7 +2305,7 @@ Namespace Controller
                     With actions(index)
                         ''次のcommandまですべてのaction information項目を消去する
                         .Identifier = String.Empty
-                        .Service = Service.Nothing
+                        .Service = VALRIVIA.Framework.Net.Scripts.Service.Nothing
                     End With
                 End If
             Next index
@@ -2515,7 +2516,7 @@ Namespace Controller
             End If
             ' The resolved name, flags and folder are logged before the existence check, so a
             ' missing archive still shows where it was looked for.
-            OnActionExecution(server, New ActionEntity() With {.Request = String.Format("[Use ZipFile] {0} / [Truncate] {1} / [Path] {2}", fileName, CType(server.TruncateGroup, TruncateGroup), directory)})
+            OnActionExecution(server, New ActionEntity() With {.Request = String.Format("[Use ZipFile] {0} / [Truncate] {1} / [Path] {2}", fileName, CType(server.TruncateGroup, TruncateGroup), directory)}, Nothing)
             Return IO.File.Exists(IO.Path.Combine(directory, fileName))
         End Function
 
@@ -2571,7 +2572,7 @@ Namespace Controller
                 ' Convert.ToInt32 rounds half to even, so 29.5 s elapsed gives 30. The loop ends
                 ' once remain drops below 0, so Retry 30 allows attempts for just over 30 seconds.
                 remain = actionRetry - Convert.ToInt32(watch.ElapsedMilliseconds / 1000)
-                OnActionExecution(server, New ActionEntity With {.Service = actionEntity.Service, .Request = String.Format("Echo OK:{0} / PingCheck OK:{1} TimeRemain:{2}sec", echoCheck, pingCheck, remain)})
+                OnActionExecution(server, New ActionEntity With {.Service = actionEntity.Service, .Request = String.Format("Echo OK:{0} / PingCheck OK:{1} TimeRemain:{2}sec", echoCheck, pingCheck, remain)}, Nothing)
                 If Not pingCheck AndAlso remain >= 0 Then
                     Threading.Thread.Sleep(interval)
                 End If

@@ -8,6 +8,8 @@ Imports Midarel.Entity
 Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Library
 Imports Midarel.SFC.Manager
+Imports Midarel.Manager
+Imports Midarel.SELRINIA.Manager
 Imports System.IO
 Imports VALRIVIA.Framework.Security.Cryptography
 Imports System.Text
@@ -113,7 +115,7 @@ Namespace SFC.Controller
                 ' OrElse skips CBool for "?AVOIDANCE", which it could not convert. The zip then
                 ' goes to <all-users app data>\backup\<server name>\<yyyyMMddHHmmss>.
                 Dim builder As New StringBuilder()
-                builder.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath)
+                builder.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath)
                 builder.Append(server.Name)
                 builder.Append("\")
                 builder.Append(System.DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -152,7 +154,7 @@ Namespace SFC.Controller
             ' Request fields: 1 is the ';'-separated directory specs, 3 to 5 become
             ' BackupManufacture's format/password, identifier and folder flag, and 6 is the SKIP
             ' switch.
-            Dim ActionSplited = StringUtils.SplitData(sourceAction.Request)
+            Dim ActionSplited = Midarel.Common.Util.StringUtils.SplitData(sourceAction.Request)
             Dim splitedValue As String() = ActionSplited
 
             ' Reconstract args.
@@ -241,9 +243,8 @@ Namespace SFC.Controller
 
             Dim manager As New ManufactureManager()
             manager.WorkDirectory = Path.GetDirectoryName(_recentFileName)
-            ' Name and password come from field 3, as in BackupManufacture. The name is built from
-            ' DateTime.Now again at this point.
-            manager.ZipFileName = String.Format("{0}.zip", DateTime.Now.ToString(splitedValue(3).Split("/"c)(0)))
+            ' Password comes from field 3, as in BackupManufacture; the zip is the one it wrote.
+            manager.ZipFileName = Path.GetFileName(_recentFileName)
             manager.Password = splitedValue(3).Split("/"c)(1)
             manager.Server = server
             manager.AddSkipTxt(skipTxt)
@@ -416,7 +417,7 @@ Namespace SFC.Controller
                     Throw New ScriptException(CType(args(2), ActionEntity), ex)
                 End If
             Finally
-                File.Delete(romFileTemporary)
+                IO.File.Delete(romFileTemporary)
             End Try
         End Sub
         ''' <summary>
@@ -840,12 +841,12 @@ Namespace SFC.Controller
             Try
                 ' The whole remote file is the version, trimmed, and is stored under args(4).
                 ftp.Get(remotePath, controlFile)
-                Dim ControllerVersion As String = File.ReadAllText(controlFile)
+                Dim ControllerVersion As String = IO.File.ReadAllText(controlFile)
 
                 server.Version = ControllerVersion.Trim
                 server.SetParameter(versionKey, server.Version)
             Finally
-                File.Delete(controlFile)
+                IO.File.Delete(controlFile)
             End Try
         End Sub
 
@@ -906,7 +907,7 @@ Namespace SFC.Controller
 
                     server.ProhibitedTime(1) = String.Format("{0:D2}:{1:D2}", times(0), times(1))
                     server.MonthlyReport = String.Format("{0:D2}", times(2))
-                    File.Delete(timeFile.LocalFileName)
+                    IO.File.Delete(timeFile.LocalFileName)
                 Case SystemTypes.SOLVIMEX_TSC_ACTUS13
 
                     Dim lines() As String = CStr(args(1)).Split(Chr(10))
@@ -951,7 +952,7 @@ Namespace SFC.Controller
                     server.Gateway = parts(parts.Length - 1).Trim
                 End If
             Next
-            File.Delete(configFile.LocalFileName)
+            IO.File.Delete(configFile.LocalFileName)
         End Sub
 
 #Region " 抑止時間の解析します "
@@ -1036,7 +1037,7 @@ Namespace SFC.Controller
                 Next
             End If
 
-            File.Delete(settingFile.LocalFileName)
+            IO.File.Delete(settingFile.LocalFileName)
 
 
         End Sub
@@ -1089,7 +1090,7 @@ Namespace SFC.Controller
                 Dim dirList As Listing = ftp.List(identifier, String.Format("/{0}/{1}", parts(1), parts(2)), False)
                 For Each entry As ListEntry In dirList
                     ' Names without a parseable number count as 0 and never raise the maximum.
-                    Dim numberPart As String = StringUtils.GetSerialString(entry.Name)
+                    Dim numberPart As String = Midarel.Common.Util.StringUtils.GetSerialString(entry.Name)
                     Dim number As Integer = 0
                     Integer.TryParse(numberPart, number)
                     If preMaxSerialNo < number Then
@@ -1218,7 +1219,7 @@ Namespace SFC.Controller
 
                 ' The previous local file is copied aside before Write replaces it, and the copy
                 ' is overwritten on each run.
-                File.Copy(sourceFilePath, workFilePath, True)
+                IO.File.Copy(sourceFilePath, workFilePath, True)
 
                 manager.Write(sourceFilePath, defNos)
 
@@ -1229,7 +1230,7 @@ Namespace SFC.Controller
 
                 Dim settingFilePath As String = Convert.ToString(values(1))
                 ' Without a settings file, only the DefNo file is updated.
-                If File.Exists(settingFilePath) Then
+                If IO.File.Exists(settingFilePath) Then
                     Dim settingWriter As New SettingManager()
                     Dim settingEntity As Settings = settingWriter.Read(settingFilePath)
                     settingEntity.Outline = description
@@ -1655,7 +1656,7 @@ Namespace SFC.Controller
             Dim remotePath As String = args(3).ToString
             Dim settingFilePath As String = server.GetParameter("SettingFilePath").ToString
 
-            If File.Exists(settingFilePath) Then
+            If IO.File.Exists(settingFilePath) Then
                 ' The remote name is a 14-digit invariant-culture timestamp plus the local
                 ' extension. It is the form ExtractDateTime parses when settings files are
                 ' downloaded later.
@@ -1729,7 +1730,7 @@ Namespace SFC.Controller
             If CBool(args(3)) Then
                 ' Unlike BackupManufacture, only a CBool-convertible args(3) is accepted here.
                 Dim builder As New System.Text.StringBuilder()
-                builder.AppendFormat("{0}\backup\", Midarel.Common.Util.AppUtils.GetAllUsersAppDataPath)
+                builder.AppendFormat("{0}\backup\", VALRIVIA.Framework.Util.AppUtils.GetAllUsersAppDataPath)
                 builder.Append(server.Name)
                 builder.Append("\")
                 builder.Append(System.DateTime.Now.ToString("yyyyMMddHHmmss"))
@@ -1918,7 +1919,7 @@ Namespace SFC.Controller
             Dim ftp As IFtpClient = CType(args(1), IFtpClient)
             Dim currentAction As ActionEntity = CType(args(2), ActionEntity)
 
-            Dim matches() As String = StringUtils.SplitData(currentAction.Request)
+            Dim matches() As String = Midarel.Common.Util.StringUtils.SplitData(currentAction.Request)
             Dim source As String = String.Empty
             ' "?TEMPORARY" creates a new empty file, so an empty file is sent to matches(2).
             If String.Equals(matches(1), "?TEMPORARY", StringComparison.InvariantCultureIgnoreCase) Then
@@ -1928,7 +1929,7 @@ Namespace SFC.Controller
             End If
 
             ' A missing local file sends nothing, but the progress text is still cleared.
-            If File.Exists(source) Then
+            If IO.File.Exists(source) Then
                 OnProcessStateChange(VALRIVIA.Framework.UI.Forms.Control.ProcessState.Running, Path.GetFileName(source))
                 ftp.Put(source, CStr(matches(2)))
             End If
@@ -2582,14 +2583,14 @@ Namespace SFC.Controller
             Dim description As String = args(3).ToString
 
             '一度削除する()
-            File.Delete(targetFilePath)
+            IO.File.Delete(targetFilePath)
 
             ' The target was already deleted, so if validation throws, no target file remains. The
             ' returned name is relative to WorkDirectory.
             Dim copyRource As String = UploadFileValidator.ValidateCopyFile(server, description)
 
             '全ての不備が解消した場合
-            File.Copy(Path.Combine(WorkDirectory, copyRource), targetFilePath, True)
+            IO.File.Copy(Path.Combine(WorkDirectory, copyRource), targetFilePath, True)
             OnActionExecution(server, New ActionEntity With _
                         {.Request = String.Format("Created! [CopyBase] {0} / [Destination] {1}", copyRource, targetFilePath)}, Nothing)
         End Sub
