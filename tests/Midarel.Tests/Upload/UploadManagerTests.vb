@@ -1,5 +1,6 @@
 Imports Midarel.Entity
 Imports Midarel.SFC
+Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Manager
 
 ''' <summary>
@@ -13,6 +14,26 @@ Public Class UploadManagerTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _data.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub UploaderDefinitionsAreWrittenAndReadBack()
+        Dim order As New OrderEntity() With {.Name = "setting.csv", .ObjectType = ObjectTypes.File}
+        Dim process As New ProcessEntity() With {.ProcessType = ProcessTypes.Backup}
+        process.Order.Add(order)
+        Dim uploader As New UploaderEntity() With {.SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer, .Update = 2}
+        uploader.Process.Add(process)
+        Dim uploaders As New UploaderCollection()
+        uploaders.Add(uploader)
+
+        Dim manager As New UploaderManager()
+        manager.Write(_data.WorkPath("uploader.xml"), uploaders)
+        Dim read As UploaderCollection = manager.Read(_data.WorkPath("uploader.xml"))
+
+        Assert.Null(read.GetUploader(SystemTypes.TouchScreen, ServerTypes.WebServer, 1))
+        Dim backup As ProcessEntity = read.GetUploader(SystemTypes.TouchScreen, ServerTypes.WebServer, 2).GetProcess(ProcessTypes.Backup)
+        Assert.True(backup.CheckSameFileOrder("SETTING.CSV"))
+        Assert.Null(read(0).GetProcess(ProcessTypes.Delete))
     End Sub
 
     <Fact>
