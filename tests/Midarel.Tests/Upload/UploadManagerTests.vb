@@ -1,11 +1,12 @@
 Imports Midarel.Entity
 Imports Midarel.SFC
+Imports Midarel.SFC.Controller
 Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Manager
 
 ''' <summary>
-''' The jobs of 001 that need no device: the uploader definitions file and the report output of
-''' DefFileManager.
+''' The jobs of 001 that need no device: the uploader definitions file, the report output of
+''' DefFileManager and the configuration-file step of the upload script.
 ''' </summary>
 Public Class UploadManagerTests
     Implements IDisposable
@@ -54,6 +55,19 @@ Public Class UploadManagerTests
         Dim expected As String = "No,Name,Rate" & vbCrLf & "1,A,3" & vbCrLf & "2,B,6" & vbCrLf
         Assert.Equal(expected, IO.File.ReadAllText(_data.WorkPath("pulse.def")))
         Assert.Equal(expected, IO.File.ReadAllText(_data.WorkPath("day", "pulse.def")))
+    End Sub
+
+    <Fact>
+    Public Sub AacConfigStepSetsOneFieldFromTheDataFileAndKeepsTheLineEnds()
+        IO.File.WriteAllText(_data.WorkPath("aac.ini"), "[aac]" & vbCrLf & "device=ctl:old:9" & vbCrLf, Text.Encoding.ASCII)
+        IO.File.WriteAllText(_data.WorkPath("info.txt"), "model:A" & vbLf & "serial:XY7" & vbLf, Text.Encoding.ASCII)
+        Dim invoker As New ProxyInvoker() With {.WorkDirectory = _data.WorkDirectory}
+
+        ' file, search text, separator, field index, new text ({0} = value from the data file),
+        ' encoding, data file, its search text and field index
+        invoker.Invoke("write_aac_config", New Object() {New ServerEntity(), "aac.ini,device=,:,1,new-{0},utf-8,info.txt,serial,1"})
+
+        Assert.Equal("[aac]" & vbCrLf & "device=ctl:new-XY7:9" & vbCrLf, IO.File.ReadAllText(_data.WorkPath("aac.ini")))
     End Sub
 
 End Class
