@@ -21,13 +21,9 @@ namespace Midarel.SFC
             this.DefaultButton = new global::System.Windows.Forms.Button();
             this.SettingTabControl.SuspendLayout();
             this.ObjectUsageTabPage.SuspendLayout();
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectUsageSheet)).BeginInit();
             this.ObjectNameTabPage.SuspendLayout();
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectNameSheet)).BeginInit();
             this.ObjectStatusTabPage.SuspendLayout();
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectStatusSheet)).BeginInit();
             this.OtherTabPage.SuspendLayout();
-            ((global::System.ComponentModel.ISupportInitialize)(this.OtherSheet)).BeginInit();
             this.ButtonFlowLayoutPanel.SuspendLayout();
             this.SuspendLayout();
             // 
@@ -191,13 +187,9 @@ namespace Midarel.SFC
             this.Text = "import setting";
             this.SettingTabControl.ResumeLayout(false);
             this.ObjectUsageTabPage.ResumeLayout(false);
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectUsageSheet)).EndInit();
             this.ObjectNameTabPage.ResumeLayout(false);
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectNameSheet)).EndInit();
             this.ObjectStatusTabPage.ResumeLayout(false);
-            ((global::System.ComponentModel.ISupportInitialize)(this.ObjectStatusSheet)).EndInit();
             this.OtherTabPage.ResumeLayout(false);
-            ((global::System.ComponentModel.ISupportInitialize)(this.OtherSheet)).EndInit();
             this.ButtonFlowLayoutPanel.ResumeLayout(false);
             this.ResumeLayout(false);
             this.PerformLayout();

@@ -36,5 +36,12 @@ namespace Midarel.SFC.Extensions {
 		public static bool IsStartWith(this string self, string key) {
 			return self != null && self.StartsWith(key, StringComparison.OrdinalIgnoreCase);
 		}
+		/// <summary>
+		/// The enum member whose name matches self without regard to case; with no match,
+		/// default(T) when throwException is false.
+		/// </summary>
+		public static T GetMatchEnum<T>(this string self, bool throwException = true) where T : struct {
+			return Midarel.SFC.Utility.StringUtility.GetMatchEnum<T>(self, throwException);
+		}
 	}
 }
