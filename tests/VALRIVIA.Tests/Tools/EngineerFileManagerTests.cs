@@ -48,10 +48,16 @@ namespace VALRIVIA.Tests.Tools
 			create.Items.Add(Format(FormatAreas.Header, "0", "ConstSubValue,*ReplaceProperty", "#Engineering-Data-Exchange;{0}", "ImportOther,Author"));
 			create.Items.Add(Format(FormatAreas.Body, null, "4"));
 			create.Items.Add(Format(FormatAreas.Body, "0", "Alarm,Common"));
-			create.Items.Add(Format(FormatAreas.Field, "0", "3"));
+			create.Items.Add(Format(FormatAreas.Field, "0", "5"));
 			create.Items.Add(Format(FormatAreas.Item, "0_0", "ObjectName,-", "ImportObjectName,Alarm", "Const,01"));
 			create.Items.Add(Format(FormatAreas.Item, "0_1", "ObjectID,2,1", "Const,3"));
 			create.Items.Add(Format(FormatAreas.Item, "0_2", "AddDeviceNo,1000"));
+			foreach (var item in new[] { "0_3,ScheduleCount", "0_4,CalendarCount" }.Select(x => x.Split(',')))
+			{
+				var select = Format(FormatAreas.Item, item[0], "PropertyBehavior,ImportOther," + item[1], "none", "one");
+				select.Behavior = "SelectIndex";
+				create.Items.Add(select);
+			}
 			create.Items.Add(Format(FormatAreas.Body, "1", "AlarmCode,Common"));
 			create.Items.Add(Format(FormatAreas.Field, "1", "1"));
 			create.Items.Add(Format(FormatAreas.Item, "1_0", "Const,code"));
@@ -76,6 +82,8 @@ namespace VALRIVIA.Tests.Tools
 			project.Initialize(EngineerFileProjectTests.Messages(), Path.Combine(_folder, "site.xml"));
 			project.Objects.Settings.Single(o => o.Type == EngineerFileObjectType.Alarm).Use = true;
 			project.Other.Author = "Site engineer";
+			project.Other.ScheduleCount = 1;
+			project.Other.CalendarCount = -1;
 			project.Common.ImportFilePath = EngineerFileProjectTests.WriteSettings(_folder, SystemTypes.BACnet, ServerTypes.Gateway);
 			project.Common.ImportSetting();
 			return project;
@@ -98,8 +106,9 @@ namespace VALRIVIA.Tests.Tools
 			// Alarm is used: its name joins the project text and the constant; the object ID puts
 			// the type above bit 22 and the device above bit 8; the device number is the instance
 			// number set in the settings file (12). AlarmCode is not used, and the state text needs
-			// a fire-alarm input that the settings do not have.
-			Assert.Equal(new[] { "Alarm-01|" + ((2 << 22) + (3 << 8) + 1) + "|1012", "a|b", "c|d" }, data);
+			// a fire-alarm input that the settings do not have. SelectIndex picks the sub-value that
+			// the project value numbers and keeps a number outside them.
+			Assert.Equal(new[] { "Alarm-01|" + ((2 << 22) + (3 << 8) + 1) + "|1012|one|-1", "a|b", "c|d" }, data);
 		}
 
 		[Fact]
