@@ -623,7 +623,7 @@ Public Enum MessageID
     <ValueAttribute()> I02019 = 9033
     <ValueAttribute()> I2014 = 9034
     <ValueAttribute()> I2015 = 9035
-    <ValueAttribute()> ID2600 = 9036
+    <ValueAttribute()> ID2600 = 2600
     <ValueAttribute()> I_SFC1203 = 9037
     <ValueAttribute()> I_SFC1210 = 9038
     <ValueAttribute()> I_SFC1280 = 9039

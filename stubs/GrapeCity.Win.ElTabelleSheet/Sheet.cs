@@ -19,7 +19,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 	/// code raise nothing.
 	/// </summary>
 	[ToolboxItem(true)]
-	public partial class Sheet : Control
+	public partial class Sheet : Control, ISupportInitialize
 	{
 		private readonly List<Column> _columns = new List<Column>();
 		private readonly List<Row> _rows = new List<Row>();
@@ -1099,6 +1099,18 @@ namespace GrapeCity.Win.ElTabelleSheet
 				return;
 			if (--_updateCount == 0)
 				Redraw = _updateRedraw;
+		}
+
+		/// <summary>Designer initialization: painting stays off until <see cref="ISupportInitialize.EndInit"/>.</summary>
+		void ISupportInitialize.BeginInit()
+		{
+			BeginUpdate();
+		}
+
+		/// <summary>Ends the designer initialization begun by <see cref="ISupportInitialize.BeginInit"/>.</summary>
+		void ISupportInitialize.EndInit()
+		{
+			EndUpdate();
 		}
 
 		internal int DefaultColumnWidth

@@ -15,6 +15,10 @@ Namespace Entity
         Private _projectEntity As New ProjectEntity
         ''' <summary>標準データ</summary>
         Private _SystemModelNameEntity As Entity.SystemModelNameEntity
+        ''' <summary>モード有効設定情報</summary>
+        Private _baseSheetSetting As SheetSetting
+        ''' <summary>シークレットモード</summary>
+        Private _secretMode As Boolean
 
 #End Region 'フィールド
 
@@ -62,6 +66,30 @@ Namespace Entity
             End Get
             Set(ByVal value As Entity.SystemModelNameEntity)
                 _SystemModelNameEntity = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' モード有効設定情報
+        ''' </summary>
+        Public Property BaseSheetSetting() As SheetSetting
+            Get
+                Return _baseSheetSetting
+            End Get
+            Set(ByVal value As SheetSetting)
+                _baseSheetSetting = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' シークレットモード
+        ''' </summary>
+        Public Property SecretMode() As Boolean
+            Get
+                Return _secretMode
+            End Get
+            Set(ByVal value As Boolean)
+                _secretMode = value
             End Set
         End Property
 
