@@ -588,6 +588,12 @@ Public Enum MessageID
     <ValueAttribute()> WNG905 = 905
     <ValueAttribute()> W_214 = 214
     <ValueAttribute()> brefore001aCheckDigit = 1
+    ' Names used by 006's grid views (history, address), taking free values from 9201 on.
+    <ValueAttribute()> システム機種名 = 9201
+    <ValueAttribute()> タッチスクリーン = 9202
+    <ValueAttribute()> 存在しない入出力シート指定_MSG = 9203
+    <ValueAttribute()> 画像モニタ = 9204
+    <ValueAttribute()> 頭文字操作卓遠隔リレー制御装置の同区分_同アドレスは設定済みです = 9205
     <ValueAttribute()> AutoNumberingLimit = 9001
     <ValueAttribute()> CanNotOpenTemplate = 9002
     <ValueAttribute()> CheckServerSameIPAddress = 9003

@@ -103,6 +103,8 @@ Public Enum ModelTypes
     SuperSlimDuct = 33
     <VALRIVIA.Framework.Attribute.Value("Rooftop")>
     Rooftop = 34
+    <VALRIVIA.Framework.Attribute.Value("Residential Room Air Conditioner")>
+    ResidentialRAC = 35
 End Enum
 
 ''' <summary>マルチテナントのユニット課金計算対象を表します。</summary>
@@ -448,6 +450,15 @@ Public Enum TemperatureUnits
     Fahrenheit = 2
 End Enum
 
+''' <summary>
+''' TCC link kind of a unit or a capacity model: the legacy link, or the standard (T2C) link that
+''' the newer models speak.
+''' </summary>
+Public Enum TccLinkDecisionType
+    Legacy = 0
+    Standard = 1
+End Enum
+
 Public Enum TimeSynchronizationMethod
     InternalClock = 0
     ExternalPulse = 1
@@ -491,6 +502,10 @@ Public Enum UnitTypes
     SHRME = 2048
     MiniSMMSE = 4096
     SMMS7 = 8192
+    ''' <summary>The outdoor series that the settings editor's model lists add.</summary>
+    SMMSU = 16384
+    WaterCooledEngine = 32768
+    ModelingMultiV = 65536
 End Enum
 
 Public Enum UsageCloudType

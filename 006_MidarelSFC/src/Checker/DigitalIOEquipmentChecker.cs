@@ -5,6 +5,7 @@ using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Checker
 {

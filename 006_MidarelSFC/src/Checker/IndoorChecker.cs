@@ -1,4 +1,3 @@
-using VALRIVIA.Framework.Common.Utility;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -8,6 +7,7 @@ using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Checker
 {
@@ -612,13 +612,13 @@ namespace Midarel.SFC.Checker
                 var value = 0;
                 switch (type)
                 {
-                    case ZoneNameItems.FloorNo:
+                    case ZoneNameItems.Floor:
                         value = indoor.FloorNo;
                         break;
-                    case ZoneNameItems.TenantNo:
+                    case ZoneNameItems.Tenant:
                         value = indoor.TenantNo;
                         break;
-                    case ZoneNameItems.AreaNo:
+                    case ZoneNameItems.Area:
                         value = indoor.AreaNo;
                         break;
                     default:
@@ -631,13 +631,13 @@ namespace Midarel.SFC.Checker
                     string propName;
                     switch (type)
                     {
-                        case ZoneNameItems.FloorNo:
+                        case ZoneNameItems.Floor:
                             propName = nameof(indoor.FloorNo);
                             break;
-                        case ZoneNameItems.TenantNo:
+                        case ZoneNameItems.Tenant:
                             propName = nameof(indoor.TenantNo);
                             break;
-                        case ZoneNameItems.AreaNo:
+                        case ZoneNameItems.Area:
                             propName = nameof(indoor.AreaNo);
                             break;
                         default:
@@ -649,30 +649,33 @@ namespace Midarel.SFC.Checker
                 }
             }
 
-            // System types not listed here skip the floor, tenant and area checks; MultiSite
-            // requires only the floor.
+            // System types not listed here skip the floor, tenant and area checks; the Wi-Fi
+            // control requires only the floor (as ZoneNameChecker checks only its floor names).
             switch (Settings.SystemType)
             {
-                case SystemTypes.BuildingManagementSystem:
-                case SystemTypes.DirectDigitalControl:
-                    checker(ZoneNameItems.FloorNo);
-                    checker(ZoneNameItems.TenantNo);
-                    checker(ZoneNameItems.AreaNo);
+                case SystemTypes.Compliant:
+                case SystemTypes.Compliant0Series:
+                case SystemTypes.Compliant1Series:
+                case SystemTypes.Seemas:
+                case SystemTypes.SeemasII:
+                    checker(ZoneNameItems.Floor);
+                    checker(ZoneNameItems.Tenant);
+                    checker(ZoneNameItems.Area);
 
                     break;
 
-                case SystemTypes.InteliGateII:
-                case SystemTypes.InteliGateIII:
-                case SystemTypes.InteliGateIIII:
-                case SystemTypes.InteliGateEN:
-                    checker(ZoneNameItems.FloorNo);
-                    checker(ZoneNameItems.TenantNo);
-                    checker(ZoneNameItems.AreaNo);
+                case SystemTypes.TouchScreen:
+                case SystemTypes.TouchScreen0Series:
+                case SystemTypes.TouchScreen1Series:
+                case SystemTypes.TouchScreen128:
+                    checker(ZoneNameItems.Floor);
+                    checker(ZoneNameItems.Tenant);
+                    checker(ZoneNameItems.Area);
 
                     break;
 
-                case SystemTypes.MultiSite:
-                    checker(ZoneNameItems.FloorNo);
+                case SystemTypes.WifiControl:
+                    checker(ZoneNameItems.Floor);
 
                     break;
             }
@@ -993,7 +996,7 @@ namespace Midarel.SFC.Checker
         private void CheckIndoorCountForBACnet()
         {
             // BACnet requires at least one unit only in detailed setting mode.
-            if (Settings.SystemSetting.DetailSettingMode == SettingModeType.NotDetailSetting) //詳細設定非表示の場合はスキップ。
+            if (Settings.SystemSetting.DetailSettingMode == SettingModeType.Simple) //詳細設定非表示の場合はスキップ。
             {
                 return;
             }

@@ -6,6 +6,7 @@ using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Checker
 {
@@ -92,13 +93,13 @@ namespace Midarel.SFC.Checker
                 // The count comes from all registered outdoor settings on the main server, not
                 // only from the grid rows in this group.
                 var connectedOutdoorCount = Settings.OutdoorSettings.GetOutdoorListToInterface(MainServerNo, x.Key).Count;
-                var interfaceCount = Utilities.ConstUtility.GetOutdoorLimitedMaxConnectLine(Settings, x.Key, GridView.IsSecretMode);
+                var interfaceCount = ConstUtility.GetOutdoorLimitedMaxConnectLine(Settings, x.Key, GridView.IsSecretMode);
                 if (connectedOutdoorCount > interfaceCount)
                 {
                     var message = GetPrefixMessageOutdoorCaution(x.Key) + GetMessage(MessageID.I00263, GetMessage(Settings.InterfaceNoMessageID()), interfaceCount);
-                    // The reported row is the group's address value, used as a row index. An empty
-                    // group would fall back to 0.
-                    var selectIndex = x.FirstOrDefault().GetOrDefault(y => y.Address, 0);
+                    // The reported row is the group's first row. An empty group would fall back
+                    // to 0.
+                    var selectIndex = x.FirstOrDefault().GetOrDefault(y => y.SelectIndex, 0);
                     throw new InadequateInputGridException(message, Grid, ColumnAddress.AddressKey, selectIndex);
                 }
             });
@@ -306,7 +307,7 @@ namespace Midarel.SFC.Checker
                 return string.Empty;
             }
 
-            var pair = Utilities.ConstUtility.GetLegacyUnitCountLimitFactor(Settings, interfaceNo);
+            var pair = ConstUtility.GetLegacyUnitCountLimitFactor(Settings, interfaceNo);
             // When the factor pair matches neither outdoor nor indoor, no prefix is added to the
             // message.
             if (pair.Key.IsOutdoor())

@@ -13,7 +13,7 @@ namespace Midarel.SFC.Checker
         /// </summary>
         /// <param name="gridView"></param>
         /// <param name="settings"></param>
-        public PulseChecker(AbstractGridView gridView, Entity.Settings settings) : base(gridView, settings)
+        public PulseChecker(AbstractGridView gridView, Midarel.Entity.Settings settings) : base(gridView, settings)
         {
 
         }
@@ -38,7 +38,7 @@ namespace Midarel.SFC.Checker
             var min = Convert.ToDouble(column.MinValue);
             var max = Convert.ToDouble(column.MaxValue);
 
-            foreach (var item in Settings.TargetInterfaces(IOFunctions.Pulse, false))
+            foreach (var item in Settings.TargetInterfaces(IOFunctions.PowerMeter, false))
             {
                 // When no grid row matches the channel, the error falls back to the first visible
                 // row, index 0.
@@ -49,7 +49,7 @@ namespace Midarel.SFC.Checker
                 if (item.Channel.PulseConstants < min)
                 {
                     //W00222 パルス定数には{0}～{1}までの数字を半角で入力してください。{2}{3}-{4}
-                    var message = GetMessage(Midarel.MessageID.I00222, min, max, Settings.TargetServer().MasterName, item.InterfaceNo + 1, item.Channel.Name);
+                    var message = GetMessage(MessageID.I00222, min, max, Settings.TargetServer().MasterName, item.InterfaceNo + 1, item.Channel.Name);
                     var options = Grid.GetColumn(ColumnAddress.PulseConstantsKey);
                     throw new InadequateInputGridException(message, Grid, options.Index, index);
                 }
@@ -62,7 +62,7 @@ namespace Midarel.SFC.Checker
                     if (string.IsNullOrEmpty(item.Channel.DisplayName))
                     {
                         //W00214 {0}が入力されておりませんので、入力してください。No{1}
-                        var message = GetMessage(Midarel.MessageID.I00214, Grid.GetColumn(ColumnAddress.DisplayNameKey).Header.Caption, index + 1);
+                        var message = GetMessage(MessageID.I00214, Grid.GetColumn(ColumnAddress.DisplayNameKey).Header.Caption, index + 1);
                         var options = Grid.GetColumn(ColumnAddress.DisplayNameKey);
                         throw new InadequateInputGridException(message, Grid, options.Index, index);
                     }

@@ -7,6 +7,7 @@ using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.UI.Forms.Control;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Checker
 {
@@ -138,7 +139,7 @@ namespace Midarel.SFC.Checker
             var server = Settings.TargetServer();
 
             // IPアドレス割り当てが「手動設定」に設定された場合のみ入力チェックを実施する
-            if (server.AddressSettingType == SettingMethodType.ManuallySetting)
+            if (server.AddressSettingType == SettingMethodType.Manual)
             {
                 //IPアドレス
                 CheckIPAddress(server);

@@ -1,18 +1,14 @@
 using system = System;
 using text = System.Text;
-using log = VALRIVIA.Framework.Logging;
-using VALRIVIA.Framework.Reflection.Common;
 using VALRIVIA.Framework.Collections;
-using SFC.Library;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 using Midarel.Entity;
 using ug = Infragistics.Win.UltraWinGrid;
 using ui = Midarel.SFC.UI;
 using Midarel.SFC.UI.Forms.Control;
 using MessageID = Midarel.SFC.MessageID;
-using Midarel.SFC.Downloader;
-using ControlChars = Midarel.SFC.Utilities.ControlChars;
 
 namespace Midarel.SFC.Checker {
 	/// <summary>

@@ -1,17 +1,15 @@
 using system = System;
 using text = System.Text;
-using log = VALRIVIA.Framework.Logging;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 using Midarel.Entity;
 using VALRIVIA.Framework.Collections;
-using SFC.Library;
 using ui = Midarel.SFC.UI;
 using Midarel.SFC.UI.Forms.Control;
 using ug = Infragistics.Win.UltraWinGrid;
 using System.Linq;
 using MessageID = Midarel.SFC.MessageID;
-using Midarel.SFC.Downloader;
 
 namespace Midarel.SFC.Checker {
 	/// <summary>
@@ -47,13 +45,13 @@ namespace Midarel.SFC.Checker {
 			//----------------------------------
 			if (Settings.IsTouchScreenSeries()) {
 				// フロア名称
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.FLOOR);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.Floor);
 				// テナント名称(月次集計対象フロア名称)
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.MonthlyReportTenants, ZoneNameItems.TENANT_MONTHLY);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.MonthlyReportTenants, ZoneNameItems.MonthlyReportTenant);
 				// テナント名称(設定ファイルタイプにより名称を使い分ける)
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.TenantNames, ZoneNameItems.TENANT);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.TenantNames, ZoneNameItems.Tenant);
 				// 部屋名称
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.AreaNames, ZoneNameItems.AREA);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.AreaNames, ZoneNameItems.Area);
 				return;
 			}
 			//----------------------------------
@@ -61,13 +59,13 @@ namespace Midarel.SFC.Checker {
 			//----------------------------------
 			if (Settings.IsCompliantSeries()) {
 				// フロア名称
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.FLOOR);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.Floor);
 				// テナント名称(月次集計対象フロア名称)
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.MonthlyReportTenants, ZoneNameItems.TENANT_MONTHLY);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.MonthlyReportTenants, ZoneNameItems.MonthlyReportTenant);
 				// テナント名称(設定ファイルタイプにより名称を使い分ける)
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.TenantNames, ZoneNameItems.TENANT);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.TenantNames, ZoneNameItems.Tenant);
 				// 部屋名称
-				this.CheckZoneNameSetting(Settings.ZoneNameSetting.AreaNames, ZoneNameItems.AREA);
+				this.CheckZoneNameSetting(Settings.ZoneNameSetting.AreaNames, ZoneNameItems.Area);
 				return;
 			}
 			//----------------------------------
@@ -75,7 +73,7 @@ namespace Midarel.SFC.Checker {
 			//----------------------------------
 			if (Settings.IsSDCI()) {
 				// SDCI checks only floor names; tenant and area names are not validated for it.
-				CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.FLOOR);
+				CheckZoneNameSetting(Settings.ZoneNameSetting.FloorNames, ZoneNameItems.Floor);
 			}
 		}
 
@@ -122,7 +120,7 @@ namespace Midarel.SFC.Checker {
 					);
 				}
 				// Only tenant rows must select a monthly report tenant; 0 means none was selected.
-				if (zoneType == ZoneNameItems.TENANT && zoneName.MonthlyReportTenantNo == 0) {
+				if (zoneType == ZoneNameItems.Tenant && zoneName.MonthlyReportTenantNo == 0) {
 					this.GridView.Type = zoneType;
 					throw new InadequateInputGridException(
 						this.GetMessage(MessageID.MESSAGE_DEC_ERR_SELECTE_REQUIRED_MONTHLY_REPORT_TENANTE),

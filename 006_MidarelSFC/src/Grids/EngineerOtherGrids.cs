@@ -144,7 +144,7 @@ namespace Midarel.SFC.Grids
             }
 
             // 日本以外は使用しない項目もあるので表示を切り替えます。
-            if (Country.IsJapan)
+            if (VALRIVIA.Framework.Util.Country.IsJapan)
             {
                 // In Japan every column listed in the enum is shown.
                 return true;

@@ -1,5 +1,6 @@
 using Midarel.Entity;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Models
 {

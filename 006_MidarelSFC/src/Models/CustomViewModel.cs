@@ -1,6 +1,7 @@
 using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.Models
 {

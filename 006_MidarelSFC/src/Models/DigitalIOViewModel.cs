@@ -96,9 +96,9 @@ namespace Midarel.SFC.Models
                 Channel.IOFunction = value;
                 // Choosing Relay resets the output signal type to NormalOpen and overwrites any
                 // earlier choice.
-                if (value == IOFunctions.Relay)
+                if (value == IOFunctions.General)
                 {
-                    Channel.GeneralSignal = SignalLogics.NormalOpen;
+                    Channel.GeneralSignal = SignalLogics.Positive;
                 }
             }
         }

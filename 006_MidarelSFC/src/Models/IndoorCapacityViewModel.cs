@@ -32,8 +32,8 @@ namespace Midarel.SFC.Models
         /// </summary>
         public bool UnitType_Mini
         {
-            get => BaseModel.UnitType.HasFlag(UnitTypes.Mini);
-            set => SetUnitType(UnitTypes.Mini);
+            get => BaseModel.UnitType.HasFlag(UnitTypes.MiniSMMS);
+            set => SetUnitType(UnitTypes.MiniSMMS);
         }
         /// <summary>
         /// 室内機タイプ。
@@ -56,8 +56,8 @@ namespace Midarel.SFC.Models
         /// </summary>
         public bool UnitType_DISDI
         {
-            get => BaseModel.UnitType.HasFlag(UnitTypes.DISDI);
-            set => SetUnitType(UnitTypes.DISDI);
+            get => BaseModel.UnitType.HasFlag(UnitTypes.DI_SDI);
+            set => SetUnitType(UnitTypes.DI_SDI);
         }
         /// <summary>
         /// 室内機タイプ。
@@ -227,7 +227,7 @@ namespace Midarel.SFC.Models
         {
             // Masking with the type itself clears every other flag first, so DISDI and Other are
             // only toggled on their own or when already set alone.
-            if (type == UnitTypes.DISDI || type == UnitTypes.Other)
+            if (type == UnitTypes.DI_SDI || type == UnitTypes.Other)
             {
                 BaseModel.UnitType &= type;
             }

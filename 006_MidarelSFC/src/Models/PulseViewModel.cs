@@ -48,7 +48,7 @@ namespace Midarel.SFC.Models
                 Channel.IOFunction = value;
                 // Any type other than flow amount clears the pulse constant, display name and
                 // serial, so values from a flow setting do not stay behind.
-                if (value != IOFunctions.AmountOfFlow)
+                if (value != IOFunctions.PowerMeter)
                 {
                     Channel.PulseConstants = 0;
                     Channel.DisplayName = string.Empty;

@@ -8,6 +8,19 @@ Namespace Entity
     Public Class CompareOutdoorSeriesNo
         Implements System.Collections.Generic.IComparer(Of OutdoorCapacity)
 
+        ''' <summary>
+        ''' With capacity equipment in use, the capacities are ordered by their capacity (horse power)
+        ''' before the series number.
+        ''' </summary>
+        Private ReadOnly _useCapacityEquipment As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal useCapacityEquipment As Boolean)
+            _useCapacityEquipment = useCapacityEquipment
+        End Sub
+
         Public Function Compare(ByVal x As OutdoorCapacity, ByVal y As OutdoorCapacity) As Integer Implements System.Collections.Generic.IComparer(Of OutdoorCapacity).Compare
             If x Is Nothing Then
                 Throw New ArgumentNullException("x")
@@ -15,6 +28,10 @@ Namespace Entity
 
             If y Is Nothing Then
                 Throw New ArgumentNullException("y")
+            End If
+
+            If _useCapacityEquipment AndAlso x.HorsePower <> y.HorsePower Then
+                Return x.HorsePower.CompareTo(y.HorsePower)
             End If
 
             Dim xSeriesNo = GetSeriesNo(x.Name)

@@ -138,6 +138,46 @@ Namespace Entity
 
         Public Property RequiredCentralAddress As Boolean
 
+        ' Settings of the settings editor's grid views (columns shown, limits, T2C link support);
+        ' DisplayLanguage is a comma-separated list of display language codes like Language.
+        Public Property AllowNewSettingFileFormat As Boolean
+
+        Public Property SupportT2cLink As Boolean
+
+        Public Property AllowProhibitRequest As Boolean
+
+        Public Property MaxSummerTime As Integer
+
+        Public Property AllowCentralID As Boolean
+
+        Public Property MaxPartnerIpAddress As Integer
+
+        Public Property AllowDetailedDemandValue As Boolean
+
+        Public Property AllowExtensionPulseRange As Boolean
+
+        Public Property HideReportSettings As Boolean
+
+        Public Property AllowPeakcutSettings As Boolean
+
+        Public Property AllowDisplayOfSettingGridConnectedDefrost As Boolean
+
+        Public Property AllowEnergymonitorUnitgraphExtendDisplaySetting As Boolean
+
+        Public Property AllowWhohasServiceEnabled As Boolean
+
+        Public Property AllowDualSetpointSetting As Boolean
+
+        Public Property AllowDeviceObjectNameSetting As Boolean
+
+        Public Property MaxForeignDevice As Integer
+
+        Public Property AllowOtherLineIndoorFamily As Boolean
+
+        Public Property SecretOnly As Boolean
+
+        Public Property DisplayLanguage As String = ""
+
         ''' <summary>
         ''' The copy always compares equal to this instance under Equals and gets the same hash.
         ''' </summary>
@@ -180,7 +220,26 @@ Namespace Entity
                 .DisplayGroupNameHeader = Me.DisplayGroupNameHeader,
                 .DisableCentralAddress = Me.DisableCentralAddress,
                 .GraphDisplayTemperature = Me.GraphDisplayTemperature,
-                .RequiredCentralAddress = Me.RequiredCentralAddress
+                .RequiredCentralAddress = Me.RequiredCentralAddress,
+                .AllowNewSettingFileFormat = Me.AllowNewSettingFileFormat,
+                .SupportT2cLink = Me.SupportT2cLink,
+                .AllowProhibitRequest = Me.AllowProhibitRequest,
+                .MaxSummerTime = Me.MaxSummerTime,
+                .AllowCentralID = Me.AllowCentralID,
+                .MaxPartnerIpAddress = Me.MaxPartnerIpAddress,
+                .AllowDetailedDemandValue = Me.AllowDetailedDemandValue,
+                .AllowExtensionPulseRange = Me.AllowExtensionPulseRange,
+                .HideReportSettings = Me.HideReportSettings,
+                .AllowPeakcutSettings = Me.AllowPeakcutSettings,
+                .AllowDisplayOfSettingGridConnectedDefrost = Me.AllowDisplayOfSettingGridConnectedDefrost,
+                .AllowEnergymonitorUnitgraphExtendDisplaySetting = Me.AllowEnergymonitorUnitgraphExtendDisplaySetting,
+                .AllowWhohasServiceEnabled = Me.AllowWhohasServiceEnabled,
+                .AllowDualSetpointSetting = Me.AllowDualSetpointSetting,
+                .AllowDeviceObjectNameSetting = Me.AllowDeviceObjectNameSetting,
+                .MaxForeignDevice = Me.MaxForeignDevice,
+                .AllowOtherLineIndoorFamily = Me.AllowOtherLineIndoorFamily,
+                .SecretOnly = Me.SecretOnly,
+                .DisplayLanguage = Me.DisplayLanguage
             }
             ' The initializer leaves out TccLinkSettings, so its entries are copied into the new
             ' list that New created. The clone never shares the list with this instance: adding or
@@ -257,7 +316,26 @@ Namespace Entity
                     (other.TccLinkSettings IsNot Nothing AndAlso Me.TccLinkSettings.SequenceEqual(other.TccLinkSettings)) AndAlso
                     Me.DisableCentralAddress = other.DisableCentralAddress AndAlso
                     Me.GraphDisplayTemperature = other.GraphDisplayTemperature AndAlso
-                    Me.RequiredCentralAddress = other.RequiredCentralAddress
+                    Me.RequiredCentralAddress = other.RequiredCentralAddress AndAlso
+                    Me.AllowNewSettingFileFormat = other.AllowNewSettingFileFormat AndAlso
+                    Me.SupportT2cLink = other.SupportT2cLink AndAlso
+                    Me.AllowProhibitRequest = other.AllowProhibitRequest AndAlso
+                    Me.MaxSummerTime = other.MaxSummerTime AndAlso
+                    Me.AllowCentralID = other.AllowCentralID AndAlso
+                    Me.MaxPartnerIpAddress = other.MaxPartnerIpAddress AndAlso
+                    Me.AllowDetailedDemandValue = other.AllowDetailedDemandValue AndAlso
+                    Me.AllowExtensionPulseRange = other.AllowExtensionPulseRange AndAlso
+                    Me.HideReportSettings = other.HideReportSettings AndAlso
+                    Me.AllowPeakcutSettings = other.AllowPeakcutSettings AndAlso
+                    Me.AllowDisplayOfSettingGridConnectedDefrost = other.AllowDisplayOfSettingGridConnectedDefrost AndAlso
+                    Me.AllowEnergymonitorUnitgraphExtendDisplaySetting = other.AllowEnergymonitorUnitgraphExtendDisplaySetting AndAlso
+                    Me.AllowWhohasServiceEnabled = other.AllowWhohasServiceEnabled AndAlso
+                    Me.AllowDualSetpointSetting = other.AllowDualSetpointSetting AndAlso
+                    Me.AllowDeviceObjectNameSetting = other.AllowDeviceObjectNameSetting AndAlso
+                    Me.MaxForeignDevice = other.MaxForeignDevice AndAlso
+                    Me.AllowOtherLineIndoorFamily = other.AllowOtherLineIndoorFamily AndAlso
+                    Me.SecretOnly = other.SecretOnly AndAlso
+                    Me.DisplayLanguage = other.DisplayLanguage
             End If
         End Function
 

@@ -93,6 +93,8 @@ Namespace Entity
                 _OutputPath = value
             End Set
         End Property
+        ''' <summary>Destination (a VALRIVIA.Framework.Util.Country name) of the file; the current one when the entry is made.</summary>
+        Public Property Country() As String = VALRIVIA.Framework.Util.Country.Current
 
 #End Region
 

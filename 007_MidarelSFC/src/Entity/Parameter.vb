@@ -93,6 +93,18 @@ Namespace Entity
             End Set
         End Property
 
+        ''' <summary>
+        ''' True while the settings editor fills its grids from the settings (the grid views skip
+        ''' the work that follows a user's edit).
+        ''' </summary>
+        Public Property IsRunning() As Boolean
+
+        ''' <summary>
+        ''' True when the model lists hold the capacity (conversion) equipment, whose new indoor
+        ''' units start without a remote control.
+        ''' </summary>
+        Public Property UseCapacityEquipments() As Boolean
+
 #End Region 'プロパティ
 
 

@@ -488,6 +488,126 @@ Namespace Entity
 		''' Neither argument is checked. Every property dereferences _model or _bms, so both must be
 		''' non-Nothing.
 		''' </summary>
+		' Settings of the settings editor's grid views, from the model's default setting.
+		Public ReadOnly Property AllowNewSettingFileFormat As Boolean
+			Get
+				Return _model.DefaultSetting.AllowNewSettingFileFormat
+			End Get
+		End Property
+		Public ReadOnly Property SupportT2cLink As Boolean
+			Get
+				Return _model.DefaultSetting.SupportT2cLink
+			End Get
+		End Property
+		Public ReadOnly Property AllowProhibitRequest As Boolean
+			Get
+				Return _model.DefaultSetting.AllowProhibitRequest
+			End Get
+		End Property
+		Public ReadOnly Property MaxSummerTime As Integer
+			Get
+				Return _model.DefaultSetting.MaxSummerTime
+			End Get
+		End Property
+		Public ReadOnly Property AllowCentralID As Boolean
+			Get
+				Return _model.DefaultSetting.AllowCentralID
+			End Get
+		End Property
+		Public ReadOnly Property MaxPartnerIpAddress As Integer
+			Get
+				Return _model.DefaultSetting.MaxPartnerIpAddress
+			End Get
+		End Property
+		Public ReadOnly Property AllowDetailedDemandValue As Boolean
+			Get
+				Return _model.DefaultSetting.AllowDetailedDemandValue
+			End Get
+		End Property
+		Public ReadOnly Property AllowExtensionPulseRange As Boolean
+			Get
+				Return _model.DefaultSetting.AllowExtensionPulseRange
+			End Get
+		End Property
+		Public ReadOnly Property HideReportSettings As Boolean
+			Get
+				Return _model.DefaultSetting.HideReportSettings
+			End Get
+		End Property
+		Public ReadOnly Property AllowPeakcutSettings As Boolean
+			Get
+				Return _model.DefaultSetting.AllowPeakcutSettings
+			End Get
+		End Property
+		Public ReadOnly Property AllowDisplayOfSettingGridConnectedDefrost As Boolean
+			Get
+				Return _model.DefaultSetting.AllowDisplayOfSettingGridConnectedDefrost
+			End Get
+		End Property
+		Public ReadOnly Property AllowEnergymonitorUnitgraphExtendDisplaySetting As Boolean
+			Get
+				Return _model.DefaultSetting.AllowEnergymonitorUnitgraphExtendDisplaySetting
+			End Get
+		End Property
+		Public ReadOnly Property AllowWhohasServiceEnabled As Boolean
+			Get
+				Return _model.DefaultSetting.AllowWhohasServiceEnabled
+			End Get
+		End Property
+		Public ReadOnly Property AllowDualSetpointSetting As Boolean
+			Get
+				Return _model.DefaultSetting.AllowDualSetpointSetting
+			End Get
+		End Property
+		Public ReadOnly Property AllowDeviceObjectNameSetting As Boolean
+			Get
+				Return _model.DefaultSetting.AllowDeviceObjectNameSetting
+			End Get
+		End Property
+		Public ReadOnly Property MaxForeignDevice As Integer
+			Get
+				Return _model.DefaultSetting.MaxForeignDevice
+			End Get
+		End Property
+		Public ReadOnly Property AllowOtherLineIndoorFamily As Boolean
+			Get
+				Return _model.DefaultSetting.AllowOtherLineIndoorFamily
+			End Get
+		End Property
+		Public ReadOnly Property SecretOnly As Boolean
+			Get
+				Return _model.DefaultSetting.SecretOnly
+			End Get
+		End Property
+		Public ReadOnly Property ModelName As String
+			Get
+				Return _model.ModelName
+			End Get
+		End Property
+		''' <summary>
+		''' True when this model's update number is above updateNo.
+		''' </summary>
+		Public Function IsNewerUpdate(ByVal updateNo As Integer) As Boolean
+			Return Me.Update > updateNo
+		End Function
+		''' <summary>
+		''' True when the BMS definition lists the indoor model type as connectable.
+		''' </summary>
+		Public Function AllowConnectIndoorType(ByVal modelType As ModelTypes) As Boolean
+			Return _bms.ConnectableIndoorModel.Contains(modelType)
+		End Function
+		Public Function AllowConnectIndoorType(ByVal modelType As Integer) As Boolean
+			Return AllowConnectIndoorType(CType(modelType, ModelTypes))
+		End Function
+		''' <summary>
+		''' True when the display language code is in the model's DisplayLanguage list (compared as
+		''' IsSupportedLanguage compares code-file languages).
+		''' </summary>
+		Public Function IsSupportedDisplayLanguage(ByVal languageCode As String) As Boolean
+			If String.IsNullOrEmpty(_model.DefaultSetting.DisplayLanguage) Then Return False
+			Return _model.DefaultSetting.DisplayLanguage.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries) _
+				.Any(Function(source) LanguageUtility.CompareLanguageCode(source, languageCode))
+		End Function
 		Public Sub New(ByVal model As CorrespondenceModel, ByVal bms As Midarel.Entity.BmsEntity)
 			_model = model
 			_bms = bms

@@ -7,6 +7,56 @@ Namespace Utility
     ''' </summary>
     Partial Public Class SettingUtility
 
+#Region " 初期値 "
+
+        ''' <summary>
+        ''' The starting control mode of an air-to-water unit: heating and cooling of zone 1, with
+        ''' water temperature control (isWaterTemp) or room temperature control, and the set-point
+        ''' and control ranges of that control in the given unit (Celsius or Fahrenheit).
+        ''' </summary>
+        Public Shared Function InitializeAtwControlModeEntity(ByVal indoorSetting As IndoorSetting, ByVal temperature As TemperatureUnits, Optional ByVal isWaterTemp As Boolean = False) As AtwControlModeEntity
+            Dim f As Func(Of Integer, Integer) = Function(celsius As Integer) If(temperature = TemperatureUnits.Fahrenheit, CInt(Math.Round(celsius * 9 / 5 + 32)), celsius)
+            Dim heatMin As Integer = If(isWaterTemp, 20, 10)
+            Dim heatMax As Integer = If(isWaterTemp, 55, 30)
+            Dim coolMin As Integer = If(isWaterTemp, 7, 18)
+            Dim coolMax As Integer = If(isWaterTemp, 25, 30)
+            Return New AtwControlModeEntity With {
+                .ModeHeat = True, .ModeCool = True, .UseZone1 = True,
+                .ModeWaterTemp = isWaterTemp, .ModeRoomTemp = Not isWaterTemp,
+                .Zone1HeatingTempSettingMIN = f(heatMin), .Zone1HeatingTempSettingMAX = f(heatMax),
+                .Zone2HeatingTempSettingMIN = f(heatMin), .Zone2HeatingTempSettingMAX = f(heatMax),
+                .Zone1CoolingTempSettingMIN = f(coolMin), .Zone1CoolingTempSettingMAX = f(coolMax),
+                .Zone2CoolingTempSettingMIN = f(coolMin), .Zone2CoolingTempSettingMAX = f(coolMax),
+                .HotWaterTempSettingMIN = f(40), .HotWaterTempSettingMAX = f(60),
+                .Zone1ControlTempMIN = f(20), .Zone1ControlTempMAX = f(55),
+                .Zone2ControlTempMIN = f(20), .Zone2ControlTempMAX = f(55),
+                .HotWaterControlTempMIN = f(40), .HotWaterControlTempMAX = f(75)}
+        End Function
+
+        ''' <summary>
+        ''' Gives the indoor unit new demand control settings that carry the cooling and heating
+        ''' capacity of its model (0 when the model is not in the equipment list).
+        ''' </summary>
+        Public Shared Sub InitializeDemandControlIndoorEntity(ByVal indoorSetting As IndoorSetting, ByVal equipment As EquipmentEntity)
+            Dim capacity As IndoorCapacity = If(equipment Is Nothing, Nothing, equipment.GetIndoorCapacity(indoorSetting.ModelType, indoorSetting.CapacityNo))
+            indoorSetting.DemandControlIndoor = New DemandControlIndoorSetting With {
+                .CoolingCapacity = If(capacity Is Nothing, 0, capacity.CoolingCapacity),
+                .HeatingCapacity = If(capacity Is Nothing, 0, capacity.HeatingCapacity)}
+        End Sub
+
+        ''' <summary>
+        ''' New demand control settings of an outdoor unit that carry the cooling and heating capacity
+        ''' of its model (0 when the model is not in the equipment list).
+        ''' </summary>
+        Public Shared Function InitializeDemandControlOutdoorEntity(ByVal outdoorSetting As OutdoorSetting, ByVal equipment As EquipmentEntity) As DemandControlOutdoorSetting
+            Dim capacity As OutdoorCapacity = If(equipment Is Nothing, Nothing, equipment.GetOutdoorCapacity(outdoorSetting.UnitType, outdoorSetting.CapacityNo))
+            Return New DemandControlOutdoorSetting With {
+                .CoolingCapacity = If(capacity Is Nothing, 0, capacity.CoolingCapacity),
+                .HeatingCapacity = If(capacity Is Nothing, 0, capacity.HeatingCapacity)}
+        End Function
+
+#End Region
+
 #Region " Digital IO Relay Setting関連 "
 
         ''' <summary>すべてのDigitalInputのI/F一覧を返します。</summary>

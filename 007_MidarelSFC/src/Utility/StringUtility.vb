@@ -168,6 +168,38 @@ Public Class StringUtility
     End Function
 
     ''' <summary>
+    ''' Builds a dotted address from a grid cell's address text: either the raw text of the mask
+    ''' nnn.nnn.nnn.nnn (four groups of three characters, blanks for missing digits, as
+    ''' CheckAddressString gives it) or text with dots. Each group keeps its digits as a number; text
+    ''' with no digit at all gives String.Empty. An empty group stays empty (the address is then
+    ''' invalid), except in a subnet mask (isSubnetMask), where it counts as 0.
+    ''' </summary>
+    Public Shared Function FixGridAddressValue(value As String, Optional isSubnetMask As Boolean = False) As String
+        If String.IsNullOrEmpty(value) OrElse Not value.Any(Function(c) Char.IsDigit(c)) Then Return String.Empty
+        Dim groups As String()
+        If value.Contains(".") Then
+            groups = value.Split("."c)
+        Else
+            Dim text As String = value.PadRight(12)
+            groups = Enumerable.Range(0, 4).Select(Function(i) text.Substring(i * 3, 3)).ToArray()
+        End If
+        Return String.Join(".", groups.Select(Function(g)
+                                                  Dim digits As String = New String(g.Where(Function(c) Char.IsDigit(c)).ToArray())
+                                                  If digits.Length = 0 Then Return If(isSubnetMask, "0", String.Empty)
+                                                  Return Convert.ToInt32(digits).ToString()
+                                              End Function))
+    End Function
+
+    ''' <summary>
+    ''' True when the device object name holds only half-width (printable ASCII) characters;
+    ''' Nothing and an empty name pass.
+    ''' </summary>
+    Public Shared Function ValidateDeviceObjectNameSettingCharacter(value As String) As Boolean
+        If String.IsNullOrEmpty(value) Then Return True
+        Return value.All(Function(c) c >= " "c AndAlso c <= "~"c)
+    End Function
+
+    ''' <summary>
     ''' プライベートアドレスか判断する
     ''' </summary>
     ''' <param name="address">IPアドレス</param>

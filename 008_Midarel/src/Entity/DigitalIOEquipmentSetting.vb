@@ -116,6 +116,17 @@ Namespace Entity
         <DefaultValue(0)> _
         Public Property PowerFactor() As Double = 0.0
 
+        ''' <summary>操作応答: whether the equipment answers back to operations.</summary>
+        <System.ComponentModel.DefaultValue(Permissions.NotAllowed)>
+        Public Property AllowOperationAnswerBack() As Permissions = Permissions.NotAllowed
+
+        ''' <summary>
+        ''' Address of the interface module the unit is connected to, in the newer model setting file
+        ''' format (0 in the older format).
+        ''' </summary>
+        <System.ComponentModel.DefaultValue(0)>
+        Public Property ModuleAddress() As Integer
+
         ''' <summary>
         ''' 個別区分
         ''' </summary>
@@ -163,6 +174,8 @@ Namespace Entity
                 .OutputOperationChannel = OutputOperationChannel
                 .PowerMeterChannel = PowerMeterChannel
                 .PowerFactor = PowerFactor
+                .AllowOperationAnswerBack = AllowOperationAnswerBack
+                .ModuleAddress = ModuleAddress
                 .EquipmentNumber = EquipmentNumber
             End With
             Return c

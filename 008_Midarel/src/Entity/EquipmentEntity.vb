@@ -242,6 +242,23 @@ Namespace Entity
         End Function
 
         ''' <summary>
+        ''' The model, capacity and outdoor lookups by the enum that the settings name them with
+        ''' (the indoor model number is the ModelTypes value, the outdoor one the UnitTypes value).
+        ''' </summary>
+        Public Function GetIndoorModel(ByVal modelType As ModelTypes) As IndoorModel
+            Return Me.GetIndoorModel(CType(modelType, Integer))
+        End Function
+        Public Function GetIndoorCapacity(ByVal modelType As ModelTypes, ByVal capacityNo As Integer) As IndoorCapacity
+            Return Me.GetIndoorCapacity(CType(modelType, Integer), capacityNo)
+        End Function
+        Public Function GetOutdoorModel(ByVal unitType As UnitTypes) As OutdoorModel
+            Return Me.GetOutdoorModel(CType(unitType, Integer))
+        End Function
+        Public Function GetOutdoorCapacity(ByVal unitType As UnitTypes, ByVal capacityNo As Integer) As OutdoorCapacity
+            Return Me.GetOutdoorCapacity(CType(unitType, Integer), capacityNo)
+        End Function
+
+        ''' <summary>
         ''' 室内機容量の取得
         ''' </summary>
         Public Function GetIndoorCapacity(ByVal modelNo As Integer, _

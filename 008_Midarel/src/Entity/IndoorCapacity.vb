@@ -152,6 +152,14 @@ Namespace Entity
       End Get
     End Property
 
+    ''' <summary>TCC link kind of the units of this capacity.</summary>
+    <System.ComponentModel.DefaultValue(TccLinkDecisionType.Legacy)>
+    Public Property TccLinkDecisionType() As TccLinkDecisionType = TccLinkDecisionType.Legacy
+
+    ''' <summary>A capacity kept for capacity calculation only; model pickers leave it out.</summary>
+    <System.ComponentModel.DefaultValue(False)>
+    Public Property IsCapacityModel() As Boolean
+
 #End Region
 
 #Region " 製品名 "
@@ -670,6 +678,8 @@ Namespace Entity
       Dim clone As New IndoorCapacity()
       With clone
         .No = Me.No
+        .TccLinkDecisionType = Me.TccLinkDecisionType
+        .IsCapacityModel = Me.IsCapacityModel
         .UnitType = Me.UnitType
         ' Name goes through its setter, so the clone parses DevelopmentNo and SequenceNo again on
         ' demand and does not copy the caches.

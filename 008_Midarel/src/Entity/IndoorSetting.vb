@@ -520,6 +520,19 @@ Namespace Entity
         Public Property ConnectRemoteControl() As RemoteControlType = RemoteControlType.None
 
         ''' <summary>
+        ''' TCC link kind, taken from the capacity model when the unit's model is chosen.
+        ''' </summary>
+        <DefaultValue(TccLinkDecisionType.Legacy)>
+        Public Property TccLinkDecisionType() As TccLinkDecisionType = TccLinkDecisionType.Legacy
+
+        ''' <summary>
+        ''' Address of the interface module the unit is connected to, in the newer model setting file
+        ''' format (0 in the older format).
+        ''' </summary>
+        <DefaultValue(0)>
+        Public Property ModuleAddress() As Integer
+
+        ''' <summary>
         ''' 9.CMB編集モデル
         ''' </summary>
         Public Property CombinedModel() As String
@@ -1423,7 +1436,7 @@ Namespace Entity
                 ' added to that list. None and every other type give False.
                 Dim flag As Boolean = False
                 Select Case (UnitType)
-                    Case UnitTypes.MiniSMMS, UnitTypes.SMMS, UnitTypes.SHRM, UnitTypes.SMMSI, UnitTypes.SHRMI, UnitTypes.SMMSE, UnitTypes.SHRME, UnitTypes.MiniSMMSE, UnitTypes.SMMS7
+                    Case UnitTypes.MiniSMMS, UnitTypes.SMMS, UnitTypes.SHRM, UnitTypes.SMMSI, UnitTypes.SHRMI, UnitTypes.SMMSE, UnitTypes.SHRME, UnitTypes.MiniSMMSE, UnitTypes.SMMS7, UnitTypes.SMMSU
                         flag = True
                         Exit Select
                     Case Else
@@ -1480,6 +1493,13 @@ Namespace Entity
             End Set
         End Property
         Dim _ObjectSerialNo As Integer = 0
+
+        ''' <summary>
+        ''' Number that tells the unit apart for good (0 until numbered). Clone and CopyFrom leave it
+        ''' out, so a copy is a new unit that gets its own number.
+        ''' </summary>
+        <DefaultValue(0)>
+        Public Property UniqueID() As Integer
 
 #End Region
 
@@ -1557,6 +1577,8 @@ Namespace Entity
             ' except Name.
             Me._server = source.Server
             Me._interfaceNo = source.InterfaceNo
+            Me.TccLinkDecisionType = source.TccLinkDecisionType
+            Me.ModuleAddress = source.ModuleAddress
             Me._centralAddress = source.CentralAddress
             Me._lineAddress = source.LineAddress
             Me._modelNo = source.ModelNo
@@ -1679,6 +1701,8 @@ Namespace Entity
                 .SubTotalZoneLevel = Me.SubTotalZoneLevel,
                 .TallyClassification = Me.TallyClassification,
                 ._server = Me._server,
+                .TccLinkDecisionType = Me.TccLinkDecisionType,
+                .ModuleAddress = Me.ModuleAddress,
                 ._interfaceNo = Me._interfaceNo,
                 ._centralAddress = Me._centralAddress,
                 ._lineAddress = Me._lineAddress,

@@ -69,6 +69,14 @@ Namespace Entity
         '============================================================
 #Region "＜プロパティ＞"
 
+        ''' <summary>TCC link kind of the units of this capacity.</summary>
+        <System.ComponentModel.DefaultValue(TccLinkDecisionType.Legacy)>
+        Public Property TccLinkDecisionType() As TccLinkDecisionType = TccLinkDecisionType.Legacy
+
+        ''' <summary>A capacity kept for capacity calculation only; model pickers leave it out.</summary>
+        <System.ComponentModel.DefaultValue(False)>
+        Public Property IsCapacityModel() As Boolean
+
         '--------------------------------------------------
         '../Entity/Model2006.vb
         <Xml.Serialization.XmlAttribute()> _
@@ -529,6 +537,8 @@ Namespace Entity
             Dim returnValue As New OutdoorCapacity
             With returnValue
                 .No = Me.No
+                .TccLinkDecisionType = Me.TccLinkDecisionType
+                .IsCapacityModel = Me.IsCapacityModel
                 .UnitType = Me.UnitType
                 .Name = Me.Name
                 .CapacityRank = Me.CapacityRank

@@ -1036,6 +1036,24 @@ Public Class OutdoorSetting
             Me._DemandControlOutdoor = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' TCC link kind, taken from the capacity model when the unit's model is chosen.
+    ''' </summary>
+    <System.ComponentModel.DefaultValue(TccLinkDecisionType.Legacy)>
+    Public Property TccLinkDecisionType() As TccLinkDecisionType = TccLinkDecisionType.Legacy
+
+    ''' <summary>
+    ''' Demand thresholds of this outdoor unit for peak-cut control.
+    ''' </summary>
+    Public Property PeakCutDemand() As PeakCutDemandSetting = New PeakCutDemandSetting()
+
+    ''' <summary>
+    ''' Address of the interface module the unit is connected to, in the newer model setting file
+    ''' format (0 in the older format).
+    ''' </summary>
+    <System.ComponentModel.DefaultValue(0)>
+    Public Property ModuleAddress() As Integer
 #End Region
 
 #Region "メソッド"
@@ -1230,6 +1248,9 @@ Public Class OutdoorSetting
         retObject.HeatingDryForFAIntake = Me.HeatingDryForFAIntake
         retObject.ObjectSerialNoList.AddRange(Me._objectSerialNoList)
         retObject.DemandControlOutdoor = Me.DemandControlOutdoor.Clone
+        retObject.TccLinkDecisionType = Me.TccLinkDecisionType
+        retObject.PeakCutDemand = Me.PeakCutDemand.Clone
+        retObject.ModuleAddress = Me.ModuleAddress
         Return retObject
     End Function
 

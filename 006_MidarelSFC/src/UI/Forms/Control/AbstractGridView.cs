@@ -2,6 +2,7 @@ namespace Midarel.SFC.UI.Forms.Control
 {
     using Infragistics.Win;
     using Infragistics.Win.UltraWinGrid;
+    using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
     using Infragistics.Win.UltraWinMaskedEdit;
     using VALRIVIA.Framework.UI.Forms.Control;
     using System;
@@ -14,6 +15,7 @@ namespace Midarel.SFC.UI.Forms.Control
     using Midarel.SFC.Entity;
     using Midarel.SFC.Extensions;
     using Midarel.SFC.Utilities;
+    using Midarel.SFC.Utility;
     using Midarel.Entity;
 
     public class AbstractGridView : UserControl
@@ -280,12 +282,11 @@ namespace Midarel.SFC.UI.Forms.Control
                 .Select(x => new ValueListItem(x.UniqueNo, x.Channel.Name))
                 .ToArray();
 
-            // Item 0 is kept as a fixed first entry, and the entries after it are rebuilt. This
-            // assumes the column's list already holds at least one item.
-            if (!(Grid.GetColumn(columnKey).ValueList is ValueList list)) return;
+            // Item 0 is kept as a fixed first entry, and the entries after it are rebuilt.
+            var list = GetFixedFirstValueList(Grid.GetColumn(columnKey));
 
             var item = list.ValueListItems[0];
-            if (function == IOFunctions.PULSE_IN)
+            if (function == IOFunctions.PowerMeter)
             {
                 // For pulse input, the wording of the first entry depends on whether any channels
                 // exist.
@@ -300,27 +301,27 @@ namespace Midarel.SFC.UI.Forms.Control
 
         protected void UpdateZoneNameDropDownItems()
         {
-            UpdateZoneNameDropDownItems(ZoneNameItems.FloorName);
-            UpdateZoneNameDropDownItems(ZoneNameItems.AreaName);
-            UpdateZoneNameDropDownItems(ZoneNameItems.TenantName);
+            UpdateZoneNameDropDownItems(ZoneNameItems.Floor);
+            UpdateZoneNameDropDownItems(ZoneNameItems.Area);
+            UpdateZoneNameDropDownItems(ZoneNameItems.Tenant);
         }
 
         protected void UpdateZoneNameDropDownItems(ZoneNameItems type)
         {
             // Light has no zone column. Every other type besides AreaName and FloorName goes to
             // TenantNo.
-            if (type == ZoneNameItems.Light) return;
+            if (type == ZoneNameItems.MonthlyReportTenant) return;
 
-            var column = type == ZoneNameItems.AreaName ? Grid.GetColumn("AreaNo")
-                : type == ZoneNameItems.FloorName ? Grid.GetColumn("FloorNo")
+            var column = type == ZoneNameItems.Area ? Grid.GetColumn("AreaNo")
+                : type == ZoneNameItems.Floor ? Grid.GetColumn("FloorNo")
                 : Grid.GetColumn("TenantNo");
 
             var items = Settings.GetZoneNames(type)
-                .Where(x => x.ListDisplayValidity == ListDisplays.Enable)
+                .Where(x => x.ListDisplayValidity == ListDisplays.Display)
                 .Select(x => new ValueListItem(x.No, string.IsNullOrEmpty(x.Name) ? " " : x.Name))
                 .ToArray();
 
-            if (!(column.ValueList is ValueList list)) return;
+            var list = GetFixedFirstValueList(column);
 
             var item = list.ValueListItems[0];
             list.ValueListItems.Clear();
@@ -328,6 +329,21 @@ namespace Midarel.SFC.UI.Forms.Control
             list.ValueListItems.AddRange(items);
 
             this.UpdateEnabledDropDownColumn(column.Key);
+        }
+
+        /// <summary>
+        /// The drop-down list of a channel or zone column, whose first entry (0, "none") stays
+        /// fixed. The designers hold no lists, so a column without one gets a list of that entry.
+        /// </summary>
+        private ValueList GetFixedFirstValueList(UltraGridColumn column)
+        {
+            if (column.ValueList is ValueList list && list.ValueListItems.Count > 0) return list;
+
+            list = new ValueList();
+            this.Grid.SetValueListHeight(list);
+            list.ValueListItems.Add(new ValueListItem(0, " "));
+            column.ValueList = list;
+            return list;
         }
 
         protected void UpdateEnabledDropDownColumn(string columnKey)

@@ -10,6 +10,7 @@ using Midarel.SFC.Models;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.Entity;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -204,11 +205,11 @@ namespace Midarel.SFC.UI.Forms.Control
             AtwControlModeEntity initializeEntity = null;
             switch (Settings.SystemSetting.TemperatureUnit)
             {
-                case TemperatureUnits.C:
-                    initializeEntity = SettingUtility.InitializeAtwControlModeEntity(model.GetSetting(), TemperatureUnits.C, model.ModeWaterTemp);
+                case TemperatureUnits.Celsius:
+                    initializeEntity = SettingUtility.InitializeAtwControlModeEntity(model.GetSetting(), TemperatureUnits.Celsius, model.ModeWaterTemp);
                     break;
-                case TemperatureUnits.F:
-                    initializeEntity = SettingUtility.InitializeAtwControlModeEntity(model.GetSetting(), TemperatureUnits.F, model.ModeWaterTemp);
+                case TemperatureUnits.Fahrenheit:
+                    initializeEntity = SettingUtility.InitializeAtwControlModeEntity(model.GetSetting(), TemperatureUnits.Fahrenheit, model.ModeWaterTemp);
                     break;
             }
             model.Zone1HeatingTempSettingMIN = initializeEntity.Zone1HeatingTempSettingMIN;
@@ -240,11 +241,11 @@ namespace Midarel.SFC.UI.Forms.Control
             var maxTemperature = 0;
             switch (Settings.SystemSetting.TemperatureUnit)
             {
-                case TemperatureUnits.C:
+                case TemperatureUnits.Celsius:
                     minTemperature = -35;
                     maxTemperature = 92;
                     break;
-                case TemperatureUnits.F:
+                case TemperatureUnits.Fahrenheit:
                     minTemperature = -31;
                     maxTemperature = 198;
                     break;

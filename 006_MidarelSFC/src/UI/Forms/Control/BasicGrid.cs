@@ -1,5 +1,6 @@
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -203,9 +204,9 @@ namespace Midarel.SFC.UI.Forms.Control
         /// <param name="columnIndex">動作対象列番号</param>
         public void SetValueListType<T>(int columnIndex) where T : struct
         {
-            // If the column has no ValueList, or it is not a ValueList, the cast gives null and
-            // the private overload returns without doing anything.
-            SetValueListType<T>(GetColumn(columnIndex).ValueList as ValueList);
+            // If the column's list is not a ValueList, the cast gives null and the private
+            // overload returns without doing anything.
+            SetValueListType<T>(GetEnumValueList<T>(GetColumn(columnIndex)));
         }
 
         /// <summary>
@@ -215,7 +216,24 @@ namespace Midarel.SFC.UI.Forms.Control
         /// <param name="columnKey">動作対象列キー</param>
         public void SetValueListType<T>(string columnKey) where T : struct
         {
-            SetValueListType<T>(GetColumn(columnKey).ValueList as ValueList);
+            SetValueListType<T>(GetEnumValueList<T>(GetColumn(columnKey)));
+        }
+
+        /// <summary>
+        /// 列のドロップダウンリストを取得します。The designers hold no lists, so an enum column
+        /// without one gets a list of every value of the enum, shown by name.
+        /// </summary>
+        private ValueList GetEnumValueList<T>(UltraGridColumn column) where T : struct
+        {
+            if (column.ValueList == null && typeof(T).IsEnum)
+            {
+                var list = new ValueList();
+                SetValueListHeight(list);
+                list.ValueListItems.AddRange(Enum.GetValues(typeof(T)).Cast<object>().Select(v => new ValueListItem(v, v.ToString())).ToArray());
+                column.ValueList = list;
+            }
+
+            return column.ValueList as ValueList;
         }
 
         /// <summary>
@@ -442,7 +460,7 @@ namespace Midarel.SFC.UI.Forms.Control
                         }
 
                         // デクリメント処理を行う
-                        text = Utilities.StringUtility.DecrementString(text);
+                        text = Midarel.SFC.Utility.StringUtility.DecrementString(text);
 
                         //　デクリメントした文字を代入
                         c.Value = text;

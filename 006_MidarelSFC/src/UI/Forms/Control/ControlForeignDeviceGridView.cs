@@ -10,6 +10,7 @@ using Midarel.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control
 {

@@ -100,9 +100,9 @@ namespace Midarel.SFC.UI.Forms.Control
                 var server = this.Settings.TargetServer();
                 // ChannelNo is shifted by one when stored, so channel index 0 is saved as 1.
                 var interfaces = this.Settings.TargetInterfaces(this.FunctionType)
-                    .Select(d => new { Name = d.Channel.Name, Control = new ControlInputEntity() { InputType = ControlInputTypes.IoFunction, ServerNo = server.No, InterfaceIndexNo = d.InterfaceNo, ChannelNo = (d.ChannelNo + 1) } });
+                    .Select(d => new { Name = d.Channel.Name, Control = new ControlInputEntity() { InputType = ControlInputTypes.Interface, ServerNo = server.No, InterfaceIndexNo = d.InterfaceNo, ChannelNo = (d.ChannelNo + 1) } });
                 var links = this.Settings.ControlCommunicationSetting.Links.Where(l => l.IOFunction == this.FunctionType)
-                    .Select(l => new { Name = l.SignalName, Control = new ControlInputEntity() { InputType = ControlInputTypes.LinkedSignal, LinkNo = l.No } });
+                    .Select(l => new { Name = l.SignalName, Control = new ControlInputEntity() { InputType = ControlInputTypes.ControlLink, LinkNo = l.No } });
                 var controls = interfaces.Concat(links).ToArray();
 
                 var dataBand = this.ControlIndoorDataSource.Band;

@@ -2,10 +2,8 @@ using System.ComponentModel;
 using System.Linq;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
-using VALRIVIA.Framework.Utility;
 using Midarel;
 using Midarel.Entity;
-using Midarel.Models.UI;
 using Midarel.SFC;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
@@ -27,7 +25,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
 		internal global::VALRIVIA.Framework.UI.Forms.Control.BasicButton ControlLinkDeleteButton;
 
-		private Midarel.Models.UI.BasicGrid ControlLinkGrid;
+		private BasicGrid ControlLinkGrid;
 
 		private System.Windows.Forms.BindingSource ControlLinkEntityBindingSource;
 
@@ -232,8 +230,8 @@ namespace Midarel.SFC.UI.Forms.Control
 					ControlLinkEntity controlLinkEntity = new ControlLinkEntity
 					{
 						No = SourceItems.Length + 1,
-						SignalLogic = SignalLogics.Open,
-						GeneralSignal = SignalLogics.Open
+						SignalLogic = SignalLogics.Positive,
+						GeneralSignal = SignalLogics.Positive
 					};
 					Settings.ControlCommunicationSetting.Links.Add(controlLinkEntity);
 					// The new entity is already in Links, but SourceItems still holds only the old
@@ -265,7 +263,7 @@ namespace Midarel.SFC.UI.Forms.Control
 		{
 			try
 			{
-				if (HasSelectedRow && ShowConfirmMessage(MessageID.EI286) == System.Windows.Forms.DialogResult.OK)
+				if (HasSelectedRow && ShowConfirmMessage(MessageID.EI286, System.Windows.Forms.MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.OK)
 				{
 					TryBeginUpdate(delegate
 					{
@@ -312,7 +310,7 @@ namespace Midarel.SFC.UI.Forms.Control
 				where ExistUsageIoFunctionSetting(x)
 				select x).FirstOrDefault().ExistAction(delegate
 			{
-				if (ShowConfirmMessage(MessageID.WI201) != System.Windows.Forms.DialogResult.OK)
+				if (ShowConfirmMessage(MessageID.WI201, System.Windows.Forms.MessageBoxIcon.Question) != System.Windows.Forms.DialogResult.OK)
 				{
 					throw new System.OperationCanceledException();
 				}
@@ -340,7 +338,7 @@ namespace Midarel.SFC.UI.Forms.Control
 					IOFunctions.Security => s.ControlLink.Security,
 					IOFunctions.PrivatePowerGeneration => s.ControlLink.PrivatePowerGeneration,
 					_ => s.ControlLink.General,
-				}).Any((ControlInputCollection list) => list.Any((ControlInputEntity item) => item.InputType == ControlInputTypes.IndoorCategory && item.LinkNo == changeLinkNo && item.Level > 0));
+				}).Any((ControlInputCollection list) => list.Any((ControlInputEntity item) => item.InputType == ControlInputTypes.ControlLink && item.LinkNo == changeLinkNo && item.Level > 0));
 		}
 
 		private void UpdateLinkNo()
@@ -355,7 +353,7 @@ namespace Midarel.SFC.UI.Forms.Control
 				}).ToDictionary(x => x.Old, x => x.New);
 			void action(ControlInputCollection links)
 			{
-				links.Where((ControlInputEntity s) => s.InputType == ControlInputTypes.IndoorCategory).Iterate(delegate(ControlInputEntity s)
+				links.Where((ControlInputEntity s) => s.InputType == ControlInputTypes.ControlLink).Iterate(delegate(ControlInputEntity s)
 				{
 					s.LinkNo = (changeNos.ContainsKey(s.LinkNo) ? changeNos[s.LinkNo] : (-1));
 				});
@@ -386,7 +384,7 @@ namespace Midarel.SFC.UI.Forms.Control
 			row.Cells["GeneralSignal"].SetEnabled(enabled);
 			if (!enabled)
 			{
-				controlLink.GeneralSignal = SignalLogics.Open;
+				controlLink.GeneralSignal = SignalLogics.Positive;
 			}
 			if (!(Grid.GetColumn("ObjectType").ValueList is ValueList base_ValueList))
 			{
@@ -399,13 +397,13 @@ namespace Midarel.SFC.UI.Forms.Control
 			var source = new ValueListItem[0];
 			if (controlLink.IOFunction == IOFunctions.Demand)
 			{
-				source = valueList.ValueListItems.OfType<ValueListItem>().Where((ValueListItem v) => ControlObjectTypes.Light9 != (ControlObjectTypes)v.DataValue).ToArray();
-				controlLink.ObjectType = ControlObjectTypes.Light9;
+				source = valueList.ValueListItems.OfType<ValueListItem>().Where((ValueListItem v) => ControlObjectTypes.MI != (ControlObjectTypes)v.DataValue).ToArray();
+				controlLink.ObjectType = ControlObjectTypes.MI;
 			}
 			else
 			{
-				source = valueList.ValueListItems.OfType<ValueListItem>().Where((ValueListItem v) => ControlObjectTypes.Light9 == (ControlObjectTypes)v.DataValue).ToArray();
-				if (controlLink.ObjectType == ControlObjectTypes.Light9)
+				source = valueList.ValueListItems.OfType<ValueListItem>().Where((ValueListItem v) => ControlObjectTypes.MI == (ControlObjectTypes)v.DataValue).ToArray();
+				if (controlLink.ObjectType == ControlObjectTypes.MI)
 				{
 					controlLink.ObjectType = new ControlLinkEntity().ObjectType;
 				}
@@ -456,7 +454,7 @@ namespace Midarel.SFC.UI.Forms.Control
 			Infragistics.Win.Appearance appearance7 = new Infragistics.Win.Appearance();
 			Infragistics.Win.Appearance appearance8 = new Infragistics.Win.Appearance();
 			Infragistics.Win.Appearance appearance9 = new Infragistics.Win.Appearance();
-			ControlLinkGrid = new Midarel.Models.UI.BasicGrid();
+			ControlLinkGrid = new BasicGrid();
 			ControlLinkEntityBindingSource = new System.Windows.Forms.BindingSource(components);
 			ControlLinkRightPanel = new System.Windows.Forms.Panel();
 			ControlLinkDeleteButton = new VALRIVIA.Framework.UI.Forms.Control.BasicButton();

@@ -10,6 +10,7 @@ using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Properties;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control;
 
@@ -130,7 +131,7 @@ public class ControlModeGridView : AbstractGridView
       }
       else if (setting.IsMulti)
       {
-        if (setting.ModelType == ModelTypes.Hiper)
+        if (setting.ModelType == ModelTypes.DirectExpansion)
         {
           disabledKeys = new[] { nameof(ControlModeViewModel.VentilationModeNormal), nameof(ControlModeViewModel.VentilationMode24H) };
         }

@@ -136,37 +136,17 @@ namespace Midarel.SFC.UI.Forms.Control
 
                 switch (o.Objects)
                 {
-                    // 停電制御設定
-                    case ControlObjects.EmergTimeDemandLimitCtrlE:
-                    case ControlObjects.EmergTimeDemandLimitCtrlF:
-                        // 変更不可能
-                        break;
-                    // ファンコイル停止許可設定
-                    case ControlObjects.FcoilStopCtrlAE:
-                    case ControlObjects.FcoilStopCtrlAF:
-                        // 変更不可能
-                        break;
-                    // 室内機冷媒漏洩判定設定
-                    case ControlObjects.ResidentialRacLeakJudgeSettingCtrlAE:
-                    case ControlObjects.ResidentialRacLeakJudgeSettingCtrlAF:
-                        // 変更不可能
-                        break;
-                    // ソレノイド弁故障判定許可設定
-                    case ControlObjects.RestrictSolStatusCovNoCtrlAE:
-                    case ControlObjects.RestrictSolStatusCovNoCtrlAF:
-                        // 変更不可能
-                        break;
-                    // 室内機排気切換設定/室内機換気設定
-                    case ControlObjects.IduEhVentStatusCtrlAE:
-                    case ControlObjects.IduEhVentStatusCtrlAF:
-                    case ControlObjects.IduEhVentCapStatusCtrlAE:
-                    case ControlObjects.IduEhVentCapStatusCtrlAF:
-                        // 変更不可能
-                        break;
-                    // 圧縮機過渡判定設定
-                    case ControlObjects.CompTransientCtrlAE:
-                    case ControlObjects.CompTransientCtrlAF:
-                        // 変更不可能
+                    // The objects that take an event judge time (those that the default
+                    // settings give one, see SettingUtility.InitializeSystemSetting).
+                    case ControlObjects.Alarm:
+                    case ControlObjects.ManeuveringState:
+                    case ControlObjects.CommunicationErrorDIO:
+                    case ControlObjects.NightLowNoiseRefer:
+                    case ControlObjects.CommunicationErrorObject:
+                    case ControlObjects.FilterSign:
+                    case ControlObjects.TemperatureSettingRefer:
+                    case ControlObjects.AirTemperature:
+                        // 変更可能
                         break;
                     // Only the objects listed above keep EventJudgeTime editable. Any other
                     // object, including values added to ControlObjects later, gets a locked
@@ -307,7 +287,7 @@ namespace Midarel.SFC.UI.Forms.Control
         /// </summary>
         public void SetHiddenRows()
         {
-            TryBeginUpdate(tj);
+            TryBeginUpdate(UpdateHiddenRows);
         }
 
 		/// <summary>
@@ -397,6 +377,49 @@ namespace Midarel.SFC.UI.Forms.Control
             Settings.ControlCommunicationSetting.Objects.Sort();
         }
 
+
+        /// <summary>
+        /// コントロールに値をセットする。The objects that a newer version adds are added to the
+        /// settings first, then the grid shows every control object of the settings.
+        /// </summary>
+        public override void SetValue()
+        {
+            TryBeginUpdate(() =>
+            {
+                UpdateDifferentialSetting();
+                Grid.DataSource = Settings.ControlCommunicationSetting.Objects.Select(o => new ControlObjectViewModel(o)).ToArray();
+                UpdateHiddenRows();
+            });
+        }
+
+        /// <summary>
+        /// Hides the ventilation objects that the system defaults do not offer, and shows the others.
+        /// </summary>
+        private void UpdateHiddenRows()
+        {
+            var sources = SourceItems;
+            Grid.GetDataRows().Iterate(r =>
+            {
+                switch (sources[r.Index].Objects)
+                {
+                    case ControlObjects.VentilationModeRefer:
+                    case ControlObjects.VentilationMode:
+                        r.Hidden = !SystemDefault.AllowControlObjectVentilationMode;
+                        break;
+                    case ControlObjects.VentilationCapacityRefer:
+                    case ControlObjects.VentilationCapacity:
+                        r.Hidden = !SystemDefault.AllowControlObjectVentilationCapacity;
+                        break;
+                    case ControlObjects.VentilationOperationRefer:
+                    case ControlObjects.VentilationOperation:
+                        r.Hidden = !SystemDefault.AllowControlObjectVentilationOperation;
+                        break;
+                    default:
+                        r.Hidden = false;
+                        break;
+                }
+            });
+        }
 
         /// <summary>
         ///  室内機ごとの条件に合致しているか

@@ -14,6 +14,7 @@ using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Properties;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -277,7 +278,7 @@ namespace Midarel.SFC.UI.Forms.Control
             Infragistics.Win.Appearance appearance2 = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance appearance3 = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance appearance4 = new Infragistics.Win.Appearance();
-            this.ControlPartnerGrid = new VALRIVIA.Framework.UI.Forms.Control.BasicGrid();
+            this.ControlPartnerGrid = new BasicGrid();
             this.ControlPartnerEntityBindingSource = new System.Windows.Forms.BindingSource(this.components);
             this.ControlPartnerRightPanel = new System.Windows.Forms.Panel();
             this.ControlPartnerDeleteButton = new VALRIVIA.Framework.UI.Forms.Control.BasicButton();

@@ -78,7 +78,7 @@ namespace Midarel.SFC.UI.Forms.Control
 					return;
 
 				// 先頭の対象以外は、優先度の先頭項目を選択できないようにする
-				if (this.SourceItems[e.Row.Index].Objects == ControlPriorityObjects.IndoorError)
+				if (this.SourceItems[e.Row.Index].Objects == ControlPriorityObjects.Control)
 					return;
 
 				// The row is looked up by grid index in SourceItems, so grid row order must match

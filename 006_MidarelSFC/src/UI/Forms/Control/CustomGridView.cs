@@ -107,7 +107,7 @@ namespace Midarel.SFC.UI.Forms.Control
 			this.TryBeginUpdate(() =>
 			{
 				// 電力チャンネルの設定値をドロップダウンリストに反映
-				this.UpdateChannelDropDownItems(nameof(CustomViewModel.PowerMeterChannel), IOFunctions.Power, false);
+				this.UpdateChannelDropDownItems(nameof(CustomViewModel.PowerMeterChannel), IOFunctions.PowerMeter, false);
 
 				// カスタム or 汎用ユニットを取得
 				var items = this.Settings.GetIndoors()

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 using Midarel.SFC.Models;
 using Midarel.SFC.Extensions;
-using Midarel.SFC.Forms.Extensions;
 using Infragistics.Win.UltraWinGrid;
 using Infragistics.Win;
 using VALRIVIA.Framework.UI.Forms.Control;

@@ -206,13 +206,13 @@ namespace Midarel.SFC.UI.Forms.Control
 		private void SetColumnEnabled(UltraGridRow row)
 		{
 			DigitalIOViewModel digitalIOViewModel = SourceItems[row.Index];
-			// A row is editable only for an output channel whose function is not Input.
-			row.SetEnabled(!digitalIOViewModel.IsInput && digitalIOViewModel.IOFunction != Input);
+			// A row is editable only for an output channel whose function is not Demand (the demand input).
+			row.SetEnabled(!digitalIOViewModel.IsInput && digitalIOViewModel.IOFunction != IOFunctions.Demand);
 		}
 
 		private void SetOutputChannelTextCell(UltraGridRow row, DigitalIOViewModel current)
 		{
-			string setText = ((current.IOFunction == Input) ? GetMessage(MessageID.Q2175) : "-");
+			string setText = ((current.IOFunction == IOFunctions.Demand) ? GetMessage(MessageID.Q2175) : "-");
 			(row.Cells["SignalLogic"].ValueList as ValueList)?.ValueListItems.OfType<ValueListItem>().Iterate(delegate(ValueListItem v)
 			{
 				v.DisplayText = setText;

@@ -100,7 +100,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     // The cast assumes the edited cell holds an IOFunctions value; choosing なし is
                     // never checked for duplicates, so several channels may share it.
                     var newIoFunc = (IOFunctions)e.NewValue;
-                    if (newIoFunc == IOFunctions.なし) { return; }
+                    if (newIoFunc == IOFunctions.None) { return; }
 
                     // 指定した機能が既に他の項目に設定されている場合は再設定するか確認を行う
                     if (this.Settings.TargetInterfaces(newIoFunc).Any()
@@ -114,7 +114,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
                     // 指定した機能をなしに
                     this.Settings.TargetInterfaces(newIoFunc)
-                        .Iterate(d => d.Channel.IOFunction = IOFunctions.なし);
+                        .Iterate(d => d.Channel.IOFunction = IOFunctions.None);
                 }
             }
             catch (Exception ex) { this.ShowException(ex); }
@@ -186,18 +186,18 @@ namespace Midarel.SFC.UI.Forms.Control
         {
             // PEAK計測 must be assigned to at least one channel; the exception points at the first
             // cell so the grid can focus it.
-            if (this.Settings.TargetInterfaces(IOFunctions.PEAK計測).IsEmpty())
+            if (this.Settings.TargetInterfaces(IOFunctions.PowerMeter).IsEmpty())
             {
-                string name = this.GetIoFunctionName(IOFunctions.PEAK計測);
+                string name = this.GetIoFunctionName(IOFunctions.PowerMeter);
                 throw new InadequateInputGridException(this.GetMessage(MessageID.RE041, name), this.Grid, 0, 0);
             }
 
             // The net sync start pulse is required only under standard time synchronization,
             // matching the drop-down, which drops that item under other methods.
-            if (this.Settings.DemandControlSetting.TimeSynchronization == TimeSynchronizationMethod.標準
-                && this.Settings.TargetInterfaces(IOFunctions.ネット同期止定開始パルス).IsEmpty())
+            if (this.Settings.DemandControlSetting.TimeSynchronization == TimeSynchronizationMethod.InternalClock
+                && this.Settings.TargetInterfaces(IOFunctions.SynchronizingPulse).IsEmpty())
             {
-                string name = this.GetIoFunctionName(IOFunctions.ネット同期止定開始パルス);
+                string name = this.GetIoFunctionName(IOFunctions.SynchronizingPulse);
                 throw new InadequateInputGridException(this.GetMessage(MessageID.RE041, name), this.Grid, 0, 0);
             }
         }
@@ -228,7 +228,7 @@ namespace Midarel.SFC.UI.Forms.Control
             var internalClockValueList = valueList.Clone();
             internalClockValueList.ItemHeight = valueList.ItemHeight;
             var target = internalClockValueList.ValueListItems.OfType<ValueListItem>()
-                .FirstOrDefault(v => (IOFunctions)v.DataValue == IOFunctions.ネット同期止定開始パルス);
+                .FirstOrDefault(v => (IOFunctions)v.DataValue == IOFunctions.SynchronizingPulse);
             // If the item is not found, target is null and the clone is left as a full copy.
             internalClockValueList.ValueListItems.Remove(target);
 
@@ -238,7 +238,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 // The list is swapped on each drop-down rather than once, because the time
                 // synchronization method can change after the grid is set up.
                 var column = e.Cell;
-                column.ValueList = this.Settings.DemandControlSetting.TimeSynchronization != TimeSynchronizationMethod.標準
+                column.ValueList = this.Settings.DemandControlSetting.TimeSynchronization != TimeSynchronizationMethod.InternalClock
                     ? internalClockValueList
                     : this.Grid.GetColumn(Key_Seemas2IOFunction).ValueList;
 
@@ -274,7 +274,7 @@ namespace Midarel.SFC.UI.Forms.Control
             // order and must not be sorted or filtered.
             var data = this.SourceItems[row.Index];
             // Rows set to 使用しない are disabled as a whole.
-            row.SetEnabled(data.IOFunction != IOFunctions.使用しない);
+            row.SetEnabled(data.IOFunction != IOFunctions.None);
         }
 
         /// <summary>

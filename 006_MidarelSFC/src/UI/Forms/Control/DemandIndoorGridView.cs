@@ -81,7 +81,7 @@ namespace Midarel.SFC.UI.Forms.Control
         {
             this.TryBeginUpdate(() =>
             {
-                var inputs = this.Settings.TargetInterfaces(Midarel.IOFunctions.Input)
+                var inputs = this.Settings.TargetInterfaces(Midarel.IOFunctions.Demand)
                                           .Select(d => new
                                           {
                                               Detail = d,

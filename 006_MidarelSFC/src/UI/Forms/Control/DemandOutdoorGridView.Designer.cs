@@ -8,7 +8,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
         private System.ComponentModel.IContainer components;
 
-        private VALRIVIA.Framework.UI.Forms.Control.BasicGrid DemandOutdoorGrid;
+        private BasicGrid DemandOutdoorGrid;
 
         private Infragistics.Win.UltraWinDataSource.UltraDataSource DemandOutdoorDataSource;
 
@@ -63,7 +63,7 @@ namespace Midarel.SFC.UI.Forms.Control
             Infragistics.Win.UltraWinDataSource.UltraDataColumn ultraDataColumn5 = new Infragistics.Win.UltraWinDataSource.UltraDataColumn(Key_DemandInput);
             VALRIVIA.Framework.Globalization.Formatter.CustomFormatter customFormatter1 = new VALRIVIA.Framework.Globalization.Formatter.CustomFormatter();
             VALRIVIA.Framework.Globalization.Formatter.CustomFormatter customFormatter2 = new VALRIVIA.Framework.Globalization.Formatter.CustomFormatter();
-            this.DemandOutdoorGrid = new VALRIVIA.Framework.UI.Forms.Control.BasicGrid();
+            this.DemandOutdoorGrid = new BasicGrid();
             this.DemandOutdoorDataSource = new Infragistics.Win.UltraWinDataSource.UltraDataSource(this.components);
             this.DemandOutdoorTopPanel = new System.Windows.Forms.FlowLayoutPanel();
             this.DemandOutdoorHeadLabel = new VALRIVIA.Framework.UI.Forms.Control.BasicLabel();

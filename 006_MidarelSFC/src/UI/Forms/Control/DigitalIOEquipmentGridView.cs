@@ -1,5 +1,6 @@
 using Infragistics.Shared;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using VALRIVIA.Framework.UI.Forms.Control;
 using System;
 using System.Collections.Generic;
@@ -12,6 +13,7 @@ using Midarel.SFC;
 using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 #pragma warning disable IDE0080
 #pragma warning disable IDE0059
 #pragma warning disable IDE0060
@@ -387,20 +389,20 @@ public partial class DigitalIOEquipmentGridView : AbstractGridView
     public void UpdateChannelList()
         => this.TryBeginUpdate(() =>
         {
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceOperationMonitoringChannel), IOFunctions.Input機器運転状態監視, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceAlarmMonitoringChannel), IOFunctions.Input機器故障状態監視, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceOperationMonitoringChannel), IOFunctions.DeviceOperationMonitoring, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceAlarmMonitoringChannel), IOFunctions.DeviceAlarmMonitoring, true);
 
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceOperationOutputChannel), IOFunctions.Output機器運転状態出力, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceProhibitedHandOutputChannel), IOFunctions.Output機器禁止手動状態出力, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceOperationOutputChannel), IOFunctions.DeviceOperationOutput, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DeviceProhibitedHandOutputChannel), IOFunctions.DeviceProhibitedHandOutput, true);
 
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DoorLockChannel), IOFunctions.Input出入口鍵監視, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.FireAlarmChannel), IOFunctions.Input火報, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.PowerMeterChannel), IOFunctions.Input電力計1, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.DoorLockChannel), IOFunctions.DoorLock, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.FireAlarmChannel), IOFunctions.FireAlarm, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.PowerMeterChannel), IOFunctions.PowerMeter, true);
 
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.InputStopChannel), IOFunctions.Input機器手動停止, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.InputOperationChannel), IOFunctions.Input機器手動起動, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.OutputAlarmChannel), IOFunctions.Output機器故障状態出力, true);
-            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.OutputOperationChannel), IOFunctions.Output出入口鍵状態出力, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.InputStopChannel), IOFunctions.Stoppage, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.InputOperationChannel), IOFunctions.Operation, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.OutputAlarmChannel), IOFunctions.UnitAlarmOutput, true);
+            this.UpdateChannelDropDownItems(nameof(DigitalIOEquipmentSetting.OutputOperationChannel), IOFunctions.OperationOutput, true);
         });
 
 

@@ -41,7 +41,7 @@ namespace Midarel.SFC.UI.Forms.Control
         /// </summary>
         private DigitalIOViewModel[] SourceItems => Grid.DataSource as DigitalIOViewModel[] ?? new DigitalIOViewModel[0];
 
-        private IOFunctions[] DefaultOutputFunctions => new IOFunctions[] { IOFunctions.None, IOFunctions.Alarm };
+        private IOFunctions[] DefaultOutputFunctions => new IOFunctions[] { IOFunctions.None, IOFunctions.SystemAlarmOutput };
 
         /// <summary>
         ///     直前に値が保持していたIO機能の値
@@ -171,7 +171,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
                     // 入力の場合、intelliでは複数のIO機能で同時に使うことがあるため、
                     // 別のIO機能で既に使われていないか調べ、使われていた場合確認メッセージを表示する。
-                    if (source.IsOutput && selected == IOFunctions.Alarm)
+                    if (source.IsOutput && selected == IOFunctions.SystemAlarmOutput)
                     {
                         // 異常出力が空ではないとき
                         if (Settings.TargetInterfaces(selected, false).Any() && Settings.TargetInterfaces(selected, false).Skip(1).IsEmpty())
@@ -187,7 +187,7 @@ namespace Midarel.SFC.UI.Forms.Control
                         }
 
                     }
-                    else if (source.IsOutput && selected == IOFunctions.SFCEquipmentOperation)
+                    else if (source.IsOutput && selected == IOFunctions.OperationOutput)
                     {
                         // SFC装置運転信号が空ではないとき
                         if (Settings.TargetInterfaces(selected, false).Any())
@@ -255,8 +255,8 @@ namespace Midarel.SFC.UI.Forms.Control
                     {
                         // A change either into or out of FreezeControl affects the demand
                         // settings, which is why the old value is compared as well as the new one.
-                        if (current.IOFunction == IOFunctions.FreezeControl
-                            || this.BeforeIoFunction == IOFunctions.FreezeControl)
+                        if (current.IOFunction == IOFunctions.Demand
+                            || this.BeforeIoFunction == IOFunctions.Demand)
                         {
                             // ディマンド設定に影響ある変更を通知する
                             this.OnDemandChanged();
@@ -381,11 +381,11 @@ namespace Midarel.SFC.UI.Forms.Control
                         // A hidden channel is left with no function and normal-open logic, so it
                         // contributes nothing to the saved settings.
                         x.Data.IOFunction = IOFunctions.None;
-                        x.Data.SignalLogic = SignalLogics.NormalOpen;
+                        x.Data.SignalLogic = SignalLogics.Positive;
 
                         if (Settings.IsBACnet())
                         {
-                            x.Data.GeneralSignal = SignalLogics.NormalOpen;
+                            x.Data.GeneralSignal = SignalLogics.Positive;
                         }
 
                         // Runs after the reset so the GeneralSignal cell matches the function,
@@ -462,6 +462,63 @@ namespace Midarel.SFC.UI.Forms.Control
 
         #region privateメソッド
         /// <summary>
+        /// ドロップダウンリストの初期設定を行う。The IO function list holds the digital IO
+        /// functions only (the pulse functions are left out); the 128 touch screen and SEEMAS II
+        /// lists hold the same choices.
+        /// </summary>
+        private void InitializeDropDownList()
+        {
+            this.Grid.SetAllValueListHeight();
+            this.Grid.SetValueListType<DigitalIOViewModel.ChannelType>(nameof(DigitalIOViewModel.Type));
+            this.Grid.SetValueListType<IOFunctions>(nameof(DigitalIOViewModel.IOFunction));
+            this.Grid.SetValueListType<IOFunctions>(Key_Seemas2IOFunction);
+            this.Grid.SetValueListType<IOFunctions>(Key_128TscIOFunction);
+            this.Grid.SetValueListType<SignalLogics>(nameof(DigitalIOViewModel.SignalLogic));
+            this.Grid.SetValueListType<SignalLogics>(nameof(DigitalIOViewModel.GeneralSignal));
+
+            var pulseFunctions = new[] { IOFunctions.PowerMeter, IOFunctions.PowerMeterForTrade };
+            new[] { nameof(DigitalIOViewModel.IOFunction), Key_Seemas2IOFunction, Key_128TscIOFunction }
+                .Select(key => this.Grid.GetColumn(key).ValueList as ValueList)
+                .Where(list => list != null)
+                .Iterate(list => this.RemoveValueList(list, pulseFunctions));
+        }
+
+        /// <summary>
+        /// 行のセルを初期設定する。An output channel offers only the output functions and shows
+        /// its signal logic as a text of its own; an input channel offers every function but the
+        /// outputs.
+        /// </summary>
+        /// <param name="row">行</param>
+        private void InitializeRowCellsSetting(UltraGridRow row)
+        {
+            var current = this.SourceItems[row.Index];
+            var functions = this.Grid.GetColumn(nameof(DigitalIOViewModel.IOFunction)).ValueList as ValueList;
+            if (current.IsOutput)
+            {
+                var signal = row.Cells[nameof(DigitalIOViewModel.SignalLogic)];
+                signal.SetEnabled(false);
+                signal.Appearance.TextHAlign = Infragistics.Win.HAlign.Center;
+                // Each output row gets its own copy of the list, since its texts are rewritten for
+                // the row.
+                signal.ValueList = (this.Grid.GetColumn(nameof(DigitalIOViewModel.SignalLogic)).ValueList as ValueList)?.Clone();
+                this.SetOutputChannelTextCell(row, current);
+
+                if (functions != null)
+                {
+                    var list = functions.Clone();
+                    this.FilterValueList(list, this.DefaultOutputFunctions);
+                    row.Cells[nameof(DigitalIOViewModel.IOFunction)].ValueList = list;
+                }
+            }
+            else if (functions != null)
+            {
+                var list = functions.Clone();
+                this.RemoveValueList(list, this.DefaultOutputFunctions.Where(f => f != IOFunctions.None).ToArray());
+                row.Cells[nameof(DigitalIOViewModel.IOFunction)].ValueList = list;
+            }
+        }
+
+        /// <summary>
         /// 初期非表示の列を設定する。
         /// </summary>
         private void InitializeHiddenColumns()
@@ -480,7 +537,7 @@ namespace Midarel.SFC.UI.Forms.Control
         private void SetColumnEnabled(UltraGridRow row)
         {
             // GeneralSignal can be edited only when the row's function is GeneralI.
-            var isBACnet = this.SourceItems[row.Index].IOFunction == IOFunctions.GeneralI;
+            var isBACnet = this.SourceItems[row.Index].IOFunction == IOFunctions.General;
             row.Cells[nameof(DigitalIOViewModel.GeneralSignal)].SetEnabled(isBACnet);
         }
 
@@ -530,7 +587,7 @@ namespace Midarel.SFC.UI.Forms.Control
         private void SetOutputChannelTextCell(UltraGridRow row, DigitalIOViewModel current)
         {
             // Alarm outputs show the message text; every other output shows "-".
-            var setText = current.IOFunction == IOFunctions.Alarm
+            var setText = current.IOFunction == IOFunctions.SystemAlarmOutput
                 ? GetMessage(MessageID.SFC0269)
                 : "-";
 

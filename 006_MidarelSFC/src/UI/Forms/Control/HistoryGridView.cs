@@ -8,6 +8,7 @@ using Midarel.SFC.Extensions;
 using VALRIVIA.Framework.UI.Forms.Control;
 using System.Collections.Generic;
 using System.IO;
+using VALRIVIA.Framework.Util;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -76,7 +77,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 var cellValue= Parameter.ProjectEntity.HistoryCollection[cellRowListIndex];
                 // A saved entry can point to a file that was moved or deleted since; this raises a
                 // message instead of passing on a dead path.
-                if (!File.Exists(cellValue.FilePath))
+                if (!System.IO.File.Exists(cellValue.FilePath))
                     throw new ApplicationException(GetMessage(MessageID.存在しない入出力シート指定_MSG));
 
                 OnCellDoubleClick(new SelectRowDataEventArgs(cellValue.FilePath));

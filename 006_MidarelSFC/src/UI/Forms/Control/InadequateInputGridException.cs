@@ -65,6 +65,14 @@ namespace Midarel.SFC.UI.Forms.Control
         public InadequateInputGridException(SFC.MessageID messageID, BasicGrid grid, string columnKey, int row) : this(Convert.ToInt32(messageID), grid, grid.GetColumn(columnKey).Index, row) { }
 
         /// <summary>
+        /// コンストラクタ (the first row of a grid that holds one row)
+        /// </summary>
+        /// <param name="messageID">メッセージID</param>
+        /// <param name="grid">グリッド</param>
+        /// <param name="columnKey">列キー</param>
+        public InadequateInputGridException(SFC.MessageID messageID, BasicGrid grid, string columnKey) : this(messageID, grid, columnKey, 0) { }
+
+        /// <summary>
         /// コンストラクタ
         /// </summary>
         /// <param name="message">エラーの詳細情報</param>

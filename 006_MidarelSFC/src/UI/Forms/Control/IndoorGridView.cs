@@ -7,6 +7,7 @@ using Midarel.Common.Util;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -949,14 +950,14 @@ namespace Midarel.SFC.UI.Forms.Control
                 UpdateChannelDropDownItems("FireAlarmChannel", IOFunctions.FireAlarm);
                 UpdateChannelDropDownItems("DoorLockChannel", IOFunctions.DoorLock);
 
-                UpdateChannelDropDownItems("InputStopChannel", IOFunctions.InputStop);
-                UpdateChannelDropDownItems("InputOperationChannel", IOFunctions.InputOperation);
+                UpdateChannelDropDownItems("InputStopChannel", IOFunctions.Stoppage);
+                UpdateChannelDropDownItems("InputOperationChannel", IOFunctions.Operation);
 
-                UpdateChannelDropDownItems("OutputAlarmChannel", IOFunctions.OutputAlarm);
-                UpdateChannelDropDownItems("OutputOperationChannel", IOFunctions.OutputOperation);
-                UpdateChannelDropDownItems("OutputRefrigerantLeakChannel", IOFunctions.OutputRefrigerantLeak);
+                UpdateChannelDropDownItems("OutputAlarmChannel", IOFunctions.UnitAlarmOutput);
+                UpdateChannelDropDownItems("OutputOperationChannel", IOFunctions.OperationOutput);
+                UpdateChannelDropDownItems("OutputRefrigerantLeakChannel", IOFunctions.RefrigerantLeakageOutput);
 
-                UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.PWMeter);
+                UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.PowerMeter);
             });
         }
 
@@ -1193,7 +1194,7 @@ namespace Midarel.SFC.UI.Forms.Control
             Grid.GetColumn("LocalSerialNo").SetMaxValueInt(maxIndoor);
 
             // Under BACnet with family counting, the parent limit is scaled by the family size.
-            if (Settings.IsBACnet() && Settings.BACnetSetting.IndoorCountType == IndoorCountTypes.Family)
+            if (Settings.IsBACnet() && Settings.BACnetSetting.IndoorCountType == IndoorCountTypes.Both)
             {
                 maxIndoor *= ConstUtility.GetMaxFamily(false, false, false);
             }
@@ -1307,7 +1308,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
                 // With capacity equipments, generic units are also limited to the allowed indoor
                 // types.
-                if (Parameter.UseCapacityEquipments && unitType == UnitTypes.Generic && !SystemDefault.AllowConnectIndoorType(match.Type)) return newIndoor;
+                if (Parameter.UseCapacityEquipments && unitType == UnitTypes.Other && !SystemDefault.AllowConnectIndoorType(match.Type)) return newIndoor;
 
                 newIndoor.ModelType = match.Type;
                 newIndoor.CapacityNo = match.Capacity.No;

@@ -892,7 +892,7 @@ namespace Midarel.SFC.UI.Forms.Control {
         public IndoorModelEditorGridView(VALRIVIA.Framework.UI.Forms.Control.MessageManager message, IndoorModel model) {
 
             InitializeComponent();
-            this.Initialize(message);
+            this.Initialize(message, null);
             this.IndoorModel = model;
 
             // Without a grid, no events are wired and no No header label is added.
@@ -930,7 +930,7 @@ namespace Midarel.SFC.UI.Forms.Control {
 
                         // A number outside the indoor capacity range, or one already in use, is
                         // rejected silently by cancelling the edit. No message is shown.
-                        if (newModel.CapacityType != ModelCapacityType.Indoor ||
+                        if (newModel.CapacityType != ModelCapacityType.User ||
                             IndoorModel.Capacity.Any(x => x.No == newNo) == true) {
 
                             // Exceptionとすると大変なことになる．．．
@@ -1037,7 +1037,7 @@ namespace Midarel.SFC.UI.Forms.Control {
 
                 var capacity = new IndoorCapacity()
                 {
-                    No = this.IndoorModel.GetFreeCapacityNo(ModelCapacityType.Indoor)
+                    No = this.IndoorModel.GetFreeCapacityNo(ModelCapacityType.User)
                 };
                 this.IndoorModel.Capacity.Add(capacity);
 
@@ -1138,7 +1138,7 @@ namespace Midarel.SFC.UI.Forms.Control {
             var ret = baseItem.Clone();
             // Each copy gets its own free number and a name that is not yet used, so both
             // uniqueness rules still hold.
-            ret.No = this.IndoorModel.GetFreeCapacityNo(ModelCapacityType.Indoor);
+            ret.No = this.IndoorModel.GetFreeCapacityNo(ModelCapacityType.User);
             ret.Name = this.GetIncrementName(ret.Name);
 
             this.IndoorModel.Capacity.Add(ret.GetCapacity());
@@ -1176,7 +1176,7 @@ namespace Midarel.SFC.UI.Forms.Control {
             // Unit-type exclusion rules: a row with DISDI disables every other type, a row with
             // Other disables every type but Other, and a row with any other flag disables only
             // DISDI and Other. Checking DISDI first means it wins if both DISDI and Other are set.
-            if (types.HasFlag(UnitTypes.DISDI) == true)
+            if (types.HasFlag(UnitTypes.DI_SDI) == true)
             {
                 targets = targets.Where(k => k.IsKeyword("UnitType_DISDI") == false);
             }

@@ -109,7 +109,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 // index it by row position.
                 this.Grid.DataSource = value.ToArray();
 
-                if (modelType == ModelTypes.IDU)
+                if (modelType == ModelTypes.DigitalIO)
                 {
                     // IDU選択指示画面からの呼出の場合
                     var array = this.SourceItems;

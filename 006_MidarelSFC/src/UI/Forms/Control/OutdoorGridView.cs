@@ -3,14 +3,15 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.Common.Util;
-using Midarel.Components;
 using Midarel.Entity;
 using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Models;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -538,7 +539,7 @@ namespace Midarel.SFC.UI.Forms.Control
             this.TryBeginUpdate(() =>
            {
                this.UpdateInterfaceDropDownItems("Address");
-               this.UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.OutdoorPowerMeter, true);
+               this.UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.PowerMeter, true);
                this.UpdateDataSource();
                this.SetHiddenColumns();
                this.OnGridOperation(new GridOperationEventArgs(EnabledOperationType.GridSelectionCell));
@@ -741,7 +742,7 @@ namespace Midarel.SFC.UI.Forms.Control
         /// </summary>
         public void UpdateChannelList()
         {
-            this.TryBeginUpdate(() => this.UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.OutdoorPowerMeter, true));
+            this.TryBeginUpdate(() => this.UpdateChannelDropDownItems("PowerMeterChannel", IOFunctions.PowerMeter, true));
         }
 
         /// <summary>

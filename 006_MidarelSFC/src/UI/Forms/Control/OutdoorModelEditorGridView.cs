@@ -11,7 +11,6 @@ using Infragistics.Win.UltraWinGrid;
 using VALRIVIA.Framework.Collections;
 using VALRIVIA.Framework.UI.Forms.Control;
 
-using Midarel.Common.Control;
 using Midarel.Common.Util;
 using Midarel.Entity;
 using Midarel.SFC.Extensions;
@@ -75,7 +74,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
             // The message manager is set up first, because the handlers wired below show messages
             // through it.
-            base.Initialize(message);
+            base.Initialize(message, null);
             this.OutdoorModel = model;
 
             // The handlers and the label need the grid. If it is missing, the view stays without
@@ -122,7 +121,7 @@ namespace Midarel.SFC.UI.Forms.Control
                         int.TryParse(newValue, out int newNo);
 
                         // 指定したNoをもつ室外能力モデルは単一能力モデルか
-                        if (new OutdoorCapacity { No = newNo }.CapacityType != ModelCapacityType.Single ||
+                        if (new OutdoorCapacity { No = newNo }.CapacityType != ModelCapacityType.User ||
 
                             // 指定したNoをもつ室外能力モデルは存在するか
                             this.OutdoorModel.Capacity.Any(x => x.No == newNo))
@@ -276,7 +275,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 var capacity = new OutdoorCapacity
                 {
                     // 単一能力の空いてる最大のNoを取得する
-                    No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.Single),
+                    No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.User),
 
                     // 室外機のシリーズ種類をセットする
                     UnitType = (UnitTypes)this.OutdoorModel.No,
@@ -433,7 +432,7 @@ namespace Midarel.SFC.UI.Forms.Control
             var capacity = baseItem.Clone();
 
             // 単一能力の空いてる最大のNoを取得する
-            capacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.Single);
+            capacity.No = this.OutdoorModel.GetFreeCapacityNo(ModelCapacityType.User);
 
             // 名前をインクリメントする
             capacity.Name = this.GetIncrementName(capacity.Name);
@@ -557,7 +556,7 @@ namespace Midarel.SFC.UI.Forms.Control
             Infragistics.Win.UltraWinGrid.UltraGridColumn ultraGridColumn5 = new Infragistics.Win.UltraWinGrid.UltraGridColumn("IsEditable");
             Infragistics.Win.UltraWinGrid.UltraGridGroup ultraGridGroup1 = new Infragistics.Win.UltraWinGrid.UltraGridGroup("combined models", 1788610282);
             Infragistics.Win.Appearance appearance17 = new Infragistics.Win.Appearance();
-            this.OutdoorCapacityGrid = new Midarel.Common.Control.BasicGrid();
+            this.OutdoorCapacityGrid = new BasicGrid();
             this.OutdoorCapacityViewModelBindingSource = new System.Windows.Forms.BindingSource(this.components);
             ((System.ComponentModel.ISupportInitialize)(this.OutdoorCapacityGrid)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.OutdoorCapacityViewModelBindingSource)).BeginInit();

@@ -104,8 +104,8 @@ namespace Midarel.SFC.UI.Forms.Control
 			try {
 				var key = e.Cell.Column.Key;
 				if (key.IsKeyword(nameof(PulseViewModel.IOFunction))) { 
-					var fn = e.Cell.GetValue(IOFunctions.未設定);
-					if (fn == IOFunctions.未設定) return;
+					var fn = e.Cell.GetValue(IOFunctions.None);
+					if (fn == IOFunctions.None) return;
 
 					// Grid rows map to SourceItems by row index. This relies on the grid staying
 					// unsorted and in the same order as the bound array.
@@ -251,7 +251,7 @@ namespace Midarel.SFC.UI.Forms.Control
 						x.Row.Hidden = (x.Data.IsStandard && x.Data.Index >= this.Settings.TargetServer().PulseCount);
 						if (!x.Row.Hidden) return;
 
-						if (x.Data.IOFunction != IOFunctions.未設定)
+						if (x.Data.IOFunction != IOFunctions.None)
 						{
 							// A hidden row may still hold a function that is used elsewhere. Its
 							// interface detail is found first so that those uses can be cleared.
@@ -261,7 +261,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
 						// A hidden row is reset so it keeps no function, constant or name. Its
 						// cells are then disabled because the function is no longer pulse.
-						x.Data.IOFunction = IOFunctions.未設定;
+						x.Data.IOFunction = IOFunctions.None;
 						x.Data.PulseConstants = 0;
 						x.Data.DisplayName = string.Empty;
 						this.SetColumnEnabled(x.Row);
@@ -283,7 +283,7 @@ namespace Midarel.SFC.UI.Forms.Control
 				// set. The matching built-in pulse rows are disabled so one channel is not used
 				// twice.
 				var usedIndexs = Enumerable.Range(0, builtIn.IOInterfacePulse[interfaceIndex].Channels.Length)
-					.Where(i => builtIn.IOInterface[interfaceIndex].Channels[i].IOFunction != IOFunctions.未設定).ToArray();
+					.Where(i => builtIn.IOInterface[interfaceIndex].Channels[i].IOFunction != IOFunctions.None).ToArray();
 
 				this.Grid.GetDataRows(false)
 					.Where(r => sources[r.Index].IsBuiltIn)
@@ -359,7 +359,7 @@ namespace Midarel.SFC.UI.Forms.Control
 		/// <param name="row">対象行</param>
 		private void SetColumnEnabled(UltraGridRow row)
 		{
-			var isPulse = this.SourceItems[row.Index].IOFunction == IOFunctions.パルス;
+			var isPulse = this.SourceItems[row.Index].IOFunction == IOFunctions.PowerMeter;
 			if (isPulse)
 			{
 				row.Cells[nameof(PulseViewModel.PulseConstants)].SetEnabled(true);

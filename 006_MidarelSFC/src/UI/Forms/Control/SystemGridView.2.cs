@@ -5,6 +5,7 @@ using System.Linq;
 using Midarel.SFC;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 using static System.Linq.Enumerable;
 
 namespace Midarel.SFC.UI.Forms.Control
@@ -77,11 +78,11 @@ namespace Midarel.SFC.UI.Forms.Control
             {
                 if (Grid.GetColumn("TemperatureUnit").ValueList is ValueList valueList)
                 {
-                    // The BACnet list keeps its display texts but stores the integer forms of
-                    // Celsius and Fahrenheit as its data values. This assumes item 0 is Celsius
-                    // and item 1 is Fahrenheit.
-                    valueList.ValueListItems[0].DataValue = Midarel.TemperatureUnits.TemperatureUnit_Celsius_Int;
-                    valueList.ValueListItems[1].DataValue = Midarel.TemperatureUnits.TemperatureUnit_Fahrenheit_Int;
+                    // BACnet offers Celsius and Fahrenheit only.
+                    valueList.ValueListItems.OfType<ValueListItem>()
+                        .Where(v => !Equals(v.DataValue, Midarel.TemperatureUnits.Celsius) && !Equals(v.DataValue, Midarel.TemperatureUnits.Fahrenheit))
+                        .ToArray()
+                        .Iterate(v => valueList.ValueListItems.Remove(v));
                 }
             }
 
@@ -101,12 +102,11 @@ namespace Midarel.SFC.UI.Forms.Control
             {
                 if (Grid.GetColumn("CentralID").ValueList is ValueList valueList)
                 {
-                    // Items are picked by fixed position: 0, 19 and 20 of the list built from
-                    // Midarel.CentralIDType. If that enum gains, loses or reorders members, these
-                    // picks change and the index access can throw. They must be read before Clear.
+                    // Items are picked from the list built from Midarel.CentralIDType: the first
+                    // ("none"), UniqueId and Sequence. They must be read before Clear.
                     var listItem1 = valueList.ValueListItems[0];
-                    var listItem2 = valueList.ValueListItems[19];
-                    var listItem3 = valueList.ValueListItems[20];
+                    var listItem2 = valueList.ValueListItems.OfType<ValueListItem>().First(v => Equals(v.DataValue, Midarel.CentralIDType.UniqueId));
+                    var listItem3 = valueList.ValueListItems.OfType<ValueListItem>().First(v => Equals(v.DataValue, Midarel.CentralIDType.Sequence));
                     valueList.ValueListItems.Clear();
                     valueList.ValueListItems.Add(listItem1);
                     valueList.ValueListItems.Add(listItem2);
@@ -202,7 +202,7 @@ namespace Midarel.SFC.UI.Forms.Control
             // デバイスインスタンス番号(※1)が、[{Instance番号設定}にて指定]の場合のみ
             // インスタンス番号を入力可能とする
             Grid.GetColumn(Key_BACnetInstanceNumberSetting)
-                .SetEnabled(Settings.BACnetSetting.DeviceInstanceNumber == Midarel.DeviceInstanceNumberTypes.InstanceNumberSetting);
+                .SetEnabled(Settings.BACnetSetting.DeviceInstanceNumber == Midarel.DeviceInstanceNumberTypes.UserSetting);
 
             // 中国・シンガポール以外で工場出荷時、「コントローラ識別番号」が「ユニークID」以外の場合、
             // Together連携機能の「スマートマネージャ」「タッチコントローラ」
@@ -211,8 +211,8 @@ namespace Midarel.SFC.UI.Forms.Control
             if (SystemDefault.AllowCentralID
                 && (SourceItem.CentralID != Midarel.CentralIDType.UniqueId))
             {
-                SourceItem.TogetherSmartManager = Midarel.Permissions.NotAllow;
-                SourceItem.TogetherTouchController = Midarel.Permissions.NotAllow;
+                SourceItem.TogetherSmartManager = Midarel.Permissions.NotAllowed;
+                SourceItem.TogetherTouchController = Midarel.Permissions.NotAllowed;
                 Grid.GetColumn("TogetherTouchController").SetEnabled(false);
                 Grid.GetColumn("TogetherSmartManager").SetEnabled(false);
             }
@@ -222,7 +222,7 @@ namespace Midarel.SFC.UI.Forms.Control
             // 「詳細設定モード」設定に従う。
             if (!IsSecretMode && SystemDefault.DetailSettingMode)
             {
-                var value = Settings.SystemSetting.DetailSettingMode == Midarel.SettingModeType.ExtendedSetting;
+                var value = Settings.SystemSetting.DetailSettingMode == Midarel.SettingModeType.Detail;
                 Grid.GetColumn("EventPriority").SetEnabled(value);
 
                 SetHiddenColumns();
@@ -326,7 +326,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     .ConcatOrSelf(SystemDefault.HideReportSettings, "DailyReport", "MonthlyReport")
                     .ConcatOrSelf(!SystemDefault.AllowPeakcutSettings, "PowerPeakcutCondition", "PowerPeakcutMeasurement")
                     .ConcatOrSelf(!SystemDefault.AllowDisplayOfSettingGridConnectedDefrost, "DisplayOfSettingGridConnectedDefrost")
-                    .ConcatOrSelf(!IsSecretMaxLavel || !SystemDefault.AllowNewSettingFileFormat, "CalcTargetMultiTenantSetting")
+                    .ConcatOrSelf(!IsSecretMode || !SystemDefault.AllowNewSettingFileFormat, "CalcTargetMultiTenantSetting")
                     .ConcatOrSelf(!SystemDefault.AllowEnergymonitorUnitgraphExtendDisplaySetting, "EnergymonitorUnitgraphExtendDisplaySetting", "EstimatedEerCopDisplayScopeSetting");
 
             // The exclusions are turned into an array so the deferred Where filter below works on
@@ -521,7 +521,7 @@ namespace Midarel.SFC.UI.Forms.Control
 
                     // Five-speed wind velocity is dropped in simple setting mode, outside secret
                     // mode.
-                    if (SourceItem.DetailSettingMode == Midarel.SettingModeType.SimpleSetting)
+                    if (SourceItem.DetailSettingMode == Midarel.SettingModeType.Simple)
                     {
                         keys = keys.Where(k => !k.IsKeyword("EnabledWindVelocity5Speed"));
                     }
@@ -658,17 +658,6 @@ namespace Midarel.SFC.UI.Forms.Control
             // With zero or one supported language there is nothing to choose, so the column is
             // only enabled when at least two remain.
             column.SetEnabled(supportedLanguageItems.Length > 1);
-        }
-
-        /// <inheritdoc />
-        protected override void Dispose(bool disposing)
-        {
-            // Releases the designer components before the base class disposes the control.
-            if (disposing && (components != null))
-            {
-                components.Dispose();
-            }
-            base.Dispose(disposing);
         }
     }
 }

@@ -1,5 +1,3 @@
-using Midarel.SFC.Common;
-using Midarel.SFC.UI.Forms.Basic;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -435,7 +433,7 @@ namespace Midarel.SFC.UI.Forms.Control
             Infragistics.Win.Appearance appearance6 = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance appearance7 = new Infragistics.Win.Appearance();
             Infragistics.Win.Appearance appearance8 = new Infragistics.Win.Appearance();
-            this.SystemGrid = new Midarel.SFC.UI.Forms.Basic.BasicGrid();
+            this.SystemGrid = new BasicGrid();
             this.SystemSettingBindingSource = new System.Windows.Forms.BindingSource(this.components);
             ((System.ComponentModel.ISupportInitialize)(this.SystemGrid)).BeginInit();
             ((System.ComponentModel.ISupportInitialize)(this.SystemSettingBindingSource)).BeginInit();

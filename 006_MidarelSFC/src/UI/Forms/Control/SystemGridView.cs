@@ -5,16 +5,16 @@ using System.Linq;
 using System.Windows.Forms;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using ColumnStyle = Infragistics.Win.UltraWinGrid.ColumnStyle;
 using Infragistics.Win.UltraWinMaskedEdit;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.Entity;
 using Midarel.SFC;
-using Midarel.SFC.Core;
 using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Manager;
-using Midarel.SFC.UI.Forms.Parts;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -29,9 +29,7 @@ namespace Midarel.SFC.UI.Forms.Control
         private const string Key_DayMonthYearFormatPatternType2 = "DayMonthYearFormatPattern_Type2";
         private const string Key_GroupContacts = "Group_Contacts";
         #region Fields
-        private IContainer components;
         private BasicGrid SystemGrid;
-        private BindingSource SystemSettingBindingSource;
         private readonly string[] SetContactKeys = new string[] { "Contact1", "Contact2", "Contact3", "Contact4", "Contact5", "Contact6", "Contact7", "Contact8", "Contact9", "Contact10" };
         #endregion
 
@@ -278,7 +276,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     // 保存時も簡易設定值で使われる電力会社設定は使用不可なので、早期に使用不可にする
                     if (Grid.GetColumn("EnergyMonitoring").IsDisabled())
                     {
-                        this.SourceItem.EnergyMonitoring = EnergyMonitorings.None;
+                        this.SourceItem.EnergyMonitoring = EnergyMonitorings.Void;
                     }
 
                     this.OnSimpleModeChanged();
@@ -313,7 +311,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     // separator. Switching back to Celsius leaves both of these as they are.
                     if (this.SourceItem.TemperatureUnit == Settings.GetFahrenheit())
                     {
-                        this.SourceItem.TemperatureInterval = TemperatureIntervals.Fahrenheit;
+                        this.SourceItem.TemperatureInterval = TemperatureIntervals.One;
                         this.SourceItem.DecimalSeparator = DecimalSeparator.Comma;
                     }
                     this.OnTemperatureUnitChanged();

@@ -102,7 +102,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     // For BACnet each input order's Name is used as a search pattern in the
                     // directory, so one order can list several matching files.
                     items = orders
-                        .Where(o => o.ObjectType == ObjectTypes.Input)
+                        .Where(o => o.ObjectType == ObjectTypes.File)
                         .Select(o => new
                         {
                             Order = o,
@@ -132,7 +132,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 else
                 {
                     // Outside BACnet there is one row per input order, with no directory search.
-                    items = orders.Where(o => o.ObjectType == ObjectTypes.Input).Select(o => new UploadFileListViewModel(o.Name, directory, o.HasNewSettingFile()));
+                    items = orders.Where(o => o.ObjectType == ObjectTypes.File).Select(o => new UploadFileListViewModel(o.Name, directory, o.HasNewSettingFile()));
                 }
 
                 // Extra files are appended after the order rows, and only those the system

@@ -4,6 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using Infragistics.Win.UltraWinGrid;
 using VALRIVIA.Framework.Globalization;
+using Localizer = VALRIVIA.Framework.Globalization.Localizer;
 using VALRIVIA.Framework.UI.Forms.Control;
 using Midarel.Common.Util;
 using Midarel.Entity;
@@ -11,6 +12,7 @@ using Midarel.SFC.Entity;
 using Midarel.SFC.Extensions;
 using Midarel.SFC.Properties;
 using Midarel.SFC.Utilities;
+using Midarel.SFC.Utility;
 using ApplicationException = System.ApplicationException;
 namespace Midarel.SFC.UI.Forms.Control
 {
@@ -651,7 +653,7 @@ namespace Midarel.SFC.UI.Forms.Control
             }
 
             var items = Settings.ZoneNameSetting.MonthlyReportTenants
-                .Where(s => s.ListDisplayValidity == ListDisplays.Show)
+                .Where(s => s.ListDisplayValidity == ListDisplays.Display)
                 .Select(x => new Infragistics.Win.ValueListItem(x.No, x.Name))
                 .ToArray();
 
