@@ -744,7 +744,10 @@ namespace GrapeCity.Win.ElTabelleSheet
 			return data;
 		}
 
-		/// <summary>The cells as a spreadsheet XML workbook (every cell written, as a string).</summary>
+		/// <summary>
+		/// The cells as a spreadsheet XML workbook (every cell written, as a string), in Excel's form:
+		/// elements in the default namespace, attributes with the ss prefix.
+		/// </summary>
 		private static byte[] SpreadsheetXml(string[,] cells)
 		{
 			const string ns = "urn:schemas-microsoft-com:office:spreadsheet";
@@ -755,26 +758,26 @@ namespace GrapeCity.Win.ElTabelleSheet
 				using (XmlWriter writer = XmlWriter.Create(stream, settings))
 				{
 					writer.WriteStartDocument();
-					writer.WriteStartElement("Workbook", ns);
+					writer.WriteStartElement("", "Workbook", ns);
 					writer.WriteAttributeString("xmlns", "ss", null, ns);
-					writer.WriteStartElement("Styles", ns);
-					writer.WriteStartElement("Style", ns);
-					writer.WriteAttributeString("ID", ns, "Default");
+					writer.WriteStartElement("", "Styles", ns);
+					writer.WriteStartElement("", "Style", ns);
+					writer.WriteAttributeString("ss", "ID", ns, "Default");
 					writer.WriteEndElement();
 					writer.WriteEndElement();
-					writer.WriteStartElement("Worksheet", ns);
-					writer.WriteAttributeString("Name", ns, "Sheet1");
-					writer.WriteStartElement("Table", ns);
-					writer.WriteAttributeString("ExpandedColumnCount", ns, cells.GetLength(0).ToString(CultureInfo.InvariantCulture));
-					writer.WriteAttributeString("ExpandedRowCount", ns, cells.GetLength(1).ToString(CultureInfo.InvariantCulture));
+					writer.WriteStartElement("", "Worksheet", ns);
+					writer.WriteAttributeString("ss", "Name", ns, "Sheet1");
+					writer.WriteStartElement("", "Table", ns);
+					writer.WriteAttributeString("ss", "ExpandedColumnCount", ns, cells.GetLength(0).ToString(CultureInfo.InvariantCulture));
+					writer.WriteAttributeString("ss", "ExpandedRowCount", ns, cells.GetLength(1).ToString(CultureInfo.InvariantCulture));
 					for (int r = 0; r < cells.GetLength(1); r++)
 					{
-						writer.WriteStartElement("Row", ns);
+						writer.WriteStartElement("", "Row", ns);
 						for (int c = 0; c < cells.GetLength(0); c++)
 						{
-							writer.WriteStartElement("Cell", ns);
-							writer.WriteStartElement("Data", ns);
-							writer.WriteAttributeString("Type", ns, "String");
+							writer.WriteStartElement("", "Cell", ns);
+							writer.WriteStartElement("", "Data", ns);
+							writer.WriteAttributeString("ss", "Type", ns, "String");
 							writer.WriteString(cells[c, r]);
 							writer.WriteEndElement();
 							writer.WriteEndElement();

@@ -106,7 +106,8 @@ namespace Midarel.SFC.Manager
 					throw new ReadSettingFileException(MessageID.CanNotOpenTemplate);
 				}
 
-				Templates = new TemplateManager().Load(model.TemplateFilePath);
+				// The template path of the system model is under the application folder.
+				Templates = new TemplateManager().Load(model.GetTemplateFullPath());
 			}
 		}
 

@@ -1,0 +1,218 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using GrapeCity.Win.ElTabelleSheet;
+using Midarel.SFC;
+using Midarel.SFC.UI.Forms.Control;
+using VALRIVIA.Framework.Util;
+using Xunit;
+using Range = GrapeCity.Win.ElTabelleSheet.Range;
+
+namespace VALRIVIA.Tests.Tools
+{
+	/// <summary>
+	/// The model editor's window jobs (M2, M4, M7, M8, M9, M11, M12, M13) through
+	/// ModelEditorMainWindow and its sheets, on the model list the tool ships.
+	/// </summary>
+	[Collection("WinForms")]
+	public class ModelEditorWindowTests : IDisposable
+	{
+		public ModelEditorWindowTests()
+		{
+			ToolWindows.InstallCulture();
+			string modelList = Path.Combine(AppUtils.GetAppPath(), AppUtils.GetAppSetting("Model"));
+			Directory.CreateDirectory(Path.GetDirectoryName(modelList));
+			File.Copy(Path.Combine(AppUtils.GetAppPath(), "Data", "Tools", "Model.xml"), modelList, true);
+		}
+
+		public void Dispose()
+		{
+			ToolWindows.RemoveCulture();
+		}
+
+		private static ModelEditorMainWindow Start()
+		{
+			var window = new ModelEditorMainWindow();
+			window.Show();
+			Application.DoEvents();
+			Application.DoEvents();
+			return window;
+		}
+
+		/// <summary>Double-clicks the model node of that name.</summary>
+		private static ModelEditorChildWindow Open(ModelEditorMainWindow window, string node)
+		{
+			var tree = ToolWindows.Control<TreeView>(window, "ModelTreeView");
+			tree.SelectedNode = tree.Nodes.Find(node, true).Single();
+			ToolWindows.Raise(tree, typeof(Control), "OnDoubleClick", EventArgs.Empty);
+			Application.DoEvents();
+			return (ModelEditorChildWindow)window.ActiveMdiChild;
+		}
+
+		private static ModelSheet Sheet(Form child)
+		{
+			return child.Controls.OfType<ModelSheet>().Single();
+		}
+
+		/// <summary>Clicks a cell, or with <paramref name="select"/> clicks into that selected block.</summary>
+		private static void Click(ModelSheet sheet, int column, int row, Range? select = null)
+		{
+			if (select.HasValue)
+			{
+				sheet.UIReSelection(select.Value);
+			}
+			else
+			{
+				sheet.ActivePosition = new Position(column, row);
+			}
+			var e = Activator.CreateInstance(typeof(ClickEventArgs), BindingFlags.Instance | BindingFlags.NonPublic, null, new object[] { column, row }, null);
+			ToolWindows.Raise(sheet, typeof(Sheet), "OnCellClick", (EventArgs)e);
+		}
+
+		private static bool[] Enabled(Form window, params string[] items)
+		{
+			return items.Select(i => ToolWindows.Item(window, i).Enabled).ToArray();
+		}
+
+		private static readonly string[] RowCommands = { "EditAddtoolStripMenuItem", "EditDeleteToolStripMenuItem", "EditRowCopyToolStripMenuItem", "EditCutToolStripMenuItem" };
+
+		[Fact]
+		public void AModelOpensOnceInItsSheetAndTheEditCommandsFollowTheSelection()
+		{
+			using (var window = Start())
+			{
+				var child = Open(window, "Outdoor50STDModelNo2");
+				var sheet = Sheet(child);
+				Assert.Equal("Outdoor units 50Hz/STD: SMMS", child.Text);
+				Assert.Equal(new[] { "MMY-080", "MMY-100", "MMY-180" }, Enumerable.Range(0, sheet.MaxRows).Select(r => sheet.GetText(1, r)));
+				Assert.Same(child, Open(window, "Outdoor50STDModelNo2"));
+				Assert.Equal(1, window.ChildWindowCount);
+
+				// The user's band: add, delete and copy it; the cell commands stay off.
+				Click(sheet, 1, 2);
+				Assert.Equal(new[] { true, true, true, false }, Enabled(window, RowCommands));
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+				Assert.Equal(4, sheet.MaxRows);
+				Assert.True(ToolWindows.Item(window, "FileSaveToolStripMenuItem").Enabled);
+				// Two user bands: add and delete, no copy.
+				Click(sheet, 1, 3, new Range(1, 2, 1, 3));
+				Assert.Equal(new[] { true, true, false, false }, Enabled(window, RowCommands));
+				// A standard band cannot be changed.
+				Click(sheet, 1, 0);
+				Assert.Equal(new[] { false, false, false, false }, Enabled(window, RowCommands));
+
+				Click(sheet, 1, 2);
+				child.Close();
+				Application.DoEvents();
+				Assert.Equal(0, window.ChildWindowCount);
+				Assert.Equal(new[] { false, false, false, false }, Enabled(window, RowCommands));
+			}
+		}
+
+		[Fact]
+		public void RowMultiCopyCopiesTheBandAsOftenAsTheCountDialogSays()
+		{
+			using (var window = Start())
+			{
+				var child = Open(window, "Indoor60STDModelNo1");
+				var sheet = Sheet(child);
+				Click(sheet, 1, 2);
+				string corrected = null;
+
+				Form dialog = ToolWindows.Answer(() => ToolWindows.Item(window, "EditRowMultiCopyToolStripMenuItem").PerformClick(), d =>
+				{
+					var count = (NumericUpDown)d.Controls.Find("UnitCountNumericUpDown", true).Single();
+					// Typed beyond the maximum, then spun down to two; Enter is OK.
+					count.Text = "1500";
+					corrected = count.Text;
+					count.Value = 2;
+					ToolWindows.Raise(count, typeof(Control), "OnKeyDown", new KeyEventArgs(Keys.Enter));
+				});
+
+				Assert.IsType<UnitCountDialog>(dialog);
+				Assert.Equal("999", corrected);
+				Assert.Equal(new[] { "MMU-AP0071", "MMU-AP0091", "MMU-USER-1", "MMU-USER-2", "MMU-USER-3" },
+					Enumerable.Range(0, sheet.MaxRows).Select(r => sheet.GetText(1, r)));
+			}
+		}
+
+		[Fact]
+		public void IncrementAndDecrementChangeTheUnlockedSelectedCells()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				sheet.UIReSelection(new Range(1, 2, 2, 2));
+
+				sheet.Increment();
+				Assert.Equal(new[] { "MMY-181", "19" }, new[] { sheet.GetText(1, 2), sheet.GetText(2, 2) });
+				sheet.Decrement();
+				sheet.Decrement();
+				Assert.Equal(new[] { "MMY-179", "17" }, new[] { sheet.GetText(1, 2), sheet.GetText(2, 2) });
+			}
+		}
+
+		[Fact]
+		public void CopiedCellsArePastedIntoTheSelectionAndCutCellsAreEmptiedByThePaste()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+
+				sheet.UIReSelection(new Range(3, 2, 4, 2));
+				sheet.UICopy();
+				sheet.UIReSelection(new Range(3, 3, 3, 3));
+				sheet.UIPaste();
+				Assert.Equal(new[] { "MMY-080", "MMY-100" }, new[] { sheet.GetText(3, 3), sheet.GetText(4, 3) });
+
+				sheet.UICut();
+				sheet.UIReSelection(new Range(5, 3, 5, 3));
+				sheet.UIPaste();
+				Assert.Equal(new[] { "", "", "MMY-080", "MMY-100" }, Enumerable.Range(3, 4).Select(c => sheet.GetText(c, 3)));
+				Assert.Equal("MMY-080", sheet.GetText(3, 2));
+			}
+		}
+
+		[Fact]
+		public void ClosingWithChangesAsksFirstAndNoKeepsTheWindow()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+
+				Form question = ToolWindows.Answer(window.Close, box => box.DialogResult = DialogResult.No);
+				Assert.Equal("Model list editor", question.Text);
+				Assert.False(window.IsDisposed);
+
+				ToolWindows.Answer(window.Close, box => box.DialogResult = DialogResult.Yes);
+				Assert.True(window.IsDisposed);
+			}
+		}
+
+		[Fact]
+		public void VersionShowsTheAboutBoxThatAClickCloses()
+		{
+			using (var window = Start())
+			{
+				string product = null, version = null;
+				Form about = ToolWindows.Answer(() => ToolWindows.Item(window, "HelpVersionToolStripMenuItem").PerformClick(), box =>
+				{
+					product = box.Controls.Find("ProductNameLabel", true).Single().Text;
+					version = box.Controls.Find("VersionLabel", true).Single().Text;
+					ToolWindows.Raise(box, typeof(Form), "OnClick", EventArgs.Empty);
+				});
+
+				Assert.IsType<SplashWindow>(about);
+				Assert.Equal("Setting File Creation Software", product);
+				Assert.StartsWith("Version ", version);
+				Assert.True(about.IsDisposed);
+			}
+		}
+	}
+}
