@@ -163,13 +163,18 @@ namespace GrapeCity.Win.ElTabelleSheet
 				new HeaderRow(area, i).Height = height;
 		}
 
-		/// <summary>Removes header row <paramref name="index"/> of the column headers; later rows move up.</summary>
+		/// <summary>
+		/// Removes header row <paramref name="index"/> of the column headers: later rows move up and an
+		/// empty row takes the last place, so the number of header rows stays (callers lower
+		/// <see cref="MaxRows"/> themselves).
+		/// </summary>
 		public void RemoveRow(int index)
 		{
 			HeaderArea area = ColumnHeaderArea;
 			if (index < 0 || index >= area.Sizes.Count)
 				throw new ArgumentOutOfRangeException("index");
 			area.Sizes.RemoveAt(index);
+			area.Sizes.Add(DefaultHeight);
 			area.ShiftRows(index);
 			_sheet.CornerHeaders.ShiftRows(index);
 			_sheet.LayoutChanged();

@@ -1,12 +1,15 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Resources;
 using Midarel;
 using Midarel.Entity;
 using Midarel.Manager;
 using Midarel.SFC;
 using Midarel.SFC.Manager;
 using Midarel.SFC.Models;
+using Midarel.SFC.Sheets;
+using Midarel.SFC.UI.Forms.Control;
 using VALRIVIA.Framework.Globalization.Localizer;
 using VALRIVIA.Framework.Serialization;
 using VALRIVIA.Framework.UI.Forms.Control;
@@ -20,6 +23,7 @@ namespace VALRIVIA.Tests.Tools
 	/// templates) and the example setting file of the tests (Tools/Data/settings-bacnet.xml, as the
 	/// BACnet address conversion tool writes it): jobs E5, E8 and E6 as the main window runs them.
 	/// </summary>
+	[Collection("WinForms")]
 	public class EngineerFileDataTests : IDisposable
 	{
 		private readonly string _folder = Path.Combine(Path.GetTempPath(), "tools-data-" + Guid.NewGuid().ToString("N"));
@@ -74,6 +78,19 @@ namespace VALRIVIA.Tests.Tools
 				Lines(manager, "StateTextsFileName"));
 			Assert.Contains("64;degrees-Fahrenheit", Lines(manager, "UnitsFileName"));
 			Assert.Contains("14;multi-state-output", Lines(manager, "ObjectTypeFileName"));
+
+			// The result tab shows the header lines as its column headers and the rest as rows.
+			var resources = new ResourceManager("Midarel.SFC.Properties.Resources", typeof(ModelSheet).Assembly);
+			using (var sheet = new ModelSheet { SheetKey = "EdeFileName" })
+			{
+				sheet.LoadDesign((byte[])resources.GetObject("EngineerFileResultSheet"));
+				new EngineerResultSheets(new[] { sheet }, new MessageManager()).SetValue(manager.Results);
+				Assert.Equal(7, sheet.ColumnHeaders.MaxRows);
+				Assert.Equal("site.xml", sheet.ColumnHeaders[1, 1].Caption);
+				Assert.Equal("# keyname", sheet.ColumnHeaders[0, 6].Caption);
+				Assert.Equal(ede.Length - 7, sheet.MaxRows);
+				Assert.Equal("DEV_0001200", sheet.GetText(0, 0));
+			}
 
 			manager.Output();
 
