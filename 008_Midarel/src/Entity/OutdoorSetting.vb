@@ -894,7 +894,8 @@ Public Class OutdoorSetting
                     UnitTypes.SMMSE, _
                     UnitTypes.SHRME, _
                     UnitTypes.MiniSMMSE, _
-                    UnitTypes.SMMS7
+                    UnitTypes.SMMS7, _
+                    UnitTypes.SMMSU
 
                     Return True
                 Case Else

@@ -29,7 +29,7 @@ namespace Midarel.SFC.UI.Forms.Control
         /// designer's BindingSource. Indexing it then throws, and the handlers' catch blocks report
         /// the exception.
         /// </summary>
-        private ServerViewModel[] SourceItems => (base.Grid.DataSource as ServerViewModel[]) ?? new ServerViewModel[0];
+        private ServerViewModel[] SourceItems => (this.Grid.DataSource as ServerViewModel[]) ?? new ServerViewModel[0];
 
         public event EventHandler TcsNetCountChanged;
 
@@ -40,16 +40,16 @@ namespace Midarel.SFC.UI.Forms.Control
         public ServerGridView()
         {
             this.InitializeComponent();
-            if (base.Grid != null)
+            if (this.Grid != null)
             {
-                base.Grid.InitializeRow += Grid_InitializeRow;
-                base.Grid.BeforeCellUpdate += Grid_BeforeCellUpdate;
-                base.Grid.AfterCellUpdate += Grid_AfterCellUpdate;
+                this.Grid.InitializeRow += Grid_InitializeRow;
+                this.Grid.BeforeCellUpdate += Grid_BeforeCellUpdate;
+                this.Grid.AfterCellUpdate += Grid_AfterCellUpdate;
                 // Leaving the grid commits a pending edit, so the value still passes through the
                 // BeforeCellUpdate checks.
-                base.Grid.LostFocus += delegate
+                this.Grid.LostFocus += delegate
                 {
-                    base.Grid.PerformAction(UltraGridAction.ExitEditMode);
+                    this.Grid.PerformAction(UltraGridAction.ExitEditMode);
                 };
             }
         }
@@ -75,7 +75,7 @@ namespace Midarel.SFC.UI.Forms.Control
             {
                 // Every BeginUpdate is matched by an EndUpdate in the finally block, so an
                 // exception cannot leave the grid's painting suspended.
-                base.Grid.BeginUpdate();
+                this.Grid.BeginUpdate();
                 if (!e.ReInitialize)
                 {
                     // This relies on row order matching the DataSource array order. On
@@ -90,7 +90,7 @@ namespace Midarel.SFC.UI.Forms.Control
             }
             finally
             {
-                base.Grid.EndUpdate();
+                this.Grid.EndUpdate();
             }
         }
 
@@ -149,7 +149,7 @@ namespace Midarel.SFC.UI.Forms.Control
         {
             try
             {
-                base.Grid.BeginUpdate();
+                this.Grid.BeginUpdate();
                 string key = e.Cell.Column.Key;
                 if (key.IsKeyword("AddressSettingType"))
                 {
@@ -176,7 +176,7 @@ namespace Midarel.SFC.UI.Forms.Control
             }
             finally
             {
-                base.Grid.EndUpdate();
+                this.Grid.EndUpdate();
                 // This is raised in the finally block, so it fires after every cell update, for
                 // any column, even one that threw.
                 this.OnEdited(new EventArgs());
@@ -198,9 +198,9 @@ namespace Midarel.SFC.UI.Forms.Control
                 // The system name is written to the target server before the view models are
                 // built, so the rows pick it up.
                 base.Settings.TargetServer().MasterName = new CountrySettingManager().GetSystemName(base.Settings.SystemType);
-                base.Grid.DataSource = (from x in base.Settings.ServerSettings
+                this.Grid.DataSource = (from x in base.Settings.ServerSettings
                                         select new ServerViewModel(x, base.Settings)).ToArray();
-                (from c in base.Grid.GetColumns()
+                (from c in this.Grid.GetColumns()
                  where !c.Hidden && c.IsAllowEdit()
                  select c).Iterate(delegate (UltraGridColumn c)
                  {
@@ -219,7 +219,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 // and every column is hidden.
                 IEnumerable<string> source = (!base.Settings.IsTouchScreenSeries()) ? (base.Settings.IsCompliantSeries() ? this.GetVisibleKeysForCompliant() : ((!base.Settings.IsBACnet()) ? (base.Settings.IsChillerRemote() ? this.GetVisibleKeysForChillerRemote() : ((!base.Settings.IsMultiRemote()) ? (base.Settings.IsSDCI() ? this.GetVisibleKeysForWifiControl() : Enumerable.Empty<string>()) : this.GetVisibleKeysForMultiRemote())) : this.GetVisibleKeysForBACnet())) : this.GetVisibleKeysForTouchScreen();
                 string[] keys = source.ToArray();
-                base.Grid.GetColumns().Iterate(delegate (UltraGridColumn c)
+                this.Grid.GetColumns().Iterate(delegate (UltraGridColumn c)
                 {
                     // Any column whose key is not in the list is hidden, including columns hidden
                     // by the designer.
@@ -230,20 +230,20 @@ namespace Midarel.SFC.UI.Forms.Control
 
         private void InitializeDropDownList()
         {
-            base.Grid.SetAllValueListHeight();
+            this.Grid.SetAllValueListHeight();
             // The address mode drop-down lists the SettingMethodType values.
-            base.Grid.SetValueListType<SettingMethodType>("AddressSettingType");
+            this.Grid.SetValueListType<SettingMethodType>("AddressSettingType");
         }
 
         private void InitializeHeaderCapction()
         {
-            base.Grid.GetColumn("MasterName").Header.Caption = base.GetMessage(MessageID.MasterName);
+            this.Grid.GetColumn("MasterName").Header.Caption = base.GetMessage(MessageID.MasterName);
             string message = base.Settings.IsTouchScreenSeries() ? base.GetMessage(MessageID.TCJC) : base.GetMessage(MessageID.Master);
             // The pulse column caption names the TCJC for touch screen series and the master
             // otherwise.
-            base.Grid.GetColumn("PulseCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, message);
-            base.Grid.GetColumn("TcsNetCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, base.GetMessage(MessageID.Tcs));
-            base.Grid.GetColumn("DigitalIOCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, base.GetMessage(MessageID.DigitalIO));
+            this.Grid.GetColumn("PulseCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, message);
+            this.Grid.GetColumn("TcsNetCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, base.GetMessage(MessageID.Tcs));
+            this.Grid.GetColumn("DigitalIOCount").Header.Caption = base.GetMessage(MessageID.NumberOfUnitInfo, base.GetMessage(MessageID.DigitalIO));
         }
 
         private void InitializeInputLimitValue()
@@ -251,8 +251,8 @@ namespace Midarel.SFC.UI.Forms.Control
             // The 512 touch screen raises these limits from the designer's 4 to 8.
             if (base.Settings.Is512TouchScreen())
             {
-                base.Grid.GetColumn("DigitalIOCount").MaxValue = 8;
-                base.Grid.GetColumn("PulseCount").MaxValue = 8;
+                this.Grid.GetColumn("DigitalIOCount").MaxValue = 8;
+                this.Grid.GetColumn("PulseCount").MaxValue = 8;
             }
         }
 
@@ -260,7 +260,7 @@ namespace Midarel.SFC.UI.Forms.Control
         {
             // When the mode column is hidden, the address cells keep whatever enabled state they
             // already had.
-            if (!base.Grid.GetColumn("AddressSettingType").Hidden)
+            if (!this.Grid.GetColumn("AddressSettingType").Hidden)
             {
                 // Only Manual mode lets the user type addresses. In any other mode the four
                 // address cells are disabled.

@@ -1,6 +1,8 @@
 using Infragistics.Win;
 using Infragistics.Win.UltraWinGrid;
+using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using Midarel.SFC;
 using Midarel.SFC.Extensions;
@@ -17,6 +19,7 @@ namespace Midarel.SFC.UI.Forms.Control
         /// </summary>
         private void InitializeDropDownList()
         {
+            InitializeLanguageLists();
             Grid.SetAllValueListHeight();
             Grid.SetValueListType<Midarel.Permissions>("ControllerBuiltInIO");
             Grid.SetValueListType<Midarel.CentralizedControlTypes>("LinkageLockCentralizedControl");
@@ -113,6 +116,28 @@ namespace Midarel.SFC.UI.Forms.Control
                     valueList.ValueListItems.Add(listItem3);
                 }
             }
+        }
+
+        /// <summary>
+        /// The language lists. The designers hold none, so the code file languages (two-letter
+        /// codes) and the display languages (culture names) are listed here: Japanese, English and
+        /// the languages the settings hold, each shown by the language's English name, so that a
+        /// display language and its code file language show the same text.
+        /// </summary>
+        private void InitializeLanguageLists()
+        {
+            ValueList languages(params string[] codes)
+            {
+                var list = new ValueList();
+                list.ValueListItems.AddRange(codes.Where(c => c.IsNotEmpty()).Distinct(StringComparer.OrdinalIgnoreCase)
+                    .Select(c => new ValueListItem(c, CultureInfo.GetCultureInfo(c.Split('-')[0]).EnglishName))
+                    .ToArray());
+                return list;
+            }
+
+            Grid.GetColumn("DisplayLanguage").ValueList = languages("ja-JP", "en-US", Settings.SystemSetting.DisplayLanguage);
+            Grid.GetColumn("CodeFileLanguage").ValueList = languages("ja", "en", Settings.SystemSetting.CodeFileLanguage);
+            Grid.GetColumn(Key_CodeFileAndTreeLanguage).ValueList = languages("ja", "en", Settings.SystemSetting.CodeFileLanguage);
         }
 
         /// <summary>
