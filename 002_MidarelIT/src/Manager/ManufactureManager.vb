@@ -152,7 +152,7 @@ Namespace Manager
                         ' The log name uses "/" separators and no drive colon, so "C:\data\a.csv"
                         ' becomes "C/data/a.csv". Restore looks entries up by this name, and
                         ' AddVolumeSeparatorChar puts the colon back.
-                        logEntity.FileName = entry.FullName.Replace(IO.Path.DirectorySeparatorChar, "/").Replace(IO.Path.VolumeSeparatorChar, "")
+                        logEntity.FileName = entry.FullName.Replace(IO.Path.DirectorySeparatorChar, "/").Replace(":", "")
                         logEntity.Size = entry.Length
                         logEntity.LastWriteDate = entry.LastWriteTime
                         logEntity.IsSuccess = True
@@ -164,7 +164,7 @@ Namespace Manager
                         logCollection.Add(logEntity)
 
                         ' compress
-                        zip.Write(entry.Stream, entry.FullName.Replace(IO.Path.VolumeSeparatorChar, ""))
+                        zip.Write(entry.Stream, entry.FullName.Replace(":", ""))
                     End If
                 Next
 
@@ -754,7 +754,7 @@ Namespace Manager
 
                     ' "/C:/data/empty" gives "C/data/empty". Blank names and names already in the
                     ' archive are skipped.
-                    Dim entryName As String = root.TrimStart("/"c).Replace(IO.Path.VolumeSeparatorChar, "")
+                    Dim entryName As String = root.TrimStart("/"c).Replace(":", "")
 
                     ' Zip内ファイル検索
                     If Not String.IsNullOrEmpty(entryName.Trim) AndAlso Not zipStream.Exists(entryName) Then

@@ -154,7 +154,7 @@ Namespace SFC.Manager
                         ' The log name uses "/" and drops the colon, so "C:\data\a.csv" becomes
                         ' "C/data/a.csv". Restore and Extract look entries up by this name.
                         ' AddVolumeSeparatorChar puts the colon back only for C and D.
-                        log.FileName = item.FullName.Replace(Path.DirectorySeparatorChar, "/").Replace(Path.VolumeSeparatorChar, "")
+                        log.FileName = item.FullName.Replace(Path.DirectorySeparatorChar, "/").Replace(":", "")
                         log.Size = item.Length
                         log.LastWriteDate = item.LastWriteTime
                         log.IsSuccess = True
@@ -164,7 +164,7 @@ Namespace SFC.Manager
                             log.IsRestore = True
                         End If
                         logCollection.Add(log)
-                        zipStream.Write(item.Stream, item.FullName.Replace(Path.VolumeSeparatorChar, ""))
+                        zipStream.Write(item.Stream, item.FullName.Replace(":", ""))
                     End If
                 Next
                 Using logStream As New LogStream(backupLogPath, _systemDefault.GetTemplateFullPath)
@@ -516,7 +516,7 @@ Namespace SFC.Manager
                 For Each root In rootCollection
                     ' For example, "/C:/data/empty" becomes "C/data/empty". Blank roots and roots
                     ' already in the archive are skipped.
-                    Dim dirPath As String = root.TrimStart("/"c).Replace(Path.VolumeSeparatorChar, "")
+                    Dim dirPath As String = root.TrimStart("/"c).Replace(":", "")
                     If String.IsNullOrEmpty(dirPath.Trim) = True OrElse zipStream.Exists(dirPath) Then Continue For
 
                     Dim empty As String = Path.Combine(addPath, dirPath.Replace("/", Path.DirectorySeparatorChar))
