@@ -146,14 +146,14 @@ Namespace Manager
       Dim collection As New Dictionary(Of String, String)
 
       ' The key set depends on the server type; only these keys are filled from the stream.
-      If serverType = ServerTypes.CT Then
+      If serverType = ServerTypes.BacnetWebview Then
         collection.Add(BACnetAacKey, "")
         collection.Add(BACnetLibKey, "")
         collection.Add(BACnetConfigBuilder, "")
         collection.Add(BACnetMACS, "")
         collection.Add(BACnetSystemManager, "")
         '@@@20161013 Add Sta
-      ElseIf serverType = ServerTypes.Chiller Then
+      ElseIf serverType = ServerTypes.TE5000 Then
         collection.Add(BACnetAacKey, "")
         collection.Add(BACnetLibKey, "")
         collection.Add(BACnetMACS, "")
@@ -267,7 +267,7 @@ Namespace Manager
           Dim rgNumOnly As New Regex("[^0-9]")
           Dim rgStrOnly As New Regex("[0-9]")
 
-          ret = Convert.ToInt32(rgNumOnly.Replace(s, String.Empty)).CompareTo(Convert.ToInt32(rgNumOnly.Replace(d, String.Empty)))
+          ret = Convert.ToInt64(rgNumOnly.Replace(s, String.Empty)).CompareTo(Convert.ToInt64(rgNumOnly.Replace(d, String.Empty)))
           If ret = 0 Then
             ret = String.Compare(rgStrOnly.Replace(s, String.Empty), rgStrOnly.Replace(d, String.Empty))
           End If

@@ -2157,8 +2157,7 @@ Namespace Controller
                 upgradeManager.ValidateMajorVersion(versions, manager)
             End If
 
-            ' manager(key) throws KeyNotFoundException when upgrade.txt has no entry for a
-            ' registered key, so the archive must carry every key listed below for its system
+            ' The keys registered below are those UpgradeManager reads for the system and server
             ' type. A key whose archived version is empty is left out of the comparison.
             Dim register As Action(Of String) = Sub(key As String)
                                                     If Not String.IsNullOrEmpty(manager(key)) Then

@@ -13,12 +13,13 @@ Namespace Device
         Public Property Name As String = "device"
         Public Property SystemType As SystemTypes
         Public Property ServerType As ServerTypes
+        Public Property ModelNo As Integer = 1
         Public Property Operation As Integer
         Public Property TruncateGroup As Integer
         Public Property WorkDirectory As String
         Public Property BackupDirectory As String
         Public Property RestoreDirectory As String
-        ''' <summary>Items of the server's State; a "pulse" item becomes an empty list of pulse channels.</summary>
+        ''' <summary>Items of the server's State; "pulse" becomes an empty list of pulse channels, an array of paths a list of files.</summary>
         Public Property State As Object()
         ''' <summary>Parameters whose values the result reports.</summary>
         Public Property Parameters As String() = New String() {}
@@ -71,9 +72,9 @@ Namespace Device
                 .Address = "127.0.0.1", .SystemType = request.SystemType, .ServerType = request.ServerType,
                 .Operation = request.Operation, .TruncateGroup = request.TruncateGroup,
                 .BackupDirectory = request.BackupDirectory, .RestoreDirectory = request.RestoreDirectory}
-            server.SetParameter("SystemDefault", New Midarel.SFC.Manager.SystemModelDefaultManager().GetSystemModelDefault(request.SystemType, 1))
+            server.SetParameter("SystemDefault", New Midarel.SFC.Manager.SystemModelDefaultManager().GetSystemModelDefault(request.SystemType, request.ModelNo))
             If request.State IsNot Nothing Then
-                server.State = request.State.Select(Function(item) If(Equals(item, "pulse"), New List(Of PulseCheckEntity)(), item)).ToArray()
+                server.State = request.State.Select(AddressOf StateItem).ToArray()
             End If
 
             Dim ended As New ManualResetEvent(False)
@@ -136,6 +137,13 @@ Namespace Device
                 End If
             End SyncLock
             Return result
+        End Function
+
+        ''' <summary>"pulse" stands for an empty list of pulse channels, an array of paths for a list of files.</summary>
+        Private Shared Function StateItem(ByVal item As Object) As Object
+            If Equals(item, "pulse") Then Return New List(Of PulseCheckEntity)()
+            If TypeOf item Is String() Then Return CType(item, String()).Select(Function(f) New IO.FileInfo(f)).ToList()
+            Return item
         End Function
 
         ''' <summary>The statuses that end each job, with success first.</summary>

@@ -60,6 +60,107 @@ Namespace Device
             End Using
         End Sub
 
+        <Fact>
+        Public Sub BACnetUploadOverSshTakesTheNewestLogVersionAndSendsTheSettingAndExtraFiles()
+            _device.Seed("version.txt", "[UIVERSION] 3.20" & vbLf)
+            _device.Seed("log/aac1.log", "2016/05/01 10:00:00,AAC,Application start,Warm Start Ver049-00-00A" & vbLf)
+            _device.Seed("log/aac2.log", "2016/05/20 10:00:00,AAC,Application start,Warm Start Ver050-00-00B" & vbLf &
+                                         "2016/05/20 10:00:01,AAC,BACnet library initialize,Ver141-klv44NP14040702 x" & vbLf)
+            IO.File.SetLastWriteTime(_device.DevicePath("log/aac1.log"), New Date(2016, 5, 1, 10, 0, 0))
+            IO.File.SetLastWriteTime(_device.DevicePath("log/aac2.log"), New Date(2016, 5, 20, 10, 0, 0))
+            _device.Seed("bacnet/")
+            IO.File.WriteAllText(_data.WorkPath("device.ini"), "[device]" & vbLf)
+            IO.File.WriteAllText(_data.WorkPath("point.ini"), "[point]" & vbLf)
+            IO.File.WriteAllText(_data.WorkPath("notes.txt"), "not mapped")
+            Directory.CreateDirectory(_data.WorkPath("extra"))
+            IO.File.WriteAllText(_data.WorkPath("extra", "logo.png"), "png")
+
+            Dim result As JobResult = _device.Jobs.Run("UploadBACnet", New JobRequest() With {
+                .SystemType = SystemTypes.BACnet, .ServerType = ServerTypes.BACnet, .WorkDirectory = _data.WorkDirectory,
+                .State = {New String() {_data.WorkPath("extra", "logo.png")}}, .Parameters = {"BACnetLib"}})
+
+            Assert.Equal({StatusValue.BeginUpload, StatusValue.EndUpload}, result.Statuses.ToArray())
+            Assert.Equal("3.20", result.Values("UIVersion"))
+            Assert.Equal("050", result.Values("Version"))
+            Assert.Equal("141-klv44NP14040702", result.Values("BACnetLib"))
+            Assert.Equal({"device.ini", "logo.png", "point.ini"}, Directory.GetFiles(_device.DevicePath("bacnet")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub UploadTakesTheNextCandidateWhenTheDeviceAnswers550()
+            SeedTouchScreen()
+            IO.File.Delete(_device.DevicePath("rom/ui.dll"))
+            _device.Seed("rom/ui_old.dll", IO.File.ReadAllBytes(GetType(FactAttribute).Assembly.Location))
+
+            Dim result As JobResult = Upload()
+
+            Assert.Equal(StatusValue.EndUpload, result.Statuses.Last())
+            Assert.Equal(Diagnostics.FileVersionInfo.GetVersionInfo(GetType(FactAttribute).Assembly.Location).ProductVersion, result.Values("UIProductVersion"))
+        End Sub
+
+        <Fact>
+        Public Sub UploadStopsBeforeSendingWhenTheDeviceRunsAnotherMajorVersion()
+            SeedTouchScreen()
+            _device.Seed("version.txt", "[VERSION] 2.05" & vbLf)
+
+            Dim result As JobResult = Upload()
+
+            Assert.Equal({StatusValue.BeginUpload, StatusValue.ExceptionUpload}, result.Statuses.ToArray())
+            Assert.Contains(result.Actions, Function(a) a.StartsWith("confirm_target_server_version ! VersionMismatchException"))
+            Assert.Empty(Directory.GetFiles(_device.DevicePath("setting")))
+            Assert.Empty(Directory.GetFiles(_data.WorkDirectory, "*.zip"))
+        End Sub
+
+        <Fact>
+        Public Sub PulseDownloadReadsTheChannelsAndTheDailyCountsAndMovesTheDefinitions()
+            _device.Seed("def/WHM_CH.DEF", ";No,Device,Channel,Constant,Start" & vbLf & "1,1,1,1.0,100" & vbLf & "2,1,2,0.5,200" & vbLf & "3,1,3,0.5,300" & vbLf)
+            _device.Seed("daily/DAILY.whm", "1,150" & vbLf & "2,260" & vbLf)
+            Dim destination As String = _data.WorkPath("pulse")
+
+            Dim result As JobResult = _device.Jobs.Run("PulseDownload", New JobRequest() With {
+                .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer,
+                .WorkDirectory = _data.WorkPath("work"), .State = {"pulse", destination}})
+
+            Assert.Equal({StatusValue.BeginPulseDownload, StatusValue.EndPulseDownload}, result.Statuses.ToArray())
+            ' The first daily count of a channel is also its start value; a channel without one is reset to 0.
+            Assert.Equal("1:1:150:150;2:2:260:260;3:3:0:0", result.Values("State0"))
+            Dim moved As String = Assert.Single(Directory.GetDirectories(destination))
+            Assert.True(IO.File.Exists(Path.Combine(moved, "WHM_CH.DEF")))
+            Assert.Empty(Directory.GetFiles(_data.WorkPath("work", "def")))
+        End Sub
+
+        <Fact>
+        Public Sub SettingDownloadKeepsTheNewestSettingsFileAndMovesTheOthersIntoAStampedFolder()
+            _device.Seed("setting/20240101000000.xml", "<Settings>old</Settings>")
+            _device.Seed("setting/20240301000000.xml", "<Settings>new</Settings>")
+            _device.Seed("setting/floor.def", "1,Lobby")
+
+            Dim result As JobResult = _device.Jobs.Run("SettingDownload", New JobRequest() With {
+                .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer,
+                .WorkDirectory = _data.WorkDirectory, .Parameters = {"SettingFileInfo", "DefFolderName"}})
+
+            Assert.Equal({StatusValue.BeginSettingDownload, StatusValue.EndSettingDownload}, result.Statuses.ToArray())
+            Assert.Equal("20240301000000.xml", result.Values("SettingFileInfo"))
+            Assert.StartsWith("Settings_", result.Values("DefFolderName"))
+            Assert.Equal("<Settings>new</Settings>", IO.File.ReadAllText(_data.WorkPath("20240301000000.xml")))
+            Assert.False(IO.File.Exists(_data.WorkPath("20240101000000.xml")))
+            Dim folder As String = _data.WorkPath(result.Values("DefFolderName"))
+            Assert.Equal({"20240301000000.xml", "floor.def"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        End Sub
+
+        <Fact>
+        Public Sub SettingDownloadFailsWhenTheDeviceRefusesTheLogin()
+            _device.Seed("setting/20240301000000.xml", "<Settings />")
+            _device.SetPassword("changed-on-the-device")
+
+            Dim result As JobResult = _device.Jobs.Run("SettingDownload", New JobRequest() With {
+                .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer, .WorkDirectory = _data.WorkDirectory})
+
+            Assert.Equal({StatusValue.BeginSettingDownload, StatusValue.ExceptionSettingDownload}, result.Statuses.ToArray())
+            Assert.Contains(result.Actions, Function(a) a.Contains("ProtocolException: 530"))
+            Assert.Empty(Directory.GetFiles(_data.WorkDirectory))
+        End Sub
+
     End Class
 
 End Namespace

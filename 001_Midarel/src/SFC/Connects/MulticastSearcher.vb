@@ -4,7 +4,10 @@ Imports System.Net.Sockets
 Namespace SFC.Connects
     Public Class MulticastSearcher : Inherits DeviceSearcher
 
-        Private Const Multicast As String = "224.0.0.1"
+        ' The group comes from the "MulticastGroup" app setting, 224.0.0.1 when it is not set. A
+        ' unicast address there (127.0.0.1 for a device on this machine) gets the search without
+        ' any group being joined.
+        Private Shared ReadOnly Multicast As String = If(VALRIVIA.Framework.Util.AppUtils.GetAppSetting("MulticastGroup"), "224.0.0.1")
 
         Public Sub New()
 
@@ -18,13 +21,14 @@ Namespace SFC.Connects
             Dim udp = New UdpClient()
 
             Dim multicastIP = System.Net.IPAddress.Parse(MulticastSearcher.Multicast)
+            Dim isGroup As Boolean = multicastIP.GetAddressBytes()(0) >= 224
 
             Try
                 ' Joins the group on RemotePort and is disposed when the search ends.
                 Using listen = New UdpClient(New IPEndPoint(IPAddress.Any, RemotePort))
-                    udp.JoinMulticastGroup(multicastIP)
+                    If isGroup Then udp.JoinMulticastGroup(multicastIP)
                     udp.MulticastLoopback = True
-                    listen.JoinMulticastGroup(IPAddress.Parse(MulticastSearcher.Multicast))
+                    If isGroup Then listen.JoinMulticastGroup(IPAddress.Parse(MulticastSearcher.Multicast))
 
                     udp.Send(Data, Data.Length, New IPEndPoint(IPAddress.Parse(MulticastSearcher.Multicast), RemotePort)) '组播发送
 
@@ -45,7 +49,7 @@ Namespace SFC.Connects
                     End Try
                 End Using
             Finally
-                udp.DropMulticastGroup(multicastIP)
+                If isGroup Then udp.DropMulticastGroup(multicastIP)
             End Try
 
             Return Nothing
