@@ -23,7 +23,10 @@ Namespace Device
             _data.Dispose()
         End Sub
 
-        ''' <summary>A touch screen controller of version 1.23 with two data files, a UI library and an empty setting folder.</summary>
+        ''' <summary>
+        ''' A touch screen controller of version 1.23 with two data files, a UI library and a history
+        ''' file, and the setting files the tool made for it in the work folder.
+        ''' </summary>
         Private Sub SeedTouchScreen()
             _device.Seed("version.txt", "[VERSION] 1.23" & vbLf & "[RELEASE] 2016/05/20" & vbLf)
             _device.Seed("data/a.csv", "1,2,3" & vbLf)
@@ -32,12 +35,15 @@ Namespace Device
             _device.Seed("setting/")
             IO.File.WriteAllText(_data.WorkPath("setting.xml"), "<Settings />")
             IO.File.WriteAllText(_data.WorkPath("floor.def"), "1,Lobby" & vbCrLf)
+            _device.Seed("setting/DefNo.txt", ";No,Information" & vbCrLf & "4,first upload" & vbCrLf)
+            IO.File.WriteAllText(_data.WorkPath("DefNo.txt"), ";No,Information" & vbCrLf & "4,first upload" & vbCrLf)
         End Sub
 
         Private Function Upload() As JobResult
             Return _device.Jobs.Run("Upload", New JobRequest() With {
                 .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer,
-                .WorkDirectory = _data.WorkDirectory, .Parameters = {"UIProductVersion"}})
+                .WorkDirectory = _data.WorkDirectory, .Parameters = {"UIProductVersion"},
+                .State = {False, _data.WorkPath("missing.xml"), 0, "second upload"}})
         End Function
 
         <Fact>
@@ -51,6 +57,9 @@ Namespace Device
             Assert.Equal(Diagnostics.FileVersionInfo.GetVersionInfo(GetType(Midarel.SFC.Controller.OperationController).Assembly.Location).ProductVersion, result.Values("UIProductVersion"))
             Assert.Equal("<Settings />", IO.File.ReadAllText(_device.DevicePath("setting/setting.xml")))
             Assert.Equal("1,Lobby" & vbCrLf, IO.File.ReadAllText(_device.DevicePath("setting/floor.def")))
+            ' The next history number, with the upload's description, goes first in the history file.
+            Assert.Equal("5", result.Values("State2"))
+            Assert.Equal(";No,Information" & vbCrLf & "5,second upload" & vbCrLf & "4,first upload" & vbCrLf, IO.File.ReadAllText(_device.DevicePath("setting/DefNo.txt")))
             Dim zip As String = Assert.Single(Directory.GetFiles(_data.WorkDirectory, "*.zip"))
             Using archive As New Midarel.File.ZipStream(zip, "device-zip")
                 Assert.True(archive.Exists("data/a.csv"))
@@ -107,7 +116,7 @@ Namespace Device
 
             Assert.Equal({StatusValue.BeginUpload, StatusValue.ExceptionUpload}, result.Statuses.ToArray())
             Assert.Contains(result.Actions, Function(a) a.StartsWith("confirm_target_server_version ! VersionMismatchException"))
-            Assert.Empty(Directory.GetFiles(_device.DevicePath("setting")))
+            Assert.False(IO.File.Exists(_device.DevicePath("setting/setting.xml")))
             Assert.Empty(Directory.GetFiles(_data.WorkDirectory, "*.zip"))
         End Sub
 

@@ -143,8 +143,8 @@ Public Class DartSftpClient
 
         'リクエストを実行する。
         Dim response As VALRIVIA.Framework.Net.Response
-        ' With throwExeption False, any failure in here is swallowed, including a failed connect,
-        ' and the method returns the same empty response as on success.
+        ' With throwExeption False, any failure in here, including a failed connect, is answered
+        ' with a 550 response instead of being thrown.
         Try
 
             If Not Connected Then
@@ -192,14 +192,15 @@ Public Class DartSftpClient
                     Throw New NotImplementedException(request.ToString())
             End Select
 
+            ' SFTP gives no reply codes, so a command done answers 250 and one that failed 550, as
+            ' an FTP server does; callers test the code (CWD to a folder that exists gives 250).
+            response = New VALRIVIA.Framework.Net.Response("250 " & request.ToString())
         Catch ex As Exception
             If throwExeption Then
                 Throw
             End If
+            response = New VALRIVIA.Framework.Net.Response("550 " & ex.Message)
         End Try
-
-        ' The response is always empty; no server reply is passed back.
-        response = New VALRIVIA.Framework.Net.Response("")
 
         Return New VALRIVIA.Framework.Net.Ftp.Invoke(request.ToString(), response)
     End Function
