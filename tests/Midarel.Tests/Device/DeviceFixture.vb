@@ -71,6 +71,11 @@ Namespace Device
             For Each port As Integer In {21, 22, 23}
                 WaitUntilListening(port)
             Next
+            ' A server that could not take its port (another one holds it) ends soon after starting.
+            Thread.Sleep(500)
+            For Each server As Process In _servers
+                If server.HasExited Then Throw New InvalidOperationException(server.StartInfo.FileName & " exited with code " & server.ExitCode)
+            Next
 
             _domain = DeviceJobs.CreateDomain(Path.Combine(_folder, "device.config"))
             Jobs = DeviceJobs.Create(_domain)
