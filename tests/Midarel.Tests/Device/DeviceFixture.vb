@@ -68,14 +68,21 @@ Namespace Device
                 vbTab & "server = /usr/sbin/telnetd" & vbLf & vbTab & "server_args = -h" & vbLf & "}" & vbLf)
             Start("/usr/sbin/xinetd", "-dontfork -stayalive -f " & inetd & " -filelog " & Path.Combine(_folder, "xinetd.log") & " -pidfile " & Path.Combine(_folder, "xinetd.pid"))
 
-            For Each port As Integer In {21, 22, 23}
-                WaitUntilListening(port)
-            Next
-            ' A server that could not take its port (another one holds it) ends soon after starting.
-            Thread.Sleep(500)
-            For Each server As Process In _servers
-                If server.HasExited Then Throw New InvalidOperationException(server.StartInfo.FileName & " exited with code " & server.ExitCode)
-            Next
+            Try
+                For Each port As Integer In {21, 22, 23}
+                    WaitUntilListening(port)
+                Next
+                ' A server that could not take its port (another one holds it) ends soon after starting,
+                ' or, for xinetd, logs it.
+                Thread.Sleep(500)
+                For Each server As Process In _servers
+                    If server.HasExited Then Throw New InvalidOperationException(server.StartInfo.FileName & " exited with code " & server.ExitCode)
+                Next
+                If IO.File.ReadAllText(Path.Combine(_folder, "xinetd.log")).Contains("bind failed") Then Throw New InvalidOperationException("port 23 is taken")
+            Catch
+                StopServers()
+                Throw
+            End Try
 
             _domain = DeviceJobs.CreateDomain(Path.Combine(_folder, "device.config"))
             Jobs = DeviceJobs.Create(_domain)
@@ -114,12 +121,19 @@ Namespace Device
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            AppDomain.Unload(_domain)
+            StopServers()
+            Try
+                AppDomain.Unload(_domain)
+            Finally
+                Directory.Delete(_folder, True)
+            End Try
+        End Sub
+
+        Private Sub StopServers()
             For Each server As Process In _servers
                 If Not server.HasExited Then server.Kill()
                 server.WaitForExit(5000)
             Next
-            Directory.Delete(_folder, True)
         End Sub
 
         Private Sub Start(ByVal file As String, ByVal arguments As String)
