@@ -81,6 +81,7 @@ Namespace Device
                 If IO.File.ReadAllText(Path.Combine(_folder, "xinetd.log")).Contains("bind failed") Then Throw New InvalidOperationException("port 23 is taken")
             Catch
                 StopServers()
+                Directory.Delete(_folder, True)
                 Throw
             End Try
 
