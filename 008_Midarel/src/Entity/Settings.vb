@@ -955,19 +955,11 @@ Public Property Customer() As String
         newSettings.PeakCutSetting = Me.PeakCutSetting.Clone
 
         newSettings.CountryType = Me._countryType
-        ' ZoneNameSetting has no Clone of its own, so each name list is copied entry by entry.
-        For Each item As ZoneNameEntity In Me._zoneNameSetting.FloorNames
-            newSettings.ZoneNameSetting.FloorNames.Add(item.Clone)
-        Next
-        For Each item As ZoneNameEntity In Me._zoneNameSetting.TenantNames
-            newSettings.ZoneNameSetting.TenantNames.Add(item.Clone)
-        Next
-        For Each item As ZoneNameEntity In Me._zoneNameSetting.AreaNames
-            newSettings.ZoneNameSetting.AreaNames.Add(item.Clone)
-        Next
-        For Each item As ZoneNameEntity In Me._zoneNameSetting.MonthlyReportTenants
-            newSettings.ZoneNameSetting.MonthlyReportTenants.Add(item.Clone)
-        Next
+        ' ZoneNameSetting has no Clone of its own; each name list's Clone copies its entries.
+        newSettings.ZoneNameSetting.FloorNames.AddRange(Me._zoneNameSetting.FloorNames.Clone)
+        newSettings.ZoneNameSetting.TenantNames.AddRange(Me._zoneNameSetting.TenantNames.Clone)
+        newSettings.ZoneNameSetting.AreaNames.AddRange(Me._zoneNameSetting.AreaNames.Clone)
+        newSettings.ZoneNameSetting.MonthlyReportTenants.AddRange(Me._zoneNameSetting.MonthlyReportTenants.Clone)
         For Each ioKit As IOKitInterface In Me._ioKitSettings
             newSettings.IOKitSettings.Add(DirectCast(ioKit.Clone, IOKitInterface))
         Next
