@@ -8,9 +8,6 @@ Namespace Sheets
     Public Class CustomSheets
         Inherits AbstractSheets
 
-        Private Const OutdoorNoGeneralPurpose As Integer = 62
-        Private Const OutdoorNoHeatExchange As Integer = 63
-        Private Const OutdoorNoCustomIndoor As Integer = 61
         Private Const OutdoorMaxParentUnit As Integer = 48
         Private Const OutdoorMaxParentUnitTsc As Integer = 512
         Private Const OutdoorMaxParentUnitCm As Integer = 48
@@ -109,14 +106,8 @@ Namespace Sheets
         ''' other custom units get 61.
         ''' </summary>
         Public Function GetCustomOutdoorNo(ByVal modelType As ModelTypes) As Integer
-            Select Case modelType
-                Case ModelTypes.GeneralPurpose, ModelTypes.EquipmentPackage
-                    Return OutdoorNoGeneralPurpose
-                Case ModelTypes.HeatExchange
-                    Return OutdoorNoHeatExchange
-                Case Else
-                    Return OutdoorNoCustomIndoor
-            End Select
+            ' The grid views number custom units by the same rule.
+            Return ConstUtility.GetCustomOutdoorNo(Me.Settings, modelType)
         End Function
 
         Public Sub NumberingSerialNoMissing()
