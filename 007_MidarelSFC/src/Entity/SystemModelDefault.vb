@@ -484,10 +484,6 @@ Namespace Entity
 			End Get
 		End Property
 
-		''' <summary>
-		''' Neither argument is checked. Every property dereferences _model or _bms, so both must be
-		''' non-Nothing.
-		''' </summary>
 		' Settings of the settings editor's grid views, from the model's default setting.
 		Public ReadOnly Property AllowNewSettingFileFormat As Boolean
 			Get
@@ -608,6 +604,10 @@ Namespace Entity
 			Return _model.DefaultSetting.DisplayLanguage.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries) _
 				.Any(Function(source) LanguageUtility.CompareLanguageCode(source, languageCode))
 		End Function
+		''' <summary>
+		''' Neither argument is checked. Every property dereferences _model or _bms, so both must be
+		''' non-Nothing.
+		''' </summary>
 		Public Sub New(ByVal model As CorrespondenceModel, ByVal bms As Midarel.Entity.BmsEntity)
 			_model = model
 			_bms = bms
