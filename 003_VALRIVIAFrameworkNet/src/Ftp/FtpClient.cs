@@ -302,8 +302,9 @@ namespace VALRIVIA.Framework.Net.Ftp
 		public FtpFile[] Get(string remoteRoot, string searchPattern, bool subDirectories)
 		{
 			List<FtpFile> results = new List<FtpFile>();
-			foreach (string remoteFileName in FindFiles(Normalize(remoteRoot), searchPattern, subDirectories))
+			foreach (ListEntry entry in FindFiles(Normalize(remoteRoot), searchPattern, subDirectories))
 			{
+				string remoteFileName = Combine(entry.Path, entry.Name);
 				MemoryStream memory = new MemoryStream();
 				long count;
 				Transfer(FtpRequest.Create(FtpCommand.Retrieve, remoteFileName, _encoding), null, delegate { return memory; }, out count);
@@ -327,8 +328,9 @@ namespace VALRIVIA.Framework.Net.Ftp
 		public FtpFile[] Get(string remoteRoot, string searchPattern, string localRoot, bool subDirectories, bool synchronize)
 		{
 			List<FtpFile> results = new List<FtpFile>();
-			foreach (string remoteFileName in FindFiles(Normalize(remoteRoot), searchPattern, subDirectories))
+			foreach (ListEntry entry in FindFiles(Normalize(remoteRoot), searchPattern, subDirectories))
 			{
+				string remoteFileName = Combine(entry.Path, entry.Name);
 				string localDirectory = localRoot;
 				if (subDirectories)
 				{
@@ -338,7 +340,7 @@ namespace VALRIVIA.Framework.Net.Ftp
 				}
 				string localFileName = System.IO.Path.Combine(localDirectory, remoteFileName.Substring(remoteFileName.LastIndexOf('/') + 1));
 
-				if (synchronize && File.Exists(localFileName) && new FileInfo(localFileName).Length == Size(remoteFileName))
+				if (synchronize && File.Exists(localFileName) && new FileInfo(localFileName).Length == entry.Size)
 					continue;
 
 				FtpFile file = Get(remoteFileName, localFileName);
@@ -661,25 +663,19 @@ namespace VALRIVIA.Framework.Net.Ftp
 			return new Listing(_encoding.GetString(text.ToArray()), listedPath, full);
 		}
 
-		private long Size(string remoteFileName)
-		{
-			Listing listing = ReadListing(remoteFileName, string.Empty, true);
-			return listing.Count == 1 ? listing[0].Size : -1;
-		}
-
 		/// <summary>
-		/// Finds the remote files below a directory whose names match a pattern.
+		/// Finds the remote files below a directory whose names match a pattern; each entry keeps
+		/// the directory it was listed in as its <see cref="ListEntry.Path"/>, and its size.
 		/// </summary>
-		private List<string> FindFiles(string remoteRoot, string searchPattern, bool subDirectories)
+		private List<ListEntry> FindFiles(string remoteRoot, string searchPattern, bool subDirectories)
 		{
-			List<string> files = new List<string>();
+			List<ListEntry> files = new List<ListEntry>();
 			foreach (ListEntry entry in ReadListing(remoteRoot, remoteRoot, true))
 			{
-				string name = Combine(remoteRoot, entry.Name);
 				if (entry.Type == EntryType.File && IsMatch(entry.Name, searchPattern))
-					files.Add(name);
+					files.Add(entry);
 				else if (entry.Type == EntryType.Directory && subDirectories)
-					files.AddRange(FindFiles(name, searchPattern, true));
+					files.AddRange(FindFiles(Combine(remoteRoot, entry.Name), searchPattern, true));
 			}
 			return files;
 		}
