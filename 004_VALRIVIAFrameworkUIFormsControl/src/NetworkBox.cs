@@ -229,9 +229,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		{
 			base.OnPaint(e);
 			Color color = Enabled ? ForeColor : SystemColors.GrayText;
+			int dotWidth = DotWidth;
 			for (int i = 0; i < FieldCount - 1; i++)
 			{
-				Rectangle bounds = new Rectangle(_fields[i].Right, _fields[i].Top, DotWidth, _fields[i].Height);
+				Rectangle bounds = new Rectangle(_fields[i].Right, _fields[i].Top, dotWidth, _fields[i].Height);
 				TextRenderer.DrawText(e.Graphics, ".", Font, bounds, color,
 					TextFormatFlags.HorizontalCenter | TextFormatFlags.Bottom | TextFormatFlags.NoPadding);
 			}
