@@ -99,13 +99,6 @@ namespace Midarel.SFC.Extensions {
 			}
 		}
 		/// <summary>
-		/// The model defaults of the settings file the project imports; null when it cannot be read.
-		/// </summary>
-		public static SystemModelDefault SystemDefault(this EngineerFileCommonModel self) {
-			var settings = string.IsNullOrEmpty(self.ImportFilePath) ? null : new SettingManager().Read(self.ImportFilePath);
-			return settings == null ? null : new SystemModelDefaultManager().GetSystemModelDefault(settings.SystemType, settings.SystemModelNo, false);
-		}
-		/// <summary>
 		/// Copies every property of source into self.
 		/// </summary>
 		public static void SetCopy(this EngineerFileOtherModel self, EngineerFileOtherModel source) {

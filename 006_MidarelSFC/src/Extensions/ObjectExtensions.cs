@@ -10,15 +10,11 @@ namespace Midarel.SFC.Extensions {
 			}
 		}
 		/// <summary>
-		/// Sets the public property name of obj, converting value to the property's type.
+		/// Sets the public property name of obj, converting value to the property's type (see
+		/// VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue).
 		/// </summary>
 		public static void SetPropertyValue(this object obj, string name, object value) {
-			var property = obj.GetType().GetProperty(name);
-			var type = Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType;
-			if (value != null && !type.IsInstanceOfType(value)) {
-				value = type.IsEnum ? Enum.ToObject(type, value) : Convert.ChangeType(value, type);
-			}
-			property.SetValue(obj, value);
+			VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(name, obj, value);
 		}
 		/// <summary>
 		/// A null obj returns defaultValue and func is not called.

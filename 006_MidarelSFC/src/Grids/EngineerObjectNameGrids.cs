@@ -29,7 +29,7 @@ namespace Midarel.SFC.Grids {
         /// </summary>
         public EngineerObjectNameGrids(BasicGrid grid, MessageManager message, EngineerFileProjectModel project) : base(grid, message) {
             Objects = project.Objects;
-            SystemDefault = project.Common.SystemDefault();
+            SystemDefault = project.Common.SystemDefault;
 
             if (BaseGrid == null) return;
 

@@ -30,7 +30,7 @@ namespace Midarel.SFC.Grids {
         /// <param name="message">メッセージ</param>
         public EngineerObjectStatusGrids(BasicGrid grid, MessageManager message, EngineerFileProjectModel project) : base(grid, message) {
             Statuses = project.ObjectStatuses;
-            SystemDefault = project.Common.SystemDefault();
+            SystemDefault = project.Common.SystemDefault;
 
             if (BaseGrid == null) return;
 

@@ -37,7 +37,7 @@ namespace Midarel.SFC.Grids
         public EngineerObjectUsageGrids(BasicGrid grid, MessageManager message, EngineerFileProjectModel project) : base(grid, message)
         {
             this.Objects = project.Objects;
-            this.SystemDefault = project.Common.SystemDefault();
+            this.SystemDefault = project.Common.SystemDefault;
         }
 
         #endregion Constructor

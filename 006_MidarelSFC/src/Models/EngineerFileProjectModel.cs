@@ -502,6 +502,14 @@ namespace Midarel.SFC.Models
         public Settings? BACnetSetting { get; private set; }
 
         /// <summary>
+        ///     読み込んだBACnet設定の機種情報を取得します。null while no setting is imported or its
+        ///     model is not known.
+        /// </summary>
+        [XmlIgnore]
+        public Entity.SystemModelDefault? SystemDefault
+            => BACnetSetting == null ? null : new Manager.SystemModelDefaultManager().GetSystemModelDefault(BACnetSetting.SystemType, BACnetSetting.SystemModelNo, false);
+
+        /// <summary>
         ///     IeiejファイルNoを取得、または設定を行います。
         /// </summary>
         [XmlIgnore]
