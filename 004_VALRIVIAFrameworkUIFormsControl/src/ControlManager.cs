@@ -140,8 +140,9 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					{
 						if (_instance != null)
 						{
-							// The add-on must expose a public Load method taking the control.
-							_instance.GetType().GetMethod("Load").Invoke(_instance, new object[] { ctrl });
+							// The add-on's public Load method takes the grids of its own kind; a grid of another
+							// kind (an UltraGrid beside the ElTabelle add-on) is skipped.
+							_instance.GetType().GetMethod("Load", new[] { ctrl.GetType() })?.Invoke(_instance, new object[] { ctrl });
 						}
 					}
 					else if (ctrl is MenuStrip)
@@ -283,7 +284,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					{
 						if (_instance != null)
 						{
-							_instance.GetType().GetMethod("Save").Invoke(_instance, new object[] { ctrl });
+							_instance.GetType().GetMethod("Save", new[] { ctrl.GetType() })?.Invoke(_instance, new object[] { ctrl });
 						}
 					}
 					else if (ctrl is MenuStrip)

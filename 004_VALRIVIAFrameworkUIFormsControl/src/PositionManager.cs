@@ -114,7 +114,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
                         // constructor; its Load method is looked up by name at call time.
                         if (this._instance != null)
                         {
-                            this._instance.GetType().GetMethod("Load").Invoke(this._instance, new object[] { con });
+                            this._instance.GetType().GetMethod("Load", new[] { con.GetType() })?.Invoke(this._instance, new object[] { con });
                         }
 					}
 
@@ -255,7 +255,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					{
                         if (this._instance != null)
                         {
-                            this._instance.GetType().GetMethod("Save").Invoke(this._instance ,new object[] { con });
+                            this._instance.GetType().GetMethod("Save", new[] { con.GetType() })?.Invoke(this._instance ,new object[] { con });
                         }
 					}
 					// フォームの場合

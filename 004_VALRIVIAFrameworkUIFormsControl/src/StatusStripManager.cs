@@ -180,7 +180,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
                         {
                             // Grid controls are handed to the created instance instead of getting
                             // focus handlers.
-                            this._instance.GetType().GetMethod("Load").Invoke(this._instance, new object[] { con });
+                            this._instance.GetType().GetMethod("Load", new[] { con.GetType() })?.Invoke(this._instance, new object[] { con });
                         }
                     }
                     else 

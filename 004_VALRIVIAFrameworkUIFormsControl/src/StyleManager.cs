@@ -139,7 +139,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					{
 						if (_instance != null)
 						{
-							_instance.GetType().GetMethod("Load").Invoke(_instance, new object[] { ctrl });
+							_instance.GetType().GetMethod("Load", new[] { ctrl.GetType() })?.Invoke(_instance, new object[] { ctrl });
 						}
 					}
 					else

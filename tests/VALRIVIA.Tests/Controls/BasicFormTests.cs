@@ -101,5 +101,24 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Equal(face, form.TitleLabel.Font.Name);
 			}
 		}
+
+		[Fact]
+		public void AGridThatTheAddOnDoesNotTakeLeavesTheTextsAndMessages()
+		{
+			// The ElTabelle add-on beside the program takes sheets only; 006's grid views are UltraGrids.
+			var culture = new CultureEntity { Name = "en" };
+			culture.ControlResource.Add(new ResourceEntity("CultureForm", "CultureForm") { Text = "Indoor units" });
+			culture.MessageResource.Add(new ResourceEntity(701) { Text = "Saved." });
+			new XmlFileSerializer<CultureEntity>().Serialize(Path.Combine(_configFolder, "culture.xml"), culture);
+
+			using (var form = new CultureForm())
+			{
+				form.Controls.Add(new Infragistics.Win.UltraWinGrid.UltraGrid { Name = "Grid" });
+				form.Show();
+
+				Assert.Equal("Indoor units", form.Text);
+				Assert.Equal("Saved.", form.Message(701));
+			}
+		}
 	}
 }
