@@ -125,9 +125,9 @@ namespace VALRIVIA.Framework.Net
         {
             get
             {
-                // Connected is true whenever a socket object exists, even one whose connect failed
-                // or that was closed, because Close never sets the field to null.
-                return (this._socket != null);
+                // The flag is set after a successful connect and cleared by Close, which also runs
+                // when the server hangs up.
+                return this._isConnect;
             }
         }
         /// <summary>
@@ -889,10 +889,16 @@ namespace VALRIVIA.Framework.Net
                 if (this._socket != null)
                 {
                     // A timeout (10060) leaves the connection open so the caller can try again;
-                    // any other socket error closes it before the exception is rethrown.
-                    if (ex.ErrorCode == 10060)
+                    // any other socket error closes it before the exception is rethrown. Mono
+                    // reports a receive timeout as WouldBlock (10035), rethrown as 10060 for the
+                    // callers that handle the timeout.
+                    if (ex.ErrorCode == 10060 || ex.ErrorCode == 10035)
                     {
                         this._socket.Blocking = true;
+                        if (ex.ErrorCode == 10035)
+                        {
+                            throw new SocketException(10060);
+                        }
                     }
                     else
                     {
@@ -949,8 +955,8 @@ namespace VALRIVIA.Framework.Net
         /// </summary>
         public override bool CanRead
         {
-            // This checks the live Socket.Connected, unlike Tcp.Connected, which only checks that
-            // a socket object exists.
+            // This checks the live Socket.Connected, unlike Tcp.Connected, which reads the flag
+            // that connect sets and Close clears.
             get { return (this._tcp.Socket != null && this._tcp.Socket.Connected); }
         }
         /// <summary>

@@ -211,8 +211,8 @@ namespace VALRIVIA.Framework.Net.Sockets
       Ipv4Header ip4Header=null;
       int responseTime=0;
 
-      // Any received datagram counts as the reply; the raw socket can also deliver ICMP packets
-      // meant for other requests.
+      // The raw socket also delivers other ICMP packets (unreachables, this request itself on the
+      // loopback, other programs' echoes); only the echo reply to this request ends the loop.
       while(!isReceive)
       {
         try
@@ -247,6 +247,14 @@ namespace VALRIVIA.Framework.Net.Sockets
         {
           // TickCount is in milliseconds and wraps about every 49.7 days.
           responseTime=Environment.TickCount-tickCount;
+
+          // Another packet: read on for what is left of the timeout, whose end returns TimedOut above.
+          int ihl=(response[0]&0x0F)*4;
+          if(response[ihl]!=0 || BitConverter.ToUInt16(response,ihl+4)!=icmp.ID || BitConverter.ToUInt16(response,ihl+6)!=icmp.SequenceNumber)
+          {
+            sock.ReceiveTimeout=Math.Max(1,_timeout-responseTime);
+            continue;
+          }
 
           byte[] ip4Buffer=new byte[20];
           Array.Copy(response,ip4Buffer,ip4Buffer.Length);

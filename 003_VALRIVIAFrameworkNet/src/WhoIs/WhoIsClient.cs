@@ -159,6 +159,7 @@ namespace VALRIVIA.Framework.Net.WhoIs
                         address = Dns.GetHostEntry(this._server).AddressList[0];
                     }
                     tcpClient.Connect(address, 43);
+                    tcpClient.ReceiveTimeout = tcpClient.SendTimeout = this._timeout;
                     TextWriter textWriter = new StreamWriter(tcpClient.GetStream());
 
                     // WriteLine ends the query with Environment.NewLine, which is CRLF on Windows,
@@ -166,8 +167,8 @@ namespace VALRIVIA.Framework.Net.WhoIs
                     textWriter.WriteLine(query);
                     textWriter.Flush();
                     TextReader textReader = new StreamReader(tcpClient.GetStream());
-                    // Both reader and writer default to UTF-8. Because ReadToEnd has no time
-                    // limit, the Timeout property is not applied here.
+                    // Both reader and writer default to UTF-8. The Timeout property limits each
+                    // read and write, so a slow server ends in a WhoIsException.
                     return textReader.ReadToEnd();
                 }
             }

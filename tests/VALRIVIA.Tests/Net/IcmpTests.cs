@@ -1,6 +1,8 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.Net;
+using System.Net.Sockets;
 using IPStatus = System.Net.NetworkInformation.IPStatus;
 using System.Threading;
 using VALRIVIA.Framework.Net.Icmp;
@@ -25,6 +27,25 @@ namespace VALRIVIA.Tests.Net
 			Assert.Equal(IPStatus.Success, result.Status);
 			Assert.Equal("127.0.0.1", result.RemoteAddress);
 			Assert.InRange(result.TTL, 1, 255);
+		}
+
+		[Fact]
+		public void PingOfAnAddressThatDoesNotAnswerIsNoSuccessThoughOtherEchoesArrive()
+		{
+			// 198.51.100.7 (TEST-NET-2) does not answer; echo requests of another program to the
+			// loopback, and their replies, reach the raw socket meanwhile
+			using (Socket other = new Socket(AddressFamily.InterNetwork, SocketType.Raw, ProtocolType.Icmp))
+			{
+				Thread sender = new Thread(() =>
+				{
+					for (int i = 0; i < 10; i++, Thread.Sleep(100))
+						other.SendTo(new byte[] { 8, 0, 0xF7, 0xFF, 0, 0, 0, 0 }, new IPEndPoint(IPAddress.Loopback, 0));
+				});
+				sender.Start();
+				EchoResult result = new Ping { Timeout = 1500 }.Send("198.51.100.7");
+				sender.Join();
+				Assert.NotEqual(IPStatus.Success, result.Status);
+			}
 		}
 
 		[Fact]

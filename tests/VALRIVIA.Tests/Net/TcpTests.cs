@@ -49,5 +49,18 @@ namespace VALRIVIA.Tests.Net
 				listener.Stop();
 			}
 		}
+
+		[Fact]
+		public void ConnectedIsFalseAfterClose()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Tcp tcp = new Tcp();
+			tcp.Connect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+			tcp.Close();
+			listener.Stop();
+
+			Assert.False(tcp.Connected);
+		}
 	}
 }

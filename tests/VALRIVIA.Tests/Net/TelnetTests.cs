@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Net.Sockets;
 using VALRIVIA.Framework.Net.Telnet;
 using Xunit;
 
@@ -23,6 +24,24 @@ namespace VALRIVIA.Tests.Net
 				Assert.Equal(OptionState.On, telnet.Echo);
 				Assert.Contains("Do TerminalType", events);
 				Assert.Contains("client Echo", events);
+			}
+			finally
+			{
+				telnet.Close();
+			}
+		}
+
+		[Fact]
+		public void AfterAWaitForThatTimesOutTheSessionStillSends()
+		{
+			Telnet telnet = new Telnet { ReceiveTimeout = 10000 };
+			try
+			{
+				telnet.Login(InetdFixture.Server, InetdFixture.User, InetdFixture.Password, "$ ");
+				telnet.ReceiveTimeout = 1000;
+				Assert.Throws<SocketException>(() => telnet.WaitFor("never shown"));
+				telnet.Send("echo $((6*7))\r\n");
+				Assert.Contains("42", telnet.WaitFor("$ "));
 			}
 			finally
 			{

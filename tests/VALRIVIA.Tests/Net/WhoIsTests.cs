@@ -52,6 +52,30 @@ namespace VALRIVIA.Tests.Net
 		}
 
 		[Fact]
+		public void AServerSlowerThanTheTimeoutGivesAWhoIsException()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 43);
+			listener.Start();
+			ManualResetEvent answer = new ManualResetEvent(false);
+			Thread server = new Thread(() =>
+			{
+				using (TcpClient client = listener.AcceptTcpClient())
+					answer.WaitOne(5000);
+			});
+			server.Start();
+			try
+			{
+				Assert.Throws<WhoIsException>(() => new WhoIsClient("127.0.0.1") { Timeout = 500 }.Lookup("example.test"));
+			}
+			finally
+			{
+				answer.Set();
+				server.Join(5000);
+				listener.Stop();
+			}
+		}
+
+		[Fact]
 		public void AHostWithoutAWhoIsServerGivesAWhoIsException()
 		{
 			Assert.Throws<WhoIsException>(() => new WhoIsClient("127.0.0.1").Lookup("example.test"));
