@@ -33,7 +33,7 @@ Namespace Manager
             Select Case systemDefault.SystemType
                 Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     result = New TouchScreenExcelManager(message, systemDefault, parameter)
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     result = New CompliantExcelManager(message, systemDefault, parameter)
                 Case SystemTypes.BACnet
                     result = New BACnetExcelManager(message, systemDefault, parameter)

@@ -17,7 +17,7 @@ Namespace Manager
                 ' Plain, SA and CT variants share one generator.
                 Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     fileManager = New TouchScreenFileManager(settings, equipmentEntity, templateCollection)
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     fileManager = New CompliantFileManager(settings, equipmentEntity, templateCollection)
                 Case SystemTypes.WebBased
                     fileManager = New WebBasedFileManager(settings, equipmentEntity, templateCollection)

@@ -839,7 +839,7 @@ Namespace Manager
                                 ' their value.
                                 If splitValue.Length > 2 AndAlso String.Equals(splitValue(2).ToLowerInvariant(), "sp") Then
                                     Select Case indoor.ModelType '2012/06/05 Use IULogicProcessor2 instead of Model17
-                                        Case ModelTypes.VerticalAHU, ModelTypes.VerticalAHU ' ETシリーズ
+                                        Case ModelTypes.VerticalAHU ' ETシリーズ
                                         Case ModelTypes.ErvControlIF
                                             ' On CT touch screens the ECC value gets a leading 1,
                                             ' so 5 becomes 15.

@@ -59,7 +59,7 @@ Namespace Sheets
 
                         '3.親ユニット
                         Select Case Settings.SystemType
-                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
                             Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen128
                                 room.OutdoorUnitNo = GetCustomOutdoorNo(room.ModelType)
@@ -117,7 +117,7 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen128
                     subUnitCount = 1
                     outdoorMax = OutdoorMaxParentUnitTsc
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     subUnitCount = 1
                     outdoorMax = OutdoorMaxParentUnitCm
                 Case Else

@@ -113,7 +113,7 @@ Namespace Sheets
 
             Dim targetServer As ServerSetting = Nothing
             Select Case Settings.SystemType
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     targetServer = Settings.CompliantSetting
                 Case SystemTypes.TouchScreen, SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     targetServer = Settings.ControllerSetting

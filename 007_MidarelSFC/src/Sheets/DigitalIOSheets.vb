@@ -49,7 +49,7 @@ Namespace Sheets
 
                     Case SystemTypes.TouchScreen128
                         ChangeInterfaceHiddenTouchScreen128()
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         ChangeInterfaceHiddenCompliant()
                     Case SystemTypes.WebBased
                         ChangeInterfaceHiddenWebBased(selectedIndex)
@@ -253,7 +253,7 @@ Namespace Sheets
                     Case SystemTypes.TouchScreen128
                         SetHeaderTouchScreen128()
 
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         SetHeaderCompliant()
 
                     Case SystemTypes.WebBased
@@ -418,7 +418,7 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen128
                     SetNameTouchScreen128()
 
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     SetNameCompliant()
 
                 Case SystemTypes.WebBased
@@ -584,7 +584,7 @@ Namespace Sheets
                     Case SystemTypes.TouchScreen128
                         SetValueTouchScreen128()
 
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         SetValueCompliant()
 
                     Case SystemTypes.WebBased
@@ -865,7 +865,7 @@ Namespace Sheets
                             End If
                         Next
                     Next
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
 
                     ' Only the first DigitalIOCount Compliant interfaces are counted. The fixed
                     ' interfaces beyond them, reset to None when shown, are skipped.
@@ -1012,7 +1012,7 @@ Namespace Sheets
                         End If
                     Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         serverList.Add(Settings.ControllerSetting)
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         serverList.Add(Settings.CompliantSetting)
                     Case SystemTypes.WebBased
                         ' Web-based searches the web server when IntegrationServer is denied, and

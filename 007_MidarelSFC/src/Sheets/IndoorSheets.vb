@@ -200,7 +200,7 @@ Namespace Sheets
         ' The cursor lands on the first usable column. NF_CS6000 also hides column 1, so the first
         ' visible column is looked up.
         Select Case Settings.SystemType
-          Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             Me.Sheets.ActivePosition = New Position(1, targetPos.Row)
           Case SystemTypes.BACnet
             If Settings.ServerType = ServerTypes.CommonController Then
@@ -638,7 +638,7 @@ Namespace Sheets
             ChangeInterfaceItem(row)
           Case SystemTypes.TouchScreen0Series
             ChangeInterfaceItem(row)
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             ChangeInterfaceItem(row)
         End Select
         Try
@@ -751,7 +751,7 @@ Namespace Sheets
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           currentCount = Me.Sheets.MaxRows
           errMsg = Me.GetMessage(MessageID.M273)
-        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
           maxCount = ConstUtility.GetMaxIndoor(Me.Settings)
           currentCount = Me.Sheets.MaxRows
           errMsg = Me.GetMessage(MessageID.M272)
@@ -867,7 +867,7 @@ Namespace Sheets
       Select Case Settings.SystemType
         Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
           ChangeServerItemTouchScreen()
-        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
           ChangeServerItemCompliant()
         Case SystemTypes.TouchScreen128
           ChangeServerItemWebBased()
@@ -899,7 +899,7 @@ Namespace Sheets
             server = Settings.IntelligentServerSettings(indoor.Server - 1)
           Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
             server = Settings.ControllerSetting
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             server = Settings.CompliantSetting
           Case SystemTypes.TouchScreen128
             ' ServerSettings is indexed by Server directly.
@@ -1073,7 +1073,7 @@ Namespace Sheets
             End If
           Case SystemTypes.TouchScreen1Series
             targetServers.Add(Settings.ControllerSetting)
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             targetServers.Add(Settings.CompliantSetting)
           Case SystemTypes.TouchScreen128
             If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
@@ -1192,7 +1192,7 @@ Namespace Sheets
             End If
           Case SystemTypes.TouchScreen1Series
             targetServers.Add(Settings.ControllerSetting)
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             targetServers.Add(Settings.CompliantSetting)
           Case SystemTypes.TouchScreen128
             If Settings.SystemSetting.IntegrationServer = Permissions.NotAllowed Then
@@ -1240,7 +1240,7 @@ Namespace Sheets
         Next
 
         Select Case Settings.SystemType
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             If Settings.SystemSetting.ControllerBuiltInIO <> Permissions.NotAllowed AndAlso Settings.SystemSetting.ControllerBuiltInIO <> Permissions.Allowed Then
               For i As Integer = 0 To Settings.CompliantSetting.BuiltInIOInterface.Length - 1
                 Dim relay As RelayInterface = Settings.CompliantSetting.BuiltInIOInterface(i)
@@ -1760,7 +1760,7 @@ Namespace Sheets
             server = Settings.IntelligentServerSettings(indoor.Server - 1)
           Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series
             server = Settings.ControllerSetting
-          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+          Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
             server = Settings.CompliantSetting
           Case SystemTypes.TouchScreen128
             server = Settings.WebServerSetting
@@ -2181,7 +2181,7 @@ Namespace Sheets
           'Server数は1
           maxServerCount = 1
           changeFlag = False
-        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
           'Server数は1
           maxServerCount = 1
         Case SystemTypes.BACnet
@@ -2272,7 +2272,7 @@ Namespace Sheets
 
       'ソート
       Select Case Settings.SystemType
-        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+        Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
           Dim comp As New CompareLocalSerialNo
           sortedIndoors.Sort(comp)
         Case SystemTypes.TouchScreen, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen0Series, SystemTypes.BACnet, SystemTypes.MultiRemote

@@ -232,7 +232,7 @@ Namespace Sheets
                     Me.Sheets.SetValue(2, position.Row, lineAddress)
                     Select Case Settings.SystemType
                         Case SystemTypes.WebBased, SystemTypes.Compliant1Series, SystemTypes.Compliant, _
-                        SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Bacnet, SystemTypes.MultiRemote
+                        SystemTypes.Compliant0Series, SystemTypes.Bacnet, SystemTypes.MultiRemote
                             If lineAddress >= 29 Then
                                 lineAddress = 28
                                 Me.Sheets.SetValue(2, position.Row, lineAddress)
@@ -627,8 +627,7 @@ endSub:
                     Case SystemTypes.TouchScreen128
                         Me.Sheets.Columns(0).Hidden = True
 
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, _
-                         SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         Me.Sheets.Columns(0).Hidden = True
 
                     Case SystemTypes.Bacnet

@@ -100,7 +100,7 @@ Namespace Sheets
                     Case SystemTypes.TouchScreen128
                         ChangeInterfaceHiddenTouchScreen128()
                     Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
-                         SystemTypes.Compliant1Series, SystemTypes.Compliant
+                         SystemTypes.Compliant1Series
                         ChangeInterfaceHiddenCompliant()
                     Case SystemTypes.WebBased
                         ChangeInterfaceHiddenWebBased(selectedIndex)
@@ -129,7 +129,7 @@ Namespace Sheets
                     Case SystemTypes.TouchScreen128
                         SetHeaderTouchScreen128()
                     Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
-                    SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    SystemTypes.Compliant1Series
                         SetHeaderCompliant()
                     Case SystemTypes.WebBased
                         SetHeaderWebBased(selectedIndex)
@@ -155,7 +155,7 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen128
                     SetNameTouchScreen128()
                 Case SystemTypes.Compliant, SystemTypes.Compliant0Series, _
-                SystemTypes.Compliant1Series, SystemTypes.Compliant
+                SystemTypes.Compliant1Series
                     SetNameCompliant()
                 Case SystemTypes.WebBased
                     SetNameWebBased()
@@ -192,8 +192,7 @@ Namespace Sheets
 
                         SetValueTouchScreen128()
 
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, _
-                        SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
 
                         SetValueCompliant()
 

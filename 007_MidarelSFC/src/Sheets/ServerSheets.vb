@@ -98,7 +98,7 @@ Namespace Sheets
                     Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         Call Me.ChangeSettingHiddenTouchScreen()
                     'CT Tool
-                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         Call Me.ChangeSettingHiddenCompliant()
                     'WebBased特殊処理
                     Case SystemTypes.WebBased
@@ -134,7 +134,7 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     'タッチスクリーン
                     Me.Settings.ControllerSetting.MasterName = Me.Sheets.RowHeaders(0, TouchScreenDisplayRow).Caption
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     'CT Tool
                     Me.Settings.CompliantSetting.MasterName = Me.Sheets.RowHeaders(0, CompliantDisplayRow).Caption
                 Case SystemTypes.WebBased
@@ -239,7 +239,7 @@ Namespace Sheets
                                 End If
                                 ' The lower bound of 1 applies to both FC branches.
                                 Me.SetMinValue(4, rowCount, 1)
-                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                            Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                                 ' Compliant types always show 2, ignoring the stored TcsNetCount.
                                 Me.Sheets.SetValue(4, rowCount, 2)
                             Case SystemTypes.BACnet
@@ -472,7 +472,7 @@ Namespace Sheets
                 Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128, SystemTypes.TouchScreen0Series
                     'タッチスクリーン
                     startRowPosition = TouchScreenDisplayRow
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     'CT Tool
                     startRowPosition = CompliantDisplayRow
                 Case SystemTypes.WebBased

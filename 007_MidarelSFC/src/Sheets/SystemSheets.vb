@@ -222,7 +222,7 @@ Namespace Sheets
                 Select Case Settings.SystemType
                     Case SystemTypes.TouchScreen0Series, SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                         ChangeSettingHiddenTouchScreen(isSecretMode)
-                    Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                    Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                         ChangeSettingHiddenCompliant(isSecretMode)
                     Case SystemTypes.WebBased
                         ChangeSettingHiddenWebBased()
@@ -346,7 +346,7 @@ Namespace Sheets
         Private Sub ChangeSettingHiddenCompliant(ByVal isSecretMode As Boolean)
             With Sheets
                 Select Case Settings.SystemType
-                    Case SystemTypes.Compliant, SystemTypes.Compliant
+                    Case SystemTypes.Compliant
                         .Rows(0).Hidden = False
                         .Rows(6).Hidden = False
                         .Rows(7).Hidden = False
@@ -658,7 +658,7 @@ Namespace Sheets
 
             SetMinValue(0, 6, 1)
             Select Case Settings.SystemType
-                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     SetMaxValue(0, 6, 128)
                 Case SystemTypes.BACnet, SystemTypes.MultiRemote
                     ' For BACnet and MR, the indoor maximum comes from ConstUtility and depends on

@@ -84,7 +84,7 @@ Namespace Sheets
                     _maxNameCount(ZoneNameItems.Tenant) = MaxNamesTscCT128
                     _maxNameCount(ZoneNameItems.Area) = MaxNamesTscCT128
                     _maxNameCount(ZoneNameItems.MonthlyReportTenant) = MaxNamesTscCT128
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     _maxNameCount(ZoneNameItems.Floor) = FloorMaxNamesCm
                     _maxNameCount(ZoneNameItems.Tenant) = TenantMaxNamesCm
                     _maxNameCount(ZoneNameItems.Area) = AreaMaxNamesCm

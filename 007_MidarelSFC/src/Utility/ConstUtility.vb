@@ -36,7 +36,7 @@ Public Class ConstUtility
                 maxIndoor = IndoorMaxUnitToServerTsc
             Case SystemTypes.TouchScreen128
                 maxIndoor = IndoorMaxUnitToServerCm
-            Case SystemTypes.MultiRemote, SystemTypes.MultiRemote, SystemTypes.MultiRemote, SystemTypes.MultiRemote
+            Case SystemTypes.MultiRemote
                 maxIndoor = IndoorMaxUnitToServerMultiRemote
             Case SystemTypes.BACnet
                 If settings.ServerType = ServerTypes.Ifbn640tl Then

@@ -68,7 +68,7 @@ Namespace Utility
             Select Case setting.SystemType
 
                 ' All four compliant relay variants share one setting and yield a single group.
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     'CR単独システムの場合
                     Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.DigitalIOInterface, setting.CompliantSetting.DigitalIOCount)
 
@@ -182,7 +182,7 @@ Namespace Utility
 
                     Next
 
-                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series, SystemTypes.Compliant
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
 
                     Yield ArrayTake(Of RelayInterface)(setting.CompliantSetting.PulseInterface, setting.CompliantSetting.PulseCount)
 

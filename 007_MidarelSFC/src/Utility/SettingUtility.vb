@@ -87,7 +87,7 @@ Namespace Utility
                     ' does not.
                     InitializeTccLinkSettingEntity(settings)
                     Return
-                Case SystemTypes.Compliant, SystemTypes.Compliant
+                Case SystemTypes.Compliant
                     settings.SystemSetting.IndoorUnitCount = 1
                     settings.SystemSetting.EnergyMonitoring = EnergyMonitorings.VoidWithCapacityDemand
                     settings.SystemSetting.DivideType = DivideTypes.ProportionalPower
@@ -292,7 +292,7 @@ Namespace Utility
                         settings.ControllerSetting.SubnetMask = bms.DefaultNetMask
                         settings.ControllerSetting.DefaultGateway = bms.DefaultGateway
                     End If
-                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     settings.ServerSettings.Add(New ServerSetting(0, settings.SystemType))
                 Case SystemTypes.WebBased
                     For i As Integer = 0 To 9 - 1
@@ -878,7 +878,7 @@ Namespace Utility
                     End If
                 Case SystemTypes.TouchScreen1Series, SystemTypes.TouchScreen128
                     list.Add(settings.ControllerSetting)
-                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     list.Add(settings.CompliantSetting)
                 Case SystemTypes.WebBased
                     ' This choice matches the one in GetUsingDigitalIOInterfaces and
@@ -1240,7 +1240,7 @@ Namespace Utility
                     End If
                     Yield settings.IOKitSettings.GetRange(0, settings.SystemSetting.IOKitCount).ConvertAll(Of RelayInterface)(Function(ioKid As IOKitInterface) CType(ioKid, RelayInterface)).ToArray
                     Yield ArrayTake(settings.ControllerSetting.DigitalIOInterface, settings.ControllerSetting.DigitalIOCount)
-                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     Yield ArrayTake(settings.CompliantSetting.DigitalIOInterface, settings.CompliantSetting.DigitalIOCount)
                 Case SystemTypes.WebBased
                     If settings.SystemSetting.IntegrationServer = Permissions.Allowed Then
@@ -1284,7 +1284,7 @@ Namespace Utility
                     For Each serverSetting As ServerSetting In settings.ServerSettings
                         Yield ArrayTake(serverSetting.PulseInterface, serverSetting.PulseCount)
                     Next
-                Case SystemTypes.Compliant, SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
+                Case SystemTypes.Compliant, SystemTypes.Compliant0Series, SystemTypes.Compliant1Series
                     Yield ArrayTake(settings.CompliantSetting.PulseInterface, settings.CompliantSetting.PulseCount)
                 Case SystemTypes.WebBased
                     If settings.SystemSetting.IntegrationServer = Permissions.Allowed Then
