@@ -19,7 +19,6 @@ Imports Midarel.SFC.Entity
 Imports Midarel.IT.Manager
 Imports Midarel.Manager
 Imports Midarel.Net.Scripts
-Imports Midarel.SELRINIA.Manager
 
 Namespace Controller
     ''' <summary>

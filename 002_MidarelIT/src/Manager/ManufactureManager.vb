@@ -4,7 +4,6 @@ Imports Midarel.Entity
 Imports Midarel.File
 Imports Midarel.Manager
 Imports Midarel.SFC.Entity
-Imports Midarel.SELRINIA.Manager
 Imports VALRIVIA.Framework.Collections
 
 Namespace Manager

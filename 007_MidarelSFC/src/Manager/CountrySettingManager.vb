@@ -1,6 +1,3 @@
-Option Strict On
-Option Explicit On
-
 Imports Midarel.SFC.Utility
 
 Namespace Manager

@@ -1,6 +1,3 @@
-Option Strict On
-Option Explicit On
-
 Namespace Manager
 
     ''' <summary>
@@ -10,17 +7,13 @@ Namespace Manager
     Public Class SettingConvertManager
 
         ''' <summary>Option key under which a settings file records that its output was validated.</summary>
-        Public Const ValidatedOutputKey As String = "ValidatedOutput"
-
-        ''' <summary>The path last read and its settings (Nothing when it could not be read).</summary>
-        Private _path As String
-        Private _settings As Midarel.Entity.Settings
+        Private Const ValidatedOutputKey As String = "ValidatedOutput"
 
         ''' <summary>
         ''' The building name of the settings file; String.Empty when the file cannot be read.
         ''' </summary>
         Public Function GetBuildingName(ByVal path As String) As String
-            Dim settings As Midarel.Entity.Settings = Me.Read(path)
+            Dim settings As Midarel.Entity.Settings = New SettingManager().Read(path)
             If settings Is Nothing Then Return String.Empty
             Return settings.SystemSetting.BuildingName
         End Function
@@ -30,22 +23,11 @@ Namespace Manager
         ''' does not, or cannot be read.
         ''' </summary>
         Public Function GetValidatedOutput(ByVal path As String) As Boolean
-            Dim settings As Midarel.Entity.Settings = Me.Read(path)
+            Dim settings As Midarel.Entity.Settings = New SettingManager().Read(path)
             If settings Is Nothing Then Return False
             Dim entity As Midarel.Entity.KeyValueEntity = settings.Options.GetKeyValueEntity(ValidatedOutputKey)
             Dim result As Boolean = False
             Return entity IsNot Nothing AndAlso Boolean.TryParse(entity.Value, result) AndAlso result
-        End Function
-
-        ''' <summary>
-        ''' The upload list asks both getters of one file in turn, so the file is read once for both.
-        ''' </summary>
-        Private Function Read(ByVal path As String) As Midarel.Entity.Settings
-            If Not String.Equals(path, _path) Then
-                _settings = New SettingManager().Read(path)
-                _path = path
-            End If
-            Return _settings
         End Function
 
     End Class

@@ -18,10 +18,6 @@ Namespace Common
         ''' </summary>
         <Extension()> _
         Public Sub Write(ByVal ex As Exception, ByVal flush As Boolean)
-            If ex Is Nothing Then
-                Return
-            End If
-
             System.Diagnostics.Trace.WriteLine(String.Format("{0:yyyy/MM/dd HH:mm:ss} {1}", DateTime.Now, ex.ToString()))
             If flush Then
                 System.Diagnostics.Trace.Flush()

@@ -8,8 +8,6 @@ Imports Midarel.Entity
 Imports Midarel.SFC.Entity
 Imports Midarel.SFC.Library
 Imports Midarel.SFC.Manager
-Imports Midarel.Manager
-Imports Midarel.SELRINIA.Manager
 Imports System.IO
 Imports VALRIVIA.Framework.Security.Cryptography
 Imports System.Text

@@ -1,5 +1,4 @@
 Imports Midarel.SFC.Manager
-Imports Midarel.SELRINIA.Manager
 Imports Midarel.Entity
 
 Namespace SFC.Entity
