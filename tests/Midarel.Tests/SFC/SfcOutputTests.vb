@@ -172,6 +172,21 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub BnifUsbDownloadIsAPasswordZipOfTheDownloadList()
+            _data.RunWithSystemFile(AddressOf WriteBnifUsbDownload)
+
+            Using archive As New Midarel.File.ZipStream(_data.WorkPath("usb-out", "usb", "download.zip"), "<ZIP_PASSWORD>")
+                archive.Read("download.txt")
+                Assert.StartsWith("FUJI-SS", New StreamReader(archive.BaseStream).ReadToEnd())
+            End Using
+        End Sub
+
+        Private Shared Sub WriteBnifUsbDownload()
+            Dim settings As New Settings(SystemTypes.BACnet) With {.SystemModelNo = 1, .ServerType = ServerTypes.Stbn10}
+            Call New BnifUsbDataManager(settings, Nothing).OutputDownloadFiles(IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData("folder")), "usb-out"))
+        End Sub
+
+        <Fact>
         Public Sub SettingsFileIsConvertedToAnotherModelAndEnteredInTheHistory()
             Dim models As SystemModelNameEntity = New CorrespondenceModelManager(SfcTestData.DataPath("CorrespondenceModel.xml")).Read()
             Dim source As CorrespondenceModel = models.GetCorrespondenceModel(SystemTypes.TouchScreen, 1)
