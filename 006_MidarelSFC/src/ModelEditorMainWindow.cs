@@ -421,7 +421,7 @@ namespace Midarel.SFC
                     this.ModelContextMenuStrip.Items.Add(context);
                     // The copy's Enabled is bound to the Edit item it came from. Enabling or
                     // disabling the Edit item is therefore enough for both menus.
-                    context.DataBindings.Add("Enabled", bindClone, DataSourceUpdateMode.OnPropertyChanged);
+                    context.DataBindings.Add("Enabled", bindClone, DataSourceUpdateMode.Never);
                     context.Click += (s, e) =>
                     {
                         // A click on the context copy is forwarded to the Edit item. Handlers are
@@ -452,7 +452,7 @@ namespace Midarel.SFC
             {
                 // Toolbar buttons take Enabled from their menu item and forward clicks to it. Only
                 // the menu items need their state changed.
-                set.Button.DataBindings.Add("Enabled", set.Menu, DataSourceUpdateMode.OnPropertyChanged);
+                set.Button.DataBindings.Add("Enabled", set.Menu, DataSourceUpdateMode.Never);
                 set.Button.Click += (s, e) =>
                 {
                     set.Menu.PerformClick();

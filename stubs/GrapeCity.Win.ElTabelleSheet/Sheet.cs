@@ -891,7 +891,10 @@ namespace GrapeCity.Win.ElTabelleSheet
 			set { MoveActive(value, false, false); }
 		}
 
-		/// <summary>The selected blocks, widened to rows or columns as <paramref name="blocksType"/> says.</summary>
+		/// <summary>
+		/// The selected blocks; with <see cref="BlocksType.Row"/> or <see cref="BlocksType.Column"/> only
+		/// those selected as whole rows or whole columns.
+		/// </summary>
 		public Range[] GetBlocks(BlocksType blocksType)
 		{
 			List<Range> result = new List<Range>();
@@ -900,10 +903,12 @@ namespace GrapeCity.Win.ElTabelleSheet
 				switch (blocksType)
 				{
 					case BlocksType.Row:
-						result.Add(new Range(0, block.TopRow, MaxColumns - 1, block.BottomRow, RangeStyle.Row));
+						if (block.Style == RangeStyle.Row)
+							result.Add(block);
 						break;
 					case BlocksType.Column:
-						result.Add(new Range(block.LeftColumn, 0, block.RightColumn, MaxRows - 1, RangeStyle.Column));
+						if (block.Style == RangeStyle.Column)
+							result.Add(block);
 						break;
 					default:
 						result.Add(block);

@@ -55,7 +55,7 @@ namespace VALRIVIA.Tests.Tools
 				Assert.True(sheet.Rows[1].Enabled);
 
 				sheets.Add();
-				sheet.ActivePosition = new Position(1, 1);
+				sheet.UIReSelection(new Range("2:2"));
 				sheets.Copy(2);
 
 				Assert.Equal(new[] { 10, 50001, 50002, 50003, 50004 }, model.Capacity.Select(c => c.No));

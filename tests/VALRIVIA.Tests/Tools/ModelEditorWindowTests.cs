@@ -76,7 +76,8 @@ namespace VALRIVIA.Tests.Tools
 			return items.Select(i => ToolWindows.Item(window, i).Enabled).ToArray();
 		}
 
-		private static readonly string[] RowCommands = { "EditAddtoolStripMenuItem", "EditDeleteToolStripMenuItem", "EditRowCopyToolStripMenuItem", "EditCutToolStripMenuItem" };
+		private static readonly string[] Commands = { "EditAddtoolStripMenuItem", "EditDeleteToolStripMenuItem", "EditRowCopyToolStripMenuItem",
+			"EditCutToolStripMenuItem", "EditCopyToolStripMenuItem", "EditPasteToolStripMenuItem", "EditIncrementToolStripMenuItem", "EditDecrementToolStripMenuItem" };
 
 		[Fact]
 		public void AModelOpensOnceInItsSheetAndTheEditCommandsFollowTheSelection()
@@ -90,24 +91,27 @@ namespace VALRIVIA.Tests.Tools
 				Assert.Same(child, Open(window, "Outdoor50STDModelNo2"));
 				Assert.Equal(1, window.ChildWindowCount);
 
-				// The user's band: add, delete and copy it; the cell commands stay off.
+				// A cell of the user's band: add and the cell commands.
 				Click(sheet, 1, 2);
-				Assert.Equal(new[] { true, true, true, false }, Enabled(window, RowCommands));
+				Assert.Equal(new[] { true, false, false, true, true, true, true, true }, Enabled(window, Commands));
+				// The user's band as a row: add, delete and copy it; the cell commands are off.
+				Click(sheet, 1, 2, new Range("3:3"));
+				Assert.Equal(new[] { true, true, true, false, false, false, false, false }, Enabled(window, Commands));
 				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
 				Assert.Equal(4, sheet.MaxRows);
 				Assert.True(ToolWindows.Item(window, "FileSaveToolStripMenuItem").Enabled);
 				// Two user bands: add and delete, no copy.
-				Click(sheet, 1, 3, new Range(1, 2, 1, 3));
-				Assert.Equal(new[] { true, true, false, false }, Enabled(window, RowCommands));
+				Click(sheet, 1, 3, new Range("3:4"));
+				Assert.Equal(new[] { true, true, false, false, false, false, false, false }, Enabled(window, Commands));
 				// A standard band cannot be changed.
 				Click(sheet, 1, 0);
-				Assert.Equal(new[] { false, false, false, false }, Enabled(window, RowCommands));
+				Assert.Equal(new bool[8], Enabled(window, Commands));
 
 				Click(sheet, 1, 2);
 				child.Close();
 				Application.DoEvents();
 				Assert.Equal(0, window.ChildWindowCount);
-				Assert.Equal(new[] { false, false, false, false }, Enabled(window, RowCommands));
+				Assert.Equal(new bool[8], Enabled(window, Commands));
 			}
 		}
 
@@ -118,7 +122,7 @@ namespace VALRIVIA.Tests.Tools
 			{
 				var child = Open(window, "Indoor60STDModelNo1");
 				var sheet = Sheet(child);
-				Click(sheet, 1, 2);
+				Click(sheet, 1, 2, new Range("3:3"));
 				string corrected = null;
 
 				Form dialog = ToolWindows.Answer(() => ToolWindows.Item(window, "EditRowMultiCopyToolStripMenuItem").PerformClick(), d =>
@@ -192,6 +196,25 @@ namespace VALRIVIA.Tests.Tools
 
 				ToolWindows.Answer(window.Close, box => box.DialogResult = DialogResult.Yes);
 				Assert.True(window.IsDisposed);
+			}
+		}
+
+		[Fact]
+		public void ADialogLeavesTheChangesUnsavedAndCloseStillAsks()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+
+				// The modal box disables the tool strip; that is not written back into the menu items.
+				ToolWindows.Answer(() => ToolWindows.Item(window, "HelpVersionToolStripMenuItem").PerformClick(),
+					box => ToolWindows.Raise(box, typeof(Form), "OnClick", EventArgs.Empty));
+				Assert.Equal(new[] { true, true }, Enabled(window, "FileSaveToolStripMenuItem", "SaveToolStripButton"));
+
+				Assert.NotNull(ToolWindows.Answer(window.Close, box => box.DialogResult = DialogResult.No));
+				Assert.False(window.IsDisposed);
 			}
 		}
 
