@@ -85,9 +85,9 @@ namespace GrapeCity.Win.ElTabelleSheet
 		Selection,
 		/// <summary>Same as <see cref="Selection"/>.</summary>
 		Selections,
-		/// <summary>The selected blocks widened to whole rows.</summary>
+		/// <summary>The blocks selected as whole rows.</summary>
 		Row,
-		/// <summary>The selected blocks widened to whole columns.</summary>
+		/// <summary>The blocks selected as whole columns.</summary>
 		Column,
 	}
 

@@ -720,7 +720,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 			if (mode == DragMode.Cells || mode == DragMode.Rows || mode == DragMode.Columns)
 			{
 				Range last = _blocks.Count > 0 ? _blocks[_blocks.Count - 1] : new Range();
-				if (_dragged && last.RowCount * last.ColumnCount > 1)
+				if ((_dragged || mode != DragMode.Cells) && last.RowCount * last.ColumnCount > 1)
 					OnBlockSelected(new BlockSelectedEventArgs());
 			}
 			if (_dragged)

@@ -74,10 +74,8 @@ namespace VALRIVIA.Tests.ElTabelle
 
 			Range block = Assert.Single(sheet.GetSelection());
 			Assert.Equal(new[] { 1, 1, 2, 3 }, new[] { block.LeftColumn, block.TopRow, block.RightColumn, block.BottomRow });
-			Range rows = Assert.Single(sheet.GetSelectedRows());
-			Assert.Equal(new[] { 0, 1, 2, 3 }, new[] { rows.LeftColumn, rows.TopRow, rows.RightColumn, rows.BottomRow });
-			Range columns = Assert.Single(sheet.GetSelectedColumns());
-			Assert.Equal(new[] { 1, 0, 2, 4 }, new[] { columns.LeftColumn, columns.TopRow, columns.RightColumn, columns.BottomRow });
+			Assert.Empty(sheet.GetSelectedRows());
+			Assert.Empty(sheet.GetSelectedColumns());
 			Assert.Equal(new Position(1, 1), sheet.ActivePosition);
 
 			sheet.Clear();
