@@ -340,28 +340,19 @@ namespace GrapeCity.Win.ElTabelleSheet
 	public class ShortCutNotifyEventArgs : EventArgs
 	{
 		private readonly Position _position;
-		private readonly KeyAction[] _keyActions;
 
 		/// <summary>
-		/// Creates the data of a short-cut pressed on <paramref name="position"/> that runs
-		/// <paramref name="keyActions"/>.
+		/// Creates the data of a short-cut pressed on <paramref name="position"/>.
 		/// </summary>
 		public ShortCutNotifyEventArgs(Position position, KeyAction[] keyActions)
 		{
 			_position = position;
-			_keyActions = keyActions ?? new KeyAction[0];
 		}
 
 		/// <summary>Active cell when the key was pressed.</summary>
 		public Position Position
 		{
 			get { return _position; }
-		}
-
-		/// <summary>Actions the short-cut runs.</summary>
-		public KeyAction[] KeyActions
-		{
-			get { return _keyActions; }
 		}
 	}
 }

@@ -12,11 +12,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 	{
 		public string Caption;
 		public HeaderDropDown DropDown;
-
-		public HeaderCellData Copy()
-		{
-			return (HeaderCellData)MemberwiseClone();
-		}
 	}
 
 	/// <summary>
@@ -203,16 +198,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		internal Sheet Sheet
 		{
 			get { return _sheet; }
-		}
-
-		internal bool IsColumnHeaders
-		{
-			get { return _kind == Kind.Column; }
-		}
-
-		internal bool IsRowHeaders
-		{
-			get { return _kind == Kind.Row; }
 		}
 
 		/// <summary>The area whose header rows the corner shares (the column headers).</summary>

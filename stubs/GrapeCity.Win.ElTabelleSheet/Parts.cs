@@ -23,12 +23,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		{
 			return (CellData)MemberwiseClone();
 		}
-
-		/// <summary>Whether the cell holds nothing of its own.</summary>
-		public bool IsBlank
-		{
-			get { return Value == null && Editor == null && !Enabled.HasValue && !Lock.HasValue && Tag == null && ForeColor.IsEmpty; }
-		}
 	}
 
 	/// <summary>

@@ -47,8 +47,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// </summary>
 		public Range(string text)
 		{
-			if (text == null)
-				throw new ArgumentNullException("text");
 			string[] parts = text.Trim().Split(':');
 			if (parts.Length > 2)
 				throw new FormatException(text);

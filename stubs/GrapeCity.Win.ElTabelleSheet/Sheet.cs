@@ -839,8 +839,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// </summary>
 		public void Sort(SortItem[] sortItems)
 		{
-			if (sortItems == null)
-				throw new ArgumentNullException("sortItems");
 			List<SortItem> keys = sortItems.Where(i => i != null && i.Order != SortOrder.None && i.Key >= 0 && i.Key < MaxColumns).ToList();
 			if (keys.Count == 0 || _rows.Count < 2)
 				return;

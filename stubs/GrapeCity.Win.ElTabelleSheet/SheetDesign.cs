@@ -86,8 +86,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// <summary>Reads a design (see the format at the top of SheetDesign.cs) from <paramref name="stream"/>.</summary>
 		public void Load(Stream stream)
 		{
-			if (stream == null)
-				throw new ArgumentNullException("stream");
 			using (StreamReader reader = new StreamReader(stream, Encoding.UTF8, true, 4096, true))
 			{
 				SheetDesign.Read(this, reader.ReadToEnd());
@@ -97,8 +95,6 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// <summary>Writes the sheet's design to <paramref name="stream"/>.</summary>
 		public void Save(Stream stream)
 		{
-			if (stream == null)
-				throw new ArgumentNullException("stream");
 			using (StreamWriter writer = new StreamWriter(stream, new UTF8Encoding(false), 4096, true))
 			{
 				writer.Write(SheetDesign.Write(this));

@@ -352,6 +352,20 @@ namespace GrapeCity.Win.ElTabelleSheet
 			OnKeyUp(e);
 		}
 
+		/// <summary>Ctrl+C, Ctrl+X and Ctrl+V: copy, cut and paste; returns whether the key was used.</summary>
+		private bool HandleClipboardKey(KeyEventArgs e)
+		{
+			if (!e.Control || e.Alt)
+				return false;
+			if (e.KeyCode == Keys.C)
+				UICopy();
+			else if (e.KeyCode == Keys.X)
+				UICut();
+			else
+				UIPaste();
+			return true;
+		}
+
 		/// <summary>Default keys while a cell is edited; returns whether the key was used.</summary>
 		private bool HandleEditKey(KeyEventArgs e)
 		{
@@ -385,15 +399,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 				case Keys.C:
 				case Keys.X:
 				case Keys.V:
-					if (!e.Control || e.Alt)
-						return false;
-					if (e.KeyCode == Keys.C)
-						UICopy();
-					else if (e.KeyCode == Keys.X)
-						UICut();
-					else
-						UIPaste();
-					return true;
+					return HandleClipboardKey(e);
 			}
 			if (e.KeyCode == Keys.Down && e.Alt)
 			{
@@ -460,15 +466,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 				case Keys.C:
 				case Keys.X:
 				case Keys.V:
-					if (!e.Control || e.Alt)
-						return false;
-					if (e.KeyCode == Keys.C)
-						UICopy();
-					else if (e.KeyCode == Keys.X)
-						UICut();
-					else
-						UIPaste();
-					return true;
+					return HandleClipboardKey(e);
 			}
 			return false;
 		}

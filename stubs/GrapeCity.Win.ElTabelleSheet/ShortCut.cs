@@ -1,5 +1,4 @@
 // Stand-in for GrapeCity ElTabelleSheet: keyboard short-cuts of a sheet.
-using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Windows.Forms;
@@ -62,16 +61,8 @@ namespace GrapeCity.Win.ElTabelleSheet
 			Add(new ShortCut(keys, keyAction));
 		}
 
-		/// <summary>Binds <paramref name="keys"/> to <paramref name="keyActions"/>.</summary>
-		public void Add(Keys keys, KeyAction[] keyActions)
-		{
-			Add(new ShortCut(keys, keyActions));
-		}
-
 		protected override void InsertItem(int index, ShortCut item)
 		{
-			if (item == null)
-				throw new ArgumentNullException("item");
 			int existing = IndexOf(item.Keys);
 			if (existing >= 0)
 			{

@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using Midarel.Entity;
 using Midarel.SFC.Entity;
 using Midarel.SFC.Manager;
@@ -107,21 +106,12 @@ namespace Midarel.SFC.Extensions {
 		}
 		#endregion
 		#region Model defaults
-		private static readonly ConditionalWeakTable<Settings, Tuple<SystemTypes, int, SystemModelDefault>> defaults = new ConditionalWeakTable<Settings, Tuple<SystemTypes, int, SystemModelDefault>>();
 		/// <summary>
 		/// The model defaults of the settings' system type and model number (see
-		/// SystemModelDefaultManager); read once for each system type and model number.
+		/// SystemModelDefaultManager).
 		/// </summary>
 		public static SystemModelDefault SystemDefault(this Settings self) {
-			lock (defaults) {
-				if (defaults.TryGetValue(self, out var entry) && entry.Item1 == self.SystemType && entry.Item2 == self.SystemModelNo) {
-					return entry.Item3;
-				}
-				var value = new SystemModelDefaultManager().GetSystemModelDefault(self.SystemType, self.SystemModelNo);
-				defaults.Remove(self);
-				defaults.Add(self, Tuple.Create(self.SystemType, self.SystemModelNo, value));
-				return value;
-			}
+			return new SystemModelDefaultManager().GetSystemModelDefault(self.SystemType, self.SystemModelNo);
 		}
 		/// <summary>
 		/// The sheet settings (input limits) of the settings' system and server type.

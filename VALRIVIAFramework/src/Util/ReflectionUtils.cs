@@ -109,8 +109,6 @@ namespace VALRIVIA.Framework.Util
 
 		private static PropertyInfo GetProperty(object target, string name)
 		{
-			if (target == null) throw new ArgumentNullException("target");
-
 			// An exact match wins over a match that differs only in case.
 			Type type = target.GetType();
 			PropertyInfo property = FindProperty(type, name, BindingFlags.Public | BindingFlags.Instance)

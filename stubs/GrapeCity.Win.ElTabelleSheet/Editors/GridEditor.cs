@@ -33,6 +33,30 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 			get { return _control; }
 		}
 
+		/// <summary>Cuts the selected text of the cell being edited to the clipboard.</summary>
+		public void Cut()
+		{
+			TextBox box = EditControl as TextBox;
+			if (box != null)
+				box.Cut();
+		}
+
+		/// <summary>Copies the selected text of the cell being edited to the clipboard.</summary>
+		public void Copy()
+		{
+			TextBox box = EditControl as TextBox;
+			if (box != null)
+				box.Copy();
+		}
+
+		/// <summary>Pastes the clipboard text into the cell being edited.</summary>
+		public void Paste()
+		{
+			TextBox box = EditControl as TextBox;
+			if (box != null)
+				box.Paste();
+		}
+
 		/// <summary>Whether the editor opens an edit control (labels, buttons and check boxes do not).</summary>
 		internal virtual bool CanEdit
 		{
@@ -211,6 +235,26 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 		internal static void Add(IList<KeyValuePair<string, string>> options, string name, object value)
 		{
 			options.Add(new KeyValuePair<string, string>(name, Convert.ToString(value, CultureInfo.InvariantCulture)));
+		}
+
+		/// <summary>Reads the "Content" of a list item into <paramref name="items"/>.</summary>
+		internal static bool ReadContent(List<string> items, IDictionary<string, string> item)
+		{
+			string content;
+			item.TryGetValue("Content", out content);
+			items.Add(content ?? string.Empty);
+			return true;
+		}
+
+		/// <summary>Writes each of <paramref name="items"/> as a list item with its "Content".</summary>
+		internal static IEnumerable<IList<KeyValuePair<string, string>>> WriteContents(List<string> items)
+		{
+			foreach (string item in items)
+			{
+				List<KeyValuePair<string, string>> options = new List<KeyValuePair<string, string>>();
+				Add(options, "Content", item);
+				yield return options;
+			}
 		}
 	}
 

@@ -90,20 +90,12 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 
 		internal override bool ReadItem(IDictionary<string, string> item)
 		{
-			string content;
-			item.TryGetValue("Content", out content);
-			_items.Add(content ?? string.Empty);
-			return true;
+			return ReadContent(_items, item);
 		}
 
 		internal override IEnumerable<IList<KeyValuePair<string, string>>> WriteItems()
 		{
-			foreach (string item in _items)
-			{
-				List<KeyValuePair<string, string>> options = new List<KeyValuePair<string, string>>();
-				Add(options, "Content", item);
-				yield return options;
-			}
+			return WriteContents(_items);
 		}
 	}
 
@@ -506,20 +498,12 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 
 		internal override bool ReadItem(IDictionary<string, string> item)
 		{
-			string content;
-			item.TryGetValue("Content", out content);
-			_items.Add(content ?? string.Empty);
-			return true;
+			return ReadContent(_items, item);
 		}
 
 		internal override IEnumerable<IList<KeyValuePair<string, string>>> WriteItems()
 		{
-			foreach (string item in _items)
-			{
-				List<KeyValuePair<string, string>> options = new List<KeyValuePair<string, string>>();
-				Add(options, "Content", item);
-				yield return options;
-			}
+			return WriteContents(_items);
 		}
 	}
 }

@@ -67,30 +67,6 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 			set { _showDropDown = value; }
 		}
 
-		/// <summary>Cuts the selected text of the cell being edited to the clipboard.</summary>
-		public void Cut()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Cut();
-		}
-
-		/// <summary>Copies the selected text of the cell being edited to the clipboard.</summary>
-		public void Copy()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Copy();
-		}
-
-		/// <summary>Pastes the clipboard text into the cell being edited.</summary>
-		public void Paste()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Paste();
-		}
-
 		internal override object ParseText(string text)
 		{
 			return string.IsNullOrEmpty(text) ? null : Limit(text, _maxLength, _lengthAsByte);
@@ -204,30 +180,6 @@ namespace GrapeCity.Win.ElTabelleSheet.Editors
 		{
 			get { return _showDropDown; }
 			set { _showDropDown = value; }
-		}
-
-		/// <summary>Cuts the selected text of the cell being edited to the clipboard.</summary>
-		public void Cut()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Cut();
-		}
-
-		/// <summary>Copies the selected text of the cell being edited to the clipboard.</summary>
-		public void Copy()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Copy();
-		}
-
-		/// <summary>Pastes the clipboard text into the cell being edited.</summary>
-		public void Paste()
-		{
-			TextBox box = EditControl as TextBox;
-			if (box != null)
-				box.Paste();
 		}
 
 		internal override bool IsNumeric

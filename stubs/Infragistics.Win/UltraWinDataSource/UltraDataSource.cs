@@ -159,11 +159,6 @@ namespace Infragistics.Win.UltraWinDataSource
 		public UltraDataColumn this[string key] => this.columns.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.Ordinal))
 			?? this.columns.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
 
-		public UltraDataColumn Add(string key)
-		{
-			return this.Add(key, typeof(string));
-		}
-
 		public UltraDataColumn Add(string key, Type dataType)
 		{
 			var column = new UltraDataColumn(key) { DataType = dataType ?? typeof(string) };

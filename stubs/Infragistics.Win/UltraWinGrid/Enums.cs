@@ -288,7 +288,6 @@ namespace Infragistics.Win.UltraWinGrid
 	public enum MultiCellOperation
 	{
 		Copy,
-		Cut,
 		Paste,
 	}
 
@@ -322,6 +321,5 @@ namespace Infragistics.Win.UltraWinGrid
 	public enum ChildRow
 	{
 		First,
-		Last,
 	}
 }

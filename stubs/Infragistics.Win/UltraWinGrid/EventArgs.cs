@@ -166,15 +166,12 @@ namespace Infragistics.Win.UltraWinGrid
 	/// </summary>
 	public class MultiCellOperationErrorInfo
 	{
-		public MultiCellOperationErrorInfo(MultiCellOperation operation, UltraGridCell cell)
+		public MultiCellOperationErrorInfo(MultiCellOperation operation)
 		{
 			this.Operation = operation;
-			this.Cell = cell;
 		}
 
 		public MultiCellOperation Operation { get; }
-
-		public UltraGridCell Cell { get; }
 	}
 
 	/// <summary>
@@ -182,27 +179,18 @@ namespace Infragistics.Win.UltraWinGrid
 	/// </summary>
 	public class ErrorEventArgs : CancelEventArgs
 	{
-		public ErrorEventArgs(ErrorType errorType, string errorText, MultiCellOperationErrorInfo multiCellOperationErrorInfo)
+		public ErrorEventArgs(ErrorType errorType, MultiCellOperationErrorInfo multiCellOperationErrorInfo)
 		{
 			this.ErrorType = errorType;
-			this.ErrorText = errorText;
 			this.MultiCellOperationErrorInfo = multiCellOperationErrorInfo;
 		}
 
 		public ErrorType ErrorType { get; }
-
-		public string ErrorText { get; }
 
 		public MultiCellOperationErrorInfo MultiCellOperationErrorInfo { get; }
 	}
 
 	public class BandEventArgs : EventArgs
 	{
-		public BandEventArgs(UltraGridBand band)
-		{
-			this.Band = band;
-		}
-
-		public UltraGridBand Band { get; }
 	}
 }

@@ -186,8 +186,6 @@ namespace Infragistics.Win.UltraWinGrid
 			this.layout = layout;
 		}
 
-		public int Count => this.bands.Count;
-
 		public UltraGridBand this[int index] => this.bands[index];
 
 		public UltraGridBand this[string key] => this.bands.FirstOrDefault(b => string.Equals(b.Key, key, StringComparison.OrdinalIgnoreCase))
@@ -230,7 +228,6 @@ namespace Infragistics.Win.UltraWinGrid
 
 		public void Add(UltraGridBand band)
 		{
-			if (band == null) throw new ArgumentNullException(nameof(band));
 			if (this.layout.Bands[0].IsPlaceholder && band.ParentIndex < 0)
 			{
 				this.layout.Bands.Replace(0, band);
@@ -400,8 +397,6 @@ namespace Infragistics.Win.UltraWinGrid
 	{
 		private readonly List<RowLayout> layouts = new List<RowLayout>();
 
-		public int Count => this.layouts.Count;
-
 		public void AddRange(RowLayout[] layouts)
 		{
 			this.layouts.AddRange(layouts);
@@ -425,10 +420,7 @@ namespace Infragistics.Win.UltraWinGrid
 	{
 		public RowLayout(string key)
 		{
-			this.Key = key;
 		}
-
-		public string Key { get; }
 
 		public RowLayoutColumnInfosCollection ColumnInfos { get; } = new RowLayoutColumnInfosCollection();
 
@@ -442,8 +434,6 @@ namespace Infragistics.Win.UltraWinGrid
 	public class RowLayoutColumnInfosCollection : IEnumerable<RowLayoutColumnInfo>
 	{
 		private readonly List<RowLayoutColumnInfo> infos = new List<RowLayoutColumnInfo>();
-
-		public int Count => this.infos.Count;
 
 		public void AddRange(RowLayoutColumnInfo[] infos)
 		{
@@ -471,8 +461,6 @@ namespace Infragistics.Win.UltraWinGrid
 
 		public RowLayoutColumnInfo(RowLayoutColumnInfoContext context, string key)
 		{
-			this.Context = context;
-			this.Key = key;
 		}
 
 		public RowLayoutColumnInfo(RowLayoutColumnInfoContext context, string key, int parentGroupIndex, DefaultableBoolean allowCellSizing)
@@ -486,10 +474,6 @@ namespace Infragistics.Win.UltraWinGrid
 		{
 			this.Band = band;
 		}
-
-		public RowLayoutColumnInfoContext Context { get; }
-
-		public string Key { get; }
 
 		internal UltraGridBand Band { get; set; }
 

@@ -116,11 +116,6 @@ namespace Infragistics.Win.UltraWinGrid
 
 			return cell;
 		}
-
-		internal bool TryGetMadeCell(UltraGridColumn column, out UltraGridCell cell)
-		{
-			return this.cells.TryGetValue(column, out cell);
-		}
 	}
 
 	/// <summary>
@@ -134,8 +129,6 @@ namespace Infragistics.Win.UltraWinGrid
 		{
 			this.row = row;
 		}
-
-		public int Count => this.row.Band.Columns.Count;
 
 		public UltraGridCell this[int index] => this.row.GetCell(this.row.Band.Columns[index]);
 
@@ -179,8 +172,6 @@ namespace Infragistics.Win.UltraWinGrid
 		public UltraGridRow Row { get; }
 
 		public UltraGridColumn Column { get; }
-
-		public UltraGridBand Band => this.Row.Band;
 
 		internal UltraGridBase Grid => this.Row.Grid;
 
@@ -447,8 +438,6 @@ namespace Infragistics.Win.UltraWinGrid
 		private readonly List<T> items = new List<T>();
 
 		public int Count => this.items.Count;
-
-		public T this[int index] => this.items[index];
 
 		/// <summary>
 		/// Unselects all.

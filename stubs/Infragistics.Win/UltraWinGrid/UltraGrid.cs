@@ -198,8 +198,6 @@ namespace Infragistics.Win.UltraWinGrid
 
 		internal bool IsDroppedDown => this.droppedDown;
 
-		internal bool IsInitializing => this.initCount > 0;
-
 		private UltraGridBand BaseBand => this.DisplayLayout.Bands[0];
 
 		#endregion
@@ -484,12 +482,11 @@ namespace Infragistics.Win.UltraWinGrid
 		#region Rows
 
 		/// <summary>
-		/// The first or last row in shown order, or null.
+		/// The first row in shown order, or null.
 		/// </summary>
 		public UltraGridRow GetRow(ChildRow child)
 		{
-			if (this.Rows.Count == 0) return null;
-			return child == ChildRow.First ? this.Rows[0] : this.Rows[this.Rows.Count - 1];
+			return this.Rows.Count == 0 ? null : this.Rows[0];
 		}
 
 		internal int GetVisibleIndex(UltraGridRow row)
@@ -562,7 +559,7 @@ namespace Infragistics.Win.UltraWinGrid
 			if (band != this.BaseBand || this.initCount > 0) return;
 			this.SortRows();
 			this.OnLayoutChanged();
-			this.AfterSortChange?.Invoke(this, new BandEventArgs(band));
+			this.AfterSortChange?.Invoke(this, new BandEventArgs());
 		}
 
 		#endregion
@@ -1032,7 +1029,7 @@ namespace Infragistics.Win.UltraWinGrid
 						continue;
 					}
 
-					var e = new ErrorEventArgs(ErrorType.MultiCellOperation, error, new MultiCellOperationErrorInfo(MultiCellOperation.Paste, cell));
+					var e = new ErrorEventArgs(ErrorType.MultiCellOperation, new MultiCellOperationErrorInfo(MultiCellOperation.Paste));
 					this.Error?.Invoke(this, e);
 					if (!e.Cancel) this.View.ShowCellError(cell, error);
 					return;

@@ -1,7 +1,6 @@
 // Stand-in for the Infragistics grid (Infragistics.Win.UltraWinTabControl), written from the callers in part 006.
 namespace Infragistics.Win.UltraWinTabControl
 {
-	using System;
 	using System.Collections;
 	using System.Collections.Generic;
 	using System.Linq;
@@ -22,7 +21,7 @@ namespace Infragistics.Win.UltraWinTabControl
 
 		public UltraTabControl()
 		{
-			this.Tabs = new UltraTabsCollection(this);
+			this.Tabs = new UltraTabsCollection();
 			this.strip.Height = this.strip.ItemSize.Height + 4;
 			this.strip.SelectedIndexChanged += (s, e) =>
 			{
@@ -96,44 +95,6 @@ namespace Infragistics.Win.UltraWinTabControl
 	{
 		private readonly List<UltraTab> tabs = new List<UltraTab>();
 
-		private readonly UltraTabControl control;
-
-		internal UltraTabsCollection(UltraTabControl control)
-		{
-			this.control = control;
-		}
-
-		public int Count => this.tabs.Count;
-
-		public UltraTab this[int index] => this.tabs[index];
-
-		public UltraTab this[string key] => this.tabs.FirstOrDefault(t => string.Equals(t.Key, key, StringComparison.Ordinal));
-
-		/// <summary>
-		/// Adds a tab with a new page of the same key.
-		/// </summary>
-		public UltraTab Add(string key, string text)
-		{
-			var tab = new UltraTab(key) { Text = text, TabPage = new UltraTabPageControl { Name = key, Dock = DockStyle.Fill } };
-			this.AddRange(new[] { tab });
-			return tab;
-		}
-
-		/// <summary>
-		/// Adds tabs; their pages join the control.
-		/// </summary>
-		public void AddRange(UltraTab[] tabs)
-		{
-			foreach (var tab in tabs)
-			{
-				tab.Control = this.control;
-				this.tabs.Add(tab);
-				if (tab.TabPage != null && !this.control.Controls.Contains(tab.TabPage)) this.control.Controls.Add(tab.TabPage);
-			}
-
-			this.control.Refresh(true);
-		}
-
 		public IEnumerator<UltraTab> GetEnumerator()
 		{
 			return this.tabs.GetEnumerator();
@@ -155,13 +116,6 @@ namespace Infragistics.Win.UltraWinTabControl
 		private bool visible = true;
 
 		private UltraTabPageControl tabPage;
-
-		public UltraTab(string key)
-		{
-			this.Key = key;
-		}
-
-		public string Key { get; }
 
 		internal UltraTabControl Control { get; set; }
 

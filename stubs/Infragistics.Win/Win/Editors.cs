@@ -21,11 +21,6 @@ namespace Infragistics.Win
 		public object DefaultOwner { get; internal set; }
 
 		/// <summary>
-		/// Whether the editor's cell is in edit mode.
-		/// </summary>
-		public bool IsInEditMode => this.Cell != null && this.Cell.IsInEditMode;
-
-		/// <summary>
 		/// The edited value while the cell is in edit mode, else the cell's value.
 		/// </summary>
 		public object Value

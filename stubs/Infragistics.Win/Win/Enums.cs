@@ -71,7 +71,6 @@ namespace Infragistics.Win
 		LessThan,
 		LessThanOrEqualTo,
 		GreaterThan,
-		GreaterThanOrEqualTo,
 	}
 }
 

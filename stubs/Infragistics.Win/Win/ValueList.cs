@@ -35,10 +35,6 @@ namespace Infragistics.Win
 	{
 		private string displayText;
 
-		public ValueListItem()
-		{
-		}
-
 		public ValueListItem(object dataValue)
 		{
 			this.DataValue = dataValue;
@@ -111,7 +107,7 @@ namespace Infragistics.Win
 
 		public ValueListItem Add(ValueListItem item)
 		{
-			this.items.Add(item ?? throw new ArgumentNullException(nameof(item)));
+			this.items.Add(item);
 			return item;
 		}
 
