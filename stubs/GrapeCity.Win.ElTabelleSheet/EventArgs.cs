@@ -239,7 +239,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 	}
 
 	/// <summary>
-	/// A cell value is about to change through the user interface;
+	/// A cell value is about to change (by editing or by code);
 	/// <see cref="CancelEventArgs.Cancel"/> keeps the old value, a handler that sets
 	/// <see cref="Value"/> changes what the cell takes.
 	/// </summary>
@@ -277,7 +277,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 	}
 
 	/// <summary>
-	/// A cell value changed through the user interface.
+	/// A cell value changed (by editing or by code).
 	/// </summary>
 	public class ValueChangedEventArgs : EventArgs
 	{

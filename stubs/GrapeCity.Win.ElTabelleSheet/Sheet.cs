@@ -14,9 +14,10 @@ namespace GrapeCity.Win.ElTabelleSheet
 	/// <summary>
 	/// A grid of cells under one or more rows of column headers and beside one or more columns of
 	/// row headers. Each cell shows its value through an editor (its own, else its row's, else its
-	/// column's, else plain text). Values changed through the user interface (editing, paste,
-	/// delete) raise <see cref="ValueChanging"/> and <see cref="ValueChanged"/>; values set by
-	/// code raise nothing.
+	/// column's, else plain text). A value that changes through the user interface (editing,
+	/// paste, delete) or through a cell's Value or Text set by code raises
+	/// <see cref="ValueChanging"/> and <see cref="ValueChanged"/>; loading a design, sorting and
+	/// adding or removing rows raise nothing.
 	/// </summary>
 	[ToolboxItem(true)]
 	public partial class Sheet : Control, ISupportInitialize
@@ -82,10 +83,10 @@ namespace GrapeCity.Win.ElTabelleSheet
 		/// <summary>Raised before editing of the active cell ends; can keep the editor open.</summary>
 		public event LeaveEditEventHandler LeaveEdit;
 
-		/// <summary>Raised before a value changes through the user interface; can keep the old value.</summary>
+		/// <summary>Raised before a cell value changes (by editing or by code); can keep the old value.</summary>
 		public event ValueChangingEventHandler ValueChanging;
 
-		/// <summary>Raised after a value changed through the user interface.</summary>
+		/// <summary>Raised after a cell value changed (by editing or by code).</summary>
 		public event ValueChangedEventHandler ValueChanged;
 
 		/// <summary>Raised before the active cell moves.</summary>
@@ -560,9 +561,13 @@ namespace GrapeCity.Win.ElTabelleSheet
 
 		internal void SetCellValue(int column, int row, object value)
 		{
+			if (!IsEditing(column, row))
+			{
+				UISetValue(column, row, value);
+				return;
+			}
 			CellDataAt(column, row, true).Value = value;
-			if (IsEditing(column, row))
-				_editEditor.SetControlText(_editControl, _editEditor.EditText(value));
+			_editEditor.SetControlText(_editControl, _editEditor.EditText(value));
 			Repaint();
 		}
 
@@ -580,8 +585,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 				_editEditor.SetControlText(_editControl, text ?? string.Empty);
 				return;
 			}
-			CellDataAt(column, row, true).Value = GetEditor(column, row).ParseText(text);
-			Repaint();
+			UISetValue(column, row, GetEditor(column, row).ParseText(text));
 		}
 
 		/// <summary>Editor that applies to the cell: its own, else its row's, else its column's.</summary>

@@ -175,7 +175,7 @@ namespace GrapeCity.Win.ElTabelleSheet
 		}
 
 		/// <summary>
-		/// Sets a value as the user's change: raises <see cref="ValueChanging"/> (which can keep the
+		/// Sets a value changed by editing or by code: raises <see cref="ValueChanging"/> (which can keep the
 		/// old value or set another) and <see cref="ValueChanged"/>; nothing happens when the value
 		/// is the same.
 		/// </summary>

@@ -4,6 +4,7 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using GrapeCity.Win.ElTabelleSheet;
+using Midarel.Entity;
 using Midarel.SFC;
 using Midarel.SFC.UI.Forms.Control;
 using VALRIVIA.Framework.Util;
@@ -159,6 +160,30 @@ namespace VALRIVIA.Tests.Tools
 		}
 
 		[Fact]
+		public void IncrementReachesTheModelAndAPastedNameInUseIsRefused()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Indoor60STDModelNo1"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditIncrementToolStripMenuItem").PerformClick();
+				Assert.Equal("MMU-USER-2", ((IndoorCapacity)sheet.Rows[2].Tag).Name);
+				Assert.True(ToolWindows.Item(window, "FileSaveToolStripMenuItem").Enabled);
+
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditCopyToolStripMenuItem").PerformClick();
+				Click(sheet, 1, 3);
+				Form box = ToolWindows.Answer(() => ToolWindows.Item(window, "EditPasteToolStripMenuItem").PerformClick(), b => b.DialogResult = DialogResult.OK);
+				Assert.Contains("This model name is already used.", box.GetType()
+					.GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+					.Where(f => f.FieldType == typeof(string)).Select(f => (string)f.GetValue(box)));
+				Assert.Equal("", sheet.GetText(1, 3));
+				Assert.Equal("", ((IndoorCapacity)sheet.Rows[3].Tag).Name);
+			}
+		}
+
+		[Fact]
 		public void CopiedCellsArePastedIntoTheSelectionAndCutCellsAreEmptiedByThePaste()
 		{
 			using (var window = Start())
@@ -178,6 +203,13 @@ namespace VALRIVIA.Tests.Tools
 				sheet.UIPaste();
 				Assert.Equal(new[] { "", "", "MMY-080", "MMY-100" }, Enumerable.Range(3, 4).Select(c => sheet.GetText(c, 3)));
 				Assert.Equal("MMY-080", sheet.GetText(3, 2));
+
+				// A name moved by cut and paste is not refused as in use by the cell it comes from.
+				sheet.UIReSelection(new Range(1, 2, 1, 2));
+				sheet.UICut();
+				sheet.UIReSelection(new Range(1, 3, 1, 3));
+				Assert.Null(ToolWindows.Answer(sheet.UIPaste, box => box.DialogResult = DialogResult.OK));
+				Assert.Equal(new[] { "", "MMY-180" }, new[] { 2, 3 }.Select(r => ((OutdoorCapacity)sheet.Rows[r].Tag).Name));
 			}
 		}
 

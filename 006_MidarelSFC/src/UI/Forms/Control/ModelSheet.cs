@@ -176,10 +176,8 @@ namespace Midarel.SFC.UI.Forms.Control
                     // 貼り付け範囲を取得
                     var selectRange = this.GetActiveSelection();
 
-                    // 文字列を貼り付け
-                    this.PasteText(selectRange, pasteData, isExcel);
-
-                    // 切取貼付時を行う
+                    // 切取貼付時を行う: the cut cells are emptied before the paste, so a moved
+                    // name is not refused as already used by the cell it comes from.
                     if (_isCut)
                     {
                         // 切取対象を空白にする
@@ -188,6 +186,9 @@ namespace Midarel.SFC.UI.Forms.Control
                         // 切取フラグをOFF
                         _isCut = false;
                     }
+
+                    // 文字列を貼り付け
+                    this.PasteText(selectRange, pasteData, isExcel);
 
                     break;
                 default:
