@@ -1,5 +1,4 @@
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using VALRIVIA.Framework.Globalization.Localizer;
 using VALRIVIA.Framework.UI.Forms.Control;
@@ -39,10 +38,7 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Equal(DialogResult.No, result);
 				Assert.NotNull(box);
 				Assert.Equal("Mail settings", box.Text);
-				Assert.Contains("Overwrite the file?", box.GetType()
-					.GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
-					.Where(f => f.FieldType == typeof(string))
-					.Select(f => (string)f.GetValue(box)));
+				Assert.Contains("Overwrite the file?", Tools.ToolWindows.Texts(box));
 			}
 		}
 	}

@@ -1,5 +1,4 @@
 using System;
-using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -7,7 +6,6 @@ using GrapeCity.Win.ElTabelleSheet;
 using Midarel.Entity;
 using Midarel.SFC;
 using Midarel.SFC.UI.Forms.Control;
-using VALRIVIA.Framework.Util;
 using Xunit;
 using Range = GrapeCity.Win.ElTabelleSheet.Range;
 
@@ -23,9 +21,7 @@ namespace VALRIVIA.Tests.Tools
 		public ModelEditorWindowTests()
 		{
 			ToolWindows.InstallCulture();
-			string modelList = Path.Combine(AppUtils.GetAppPath(), AppUtils.GetAppSetting("Model"));
-			Directory.CreateDirectory(Path.GetDirectoryName(modelList));
-			File.Copy(Path.Combine(AppUtils.GetAppPath(), "Data", "Tools", "Model.xml"), modelList, true);
+			ToolWindows.InstallModelList();
 		}
 
 		public void Dispose()
@@ -175,9 +171,7 @@ namespace VALRIVIA.Tests.Tools
 				ToolWindows.Item(window, "EditCopyToolStripMenuItem").PerformClick();
 				Click(sheet, 1, 3);
 				Form box = ToolWindows.Answer(() => ToolWindows.Item(window, "EditPasteToolStripMenuItem").PerformClick(), b => b.DialogResult = DialogResult.OK);
-				Assert.Contains("This model name is already used.", box.GetType()
-					.GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
-					.Where(f => f.FieldType == typeof(string)).Select(f => (string)f.GetValue(box)));
+				Assert.Contains("This model name is already used.", ToolWindows.Texts(box));
 				Assert.Equal("", sheet.GetText(1, 3));
 				Assert.Equal("", ((IndoorCapacity)sheet.Rows[3].Tag).Name);
 			}

@@ -1,9 +1,7 @@
 using System;
-using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Midarel.SFC;
-using VALRIVIA.Framework.Util;
 using Xunit;
 
 namespace VALRIVIA.Tests.Tools
@@ -18,9 +16,7 @@ namespace VALRIVIA.Tests.Tools
 		public ToolStartTests()
 		{
 			ToolWindows.InstallCulture();
-			string modelList = Path.Combine(AppUtils.GetAppPath(), AppUtils.GetAppSetting("Model"));
-			Directory.CreateDirectory(Path.GetDirectoryName(modelList));
-			File.Copy(Path.Combine(AppUtils.GetAppPath(), "Data", "Tools", "Model.xml"), modelList, true);
+			ToolWindows.InstallModelList();
 		}
 
 		public void Dispose()

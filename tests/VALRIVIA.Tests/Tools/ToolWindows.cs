@@ -37,6 +37,21 @@ namespace VALRIVIA.Tests.Tools
 			Directory.Delete(ConfigFolder, true);
 		}
 
+		/// <summary>Puts the model list the tools ship where the model editor reads and saves it.</summary>
+		internal static void InstallModelList()
+		{
+			string modelList = Path.Combine(AppUtils.GetAppPath(), AppUtils.GetAppSetting("Model"));
+			Directory.CreateDirectory(Path.GetDirectoryName(modelList));
+			File.Copy(Path.Combine(AppUtils.GetAppPath(), "Data", "Tools", "Model.xml"), modelList, true);
+		}
+
+		/// <summary>The strings a message box holds (its text among them), as Mono's box keeps them in fields.</summary>
+		internal static IEnumerable<string> Texts(Form box)
+		{
+			return box.GetType().GetFields(BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+				.Where(f => f.FieldType == typeof(string)).Select(f => (string)f.GetValue(box));
+		}
+
 		/// <summary>The menu or tool item of that name on the window's strips.</summary>
 		internal static ToolStripItem Item(Form window, string name)
 		{
