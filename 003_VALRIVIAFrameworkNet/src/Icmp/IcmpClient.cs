@@ -49,8 +49,8 @@ namespace VALRIVIA.Framework.Net.Icmp
 		}
 
 		/// <summary>
-		/// A string that is not an IP literal is resolved by DNS and the first returned address is
-		/// used.
+		/// A string that is not an IP literal is resolved by DNS and the first returned IPv4 address
+		/// is used, or the first address when there is none.
 		/// </summary>
 		public IcmpClient( string serverAddress )
 		{
@@ -62,7 +62,8 @@ namespace VALRIVIA.Framework.Net.Icmp
 			}
 			catch( FormatException )
 			{
-				ipAddress = System.Net.Dns.GetHostEntry( serverAddress ).AddressList[ 0 ];
+				System.Net.IPAddress[] addresses = System.Net.Dns.GetHostEntry( serverAddress ).AddressList;
+				ipAddress = Array.Find( addresses, delegate( System.Net.IPAddress a ) { return a.AddressFamily == AddressFamily.InterNetwork; } ) ?? addresses[ 0 ];
 			}
 			_serverAddress = new System.Net.IPEndPoint( ipAddress, 0 );
 		}
