@@ -56,9 +56,11 @@ namespace VALRIVIA.Framework.Net.InternetTime
 					}
 					catch (FormatException)
 					{
-						// Uses only the first resolved address. The socket is IPv4, so an IPv6
-						// first entry fails at Connect.
-						ipAddress = Dns.GetHostEntry(Server).AddressList[0];
+						// Uses the first resolved IPv4 address, since the socket is IPv4, or the
+						// first address when there is none.
+						IPAddress[] addresses = Dns.GetHostEntry(Server).AddressList;
+						ipAddress = Array.Find(addresses,
+							delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
 					}
 
 					soc.SetSocketOption(SocketOptionLevel.Socket, 
