@@ -45,7 +45,8 @@ namespace VALRIVIA.Framework.Net.InternetTime
 					catch( FormatException )
 					{
 						// ドメイン名として名前解決します。
-						addr = Dns.GetHostEntry( Server ).AddressList[ 0 ];
+						IPAddress[] addresses = Dns.GetHostEntry( Server ).AddressList;
+						addr = Array.Find( addresses, delegate( IPAddress a ) { return a.AddressFamily == AddressFamily.InterNetwork; } ) ?? addresses[ 0 ];
 					}
 					// データを送受信するときのタイムアウト ミリ秒を設定します。
 					so.SetSocketOption( SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeout, Timeout );
