@@ -71,10 +71,10 @@ namespace VALRIVIA.Framework.Net.Mail
 
 		public MailAddress(string eMailAddress)
 		{
-			// The friendly name is either a quoted run or a single whitespace character. Input
-			// without one of these, or without '@', does not match, and all three parts stay empty
-			// strings.
-			Regex r = new Regex(@"(?:""(?<friendly>[^""]*)""|(?<friendly>\s))" + 
+			// The optional friendly name is either a quoted run or a single whitespace character,
+			// and the address may sit in angle brackets. Input without '@' does not match, and all
+			// three parts stay empty strings.
+			Regex r = new Regex(@"(?:""(?<friendly>[^""]*)""|(?<friendly>\s))?\s*<?" + 
 				@"(?<user>[^<]*)\@(?<domain>[^>]*)");
 			Match m = r.Match(eMailAddress);
 
