@@ -18,10 +18,9 @@ namespace VALRIVIA.Framework.Net.Mail
 		}
 
 		/// <summary>
-		/// The empty default string still goes through Add and adds one address whose parts are all
-		/// empty.
+		/// The default constructor starts with an empty list.
 		/// </summary>
-		public MailAddresses() : this("")
+		public MailAddresses()
 		{
 		}
 
