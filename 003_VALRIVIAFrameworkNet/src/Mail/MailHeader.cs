@@ -115,7 +115,7 @@ namespace VALRIVIA.Framework.Net.Mail
 
 		public void CopyTo(MailHeader array, int index)
 		{
-			base.CopyTo(array.ToArray(), index);
+			array.SetRange(index, this);
 		}
 
 		public byte[] GetBytes()
@@ -126,7 +126,19 @@ namespace VALRIVIA.Framework.Net.Mail
 
 		public string Remove(HeaderLabelType type)
 		{
-			return Remove(Convert.ToString(ValueAttribute.GetValueAttribute(type)));
+			string label = Convert.ToString(ValueAttribute.GetValueAttribute(type));
+			string removedLabel = null;
+
+			for(int i = base.Count - 1; i >= 0; i--)
+			{
+				if(this[i].StartsWith(label))
+				{
+					removedLabel = this[i];
+					base.RemoveAt(i);
+				}
+			}
+
+			return removedLabel;
 		}
 
 		/// <summary>
