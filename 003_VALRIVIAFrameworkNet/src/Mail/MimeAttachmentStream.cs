@@ -39,7 +39,7 @@ namespace VALRIVIA.Framework.Net.Mail
 		/// Opens with FileMode.Open, so a missing file throws here.
 		/// </summary>
 		public MimeAttachmentStream(string fileName, string charset)
-			: this(new FileStream(fileName, FileMode.Open), 
+			: this(new FileStream(fileName, FileMode.Open, FileAccess.Read), 
 				fileName, ContentType.None, ContentEncoding.Base64, charset)
 		{
 		}
