@@ -200,6 +200,7 @@ namespace VALRIVIA.Framework.Net
 			while (actualRead < count)
 			{
 				int read = Read(buffer, offset + actualRead, count - actualRead);
+				if (!fill) return read;
 				if (read == 0)
 				{
 					// put data recieved back if the whole read buffer was not filled because of EndOfStreamException will.
@@ -367,6 +368,7 @@ namespace VALRIVIA.Framework.Net
 		/// <returns>A value indicating the new position within the current stream.</returns>
 		public override long Seek(long offset, SeekOrigin origin)
 		{
+			_memory = new MemoryStream();
 			return CoreStream.Seek(offset, origin);
 		}
 
