@@ -126,9 +126,10 @@ namespace VALRIVIA.Framework.Net.Sockets
     public ushort GetCheckSum()
     {
       byte[] buffer=ToByteArray();
-      // The number of 16-bit words, rounded up. For 40 bytes this gives 20; an odd length would
-      // read past the array and throw.
+      // The number of 16-bit words, rounded up. For 40 bytes this gives 20; an odd length is
+      // padded with a zero byte.
       int size=System.Convert.ToInt32(System.Math.Ceiling(System.Convert.ToDouble(PacketSize)/2));
+      System.Array.Resize(ref buffer,size*2);
       ushort[] usBuffer=new ushort[size];
       int offset=0;
 
