@@ -177,20 +177,20 @@ namespace VALRIVIA.Framework.Net.Sockets
       _serviceType=buffer[1];
 
       byte[] packetLength=new byte[2];
-      // Reads from index 1, so it covers the service type byte and byte 2. BitConverter also uses
-      // host order, not network order.
-      Array.Copy(buffer,1,packetLength,0,packetLength.Length);
-      _packetLength=System.BitConverter.ToUInt16(packetLength,0);
+      // Reads bytes 2 and 3 in network order.
+      Array.Copy(buffer,2,packetLength,0,packetLength.Length);
+      _packetLength=(ushort)((packetLength[0]<<8)|packetLength[1]);
 
       byte[] identifier=new byte[2];
       Array.Copy(buffer,4,identifier,0,identifier.Length);
+      _identifier=(ushort)((identifier[0]<<8)|identifier[1]);
 
-      // Only byte 6 is turned into a binary string; the digits are parsed as decimal numbers, so
-      // the values are the bit patterns read as decimal, not the field values.
-      string flag=System.Convert.ToString(System.Convert.ToInt32(buffer[6]),2);
+      // Bytes 6 and 7 are turned into a binary string; the first 3 digits are the flags and the
+      // remaining 13 are the fragment offset, both parsed as binary.
+      string flag=System.Convert.ToString((buffer[6]<<8)|buffer[7],2);
       flag=flag.PadLeft(16,'0');
-      _flag=System.Convert.ToByte(flag.Substring(0,3));
-      _fragmentOffset=System.Convert.ToUInt16(flag.Substring(3));
+      _flag=System.Convert.ToByte(flag.Substring(0,3),2);
+      _fragmentOffset=System.Convert.ToUInt16(flag.Substring(3),2);
 
       // The TTL at byte 8 is the only field Ping.Send reads from this header.
       _ttl=buffer[8];
