@@ -137,12 +137,18 @@ namespace VALRIVIA.Framework.Net.Telnet
 
 		private void AsyncCallbackExecute(IAsyncResult ar)
 		{
-			// EndInvoke rethrows any exception from Execute here on the callback thread, so
-			// EndExecute is not raised in that case.
-			Segment result = ((ExecuteDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			// EndInvoke rethrows any exception from Execute here on the callback thread; it is
+			// passed on to EndExecute instead of a result.
+			Segment result = null;
+			Exception error = null;
+			try {
+				result = ((ExecuteDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			} catch (Exception ex) {
+				error = ex;
+			}
 			object state = ar.AsyncState;
 			if (EndExecute!=null) {
-				EndExecute(this, new SegmentEventArgs(result, null, state));
+				EndExecute(this, new SegmentEventArgs(result, error, state));
 			}
 		}
 	}
