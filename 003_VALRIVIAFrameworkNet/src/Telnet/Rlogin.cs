@@ -139,10 +139,15 @@ namespace VALRIVIA.Framework.Net.Telnet
 
 		private void AsyncCallbackLogin(IAsyncResult ar)
 		{
-			((LoginDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			Exception error = null;
+			try {
+				((LoginDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			} catch (Exception ex) {
+				error = ex;
+			}
 			object state = ar.AsyncState;
 			if (EndLogin != null) {
-				EndLogin(this, new ExceptionEventArgs(state, null));
+				EndLogin(this, new ExceptionEventArgs(state, error));
 			}
 		}
 
