@@ -109,10 +109,21 @@ namespace VALRIVIA.Framework.Net.Telnet
 
 		private void AsyncCallbackExecute(IAsyncResult ar)
 		{
-			Segment result = ((ExecuteDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			Segment result = null;
+			Exception error = null;
+			try {
+				result = ((ExecuteDelegate)((AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+			} catch (Exception ex) {
+				error = ex;
+			}
 			object state = ar.AsyncState;
 			if (EndExecute!=null) {
-				EndExecute(this, new SegmentEventArgs(result, null, state));
+				SegmentEventArgs args = new SegmentEventArgs(result, error, state);
+				if (_synchronizingObject != null) {
+					_synchronizingObject.BeginInvoke(EndExecute, new object[] { this, args });
+				} else {
+					EndExecute(this, args);
+				}
 			}
 		}
 	}
