@@ -370,7 +370,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 
             // Focus moves on only when the length equals MaxLength exactly; with MaxLength zero
             // this never happens.
-            if (ExitOnLastChar &&
+            if (ExitOnLastChar && Focused &&
                 Text != null && Text.Length > 0 && MaxLength > 0 &&
                 Text.Length == MaxLength)
             {
