@@ -18,6 +18,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
         private bool _propertiesValid;
         private bool _setFocusOnError;
         private string _validationGroup;
+        private AbstractForm _registeredForm;
 
         /// <summary>
         /// 検証を行うコントロールの名前を取得または設定します。
@@ -159,7 +160,28 @@ namespace VALRIVIA.Framework.UI.Forms.Control
             if (form != null)
             {
                 form.Validators.Add(this);
+                _registeredForm = form;
             }
+        }
+
+        /// <summary>
+        /// 親が変更されたときに、以前のフォームの一覧から自身を削除し、新しい最上位のフォームに登録し直します。
+        /// </summary>
+        /// <param name="e">イベント データを格納している<c>EventArgs</c></param>
+        protected override void OnParentChanged(EventArgs e)
+        {
+            if (_registeredForm != null)
+            {
+                _registeredForm.Validators.Remove(this);
+                _registeredForm = null;
+            }
+            AbstractForm form = TopLevelControl as AbstractForm;
+            if (Created && form != null)
+            {
+                form.Validators.Add(this);
+                _registeredForm = form;
+            }
+            base.OnParentChanged(e);
         }
 
         /// <summary>
