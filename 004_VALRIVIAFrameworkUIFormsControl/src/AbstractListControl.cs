@@ -95,7 +95,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			RelocateControls();
 		}
 
-		protected void RelocateControls()
+		protected internal void RelocateControls()
 		{
 			for (int i = 0; i <= Controls.Count - 1;i++)
 			{

@@ -43,7 +43,15 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		public object this[int index]
 		{
 			get { return _list[index]; }
-			set { _list[index] = value; }
+			set
+			{
+				ListItem item = (ListItem)value;
+				_owner.Controls.RemoveAt(index);
+				_owner.AddControl(item);
+				_owner.Controls.SetChildIndex(_owner.Controls[_owner.Controls.Count - 1], index);
+				_owner.RelocateControls();
+				_list[index] = value;
+			}
 		}
 
 		public object SyncRoot
@@ -77,9 +85,11 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 
 		public void AddRange(ListItem[] items)
 		{
-			// AddRange, Insert and the indexer setter change the list without creating or moving
-			// child controls, so later index-based removals can act on the wrong control.
-			_list.AddRange(items);
+			// Each item gets its child control through _Add, so the two lists stay aligned.
+			foreach (ListItem item in items)
+			{
+				_Add(item);
+			}
 		}
 
 		public void Clear()
@@ -132,6 +142,9 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 
 		private void _Insert(int index, object value)
 		{
+			_owner.AddControl((ListItem)value);
+			_owner.Controls.SetChildIndex(_owner.Controls[_owner.Controls.Count - 1], index);
+			_owner.RelocateControls();
 		    _list.Insert(index, value);
 		}
 
