@@ -27,9 +27,9 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			{
 				ListItem item = (ListItem)value;
 				
-				// The value is always written as null, so Value is lost after designer
-				// serialization and only Text and Enabled remain.
-				return new InstanceDescriptor(value.GetType().GetConstructor(new Type[] {typeof(string), typeof(object), typeof(bool)}), new object[] { item.Text, null, item.Enabled}, true);
+				// Text, Value and Enabled are written, so all three remain after designer
+				// serialization.
+				return new InstanceDescriptor(value.GetType().GetConstructor(new Type[] {typeof(string), typeof(object), typeof(bool)}), new object[] { item.Text, item.Value, item.Enabled}, true);
 			}
 			else
 			{
