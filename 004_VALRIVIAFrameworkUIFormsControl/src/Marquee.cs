@@ -17,6 +17,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
         private Boolean _showBackgroundImage;
         private ArrowDirection _movingDirection = ArrowDirection.Up;
         private Boolean _isMouseDown;
+        private Boolean _resumeScroll;
         private Point _location;
 
         [Category("フレームワーク拡張")]
@@ -61,9 +62,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
             _items = new MarqueeItemCollection();
             _items.CollectionChanged += Items_OnCollectionChanged;
 
-            // System.Timers.Timer raises Elapsed on a thread-pool thread, so PositionItems runs
-            // off the UI thread.
+            // Once the handle exists, Elapsed is marshalled to the UI thread through
+            // SynchronizingObject, so PositionItems runs there together with painting and layout.
             _timer = new System.Timers.Timer();
+            _timer.SynchronizingObject = this;
             _timer.Elapsed += Timer_Elapsed;
             _timer.Interval = 25;
             _timer.Enabled = true;
@@ -105,6 +107,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
             _isMouseDown = true;
             // Dragging stops the timer so that only mouse movement moves the items until the
             // button is released.
+            _resumeScroll = _resumeScroll || _timer.Enabled;
             _timer.Enabled = false;
             Cursor = Cursors.Hand;
         }
@@ -133,7 +136,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
             _isMouseDown = false;
             // Releasing always goes back to upward scrolling, even after a downward drag.
             _movingDirection = ArrowDirection.Up;
-            _timer.Enabled = true;
+            if (_resumeScroll) {
+                _timer.Enabled = true;
+            }
+            _resumeScroll = false;
             Cursor = Cursors.Default;
         }
 
@@ -190,6 +196,14 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
 
             RecalculateItems();
             Invalidate();
+        }
+
+        protected override void Dispose(Boolean disposing) {
+            if (disposing) {
+                _timer.Elapsed -= Timer_Elapsed;
+                _timer.Dispose();
+            }
+            base.Dispose(disposing);
         }
         #endregion
 
