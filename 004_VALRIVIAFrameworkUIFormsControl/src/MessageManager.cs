@@ -56,9 +56,9 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		public MessageManager(Form owner, ResourceCollection resource)
 		{
             this._owner = owner;
-			// Assigned directly, not through Resource, so a collection passed to the constructor
-			// is not sorted here.
-			this._resource = resource;
+			// Assigned through Resource, so a collection passed to the constructor
+			// is sorted here.
+			this.Resource = resource;
 		}
 
         /// <summary>
