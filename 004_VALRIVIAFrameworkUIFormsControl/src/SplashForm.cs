@@ -232,6 +232,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
             if (this._thread == null)
             {
                 this._type = type;
+                this._ready = new ManualResetEvent(false);
                 this._thread = new Thread(new ThreadStart(this.ServiceWorkerMethod));
                 // A background thread, so an open splash never keeps the process alive. Windows
                 // Forms needs an STA thread.
@@ -245,6 +246,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
         {
             if (this._thread != null)
             {
+                this._ready.WaitOne();
                 if (this._window != null)
                 {
                     if (this._window.InvokeRequired)
@@ -282,13 +284,21 @@ namespace VALRIVIA.Framework.UI.Forms.Control
                 // here. IsAbout false keeps clicks from closing the splash. Application.Run blocks
                 // until the window closes.
                 this._window.IsAbout = false;
-                Application.Run(this._window);
+                IntPtr handle = this._window.Handle;
+                SplashForm window = this._window;
+                this._ready.Set();
+                Application.Run(window);
+            }
+            else
+            {
+                this._ready.Set();
             }
         }
 
         private Type _type;
         private SplashForm _window;
         private Thread _thread;
+        private ManualResetEvent _ready;
         #endregion
     }
     #endregion
