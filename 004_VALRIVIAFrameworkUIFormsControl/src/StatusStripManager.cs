@@ -26,7 +26,15 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		public ControlMappingCollection Controls
 		{
 			get { return this._controls; }
-			set { this._controls = value; }
+			set
+			{
+				this._controls = value;
+				if (this._instance != null)
+				{
+					// Keeps the status label used by the grid handler in step with these controls.
+					this._instance.GetType().GetProperty("StatusStripItem").SetValue(this._instance, this.StatusStripItem, null);
+				}
+			}
 		}
 
 		/// <summary>
