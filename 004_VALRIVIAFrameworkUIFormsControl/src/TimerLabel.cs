@@ -68,5 +68,16 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			    Value = value;
 			}
 		}
+
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && this._timer != null)
+			{
+				this._timer.Stop();
+				this._timer.Elapsed -= new System.Timers.ElapsedEventHandler(OnTimerElapsed);
+				this._timer.Dispose();
+			}
+			base.Dispose(disposing);
+		}
 	}
 }
