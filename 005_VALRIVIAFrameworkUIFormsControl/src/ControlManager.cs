@@ -277,7 +277,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					for (int r = 0; r <= control.MaxRows - 1; r++)
 					{
 						ResourceEntity entityRow = GetEntity(control.Rows[r]);
-						if (entityRow != null)
+						if (entityRow != null && c == 0)
 						{
 							if (string.IsNullOrEmpty(entityRow.Text) == false || entityRow.Items != null)
 							{
@@ -614,9 +614,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					// Text is copied even when it is null, so an entry that only sets Enabled or
-					// Visible also overwrites the caption.
-					editor.Text = entity.Text;
+					// Text is copied only when it is set, so an entry that only sets Enabled or
+					// Visible keeps the caption.
+					if (entity.Text != null)
+						editor.Text = entity.Text;
 					column.Editor = editor;
 				}
 			}
@@ -626,7 +627,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					editor.Text = entity.Text;
+					if (entity.Text != null)
+						editor.Text = entity.Text;
 					column.Editor = editor;
 				}
 			}
@@ -636,7 +638,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					editor.Text = entity.Text;
+					if (entity.Text != null)
+						editor.Text = entity.Text;
 					column.Editor = editor;
 				}
 			}
@@ -694,7 +697,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				ElTabelleEditors.CheckBoxEditor editor = (ElTabelleEditors.CheckBoxEditor)column.Editor.Clone();
 				if (entity != null)
 				{
-					editor.Text = entity.Text;
+					if (entity.Text != null)
+						editor.Text = entity.Text;
 					column.Editor = editor;
 				}
 			}
@@ -861,7 +865,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				{
 					// Input editors receive the resource text as the cell value. The editor itself
 					// is not reassigned.
-					control.CellValue = entity.Text;
+					if (entity.Text != null)
+						control.CellValue = entity.Text;
 				}
 			}
 			else if (control.CellEditor is ElTabelleEditors.NumberEditor)
@@ -870,7 +875,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					control.CellValue = entity.Text;
+					if (entity.Text != null)
+						control.CellValue = entity.Text;
 				}
 				
 				// Number cells always get the current culture's separators and are reassigned,
@@ -884,7 +890,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					control.CellValue = entity.Text;
+					if (entity.Text != null)
+						control.CellValue = entity.Text;
 				}
 			}
 			else if (control.CellEditor is ElTabelleEditors.MaskEditor)
@@ -893,7 +900,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				
 				if (entity != null)
 				{
-					control.CellValue = entity.Text;
+					if (entity.Text != null)
+						control.CellValue = entity.Text;
 				}
 			}
 			else if (control.CellEditor is ElTabelleEditors.LabelEditor)
