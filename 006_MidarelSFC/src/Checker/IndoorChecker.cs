@@ -409,7 +409,7 @@ namespace Midarel.SFC.Checker
                     }
                     else
                     {
-                        if (outdoor.UnitType == UnitTypes.WaterCooledEngine ? connCapacity.UnitType.HasFlag(UnitTypes.ModelingMultiV) || connCapacity.UnitType.HasFlag(UnitTypes.WaterCooledEngine)
+                        if (outdoor.UnitType == UnitTypes.WaterCooledEngine ? !(connCapacity.UnitType.HasFlag(UnitTypes.ModelingMultiV) || connCapacity.UnitType.HasFlag(UnitTypes.WaterCooledEngine))
                            : connCapacity.UnitType.HasNotFlag(outdoor.UnitType))
                         {
                             var indoorModelTypeName = Equipment.GetIndoorModel(indoor.ModelType).GetOrDefault(x => x.Name, indoor.ModelType.ToString());
