@@ -212,7 +212,7 @@ namespace Midarel.SFC.Grids
             this.BaseGrid.GetDataRows(false).FirstOrDefault(r => r.GetValue("Type", EngineerFileObjectType.None) == current.Type.GetEnabledLinkType())
                 .ExistAction(r =>
                 {
-                    r.SetEnabled(current.Use);
+                    r.SetEnabled(current.Use && r.GetValue("Type", EngineerFileObjectType.None).IsEnable(this.SystemDefault));
 
                     // A disabled linked row is also cleared, so a dependent type cannot stay used
                     // once the row it depends on is off.
