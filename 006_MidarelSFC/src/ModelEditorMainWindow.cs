@@ -194,6 +194,7 @@ namespace Midarel.SFC
             try
             {
                 this.ActiveChild?.Cut();
+                this.IsSaved = false;
             }
             catch (Exception ex)
             {
