@@ -102,6 +102,9 @@ namespace Midarel.SFC.UI.Forms.Control
                 // Only the Address column is checked; other columns pass through unchanged.
                 if (!e.Cell.Column.Key.IsKeyword(nameof(AddressViewModel.Address))) { return; }
 
+                // 値変更前のアドレスを記録
+                BeforeAddress = Convert.ToInt32(e.Cell.Value);
+
                 // A non-integer value or zero skips the duplicate check. The editors show null as
                 // "0", so an unset address never counts as a duplicate.
                 if (!(e.NewValue is int newAddress) || newAddress == 0) { return; }
@@ -115,9 +118,6 @@ namespace Midarel.SFC.UI.Forms.Control
                     ShowMessage(MessageID.頭文字操作卓遠隔リレー制御装置の同区分_同アドレスは設定済みです, MessageBoxIcon.Warning);
                     e.Cancel = true;
                 }
-
-                // 値変更前のアドレスを記録
-                BeforeAddress = Convert.ToInt32(e.Cell.Value);
             }
             catch (Exception ex)
             {
@@ -138,7 +138,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 if (e.Cell.Row.HiddenResolved) { return; }
 
                 // アドレス採番を実行
-                if (!IsRunning) { Settings.NumberingInterfaceAddress(); }
+                Settings.NumberingInterfaceAddress();
 
                 // Change events are raised only outside a run. During a run, only the numbering
                 // above happens.
