@@ -92,8 +92,8 @@ namespace Midarel.SFC.UI.Forms.Control
             this.BaseTableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 27.65095F));
             this.BaseTableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.64773F));
             this.BaseTableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 38.70132F));
-            this.BaseTableLayoutPanel.Controls.Add(this.ParentIndoorGroupBox, 0, 0);
-            this.BaseTableLayoutPanel.Controls.Add(this.LineAddressGroupBox, 0, 0);
+            this.BaseTableLayoutPanel.Controls.Add(this.ParentIndoorGroupBox, 2, 0);
+            this.BaseTableLayoutPanel.Controls.Add(this.LineAddressGroupBox, 1, 0);
             this.BaseTableLayoutPanel.Controls.Add(this.TccLinkGroupBox, 0, 0);
             this.BaseTableLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill;
             this.BaseTableLayoutPanel.Location = new System.Drawing.Point(0, 0);
