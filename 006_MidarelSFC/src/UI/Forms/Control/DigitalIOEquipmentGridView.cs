@@ -276,6 +276,8 @@ public partial class DigitalIOEquipmentGridView : AbstractGridView
         // Validation covers every selected row before anything is added. If it throws, nothing is
         // copied.
         this.ValidateCopy(); // コピー前のバリデートチェック
+        if (this.MaxDigitalIOEquipment < this.Settings.DigitalIOEquipmentSettings.Count + (this.Grid.GetSelectedRows(false).Count() * count))
+            throw new ApplicationException(this.GetMessage(MessageID.W2006, this.MaxDigitalIOEquipment));
 
         // イベントは抑止しない(行追加によるメニュー操作の有効化を行うため)
         this.TryBeginUpdate(() =>
@@ -288,7 +290,7 @@ public partial class DigitalIOEquipmentGridView : AbstractGridView
                 var item = this.SourceItems[r.Index];
 
                 // コピー対象の設定項目をコピーしてプロパティに追加するメソッドを呼び出す
-                for (var i = 0; i < count; i++) this.Copy(item);
+                this.Copy(item, count);
             });
 
             // グリッドのデータソースを更新する
