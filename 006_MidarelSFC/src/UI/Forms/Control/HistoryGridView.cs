@@ -112,7 +112,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 var name = this.CountrySettingManager.GetSystemName(v.SystemType);
                 // A row shows only for the current country, and a model marked SecretOnly shows
                 // only in restricted mode.
-                e.Row.Hidden = v.Country != Country.Current || (model.SecretOnly && !this.IsSecretMode);
+                e.Row.Hidden = v.Country != Country.Current || (model?.SecretOnly == true && !this.IsSecretMode);
                 e.Row.Cells["FullSystemName"].Value = this.GetMessage(MessageID.システム機種名, name, model?.ModelName);
             }
             catch (Exception ex) { this.ShowException(ex); }
