@@ -1046,7 +1046,7 @@ namespace Midarel.SFC.UI.Forms.Control {
                 this.Grid.DataSource = this.SourceItems.Concat(
                     new[] { new IndoorCapacityViewModel(capacity) }).ToArray();
 
-                var lastIndex = this.Grid.Rows.LastOrDefault()?.VisibleIndex ?? 0;
+                var lastIndex = this.Grid.Rows.LastOrDefault()?.Index ?? 0;
                 this.Grid.ActiveRow = this.Grid.Rows[lastIndex];
             }
             finally
