@@ -288,7 +288,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 this.OutdoorCapacityGrid.DataSource = this.SourceItems.Concat(new[] { new OutdoorCapacityViewModel(capacity) }).ToArray();
 
                 // 最終行にアクティブを移動する
-                var lastIndex = this.Grid.Rows.LastOrDefault()?.VisibleIndex ?? 0;
+                var lastIndex = this.Grid.Rows.LastOrDefault()?.Index ?? 0;
                 // At least one row exists after the new item is appended, so the fallback of 0
                 // applies only to an empty Rows collection.
                 this.Grid.ActiveRow = this.Grid.Rows[lastIndex];
