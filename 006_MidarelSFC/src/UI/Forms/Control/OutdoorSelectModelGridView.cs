@@ -116,11 +116,11 @@ namespace Midarel.SFC.UI.Forms.Control
 
                 List<OutdoorCapacity> outdoor = Parameter.GetOutdoorCapacites(type);
                 // Sorting comes before filtering, so the rows keep series order.
-                // useCapacityEquipment only changes the sort order; capacity models are always
-                // dropped on the next line.
+                // useCapacityEquipment changes the sort order, and capacity models are dropped on
+                // the next line unless it is true.
                 outdoor.Sort(new CompareOutdoorSeriesNo(useCapacityEquipment));
 
-                var target = outdoor.Where(x => x.IsCapacityModel == false);
+                var target = outdoor.Where(x => useCapacityEquipment || x.IsCapacityModel == false);
 
                 // フィルタリング
                 target = string.IsNullOrWhiteSpace(filterText) ? target : target.Where(x => x.Name.HasKeyIndexOf(filterText));
