@@ -479,7 +479,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     else
                     {
                         // 全角文字あり > 元の値に戻す
-                        this.Grid.PerformAction(UltraGridAction.ExitEditMode);
+                        this.Grid.ActiveCell.EditorResolved.Value = this.OldActiveCellValue;
                     }
                 }
             }
