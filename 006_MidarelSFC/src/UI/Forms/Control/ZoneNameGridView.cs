@@ -260,6 +260,10 @@ namespace Midarel.SFC.UI.Forms.Control
             }
 
             ValidateCopy();
+            if (MaxUnitCount < TargetSource.Count + Grid.GetSelectedRows().Count() * count)
+            {
+                throw new ApplicationException(GetMessage(MessageID.OverMaxUnitLevel, ZoneNameText));
+            }
             TryBeginUpdate(() =>
             {
                 // Each selected row is copied count times in a chain, so every copy takes the next
