@@ -112,9 +112,10 @@ namespace VALRIVIA.Framework.Net.Sockets
       {
         if(!IPAddress.TryParse(remoteHost,out address))
         {
-          // Takes the first resolved address, which may be IPv6 while the socket below is
-          // IPv4-only.
-          address=Dns.GetHostEntry(remoteHost).AddressList[0];
+          // Takes the first resolved IPv4 address, since the socket below is IPv4-only, or the
+          // first address when there is none.
+          IPAddress[] addresses=Dns.GetHostEntry(remoteHost).AddressList;
+          address=Array.Find(addresses,delegate(IPAddress a) { return a.AddressFamily==System.Net.Sockets.AddressFamily.InterNetwork; }) ?? addresses[0];
         }
       }
       catch(Exception)
