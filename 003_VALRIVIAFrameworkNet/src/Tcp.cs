@@ -544,9 +544,10 @@ namespace VALRIVIA.Framework.Net
                 }
                 catch (FormatException)
                 {
-                    // When the host name resolves to several addresses, only the first one is
-                    // used.
-                    iPAddress = Dns.GetHostEntry(client).AddressList[0];
+                    // When the host name resolves to several addresses, only the first IPv4 one
+                    // is used, since the socket is IPv4, or the first one when there is none.
+                    IPAddress[] addresses = Dns.GetHostEntry(client).AddressList;
+                    iPAddress = Array.Find(addresses, delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
                 }
             }
             IPAddress address = null;
@@ -556,7 +557,8 @@ namespace VALRIVIA.Framework.Net
             }
             catch (FormatException)
             {
-                address = Dns.GetHostEntry(server).AddressList[0];
+                IPAddress[] addresses = Dns.GetHostEntry(server).AddressList;
+                address = Array.Find(addresses, delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
             }
             // This overload throws if the connection fails, so the remote endpoint and the
             // connected flag below are only set after a successful connect.
