@@ -22,7 +22,7 @@ namespace VALRIVIA.Framework.Net.Mail
 		/// Opens the file with FileMode.Open, so a missing file throws FileNotFoundException here.
 		/// </summary>
 		public AttachmentStream(string fileName)
-			: this(new FileStream(fileName, FileMode.Open))
+			: this(new FileStream(fileName, FileMode.Open, FileAccess.Read))
 		{
 		}
 
