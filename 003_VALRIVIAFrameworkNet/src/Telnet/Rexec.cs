@@ -148,7 +148,12 @@ namespace VALRIVIA.Framework.Net.Telnet
 			}
 			object state = ar.AsyncState;
 			if (EndExecute!=null) {
-				EndExecute(this, new SegmentEventArgs(result, error, state));
+				SegmentEventArgs args = new SegmentEventArgs(result, error, state);
+				if (_synchronizingObject != null) {
+					_synchronizingObject.BeginInvoke(EndExecute, new object[] { this, args });
+				} else {
+					EndExecute(this, args);
+				}
 			}
 		}
 	}
