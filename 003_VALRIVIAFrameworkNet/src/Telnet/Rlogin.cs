@@ -147,7 +147,12 @@ namespace VALRIVIA.Framework.Net.Telnet
 			}
 			object state = ar.AsyncState;
 			if (EndLogin != null) {
-				EndLogin(this, new ExceptionEventArgs(state, error));
+				ExceptionEventArgs args = new ExceptionEventArgs(state, error);
+				if (_synchronizingObject != null) {
+					_synchronizingObject.BeginInvoke(EndLogin, new object[] { this, args });
+				} else {
+					EndLogin(this, args);
+				}
 			}
 		}
 
