@@ -28,5 +28,15 @@ namespace VALRIVIA.Tests.Net
 			Assert.Equal("\"service\" <service@example.com>", address.ToString());
 			Assert.Equal(0, address.CompareTo(new MailAddress("Other", "service", "example.com")));
 		}
+
+		[Fact]
+		public void PlainAndBracketedAddressesAreParsed()
+		{
+			MailAddress plain = new MailAddress("service@example.com");
+			Assert.Equal(new[] { "", "service", "example.com" }, new[] { plain.Friendly, plain.User, plain.Domain });
+
+			MailAddress bracketed = new MailAddress("\"Service\" <service@example.com>");
+			Assert.Equal(new[] { "Service", "service", "example.com" }, new[] { bracketed.Friendly, bracketed.User, bracketed.Domain });
+		}
 	}
 }
