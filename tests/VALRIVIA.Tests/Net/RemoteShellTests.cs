@@ -34,6 +34,21 @@ namespace VALRIVIA.Tests.Net
 		}
 
 		[Fact]
+		public void RexecPassesAFailedExecuteToItsEvent()
+		{
+			Rexec rexec = new Rexec();
+			SegmentEventArgs ended = null;
+			ManualResetEvent done = new ManualResetEvent(false);
+			rexec.EndExecute += (sender, e) => { ended = e; done.Set(); };
+
+			rexec.BeginExecute(InetdFixture.Server, InetdFixture.User, "wrong", "true", "state");
+
+			Assert.True(done.WaitOne(20000));
+			Assert.IsType<ProtocolException>(ended.Exception);
+			Assert.Equal("state", ended.State);
+		}
+
+		[Fact]
 		public void RloginLogsATrustedUserInAndSendsTheWindowSize()
 		{
 			Rlogin rlogin = new Rlogin { ReceiveTimeout = 10000 };
