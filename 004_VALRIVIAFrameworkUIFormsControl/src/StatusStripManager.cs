@@ -140,7 +140,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 			// Controls and resources are stored before the handler is created because the
 			// constructor arguments read StatusStripItem and Resource.
 			this._controls = controls;
-			this._resource = resource;
+			this.Resource = resource;
 
             //--------------------------------------------------------
             // ピボット対応用コード
