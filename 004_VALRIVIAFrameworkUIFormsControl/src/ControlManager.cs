@@ -82,7 +82,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 		public ControlManager(ControlMappingCollection controls, ResourceCollection resource)
 		{
 			_controls = controls;
-			_resource = resource;
+			Resource = resource;
 
 			// Elタベル
 			if (_instance == null)
