@@ -39,5 +39,21 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Null(list.SelectedItem);
 			}
 		}
+
+		[Fact]
+		public void RangeAndInsertedItemsGetTheirButtonsInListOrder()
+		{
+			using (var list = new CheckBoxList())
+			{
+				list.Items.AddRange(new[] { new ListItem("FTP", 1), new ListItem("SFTP", 2) });
+				list.Items.Insert(0, new ListItem("Telnet", 3));
+
+				Assert.Equal(3, list.Controls.Count);
+				for (int i = 0; i < 3; i++)
+					Assert.Same(list.Items[i], list.Controls[i].Tag);
+				Assert.True(list.Controls[0].Top < list.Controls[1].Top);
+				Assert.True(list.Controls[1].Top < list.Controls[2].Top);
+			}
+		}
 	}
 }

@@ -41,5 +41,17 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Contains("Overwrite the file?", Tools.ToolWindows.Texts(box));
 			}
 		}
+
+		[Fact]
+		public void FindsTheMessageInAnUnsortedCollection()
+		{
+			var resource = new ResourceCollection
+			{
+				new ResourceEntity(702) { Text = "Delete the file?" },
+				new ResourceEntity(701) { Text = "Enter a user name." },
+			};
+
+			Assert.Equal("Enter a user name.", new MessageManager(null, resource).GetMessage(701));
+		}
 	}
 }

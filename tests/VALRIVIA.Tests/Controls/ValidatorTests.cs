@@ -40,5 +40,25 @@ namespace VALRIVIA.Tests.Controls
 				Assert.True(form.IsValid);
 			}
 		}
+
+		[Fact]
+		public void ARemovedValidatorLeavesTheFormsList()
+		{
+			using (var form = new BasicForm { ShowInTaskbar = false })
+			{
+				var name = new BasicTextBox { Name = "NameTextBox" };
+				var required = new RequiredFieldValidator { ControlToValidate = "NameTextBox" };
+				form.Controls.AddRange(new Control[] { name, required });
+				form.Show();
+
+				form.Controls.Remove(required);
+				Assert.Equal(0, form.Validators.Count);
+				form.Validate();
+				Assert.True(form.IsValid);
+
+				form.Controls.Add(required);
+				Assert.Equal(1, form.Validators.Count);
+			}
+		}
 	}
 }
