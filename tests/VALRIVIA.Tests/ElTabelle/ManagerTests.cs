@@ -85,6 +85,35 @@ namespace VALRIVIA.Tests.ElTabelle
 		}
 
 		[Fact]
+		public void ControlManagerKeepsTheCaptionOfAColumnEntryWithoutText()
+		{
+			using (var form = new SheetForm())
+			{
+				form.Sheet.Columns[0].Editor = new LabelEditor { Text = "Gerät" };
+				var resource = new ResourceCollection { new ResourceEntity("SheetForm", "Sheet", "0", "*") { Visible = false } };
+
+				new ControlManager(form.ChildControls) { Resource = resource }.Load();
+
+				Assert.True(form.Sheet.Columns[0].Hidden);
+				Assert.Equal("Gerät", ((LabelEditor)form.Sheet.Columns[0].Editor).Text);
+			}
+		}
+
+		[Fact]
+		public void ControlManagerSavesEachRowEntryOnce()
+		{
+			using (var form = new SheetForm())
+			{
+				form.Sheet.Rows[1].Editor = new LabelEditor { Text = "Summe" };
+				var resource = new ResourceCollection();
+
+				new ControlManager(form.ChildControls) { Resource = resource }.Save();
+
+				Assert.Single(resource, e => e.Control == "Sheet" && e.Column == "*" && e.Row == "1");
+			}
+		}
+
+		[Fact]
 		public void StatusStripManagerShowsTheHintOfTheActiveCell()
 		{
 			using (var form = new SheetForm())
@@ -103,6 +132,20 @@ namespace VALRIVIA.Tests.ElTabelle
 				// A cell without a hint shows the form-wide text.
 				form.Sheet.ActivePosition = new Position(0, 2);
 				Assert.Equal("Bereit", form.Hint.Text);
+			}
+		}
+
+		[Fact]
+		public void StatusStripManagerGivenItsControlsLaterShowsTheCellHint()
+		{
+			using (var form = new SheetForm())
+			{
+				var resource = new ResourceCollection { Text("1", "1", "Betriebsart wählen") };
+
+				new StatusStripManager { Controls = form.ChildControls, Resource = resource }.Load();
+
+				form.Sheet.ActivePosition = new Position(1, 1);
+				Assert.Equal("Betriebsart wählen", form.Hint.Text);
 			}
 		}
 
