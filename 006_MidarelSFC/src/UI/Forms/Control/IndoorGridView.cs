@@ -716,18 +716,17 @@ namespace Midarel.SFC.UI.Forms.Control
             if (!HasSelectedRow) return;
 
             ValidateCopy();
+            if (ConstUtility.GetMaxIndoor(Settings, true) < Settings.GetIndoorCount(true) + Grid.GetSelectedRows().Count() * count)
+                throw new ApplicationException(GetMessage(MessageID.E_SFC2382));
 
             TryBeginUpdate(() =>
             {
                 Grid.GetSelectedRows(true).Iterate(r =>
                 {
                     IndoorViewModel item = SourceItems[r.ListIndex];
-                    // Each selected row is copied count times in a row, which is more than a
-                    // single Copy(item, count) chain.
-                    for (int i = 0; i < count; i++)
-                    {
-                        Copy(item);
-                    }
+                    // Each selected row is copied count times in a chain, so each copy's name
+                    // follows the one before it.
+                    Copy(item, count);
                 });
 
                 UpdateDataSource();
