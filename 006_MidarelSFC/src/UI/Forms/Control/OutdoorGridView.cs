@@ -606,6 +606,7 @@ namespace Midarel.SFC.UI.Forms.Control
         {
             if (!this.HasSelectedRow) return;
             this.ValidateCopy();
+            if (this.MaxParentUnit < this.Settings.OutdoorSettings.Count + this.Grid.GetSelectedRows(false).Count(r => r.IsAllowEdit()) * count) throw new ApplicationException(this.GetMessage(MessageID.W_OutdoorOutOfMaxSetting, this.MaxParentUnit));
 
             this.TryBeginUpdate(() =>
             {
@@ -613,7 +614,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 this.Grid.GetSelectedRows(true).Where(r => r.IsAllowEdit()).Iterate(r =>
                    {
                        var model = this.SourceItems[r.Index];
-                       for (var i = 0; i < count; i++) this.Copy(model, 1);
+                       this.Copy(model, count);
                    });
                 this.UpdateDataSource();
                 this.SetActiveSettingRow();
