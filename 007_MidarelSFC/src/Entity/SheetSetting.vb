@@ -17,9 +17,9 @@ Namespace Entity
 #Region "フィールド"
 
         ''' <summary>DSｷｰ</summary>
-        Private _SystemType As SystemTypes = CType(-1, SystemTypes)
+        Private _SystemType As SystemTypes = SystemTypes.None
         ''' <summary>シリアルusbORlan</summary>
-        Private _ServerType As ServerTypes = CType(0, ServerTypes)
+        Private _ServerType As ServerTypes = ServerTypes.None
         ''' <summary>シートサイズコレクション</summary>
         Private _SheetSizeCollection As New SheetSizeCollection
         ''' <summary>シート入力コレクション</summary>

@@ -41,8 +41,7 @@ Namespace Entity
         End Property
 
         Public Sub New()
-            ' Starts at the enum member with value 0, whatever that member is.
-            Me.CountryType = CType(0, CountryTypes)
+            Me.CountryType = CountryTypes.Other
             _correspondenceModelCollection = New CorrespondenceModelCollection
         End Sub
 

@@ -33,30 +33,30 @@ Namespace Manager
         End Sub
 
         Public Function GetSheetSetting() As SheetSetting
-            ' A system type of -1 selects only the general entry, and a server type of 0 skips the
+            ' A system type of None selects only the general entry, and a server type of None skips the
             ' server layer.
-            Return GetSheetSetting(CType(-1, SystemTypes), 0)
+            Return GetSheetSetting(SystemTypes.None, ServerTypes.None)
         End Function
 
         Public Function GetSheetSetting(systemType As SystemTypes, serverType As ServerTypes) As SheetSetting
             Dim sheetSetting As SheetSetting = Nothing
 
             For Each s As SheetSetting In Read.Settings
-                ' The general entry (SystemType -1) is the merge base, so it has to come before
+                ' The general entry (SystemType None) is the merge base, so it has to come before
                 ' the system entry in the file: the loop stops at the first system match.
-                If s.SystemType = -1 Then
+                If s.SystemType = SystemTypes.None Then
                     sheetSetting = s
                     ' When only the general setting is wanted, stop here without merging anything.
-                    If systemType = -1 Then
+                    If systemType = SystemTypes.None Then
                         Exit For
                     End If
                 End If
 
-                ' Server type 0 marks the system-level variant. Server-specific variants are
+                ' Server type None marks the system-level variant. Server-specific variants are
                 ' applied afterwards, so server values override system values, which override
                 ' general ones.
                 If s.SystemType = systemType AndAlso _
-                   s.ServerType = 0 Then
+                   s.ServerType = ServerTypes.None Then
                     ' BinarySearch needs sorted lists, so the base is sorted before the lookups.
                     sheetSetting.SheetInputCollection.Sort()
                     sheetSetting.SheetSizeCollection.Sort()
@@ -99,7 +99,7 @@ Namespace Manager
 
         Private Sub UpdateSheetSettingServer(systemType As SystemTypes, serverType As ServerTypes, sheetSetting As SheetSetting)
             ' A server type of 0 means there is no server layer to apply.
-            If serverType <> 0 Then
+            If serverType <> ServerTypes.None Then
                 For Each s As SheetSetting In Read.Settings
                     If s.SystemType = systemType AndAlso _
                        s.ServerType = serverType Then

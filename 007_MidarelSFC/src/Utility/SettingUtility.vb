@@ -715,9 +715,9 @@ Namespace Utility
         ''' <remarks>BACnet設定画面専用</remarks>
         Public Shared Function GetBACnetServerType(ByVal menuIndex As Integer) As ServerTypes
             Dim bms As BmsEntity = New Midarel.Manager.BmsManager().GetBmsEntity(SystemTypes.BACnet)
-            ' Country types other than JPN, ASIA and USA return ServerTypes value 0. Japan ignores
+            ' Country types other than JPN, ASIA and USA return ServerTypes.None. Japan ignores
             ' menuIndex.
-            Dim serverType As ServerTypes = CType(0, ServerTypes)
+            Dim serverType As ServerTypes = ServerTypes.None
 
             Select Case bms.CountryType
                 Case CountryTypes.Japan

@@ -61,7 +61,7 @@ Public Class SettingSheet
     Public Property ExclusionString As String = "\/:;*?""'&<>|,#"
 
     ''' <summary>機器種別(独自チェック用)</summary>
-    Public Property SystemType As SystemTypes = -1
+    Public Property SystemType As SystemTypes = SystemTypes.None
 
     ''' <summary>
     ''' shhetSettingの設定を行います
