@@ -290,7 +290,7 @@ Namespace Manager
               Dim capacityNo As Integer = 0
               If (Not Me.SetIndoorSetting(indoor, capacityNo)) Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1809, indoor.ModelName), CObj(rowIndex + 1)))
-              ElseIf (indoor.UnitType = 0 OrElse indoor.ModelType = ModelTypes.NONE) Then
+              ElseIf (indoor.UnitType = UnitTypes.None OrElse indoor.ModelType = ModelTypes.NONE) Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1832, indoor.ModelName), CObj(rowIndex + 1)))
               Else
                 ''入力した、capacityNoは型式名の能力リストにない場合

@@ -296,9 +296,9 @@ Namespace Manager
                                 Dim capacityNo As Integer = 0
                                 If SetIndoorSetting(indoor, capacityNo) = False Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1809, indoor.ModelName), rowIndex + 1)) '型式が見つかりません。
 
-                                ' A UnitType or ModelType of 0 from the master data marks a
+                                ' A UnitType or ModelType of None from the master data marks a
                                 ' special model, which this sheet rejects.
-                                If indoor.UnitType = 0 OrElse indoor.ModelType = 0 Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1832, indoor.ModelName), rowIndex + 1))
+                                If indoor.UnitType = UnitTypes.None OrElse indoor.ModelType = ModelTypes.None Then Throw New ApplicationException(String.Format(errorOutputFormat, Me(MessageID.M1832, indoor.ModelName), rowIndex + 1))
 
                                 ' Comparing each flag to True checks IsCustom first, then
                                 ' IsGeneric, then IsMulti. Custom and generic indoors need an

@@ -70,7 +70,7 @@ Namespace Entity
         Public Function GetConnectedOutdoorSetting(ByVal indoor As IndoorSetting) As OutdoorSetting
 
             ' UnitType 0 returns Nothing without looking at the collection.
-            If indoor.UnitType = 0 Then
+            If indoor.UnitType = UnitTypes.None Then
 
                 Return Nothing
 
