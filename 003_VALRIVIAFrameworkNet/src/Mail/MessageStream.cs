@@ -244,8 +244,7 @@ namespace VALRIVIA.Framework.Net.Mail
 		/// </summary>
 		public MessageStream Forward(string text, bool attachment)
 		{
-			MessageStream message = new MessageStream();
-			return message;
+			return new MessageStream();
 		}
 
 		/// <summary>
@@ -271,8 +270,7 @@ namespace VALRIVIA.Framework.Net.Mail
 		/// </summary>
 		public MessageStream Reply(bool all, string text, string prompt)
 		{
-			MessageStream replyMessage = new MessageStream();
-			return replyMessage;
+			return new MessageStream();
 		}
 
 		public override long Seek(long offset, SeekOrigin origin)

@@ -261,7 +261,7 @@ namespace VALRIVIA.Framework.Net.TraceRoute
         public IList TraceRoute(string serverAddress)
         {
             // Create the result array
-            IList traceRouteHops = (IList)new ArrayList();
+            IList traceRouteHops = new ArrayList();
 
             // Create an IcmpClient to use
             using (VALRIVIA.Framework.Net.Icmp.IcmpClient icmpClient = new VALRIVIA.Framework.Net.Icmp.IcmpClient(serverAddress))

@@ -378,11 +378,11 @@ namespace Midarel.SFC.Sheets
             {
                 if (i < indoor.CombinedModel.Count)
                 {
-                    this.SetCellValue((Columns)(int)Columns.CombinedModel1 + i, row, indoor.CombinedModel[i]);
+                    this.SetCellValue(Columns.CombinedModel1 + i, row, indoor.CombinedModel[i]);
                 }
                 else
                 {
-                    this.SetCellValue((Columns)(int)Columns.CombinedModel1 + i, row, string.Empty);
+                    this.SetCellValue(Columns.CombinedModel1 + i, row, string.Empty);
                 }
             }
 

@@ -18,8 +18,7 @@ Namespace Manager
         Public Function CheckTargetModelListFile(ByVal targetPath As String) As Boolean
             ' Only tests that the file reads as an EquipmentCollection; nothing is copied or
             ' changed.
-            Dim result As Boolean = Utility.FileUtility.CheckReadXml(Of Midarel.Entity.EquipmentCollection)(targetPath)
-            Return result
+            Return Utility.FileUtility.CheckReadXml(Of Midarel.Entity.EquipmentCollection)(targetPath)
         End Function
 
         Public Sub MakeBackupModelListFile()

@@ -1015,9 +1015,7 @@ Public Property Customer() As String
         ' Each part keeps its own decimal field only while ServerNo, interfaceNo and channelNo + 1
         ' each stay below 100. An enum value of 3 with server 1, interface 2, channel 4 gives
         ' 3000000 + 10000 + 200 + 5 = 3010205.
-        Dim ans As Integer = CInt(ifFunction) * funcUnit + ServerNo * serverUnit + interfaceNo * ifUnit + channelNo + 1
-
-        Return ans
+        Return CInt(ifFunction) * funcUnit + ServerNo * serverUnit + interfaceNo * ifUnit + channelNo + 1
 
     End Function
 

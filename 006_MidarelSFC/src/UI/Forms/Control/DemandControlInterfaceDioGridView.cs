@@ -141,7 +141,7 @@ namespace Midarel.SFC.UI.Forms.Control
 		{
 			TryBeginUpdate(delegate
 			{
-				((UltraGridBase)(object)Grid).DataSource = (from d in Settings.TargetServer().DigitalIOInterface.SelectMany((RelayInterface item, int ri) => item.Channels.Select((Channel _, int ci) => new DigitalIOViewModel(item, ri, ci)))
+				Grid.DataSource = (from d in Settings.TargetServer().DigitalIOInterface.SelectMany((RelayInterface item, int ri) => item.Channels.Select((Channel _, int ci) => new DigitalIOViewModel(item, ri, ci)))
 					select d).ToArray();
 				SetHiddenRelays();
 			});

@@ -1185,9 +1185,7 @@ namespace Midarel.SFC.UI.Forms.Control
             var doubleQuotationStart = xml.IndexOf("\"", searchTextNumber + searchText.Length, StringComparison.Ordinal);
 
             // 検索した文字列でダブルクオーテーション囲まれていた文字を切り取る
-            var searchTextvalue = xml.Substring(doubleQuotationStart + 1, xml.IndexOf("\"", doubleQuotationStart + 1, StringComparison.Ordinal) - (doubleQuotationStart + 1));
-
-            return searchTextvalue;
+            return xml.Substring(doubleQuotationStart + 1, xml.IndexOf("\"", doubleQuotationStart + 1, StringComparison.Ordinal) - (doubleQuotationStart + 1));
         }
 
         /// <summary>
