@@ -2125,26 +2125,26 @@ Namespace Controller
             Dim directory As String = server.RestoreDirectory
             Dim fileName As String = CType(args(2), String).Split("/")(0)
             Dim password As String = CType(args(2), String).Split("/")(1)
-            Dim manager As Dictionary(Of String, String) = Nothing
+            Dim archiveVersions As Dictionary(Of String, String) = Nothing
             Using file As New ZipStream(Path.Combine(directory, String.Concat(fileName, ".zip")), password)
                 If file.Read("upgrade.txt") > 0 Then
                     Select Case server.SystemType
                         Case SystemTypes.TouchScreen, SystemTypes.TouchScreen128
-                            manager = New UpgradeManager().GetTscCtVersion(file.BaseStream)
+                            archiveVersions = New UpgradeManager().GetTscCtVersion(file.BaseStream)
                         Case SystemTypes.BACnet
-                            manager = New UpgradeManager().GetBacVersion(server.ServerType, file.BaseStream)
+                            archiveVersions = New UpgradeManager().GetBacVersion(server.ServerType, file.BaseStream)
                         Case SystemTypes.Chiller, SystemTypes.TEW
-                            manager = New UpgradeManager().GetChillerVersion(file.BaseStream)
+                            archiveVersions = New UpgradeManager().GetChillerVersion(file.BaseStream)
                         Case Else
-                            manager = New UpgradeManager().GetVersion(file.BaseStream)
+                            archiveVersions = New UpgradeManager().GetVersion(file.BaseStream)
                     End Select
                 End If
             End Using
-            If manager Is Nothing Then
+            If archiveVersions Is Nothing Then
                 Return
             End If
             Dim versions As New Dictionary(Of String, String)
-            For Each key In manager.Keys
+            For Each key In archiveVersions.Keys
                 ' A missing server parameter becomes "" for the comparison.
                 versions.Add(key, If(server.GetParameter(key), "").ToString())
             Next
@@ -2153,14 +2153,14 @@ Namespace Controller
             ' "?MAJOR" runs the major-version check before any comparison, and whatever it throws
             ' ends the step.
             If args.Length > 3 AndAlso args(3).ToString.Equals("?MAJOR", StringComparison.OrdinalIgnoreCase) Then
-                upgradeManager.ValidateMajorVersion(versions, manager)
+                upgradeManager.ValidateMajorVersion(versions, archiveVersions)
             End If
 
             ' The keys registered below are those UpgradeManager reads for the system and server
             ' type. A key whose archived version is empty is left out of the comparison.
             Dim register As Action(Of String) = Sub(key As String)
-                                                    If Not String.IsNullOrEmpty(manager(key)) Then
-                                                        compare.Add(key, upgradeManager.CompareTargetVersion(key, versions, manager))
+                                                    If Not String.IsNullOrEmpty(archiveVersions(key)) Then
+                                                        compare.Add(key, upgradeManager.CompareTargetVersion(key, versions, archiveVersions))
                                                     End If
                                                 End Sub
             Select Case server.SystemType
@@ -2220,7 +2220,7 @@ Namespace Controller
             server.SetParameter("UpgradeKeys", New List(Of String)(compare.Keys))
             Dim targets As New Dictionary(Of String, String())
             For Each key As String In New List(Of String)(compare.Keys)
-                targets.Add(key, New String() {versions(key), manager(key)})
+                targets.Add(key, New String() {versions(key), archiveVersions(key)})
             Next
             server.SetParameter("Upgrades", targets)
         End Sub

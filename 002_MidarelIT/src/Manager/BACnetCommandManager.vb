@@ -233,7 +233,7 @@ Namespace Manager
             ' ignored raises Canceled and rethrows.
             Dim ping As New VALRIVIA.Framework.Net.Sockets.Ping()
 
-            Dim sss As Midarel.SFC.Connects.IFtpClient = Nothing
+            Dim ftpClient As Midarel.SFC.Connects.IFtpClient = Nothing
             Dim ts As Midarel.SFC.Connects.IRemoteLoginClient = Nothing
 
             Try
@@ -300,23 +300,23 @@ Namespace Manager
 
                                     If values(0).ToLowerInvariant() = "login" Then
 
-                                        sss = Midarel.SFC.Connects.FtpClientFactory.Create(server)
+                                        ftpClient = Midarel.SFC.Connects.FtpClientFactory.Create(server)
 
                                         ' 60-second default timeout, replaced by an optional
                                         ' fourth value in milliseconds.
-                                        sss.Timeout = 60000
-                                        sss.Server = server.Address
-                                        sss.Username = values(1)
-                                        sss.Password = values(2)
-                                        sss.FileType = VALRIVIA.Framework.Net.Ftp.FileType.Text
-                                        sss.Charset = "euc-jp"
-                                        If values.Length > 3 Then sss.Timeout = Convert.ToInt32(values(3))
+                                        ftpClient.Timeout = 60000
+                                        ftpClient.Server = server.Address
+                                        ftpClient.Username = values(1)
+                                        ftpClient.Password = values(2)
+                                        ftpClient.FileType = VALRIVIA.Framework.Net.Ftp.FileType.Text
+                                        ftpClient.Charset = "euc-jp"
+                                        If values.Length > 3 Then ftpClient.Timeout = Convert.ToInt32(values(3))
 
                                     ElseIf values(0).ToLowerInvariant() = "logoff" Then
-                                        If sss.Connected Then sss.Close()
+                                        If ftpClient.Connected Then ftpClient.Close()
 
                                     ElseIf values(0).ToLowerInvariant() = "cd" Then
-                                        sss.SetDirectory(values(1))
+                                        ftpClient.SetDirectory(values(1))
 
                                     ElseIf values(0).ToLowerInvariant() = "get" Then
 
@@ -325,7 +325,7 @@ Namespace Manager
                                             ' A lone "*" becomes an empty pattern, taken to mean
                                             ' all files.
                                             If values(2) <> "*" Then pattern = values(2)
-                                            Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile() = sss.[Get](values(1), pattern, _workDirectory, True, False)
+                                            Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile() = ftpClient.[Get](values(1), pattern, _workDirectory, True, False)
                                             arguments.Add(files)
                                         ElseIf String.Equals(values(2), "?MEMORY", StringComparison.InvariantCultureIgnoreCase) Then
 
@@ -350,7 +350,7 @@ Namespace Manager
                                             Next
 
                                             For j = 0 To paths.Count - 1
-                                                Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile() = sss.[Get](paths(j), patterns(j), False)
+                                                Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile() = ftpClient.[Get](paths(j), patterns(j), False)
                                                 arguments.Add(files)
 
                                                 ' Each directory is reported through a cloned
@@ -370,7 +370,7 @@ Namespace Manager
                                             Else
                                                 file = (Me._workDirectory & ("\" & values(2)))
                                             End If
-                                            Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = sss.[Get](values(1), file)
+                                            Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = ftpClient.[Get](values(1), file)
                                             arguments.Add(files)
                                         End If
 
@@ -382,14 +382,14 @@ Namespace Manager
                                         Else
                                             file = (Me._workDirectory & ("\" & values(1)))
                                         End If
-                                        Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = sss.Put(file, values(2))
+                                        Dim files As VALRIVIA.Framework.Net.Ftp.FtpFile = ftpClient.Put(file, values(2))
                                         arguments.Add(files)
 
                                     ElseIf values(0).ToLowerInvariant() = "mkdir" Then
 
                                         Dim path() As String = values(1).Split(";"c)
                                         For Each p In path
-                                            Dim code As String = sss.Invoke(VALRIVIA.Framework.Net.Ftp.FtpCommand.Mkd, p, False).Response.Code
+                                            Dim code As String = ftpClient.Invoke(VALRIVIA.Framework.Net.Ftp.FtpCommand.Mkd, p, False).Response.Code
                                         Next
 
                                     ElseIf values(0).ToLowerInvariant() = "delete" Then
@@ -402,7 +402,7 @@ Namespace Manager
                                         Array.Reverse(t)
 
                                         For Each p In t
-                                            files.AddRange(sss.Delete(p, String.Empty, True, True))
+                                            files.AddRange(ftpClient.Delete(p, String.Empty, True, True))
 
                                             Dim subAction As Scripts.ActionEntity = entity.Clone()
                                             subAction.Request = p
@@ -411,7 +411,7 @@ Namespace Manager
 
                                     ElseIf values(0).ToLowerInvariant() = "list" Then
 
-                                        Dim lists As VALRIVIA.Framework.Net.Ftp.Listing = sss.[List](values(1), True)
+                                        Dim lists As VALRIVIA.Framework.Net.Ftp.Listing = ftpClient.[List](values(1), True)
                                         arguments.Add(lists)
 
                                         For j = 2 To values.Length - 1
@@ -520,7 +520,7 @@ Namespace Manager
 
                                 If values(0).ToLowerInvariant() = "ftp" Then
                                     flag = True
-                                    arguments.Add(sss)
+                                    arguments.Add(ftpClient)
                                     arguments.Add(entity)
                                     ' "truncate" also passes the loaded command set.
                                     If values.Length > 1 AndAlso values(1).ToLowerInvariant() = "truncate" Then
@@ -611,7 +611,7 @@ Namespace Manager
                 ' Both clients are closed whatever the outcome; the empty Catch also covers a
                 ' client that was never created.
                 Try
-                    If sss.Connected Then sss.Close()
+                    If ftpClient.Connected Then ftpClient.Close()
 
                 Catch
                 End Try

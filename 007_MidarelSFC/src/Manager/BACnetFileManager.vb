@@ -832,8 +832,8 @@ Namespace Manager
 
                     ' Sub-column rules are keyed "column,col". The same key is passed on as the
                     ' column name when a rule recurses.
-                    Dim ccc As String = String.Format("{0}{1}{2}", columnString, templateSplitChar, col.ToString)
-                    Dim format = template.GetTemplate(FormatAreas.LineItem, ccc)
+                    Dim lineItemKey As String = String.Format("{0}{1}{2}", columnString, templateSplitChar, col.ToString)
+                    Dim format = template.GetTemplate(FormatAreas.LineItem, lineItemKey)
 
                     If Not format Is Nothing Then
 
@@ -847,7 +847,7 @@ Namespace Manager
                         ElseIf formatValues(j).Equals("CHILDELEMENT", StringComparison.InvariantCultureIgnoreCase) Then
                             ' Recurses with SubValue(0) as the rule and no target item, so a
                             ' TARGET rule inside a child element gets Nothing.
-                            editColumns.Add(GetXmlEditData(template, ccc, format.SubValue(0)))
+                            editColumns.Add(GetXmlEditData(template, lineItemKey, format.SubValue(0)))
 
                         ElseIf formatValues(j).Equals("BASESETTING", StringComparison.InvariantCultureIgnoreCase) Then
                             editColumns.Add(Me.GetEditDataBaseSetting(formatValues, j))
@@ -1064,7 +1064,7 @@ Namespace Manager
                             End If
 
                         ElseIf formatValues(j).Equals("FUNCTION", StringComparison.InvariantCultureIgnoreCase) Then
-                            Call editColumns.Add(GetEditDataIoFunction(formatValues, j, target, template, ccc, format))
+                            Call editColumns.Add(GetEditDataIoFunction(formatValues, j, target, template, lineItemKey, format))
 
                         ElseIf formatValues(j).Equals("TARGETITEM", System.StringComparison.InvariantCultureIgnoreCase) Then
                             j = 1

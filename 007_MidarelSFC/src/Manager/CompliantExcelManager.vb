@@ -765,19 +765,19 @@ Namespace Manager
 
                                 Dim intfCount As Integer = 0
                                 Dim channel As Channel = Nothing
-                                Dim intfChannel As RelayInterface = Nothing
+                                Dim targetInterface As RelayInterface = Nothing
                                 ' When a slot already has this interface number, intfCount ends as
                                 ' its 1-based position.
                                 For Each intf As RelayInterface In intfProperty
                                     intfCount += 1
                                     If intf.InterfaceNo = intfNo Then
-                                        intfChannel = intf
+                                        targetInterface = intf
                                         Exit For
                                     End If
                                 Next
 
                                 '' 登録されていない場合は新規生成
-                                If intfChannel Is Nothing Then
+                                If targetInterface Is Nothing Then
                                     ' An interface number seen for the first time takes the next
                                     ' free slot, and the count grows by one, so slots fill in
                                     ' order of first appearance, not by number. For example, with
@@ -785,20 +785,20 @@ Namespace Manager
                                     ' InterfaceNo 3, and the count and intfCount become 2.
                                     Select Case ifFunctionValue
                                         Case IFFunctions.Pulse
-                                            intfChannel = intfProperty(setting.CompliantSetting.PulseCount())
+                                            targetInterface = intfProperty(setting.CompliantSetting.PulseCount())
                                             setting.CompliantSetting.PulseCount += 1
                                             intfCount = setting.CompliantSetting.PulseCount()
 
                                         Case IFFunctions.DigitalIO
-                                            intfChannel = intfProperty(setting.CompliantSetting.DigitalIOCount())
+                                            targetInterface = intfProperty(setting.CompliantSetting.DigitalIOCount())
                                             setting.CompliantSetting.DigitalIOCount += 1
                                             intfCount = setting.CompliantSetting.DigitalIOCount()
 
                                     End Select
-                                    intfChannel.InterfaceNo = intfNo
+                                    targetInterface.InterfaceNo = intfNo
                                 End If
 
-                                channel = intfChannel.Channels(channelNo - 1)
+                                channel = targetInterface.Channels(channelNo - 1)
 
                                 ' The first row claims a channel for its function. Further rows of
                                 ' the same function may reuse it; another function is rejected.

@@ -617,10 +617,10 @@ Namespace Manager
                 Throw New ApplicationException(String.Format(messageAddress, Me(1822, Me(messageChannelID)), CObj(rowIndex + 1)))
               End If
               setting.SystemSetting.ControllerBuiltInIO = Permissions.Allowed
-              Dim relyInterface As Channel = setting.ControllerBuildInSetting.IOInterface(interfaceNo - 1).Channels(0)
-              If (relyInterface.IOFunction = IOFunctions.NONE) Then
-                relyInterface.IOFunction = ioFunction
-              ElseIf relyInterface.IOFunction <> ioFunction Then
+              Dim builtInChannel As Channel = setting.ControllerBuildInSetting.IOInterface(interfaceNo - 1).Channels(0)
+              If (builtInChannel.IOFunction = IOFunctions.NONE) Then
+                builtInChannel.IOFunction = ioFunction
+              ElseIf builtInChannel.IOFunction <> ioFunction Then
                 Throw New ApplicationException(String.Format(messageAddress, Me(1840), CObj(rowIndex + 1)))
               End If
               Dim uniqueNo As Integer = setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, 0, interfaceNo - 1, _

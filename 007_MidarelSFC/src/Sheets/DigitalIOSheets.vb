@@ -1329,8 +1329,8 @@ Namespace Sheets
                     Dim combo As Editors.SuperiorComboEditor = Sheets(0, i).Editor
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
-                        Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.FireAlarm Then
+                        Dim ioFunction As Integer = Convert.ToInt32(item.Value)
+                        If ioFunction <> IOFunctions.FireAlarm Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1351,8 +1351,8 @@ Namespace Sheets
                     Dim combo As Editors.SuperiorComboEditor = Sheets(0, i).Editor
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
-                        Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.DoorLock Then
+                        Dim ioFunction As Integer = Convert.ToInt32(item.Value)
+                        If ioFunction <> IOFunctions.DoorLock Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1376,8 +1376,8 @@ Namespace Sheets
                     Dim combo As Editors.SuperiorComboEditor = Sheets(0, i).Editor
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
-                        Dim volt As Integer = Convert.ToInt32(item.Value)
-                        If volt <> IOFunctions.Demand Then
+                        Dim ioFunction As Integer = Convert.ToInt32(item.Value)
+                        If ioFunction <> IOFunctions.Demand Then
                             newItems.Add(item)
                         End If
                     Next
@@ -1403,8 +1403,8 @@ Namespace Sheets
                     Dim combo As Editors.SuperiorComboEditor = Sheets(0, i).Editor
                     Dim newItems As New List(Of Editors.ComboItem)
                     For Each item As Editors.ComboItem In combo.Items
-                        Dim volt As Integer = Convert.ToInt32(item.Value)
-                        Select Case volt
+                        Dim ioFunction As Integer = Convert.ToInt32(item.Value)
+                        Select Case ioFunction
                             Case IOFunctions.PowerOutage
 
                             Case IOFunctions.Security
@@ -1442,8 +1442,8 @@ Namespace Sheets
                         Dim combo As Editors.SuperiorComboEditor = Sheets(0, i).Editor
                         Dim newItems As New List(Of Editors.ComboItem)
                         For Each item As Editors.ComboItem In combo.Items
-                            Dim volt As Integer = Convert.ToInt32(item.Value)
-                            If volt <> IOFunctions.ExternalDevice Then
+                            Dim ioFunction As Integer = Convert.ToInt32(item.Value)
+                            If ioFunction <> IOFunctions.ExternalDevice Then
                                 newItems.Add(item)
                             End If
                         Next

@@ -2709,10 +2709,10 @@ Namespace Sheets
                                                       targetEditor.DisplayFormat.NegativeSuffix, _
                                                       "", Nothing)
 
-      Dim numnofo As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
+      Dim numberFormat As System.Globalization.NumberFormatInfo = System.Globalization.NumberFormatInfo.CurrentInfo
 
-      targetEditor.DecimalPoint = numnofo.NumberDecimalSeparator.ToCharArray(0, 1)(0)
-      targetEditor.Separator = numnofo.NumberGroupSeparator.ToCharArray(0, 1)(0)
+      targetEditor.DecimalPoint = numberFormat.NumberDecimalSeparator.ToCharArray(0, 1)(0)
+      targetEditor.Separator = numberFormat.NumberGroupSeparator.ToCharArray(0, 1)(0)
 
       Me.Sheets.Item(column, row).Editor = targetEditor
     End Sub

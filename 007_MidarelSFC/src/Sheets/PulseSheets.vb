@@ -624,13 +624,11 @@ Namespace Sheets
         End Sub
         Private Sub SetValueRepeatedlyTsc128(ByVal setting As ServerSetting)
 
-            Dim InstrumentModule As Integer
             Dim interfaceIndex As Integer
             Dim IRow = 256
             ' Always reads four interfaces (0 to 3) regardless of PulseCount. PulseInterface must
             ' therefore hold at least four entries.
-            For InstrumentModule = 0 To 3
-                interfaceIndex = InstrumentModule
+            For interfaceIndex = 0 To 3
                 Dim [interface] As RelayInterface
                 [interface] = setting.PulseInterface(interfaceIndex)
                 For channelIndex As Integer = 0 To [interface].Channels.Length - 1

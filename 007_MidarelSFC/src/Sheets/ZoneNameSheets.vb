@@ -261,9 +261,9 @@ Namespace Sheets
                     For rowNumber As Integer = r.TopRow To r.BottomRow
                         ' c counts the rows already removed in this call, over all ranges.
                         Dim rowIndex As Integer = rowNumber - c
-                        Dim cowData As Row = Me.Sheets.Rows(rowIndex)
+                        Dim rowData As Row = Me.Sheets.Rows(rowIndex)
 
-                        Dim sheetZoneName As ZoneNameEntity = CType(cowData.Tag, ZoneNameEntity)
+                        Dim sheetZoneName As ZoneNameEntity = CType(rowData.Tag, ZoneNameEntity)
                         Select Case _zoneNameItem
                             Case ZoneNameItems.Floor
                                 Me.Settings.ZoneNameSetting.FloorNames.Remove(sheetZoneName)
@@ -280,7 +280,7 @@ Namespace Sheets
                         tenantRemoveNos.Add(sheetZoneName.No)
 
                         '「シート」から行を削除、選択行がアクティブ行となる
-                        Me.Sheets.RemoveRow(cowData.Index, 1, False)
+                        Me.Sheets.RemoveRow(rowData.Index, 1, False)
                         c += 1
                     Next
                 Next
@@ -389,8 +389,8 @@ Namespace Sheets
                     ' is removed, entities 3..5 shift to 2..4, and it is reinserted at 5. This
                     ' needs topRow >= 1 and relies on the collection order matching the sheet row
                     ' order.
-                    Dim cowData As Row = .Rows(topRow - 1)
-                    Dim entity As ZoneNameEntity = CType(cowData.Tag, ZoneNameEntity)
+                    Dim rowData As Row = .Rows(topRow - 1)
+                    Dim entity As ZoneNameEntity = CType(rowData.Tag, ZoneNameEntity)
 
                     zoneNames.Remove(entity)
                     zoneNames.Insert(bottomRow, entity)
@@ -436,8 +436,8 @@ Namespace Sheets
 
                     ' Mirror of Up: the row just below the selection is moved above it. This needs
                     ' bottomRow + 1 < MaxRows and the same order between sheet and collection.
-                    Dim cowData As Row = .Rows(bottomRow + 1)
-                    Dim entity As ZoneNameEntity = CType(cowData.Tag, ZoneNameEntity)
+                    Dim rowData As Row = .Rows(bottomRow + 1)
+                    Dim entity As ZoneNameEntity = CType(rowData.Tag, ZoneNameEntity)
 
                     zoneNames.Remove(entity)
                     zoneNames.Insert(topRow, entity)

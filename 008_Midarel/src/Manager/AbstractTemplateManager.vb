@@ -62,9 +62,9 @@ Namespace Manager
             If type.IndexOf(","c) >= 0 Then
                 ' "integer,hex" splits into type "integer" and condition "hex". Anything after a
                 ' second comma is ignored.
-                Dim shosping() As String = type.Split(New Char() {","c})
-                type = shosping(0)
-                condition = shosping(1)
+                Dim parts() As String = type.Split(New Char() {","c})
+                type = parts(0)
+                condition = parts(1)
             End If
 
             Return ConvertValue(parameter, type, condition)

@@ -730,7 +730,7 @@ Namespace SFC.Controller
             Dim manager As New UpgradeManager()
 
             Using versionStream As New MemoryStream
-                Dim Settter As New StreamWriter(versionStream)
+                Dim writer As New StreamWriter(versionStream)
 
                 ''編集して保存
                 For Each line In logs
@@ -747,8 +747,8 @@ Namespace SFC.Controller
                         If index > -1 Then
                             warmStartValue = warmStartValue.Substring(0, index)
                         End If
-                        Settter.WriteLine(String.Format("{0}:{1}", manager.GetBACnetAacKey, warmStartValue))
-                        Settter.Flush()
+                        writer.WriteLine(String.Format("{0}:{1}", manager.GetBACnetAacKey, warmStartValue))
+                        writer.Flush()
 
                     ElseIf fields(2).StartsWith(bacnetlib, StringComparison.InvariantCultureIgnoreCase) Then
                         ' Ver141-klv44NP14040702 の空白より前を取得
@@ -760,8 +760,8 @@ Namespace SFC.Controller
                         If index > -1 Then
                             libVersion = libVersion.Substring(0, index)
                         End If
-                        Settter.WriteLine(String.Format("{0}:{1}", manager.GetBACnetLibKey, libVersion))
-                        Settter.Flush()
+                        writer.WriteLine(String.Format("{0}:{1}", manager.GetBACnetLibKey, libVersion))
+                        writer.Flush()
                     ElseIf fields(2).StartsWith(bactool, StringComparison.InvariantCultureIgnoreCase) Then
                         ' Ver 入力内容　Application start,AAC:80cc6002.log, 2015 Sep  3 09:47 : 22 Software start Ver 2.0.3  12 Nov 2014 18:36:10
 
@@ -775,8 +775,8 @@ Namespace SFC.Controller
                             bactoolVersion = bactoolVersion.Substring(0, index)
                         End If
 
-                        Settter.WriteLine(String.Format("{0}:{1}", specificKey, bactoolVersion))
-                        Settter.Flush()
+                        writer.WriteLine(String.Format("{0}:{1}", specificKey, bactoolVersion))
+                        writer.Flush()
 
                     End If
 

@@ -108,8 +108,8 @@ Namespace SFC.Manager
 					' The whole file is read as the cipher text for Decrypt.
 					Dim pass As Byte() = New Byte(input.Length - 1) {}
 					input.Read(pass, 0, pass.Length)
-					Dim kijya As New RijndaelManager
-					Call kijya.Decrypt(output, pass, "<SCRIPT_FILE_PASSPHRASE>")
+					Dim rijndael As New RijndaelManager
+					Call rijndael.Decrypt(output, pass, "<SCRIPT_FILE_PASSPHRASE>")
 					Using stream As MemoryStream = New MemoryStream(output.ToArray)
 						Dim seri As New XmlFileSerializer(Of Command)
 						_command = seri.Deserialize(stream)
@@ -131,8 +131,8 @@ Namespace SFC.Manager
 				Using stream As MemoryStream = New MemoryStream()
 					Dim seri As New XmlFileSerializer(Of Command)
 					Call seri.Serialize(stream, _command)
-					Dim kijya As New RijndaelManager
-					Call kijya.Encrypt(output, stream.ToArray, "<SCRIPT_FILE_PASSPHRASE>")
+					Dim rijndael As New RijndaelManager
+					Call rijndael.Encrypt(output, stream.ToArray, "<SCRIPT_FILE_PASSPHRASE>")
 				End Using
 			End Using
 		End Sub
