@@ -456,7 +456,7 @@ namespace Midarel.SFC.Checker
                         // 【チェック】同じ系統にマルチとオーダーがある場合はエラー
                         if (indoor.IsMulti && indoorSetting.IsCustom || indoor.IsCustom && indoorSetting.IsMulti)
                         {
-                            // #146607 マルチとオーダーの混在による通信エラーの解消
+                            // マルチとオーダーの混在による通信エラーの解消
                             throw new InadequateInputGridException(this.GetMessage(MessageID.WNG281), base.Grid, "Address", i);
                         }
                     }

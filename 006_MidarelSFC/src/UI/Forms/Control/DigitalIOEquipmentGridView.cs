@@ -76,18 +76,17 @@ public partial class DigitalIOEquipmentGridView : AbstractGridView
         try
         {
             var selectedRows = this.Grid.GetSelectedRows(false);
-            // True only when exactly one row is selected and it is editable. Despite the name,
-            // this flag marks a single selected row.
-            var isEmptySelected = (selectedRows.Any() && selectedRows.Skip(1).IsEmpty() && selectedRows.All(r => r.IsAllowEdit()));
+            // True only when exactly one row is selected and it is editable.
+            var isSingleSelection = (selectedRows.Any() && selectedRows.Skip(1).IsEmpty() && selectedRows.All(r => r.IsAllowEdit()));
             // Several editable rows allow every operation, one editable row allows Add, and
             // anything else, including no selection, allows only cell operations.
-            var countryType = selectedRows.Skip(1).Any() && selectedRows.All(r => r.IsAllowEdit()) ? EnabledOperationType.All : isEmptySelected ? EnabledOperationType.Add : EnabledOperationType.Cell;
-            this.OnGridOperation(new GridOperationEventArgs(countryType));
+            var operationType = selectedRows.Skip(1).Any() && selectedRows.All(r => r.IsAllowEdit()) ? EnabledOperationType.All : isSingleSelection ? EnabledOperationType.Add : EnabledOperationType.Cell;
+            this.OnGridOperation(new GridOperationEventArgs(operationType));
 
-            this.ContextCellCopyToolStripMenuItem.Enabled = !isEmptySelected; // 最初の入力行以外が編集可能な場合のみ有効
+            this.ContextCellCopyToolStripMenuItem.Enabled = !isSingleSelection; // 最初の入力行以外が編集可能な場合のみ有効
             // Incrementing has no meaning for values picked from a list, so the menu item is
             // turned off when any selected column is a drop-down.
-            this.ContextCellIncrementToolStripMenuItem.Enabled = !isEmptySelected // 最初の入力行以外が編集可能な場合のみ有効
+            this.ContextCellIncrementToolStripMenuItem.Enabled = !isSingleSelection // 最初の入力行以外が編集可能な場合のみ有効
                 && !this.Grid.GetSelectedCells()
                     .GroupBy(c => c.Column.Index)
                     .Select(g => this.Grid.GetColumn(g.Key))
