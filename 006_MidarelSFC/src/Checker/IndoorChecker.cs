@@ -765,23 +765,23 @@ namespace Midarel.SFC.Checker
 
             // These copies keep the state as it was before the first pass, so the fallback pass
             // can start over from it.
-            var lastLocalSerialNoImitation = new Dictionary<int, int>();
+            var lastLocalSerialNoCopy = new Dictionary<int, int>();
             
             //SDCIがサーバー番号に対してインデックスで値を取ってくるためDictionaryをClonする
             foreach (var item in lastLocalSerialNo)
             {
-                lastLocalSerialNoImitation.Add(item.Key,item.Value);
+                lastLocalSerialNoCopy.Add(item.Key,item.Value);
             }
 
             //Dictionaryのディープコピー
-            var allLocalSerialNoImitation = new Dictionary<int, List<int>>();
+            var allLocalSerialNoCopy = new Dictionary<int, List<int>>();
             
             foreach (var item in allLocalSerialNo)
             {
-                allLocalSerialNoImitation.Add(item.Key, new List<int>());
+                allLocalSerialNoCopy.Add(item.Key, new List<int>());
                 // Each list is copied into a new one so that additions in the first pass do not
                 // change the fallback's view of used numbers.
-                allLocalSerialNoImitation[item.Key].AddRange(item.Value.ToArray());
+                allLocalSerialNoCopy[item.Key].AddRange(item.Value.ToArray());
             }
 
             //親機のモデルと採番する番号(ローカル編集)
@@ -908,21 +908,21 @@ namespace Midarel.SFC.Checker
                         if (!isExistInput || indoor.IsParent)
                         {
                             //親機を採番してから子機を見つけて採番する
-                            var currentSerialNo = lastLocalSerialNoImitation[indoor.Server];
-                            var setSerialNo = GetFreeSerialNo(currentSerialNo, maxIndoor, allLocalSerialNoImitation[indoor.Server]);
+                            var currentSerialNo = lastLocalSerialNoCopy[indoor.Server];
+                            var setSerialNo = GetFreeSerialNo(currentSerialNo, maxIndoor, allLocalSerialNoCopy[indoor.Server]);
 
                             if (setSerialNo != 0)
                             {
                                 indoor.LocalSerialNo = setSerialNo;    // 【編集】
-                                lastLocalSerialNoImitation[indoor.Server] = setSerialNo;    // 次の探索場所を更新
-                                allLocalSerialNoImitation[indoor.Server].Add(setSerialNo);    // 設置済みに追加
+                                lastLocalSerialNoCopy[indoor.Server] = setSerialNo;    // 次の探索場所を更新
+                                allLocalSerialNoCopy[indoor.Server].Add(setSerialNo);    // 設置済みに追加
                             }
                         }
                     }
                 }
                 // The saved last-number list is then taken from the fallback copy rather than the
                 // discarded first pass.
-                lastLocalSerialNo = lastLocalSerialNoImitation;
+                lastLocalSerialNo = lastLocalSerialNoCopy;
             }
             //前回値を更新
             Settings.OptionSetting.LastLocalIndoorSerialNo = string.Join(",", lastLocalSerialNo.Select(x => x.Value));

@@ -2858,23 +2858,23 @@ Namespace Sheets
 
       Dim dioNo As Integer = Array.IndexOf(Of RelayInterface)(Settings.ControllerSetting.DigitalIOInterface, relay)
 
-      Dim newUnitType As New Dictionary(Of Integer, String)
+      Dim channelNames As New Dictionary(Of Integer, String)
       For i As Integer = 0 To relay.Channels.Length - 1
         If relay.Channels(i).IOFunction = IOFunctions.ExternalDevice Then
-          newUnitType.Add(Settings.GetInterfaceUniqueNo(0, dioNo, i, IFFunctions.DigitalIO), relay.Channels(i).Name)
+          channelNames.Add(Settings.GetInterfaceUniqueNo(0, dioNo, i, IFFunctions.DigitalIO), relay.Channels(i).Name)
         End If
       Next
 
       For Each indoor As IndoorSetting In Settings.ZoneSetting.GetIndoorList()
-        If newUnitType.ContainsKey(indoor.CapacityNo) Then
-          indoor.ModelName = newUnitType(indoor.CapacityNo)
+        If channelNames.ContainsKey(indoor.CapacityNo) Then
+          indoor.ModelName = channelNames(indoor.CapacityNo)
         End If
       Next
 
       For rowIndex As Integer = 0 To Me.Sheets.MaxRows - 1
         If TypeOf (Me.Sheets.Rows(rowIndex).Tag) Is IndoorSetting Then
           Dim setting As IndoorSetting = DirectCast(Me.Sheets.Rows(rowIndex).Tag, IndoorSetting)
-          If newUnitType.ContainsKey(setting.CapacityNo) Then
+          If channelNames.ContainsKey(setting.CapacityNo) Then
             Try
               Me.Sheets.Reentrant = False
               Me.Sheets.SetValue(7, rowIndex, setting.ModelName)

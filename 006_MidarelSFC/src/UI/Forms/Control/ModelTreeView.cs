@@ -313,7 +313,7 @@ namespace Midarel.SFC.UI.Forms.Control
                 ModelNo = modelNo
             };
 
-            var model = new TreeNode()
+            var node = new TreeNode()
             {
                 Tag = tagData,
                 Name = nodeState.NodeName,
@@ -324,16 +324,16 @@ namespace Midarel.SFC.UI.Forms.Control
                 case TreeNodeType.Outdoor:
                     // GetOrDefault on the model result lets a missing model give an empty text,
                     // which the fallback below handles.
-                    model.Text = equipment.GetOutdoorModel(modelNo, false).GetOrDefault(x => x.Name);
+                    node.Text = equipment.GetOutdoorModel(modelNo, false).GetOrDefault(x => x.Name);
                     break;
                 case TreeNodeType.Indoor:
-                    model.Text = equipment.GetIndoorModel(modelNo, false).GetOrDefault(x => x.Name);
+                    node.Text = equipment.GetIndoorModel(modelNo, false).GetOrDefault(x => x.Name);
                     break;
             }
 
             // Keeps a visible label when the model has no name.
-            if (string.IsNullOrEmpty(model.Text)) model.Text = MessageManager.GetMessage(MessageID.NoSelectedName);
-            addNode.Add(model);
+            if (string.IsNullOrEmpty(node.Text)) node.Text = MessageManager.GetMessage(MessageID.NoSelectedName);
+            addNode.Add(node);
         }
 
         /// <summary>
