@@ -146,7 +146,7 @@ Public Class BACnetExcelManager
         Dim startRow As Integer = Convert.ToInt32(master.SubValue(0))
         Dim startColumn As Integer = Convert.ToInt32(master.SubValue(1))
         ' Format string: {0} takes the message and {1} takes the 1-based row.
-        Dim form As String = Me(1833)
+        Dim form As String = Me(MessageID.M1833)
         Dim items As String() = master.Value.Split(","c)
         ' Checked once, before the rows are read, so the same answer applies to every row.
         Dim containsCentralAddress As Boolean = CheckCentralAddressColumn(excel, template, startRow, MaxRow, startColumn, items.Length)
@@ -232,7 +232,7 @@ Public Class BACnetExcelManager
                             ' Convert.ToInt32 throw, and that is reported through the general
                             ' error path.
                             If unitNo < 1 OrElse MaxRow < unitNo OrElse setting.ZoneSetting.GetIndoorSetting(unitNo) IsNot Nothing Then
-                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1806)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1806)}), row + 1))
                             End If
 
                             '代理の場合はNo指定
@@ -407,7 +407,7 @@ Public Class BACnetExcelManager
                             ' 0 is accepted and means no central address. Any positive value turns
                             ' on CentralAddresCheck.
                             If indoor.CentralAddress < LineAddressMinimum OrElse indoor.CentralAddress > MaxLineIndoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1830)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1830)}), row + 1))
                             End If
 
                             If 0 < indoor.CentralAddress Then
@@ -447,7 +447,7 @@ Public Class BACnetExcelManager
 
                             'インターフェース設定チェック
                             If indoor.LineAddress < attrMin OrElse indoor.LineAddress > attrMax Then
-                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1811)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1811)}), row + 1))
                             End If
 
                             ' Custom and generic units are never merged with or added to
@@ -462,9 +462,9 @@ Public Class BACnetExcelManager
                             For Each outloop As OutdoorSetting In setting.OutdoorSettings.GetOutdoorListToInterface(outdoor.Server, outdoor.InterfaceNo)
                                 If outloop.LineAddress = outdoor.LineAddress Then
                                     If outloop.UnitName <> outdoor.UnitName Then
-                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(1807)}), row + 1))
+                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(MessageID.M1807)}), row + 1))
                                     ElseIf outloop.CombinatedModel <> outdoor.CombinatedModel Then
-                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(1813)}), row + 1))
+                                        Throw New ApplicationException(String.Format(form, Me(MessageID.M1812, {Me(MessageID.M1813)}), row + 1))
                                     Else
                                         '室外機重複のため非入力（入力不可）
                                     End If
@@ -517,7 +517,7 @@ Public Class BACnetExcelManager
                                 indoor.ModelNo = -1
                             End If
                             If indoor.ModelNo < 1 OrElse indoor.ModelNo > MaxLineIndoorBac Then
-                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1831)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1831)}), row + 1))
                             End If
 
                             'インターフェース内回線アドレスナンバーが一致データがあればエラー
@@ -538,7 +538,7 @@ Public Class BACnetExcelManager
                             ' ParentID only has to be a number here. Its range is checked after
                             ' all rows are read.
                             If Not Integer.TryParse(value.ToString, indoor.ParentID) Then
-                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1824)}), row + 1))
+                                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1824)}), row + 1))
                             End If
                         Case Else
                             'チェック開始
@@ -579,7 +579,7 @@ Public Class BACnetExcelManager
 
             '室内機No範囲チェック
             If room.ParentID < 0 OrElse room.ParentID > MaxRow Then
-                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(1824)}), startRow + room.No))
+                Throw New ApplicationException(String.Format(form, Me(MessageID.M1805, {Me(MessageID.M1824)}), startRow + room.No))
             End If
 
             '室内機代表機ペア存在チェック
@@ -615,7 +615,7 @@ Public Class BACnetExcelManager
 
                         '一致条件を列挙する
                         If room.CentralAddress <> room2.CentralAddress Then
-                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1825, Me(1830)) _
+                            Throw New ApplicationException(String.Format(form, Me(MessageID.M1825, Me(MessageID.M1830)) _
                                                                          , startRow + room2.No))
                         End If
 

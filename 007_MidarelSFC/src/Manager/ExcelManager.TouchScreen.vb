@@ -141,7 +141,7 @@ Namespace Manager
       Dim formatBody As FormatEntity = template.GetTemplate(FormatAreas.Body)
       Dim startRow As Integer = Convert.ToInt32(formatBody.SubValue(0))
       Dim startColumn As Integer = Convert.ToInt32(formatBody.SubValue(1))
-      Dim messageAddress As String = Me(1833)
+      Dim messageAddress As String = Me(MessageID.M1833)
       Dim columns() As String = formatBody.Value.Split(","c)
 
       Dim activeCentralAddressColumn As Boolean = Me.CheckCentralAddressColumn(excel, template, startRow, Me.MaxRow, startColumn, columns.Length)
@@ -176,7 +176,7 @@ Namespace Manager
           End If
           Continue For
         ElseIf emptyStartRow > 0 Then
-          Throw New ApplicationException(Me(1842, CObj(emptyStartRow + 1)))
+          Throw New ApplicationException(Me(MessageID.M1842, CObj(emptyStartRow + 1)))
         End If
 
         ' These objects are created only in the "no" case, so the template must put the "no"
@@ -214,7 +214,7 @@ Namespace Manager
               ' ModelNo must be in 1..MaxRow and unused. ModelID keeps this value, while a later
               ' "modelno" column may overwrite ModelNo. ParentID refers to ModelID.
               If (modelNo < 1 OrElse Me.MaxRow < modelNo OrElse (setting.ZoneSetting.GetIndoorSetting(modelNo) IsNot Nothing)) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1806)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1806)), CObj(rowIndex + 1)))
               Else
                 indoor.ModelNo = modelNo
                 indoor.ModelID = modelNo
@@ -277,7 +277,7 @@ Namespace Manager
                 End If
               End If
               If (Not existCombinationModel) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1808, outdoor.CombinatedModel), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1808, outdoor.CombinatedModel), CObj(rowIndex + 1)))
               End If
 
             Case "modelname"
@@ -289,22 +289,22 @@ Namespace Manager
               indoor.ModelName = cellValue.ToString
               Dim capacityNo As Integer = 0
               If (Not Me.SetIndoorSetting(indoor, capacityNo)) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1809, indoor.ModelName), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1809, indoor.ModelName), CObj(rowIndex + 1)))
               ElseIf (indoor.UnitType = UnitTypes.None OrElse indoor.ModelType = ModelTypes.NONE) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1832, indoor.ModelName), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1832, indoor.ModelName), CObj(rowIndex + 1)))
               Else
                 ''入力した、capacityNoは型式名の能力リストにない場合
                 Dim notExistCombination As Boolean = True
                 If (notExistCombination = indoor.IsCustom) Then
                   If ((Not outdoor.IsCustom) OrElse (capacityNo <> outdoor.CapacityNo)) Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1834, indoor.ModelName), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1834, indoor.ModelName), CObj(rowIndex + 1)))
                   End If
                 ElseIf (notExistCombination = indoor.IsGeneric) Then
                   If ((Not outdoor.IsGeneric) OrElse (capacityNo <> outdoor.CapacityNo)) Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1834, indoor.ModelName), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1834, indoor.ModelName), CObj(rowIndex + 1)))
                   ElseIf indoor.ModelType = ModelTypes.DigitalIO Then
                     If (outdoor.CombinatedModel <> indoor.ModelName) Then
-                      Throw New ApplicationException(String.Format(messageAddress, Me(1834, indoor.ModelName), CObj(rowIndex + 1)))
+                      Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1834, indoor.ModelName), CObj(rowIndex + 1)))
                     End If
                   End If
                 ElseIf (notExistCombination = indoor.IsMulti) Then
@@ -352,7 +352,7 @@ Namespace Manager
 
                   Dim ioChannel As Channel = [interface].Channels(ioGroup)
                   If ioChannel.IOFunction <> IOFunctions.NONE Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1823), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1823), CObj(rowIndex + 1)))
                   End If
                   ioChannel.IOFunction = IOFunctions.General
                   ' From here CapacityNo holds the unique interface number instead of the value
@@ -375,7 +375,7 @@ Namespace Manager
               outdoor.InterfaceNo = indoor.InterfaceNo
               If (indoor.ModelType <> ModelTypes.DigitalIO) Then
                 If (indoor.InterfaceNo < 1 OrElse setting.ControllerSetting.TcsNetInterface.Length < indoor.InterfaceNo) Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(273)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(273)), CObj(rowIndex + 1)))
                 End If
 
                 ' Slot numbers are assigned in first-seen order. InterfaceNo 0 marks a free slot,
@@ -400,7 +400,7 @@ Namespace Manager
                 Dim groupAddress As Integer = (indoor.CapacityNo - 7) \ 12
                 Dim dioInterfaceNo As Integer = TouchScreenExcelManager.DioInterfaceNoBase + setting.ControllerSetting.DigitalIOInterface(groupAddress).InterfaceNo - 1
                 If indoor.InterfaceNo <> dioInterfaceNo Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(273)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(273)), CObj(rowIndex + 1)))
                 End If
               End If
 
@@ -416,7 +416,7 @@ Namespace Manager
                 ' The central address must be 0..64. Any nonzero value turns on central address
                 ' checking.
                 If (indoor.CentralAddress < 0 OrElse TouchScreenExcelManager.MaxLineIndoorTsc < indoor.CentralAddress) Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1830)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1830)), CObj(rowIndex + 1)))
                 End If
                 If (0 < indoor.CentralAddress) Then
                   setting.OptionSetting.CentralAddresCheck = True
@@ -456,7 +456,7 @@ Namespace Manager
               End If
 
               If (indoor.LineAddress < lineAddressMin OrElse lineAddressMax < indoor.LineAddress) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1811)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1811)), CObj(rowIndex + 1)))
               End If
 
               ' Custom and generic units are never added to OutdoorSettings, so they take part in
@@ -467,9 +467,9 @@ Namespace Manager
                 For Each existOutdoor As OutdoorSetting In setting.OutdoorSettings.GetOutdoorListToInterface(outdoor.Server, outdoor.InterfaceNo)
                   If (existOutdoor.LineAddress = outdoor.LineAddress) Then
                     If (existOutdoor.UnitName <> outdoor.UnitName) Then
-                      Throw New ApplicationException(String.Format(messageAddress, Me(1812, Me(1807)), CObj(rowIndex + 1)))
+                      Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1812, Me(MessageID.M1807)), CObj(rowIndex + 1)))
                     ElseIf (existOutdoor.CombinatedModel <> outdoor.CombinatedModel) Then
-                      Throw New ApplicationException(String.Format(messageAddress, Me(1812, Me(1813)), CObj(rowIndex + 1)))
+                      Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1812, Me(MessageID.M1813)), CObj(rowIndex + 1)))
                     End If
                   End If
                 Next
@@ -519,13 +519,13 @@ Namespace Manager
                   ' example, (CapacityNo - 7) Mod 12 = 9 requires a model number of 2.
                   Dim ioUnitGroupAddress As Integer = (indoor.CapacityNo - 7) Mod 12 - 7
                   If ioUnitGroupAddress <> indoor.ModelNo Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1831)), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1831)), CObj(rowIndex + 1)))
                   End If
                 Case Else
                   ' Other models need 1..64 and a number unique among units on the same server,
                   ' interface and line address.
                   If indoor.ModelNo < 1 OrElse indoor.ModelNo > TouchScreenExcelManager.MaxLineIndoorTsc Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1831)), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1831)), CObj(rowIndex + 1)))
                   Else
                     For Each indoorItem As IndoorSetting In setting.ZoneSetting.GetindoorListToInterface(indoor.Server, indoor.InterfaceNo)
                       If (Not indoorItem.Equals(indoor)) AndAlso indoorItem.LineAddress = indoor.LineAddress AndAlso indoorItem.ModelNo = indoor.ModelNo Then
@@ -614,14 +614,14 @@ Namespace Manager
               ' the property that is set.
               If (Not Integer.TryParse(cellValue.ToString, interfaceNo) _
                   OrElse interfaceNo < 1 OrElse 3 < interfaceNo) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1822, Me(messageChannelID)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1822, Me(messageChannelID)), CObj(rowIndex + 1)))
               End If
               setting.SystemSetting.ControllerBuiltInIO = Permissions.Allowed
               Dim builtInChannel As Channel = setting.ControllerBuildInSetting.IOInterface(interfaceNo - 1).Channels(0)
               If (builtInChannel.IOFunction = IOFunctions.NONE) Then
                 builtInChannel.IOFunction = ioFunction
               ElseIf builtInChannel.IOFunction <> ioFunction Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1840), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1840), CObj(rowIndex + 1)))
               End If
               Dim uniqueNo As Integer = setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, 0, interfaceNo - 1, _
                                                                      IFFunctions.ControllerIO)
@@ -640,7 +640,7 @@ Namespace Manager
                 ' An outdoor unit shared by several rows must repeat the same power meter on every
                 ' row. An empty cell is rejected once the unit already has a channel.
                 If (Not isIndoor) AndAlso (outdoor.PowerMeterChannel <> 0) Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1812, Me(1820)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1812, Me(MessageID.M1820)), CObj(rowIndex + 1)))
                 Else
                   Continue For
                 End If
@@ -648,7 +648,7 @@ Namespace Manager
                 ' A filled cell is rejected when the shared unit was first seen without a power
                 ' meter.
                 If (Not isIndoor) AndAlso (existUnit) AndAlso outdoor.PowerMeterChannel = 0 Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1812, Me(1820)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1812, Me(MessageID.M1820)), CObj(rowIndex + 1)))
                 End If
               End If
 
@@ -670,7 +670,7 @@ Namespace Manager
 
                   ' A second door lock or fire alarm value for the same indoor unit is rejected.
                   If (indoor.DoorLockChannel <> 0) Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1841, Me(messageChannelID)), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1841, Me(messageChannelID)), CObj(rowIndex + 1)))
                   End If
 
                 Case "firealarm"
@@ -685,7 +685,7 @@ Namespace Manager
                     Continue For
                   End If
                   If (indoor.FireAlarmChannel <> 0) Then
-                    Throw New ApplicationException(String.Format(messageAddress, Me(1841, Me(messageChannelID)), CObj(rowIndex + 1)))
+                    Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1841, Me(messageChannelID)), CObj(rowIndex + 1)))
                   End If
 
                 Case "powermeter"
@@ -709,7 +709,7 @@ Namespace Manager
               End Select
 
               If (Not Me.CheckInterfaceAddress(interfaceData)) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1828, Me(messageChannelID)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1828, Me(messageChannelID)), CObj(rowIndex + 1)))
               End If
 
               ' The cell format is "interface-channel". For example, "2-5" means interface 2,
@@ -718,9 +718,9 @@ Namespace Manager
               Dim interfaceAddress As Integer = Convert.ToInt32(addressData(0))
               Dim ioAddress As Integer = Convert.ToInt32(addressData(1))
               If ((interfaceAddress < 1) OrElse (groupAddressMaximum < interfaceAddress)) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1821, Me(messageChannelID)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1821, Me(messageChannelID)), CObj(rowIndex + 1)))
               ElseIf (ioAddress < 1) OrElse (ioAddress > TouchScreenExcelManager.MaxIoInputChannelTsc) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1822, Me(messageChannelID)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1822, Me(messageChannelID)), CObj(rowIndex + 1)))
               End If
 
               Dim ioInterface As RelayInterface = Nothing
@@ -755,7 +755,7 @@ Namespace Manager
               If ioChannel.IOFunction = IOFunctions.NONE Then
                 ioChannel.IOFunction = ioFunction
               ElseIf ioChannel.IOFunction <> ioFunction Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1823), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1823), CObj(rowIndex + 1)))
               End If
               Dim uniqueNo As Integer = _
                setting.GetInterfaceUniqueNo(setting.ControllerSetting.No, interfaceIndex - 1, ioAddress - 1, interfaceType)
@@ -768,7 +768,7 @@ Namespace Manager
                 If (outdoor.PowerMeterChannel = 0) Then
                   VALRIVIA.Framework.Util.ReflectionUtils.SetPropertyValue(channelPropertyName, outdoor, CObj(uniqueNo))
                 ElseIf outdoor.PowerMeterChannel <> uniqueNo Then
-                  Throw New ApplicationException(String.Format(messageAddress, Me(1812, Me(1820)), CObj(rowIndex + 1)))
+                  Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1812, Me(MessageID.M1820)), CObj(rowIndex + 1)))
                 End If
               End If
 
@@ -779,9 +779,9 @@ Namespace Manager
                                                   CObj(startColumn + i + 1), CObj(rowIndex + 1)))
               End If
               If Not Integer.TryParse(cellValue.ToString, indoor.ParentID) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1824)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1824)), CObj(rowIndex + 1)))
               ElseIf (indoor.ModelType = ModelTypes.DigitalIO AndAlso indoor.ParentID <> 0) Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1824)), CObj(rowIndex + 1)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1824)), CObj(rowIndex + 1)))
               End If
 
             Case Else
@@ -798,7 +798,7 @@ Namespace Manager
         ' unit; both are 0 when neither is set.
         If Not indoor.IsMulti Then
           If indoor.PowerMeterChannel <> outdoor.PowerMeterChannel Then
-            Throw New ApplicationException(String.Format(messageAddress, Me(1837), CObj(rowIndex + 1)))
+            Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1837), CObj(rowIndex + 1)))
           End If
         End If
       Next
@@ -821,7 +821,7 @@ Namespace Manager
         End If
 
         If (indoorData.ParentID < 0 OrElse indoorData.ParentID > Me.MaxRow) Then
-          Throw New ApplicationException(String.Format(messageAddress, Me(1805, Me(1824)), CObj(startRow + indoorData.No)))
+          Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1805, Me(MessageID.M1824)), CObj(startRow + indoorData.No)))
         End If
 
         For Each settingIndoor As IndoorSetting In indoorList
@@ -843,13 +843,13 @@ Namespace Manager
             ' mismatch in that order is reported.
             If indoorData.IsParent AndAlso indoorData.ModelID = settingIndoor.ParentID Then
               If Not indoorData.IsMulti Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1838), CObj(startRow + settingIndoor.No)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1838), CObj(startRow + settingIndoor.No)))
               ElseIf Not settingIndoor.IsMulti Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1839), CObj(startRow + settingIndoor.No)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1839), CObj(startRow + settingIndoor.No)))
               End If
               childCount += 1
               If indoorData.CentralAddress <> settingIndoor.CentralAddress Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1825, Me(1830)), CObj(startRow + settingIndoor.No)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1825, Me(MessageID.M1830)), CObj(startRow + settingIndoor.No)))
               End If
               Dim OtherType As Integer = 0
               Select Case True
@@ -867,18 +867,18 @@ Namespace Manager
                   OtherType = 1820
               End Select
               If OtherType > 0 Then
-                Throw New ApplicationException(String.Format(messageAddress, Me(1825, Me(OtherType)), CObj(startRow + settingIndoor.No)))
+                Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1825, Me(OtherType)), CObj(startRow + settingIndoor.No)))
               End If
             End If
             If (Not indoorData.IsParent) AndAlso indoorData.ModelID = settingIndoor.ParentID Then
-              Throw New ApplicationException(String.Format(messageAddress, Me(1835), CObj(startRow + settingIndoor.No)))
+              Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1835), CObj(startRow + settingIndoor.No)))
             ElseIf (Not indoorData.IsParent) AndAlso indoorData.ParentID = settingIndoor.ModelID Then
               existParent = True
             End If
           End If
         Next
         If Not existParent Then
-          Throw New ApplicationException(String.Format(messageAddress, Me(1829, _
+          Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1829, _
                                                                           CObj(indoorData.ParentID)), CObj(startRow + indoorData.No)))
         End If
 
@@ -887,17 +887,17 @@ Namespace Manager
         Select Case indoorData.GroupType
           Case GroupTypes.Individual
             If childCount <> 0 Then
-              Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
+              Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1826), CObj(startRow + indoorData.No)))
             End If
           Case GroupTypes.Parent
             If childCount < 1 Then
-              Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
+              Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1826), CObj(startRow + indoorData.No)))
             ElseIf 7 < childCount Then
               Throw New ApplicationException(String.Format(messageAddress, Me(246), CObj(startRow + indoorData.No)))
             End If
           Case GroupTypes.Child
             If -1 < childCount Then
-              Throw New ApplicationException(String.Format(messageAddress, Me(1826), CObj(startRow + indoorData.No)))
+              Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1826), CObj(startRow + indoorData.No)))
             End If
         End Select
         '制御DOの重複チェック
@@ -907,10 +907,10 @@ Namespace Manager
           Dim groupAddress As Integer = (indoorData.CapacityNo - 7) \ 12
           Dim ioGroup As Integer = (indoorData.CapacityNo - 7) Mod 12
           If setting.ControllerSetting.DigitalIOInterface(groupAddress).Channels(ioGroup - 8).IOFunction <> IOFunctions.NONE Then
-            Throw New ApplicationException(String.Format(messageAddress, Me(1823), CObj(startRow + indoorData.No)))
+            Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1823), CObj(startRow + indoorData.No)))
           End If
           If setting.ControllerSetting.DigitalIOInterface(groupAddress).Channels(ioGroup - 4).IOFunction <> IOFunctions.NONE Then
-            Throw New ApplicationException(String.Format(messageAddress, Me(1823), CObj(startRow + indoorData.No)))
+            Throw New ApplicationException(String.Format(messageAddress, Me(MessageID.M1823), CObj(startRow + indoorData.No)))
           End If
         End If
       Next
@@ -928,13 +928,13 @@ Namespace Manager
       Next
 
       If setting.ZoneNameSetting.FloorNames.Count > TouchScreenExcelManager.FloorMaxNamesTsc Then
-        Throw New ApplicationException(Me(1827, Me(256)))
+        Throw New ApplicationException(Me(MessageID.M1827, Me(256)))
       End If
       If setting.ZoneNameSetting.TenantNames.Count > TouchScreenExcelManager.TenantMaxNamesTsc Then
-        Throw New ApplicationException(Me(1827, Me(1816)))
+        Throw New ApplicationException(Me(MessageID.M1827, Me(MessageID.M1816)))
       End If
       If setting.ZoneNameSetting.AreaNames.Count > TouchScreenExcelManager.AreaMaxNamesTsc Then
-        Throw New ApplicationException(Me(1827, Me(1817)))
+        Throw New ApplicationException(Me(MessageID.M1827, Me(MessageID.M1817)))
       End If
 
       ' Names are numbered 1..Count, so the last used number equals the count.
