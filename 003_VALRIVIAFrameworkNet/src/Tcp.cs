@@ -546,8 +546,7 @@ namespace VALRIVIA.Framework.Net
                 {
                     // When the host name resolves to several addresses, only the first IPv4 one
                     // is used, since the socket is IPv4, or the first one when there is none.
-                    IPAddress[] addresses = Dns.GetHostEntry(client).AddressList;
-                    iPAddress = Array.Find(addresses, delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
+                    iPAddress = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress(client);
                 }
             }
             IPAddress address = null;
@@ -557,8 +556,7 @@ namespace VALRIVIA.Framework.Net
             }
             catch (FormatException)
             {
-                IPAddress[] addresses = Dns.GetHostEntry(server).AddressList;
-                address = Array.Find(addresses, delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
+                address = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress(server);
             }
             // This overload throws if the connection fails, so the remote endpoint and the
             // connected flag below are only set after a successful connect.

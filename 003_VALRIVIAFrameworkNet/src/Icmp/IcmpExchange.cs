@@ -86,8 +86,7 @@ namespace VALRIVIA.Framework.Net.Icmp
 			}
 			catch( FormatException )
 			{
-				System.Net.IPAddress[] addresses = System.Net.Dns.GetHostEntry( serverAddress ).AddressList;
-				ipAddress = Array.Find( addresses, delegate( System.Net.IPAddress a ) { return a.AddressFamily == AddressFamily.InterNetwork; } ) ?? addresses[ 0 ];
+				ipAddress = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress( serverAddress );
 			}
 			_serverAddress = new System.Net.IPEndPoint( ipAddress, 0 );
 			// Only the string constructor assigns a random identifier; the others leave it at 0.

@@ -58,9 +58,7 @@ namespace VALRIVIA.Framework.Net.InternetTime
 					{
 						// Uses the first resolved IPv4 address, since the socket is IPv4, or the
 						// first address when there is none.
-						IPAddress[] addresses = Dns.GetHostEntry(Server).AddressList;
-						ipAddress = Array.Find(addresses,
-							delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
+						ipAddress = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress(Server);
 					}
 
 					soc.SetSocketOption(SocketOptionLevel.Socket, 

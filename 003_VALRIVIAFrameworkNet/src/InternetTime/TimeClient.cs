@@ -45,8 +45,7 @@ namespace VALRIVIA.Framework.Net.InternetTime
 					catch( FormatException )
 					{
 						// ドメイン名として名前解決します。
-						IPAddress[] addresses = Dns.GetHostEntry( Server ).AddressList;
-						addr = Array.Find( addresses, delegate( IPAddress a ) { return a.AddressFamily == AddressFamily.InterNetwork; } ) ?? addresses[ 0 ];
+						addr = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress( Server );
 					}
 					// データを送受信するときのタイムアウト ミリ秒を設定します。
 					so.SetSocketOption( SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeout, Timeout );

@@ -114,8 +114,7 @@ namespace VALRIVIA.Framework.Net.Sockets
         {
           // Takes the first resolved IPv4 address, since the socket below is IPv4-only, or the
           // first address when there is none.
-          IPAddress[] addresses=Dns.GetHostEntry(remoteHost).AddressList;
-          address=Array.Find(addresses,delegate(IPAddress a) { return a.AddressFamily==System.Net.Sockets.AddressFamily.InterNetwork; }) ?? addresses[0];
+          address=VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress(remoteHost);
         }
       }
       catch(Exception)

@@ -157,8 +157,7 @@ namespace VALRIVIA.Framework.Net.WhoIs
                     {
                         // Only the first resolved IPv4 address is tried, since TcpClient() is IPv4,
                         // or the first address when there is none; WHOIS uses the fixed port 43.
-                        IPAddress[] addresses = Dns.GetHostEntry(this._server).AddressList;
-                        address = Array.Find(addresses, delegate(IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
+                        address = VALRIVIA.Framework.Util.NetworkUtils.GetHostAddress(this._server);
                     }
                     tcpClient.Connect(address, 43);
                     tcpClient.ReceiveTimeout = tcpClient.SendTimeout = this._timeout;

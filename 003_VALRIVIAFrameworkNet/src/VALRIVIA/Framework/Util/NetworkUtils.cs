@@ -9,5 +9,14 @@ namespace VALRIVIA.Framework.Util
 	/// </summary>
 	public class NetworkUtils
 	{
+		/// <summary>
+		/// Resolves a host name by DNS and returns its first IPv4 address, since the sockets of this
+		/// library are IPv4, or its first address when it has none.
+		/// </summary>
+		internal static System.Net.IPAddress GetHostAddress(string hostName)
+		{
+			System.Net.IPAddress[] addresses = System.Net.Dns.GetHostEntry(hostName).AddressList;
+			return System.Array.Find(addresses, delegate(System.Net.IPAddress a) { return a.AddressFamily == AddressFamily.InterNetwork; }) ?? addresses[0];
+		}
 	}
 }
