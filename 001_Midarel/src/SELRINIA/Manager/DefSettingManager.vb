@@ -59,7 +59,7 @@ Namespace SELRINIA.Manager
                     End If
 
                     Dim values() As String = row.Split(Convert.ToChar(template.Separator))
-                    If values.Length = 0 Then
+                    If values.Length = 0 OrElse String.IsNullOrWhiteSpace(row) Then
                         Continue While
                     End If
 
