@@ -181,7 +181,7 @@ Namespace SFC.Manager
 									End If
 								Catch ex As Exception
 									If Not ae.IgnoreException Then
-										OnActionExecution(server, ae, Nothing)
+										OnActionExecution(server, ae, ex)
 									End If
 									' Response "false" is met only when Send throws. A reply with
 									' a non-success status leaves isSuccess False, so the loop
@@ -200,6 +200,10 @@ Namespace SFC.Manager
 							Do
 								Try
 									If param(0).ToLower = "login" Then
+										Try
+											If ftp IsNot Nothing AndAlso ftp.Connected Then ftp.Close()
+										Catch closeEx As Exception
+										End Try
 										ftp = FtpClientFactory.Create(server)
 										ftp.Timeout = 60000
 										ftp.Server = server.Address
