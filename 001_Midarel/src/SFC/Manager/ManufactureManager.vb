@@ -85,7 +85,7 @@ Namespace SFC.Manager
                     Dim f As New XmlFileSerializer(Of OrganizeCollection)
                     _organizeCollection = f.Deserialize(_path)
                 Else
-                    Using fs As New FileStream(_path, FileMode.Open)
+                    Using fs As New FileStream(_path, FileMode.Open, FileAccess.Read)
                         Using ms As New MemoryStream
                             Dim buffer(fs.Length - 1) As Byte
                             fs.Read(buffer, 0, buffer.Length)
