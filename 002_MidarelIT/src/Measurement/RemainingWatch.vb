@@ -66,10 +66,14 @@ Namespace Measurement
         Protected Sub Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
             ' A tick that sees the flag set skips Updated; Finally clears the flag even if a
             ' handler throws.
-            If Not _isStoped Then
-                Try
-                    _isStoped = True
+            Dim wasSet As Boolean
+            SyncLock _tickLock
+                wasSet = _isStoped
+                _isStoped = True
+            End SyncLock
 
+            If Not wasSet Then
+                Try
                     OnUpdated(e)
 
                 Finally
@@ -83,6 +87,7 @@ Namespace Measurement
         Private ReadOnly _stopwatch As New Stopwatch
         Private ReadOnly _timer As Timer
         Private _isStoped As Boolean = False
+        Private ReadOnly _tickLock As New Object
 
         '间隔触发事件
         Public Sub New(ByVal interval As Double)
