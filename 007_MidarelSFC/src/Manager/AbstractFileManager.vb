@@ -48,9 +48,11 @@ Namespace Manager
                 Case "div"
                     value = CStr(Double.Parse(value) / Double.Parse(subValue(0)))
                 Case "format"
-                    ' A date value takes subValue(0) as a date format string. Any other value goes
-                    ' through String.Format as a string, so "[{0}]" turns "5" into "[5]".
-                    If DateTime.TryParse(value, Nothing) Then
+                    ' A date value that is not a number takes subValue(0) as a date format string.
+                    ' Any other value goes through String.Format as a string, so "[{0}]" turns "5"
+                    ' into "[5]".
+                    Dim numberValue As Double
+                    If Not Double.TryParse(value, numberValue) AndAlso DateTime.TryParse(value, Nothing) Then
                         value = DateTime.Parse(value).ToString(subValue(0))
                     Else
                         value = String.Format(subValue(0), value)
