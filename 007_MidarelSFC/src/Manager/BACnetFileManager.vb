@@ -1924,7 +1924,7 @@ DECIDE:
 
             ' 桁数整形
             Select Case key.ToUpperInvariant
-                Case "ADD", "DEF", "MUL", "DIV"
+                Case "ADD", "SUB", "MUL", "DIV"
                     ' A second SubValue entry is the digit count passed to NumberUtils.RoundJis.
                     ' For example, ADD with {"10","1"} turns 23.44 into 33.44 before rounding.
                     If subValue.Count > 1 Then
