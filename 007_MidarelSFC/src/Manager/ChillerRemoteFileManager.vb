@@ -89,9 +89,9 @@ Namespace Manager
             ' from 0 up to the highest placeholder has an argument.
             Dim textList() As String = template.GetTemplateValue(FormatAreas.Line, "-1").Split("{"c)
 
-            ' This file uses the template encoding as is, so a UTF-8 template here may still write
-            ' a BOM.
-            Using writer As New StreamWriter(filePath, False, template.Encoding)
+            ' This file uses the encoding prepared by SetEncoding, so a UTF-8 template here writes
+            ' no BOM.
+            Using writer As New StreamWriter(filePath, False, Me.Encoding)
                 For i As Integer = 0 To textList.Length - 1
                     Dim formatEntity As Midarel.Entity.FormatEntity = template.GetTemplate(FormatAreas.LineItem, i.ToString)
                     ' An index without a parameter entry keeps its raw template fragment as the
