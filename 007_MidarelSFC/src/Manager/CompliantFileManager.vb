@@ -220,12 +220,12 @@ Namespace Manager
               values(i) = controllerSetting.IPAddress.ToString
 
             ElseIf value.StartsWith("localserver", StringComparison.InvariantCultureIgnoreCase) Then
-              ' This source fills Length-1 consecutive slots starting at i, not only slot i. The
-              ' first GatewayCount of them get "m,IP" with m counting from 1, and the rest are
-              ' empty. Example: GatewayCount 2 and i=0 give "1,ip", "2,ip", "", and so on. Every
-              ' row uses the CompliantSetting address, and later slots that have their own O
-              ' entries overwrite these.
-              For m As Integer = 1 To values.Length - 1
+              ' This source fills up to Length-1 consecutive slots starting at i, stopping at the
+              ' last slot, not only slot i. The first GatewayCount of them get "m,IP" with m
+              ' counting from 1, and the rest are empty. Example: GatewayCount 2 and i=0 give
+              ' "1,ip", "2,ip", "", and so on. Every row uses the CompliantSetting address, and
+              ' later slots that have their own O entries overwrite these.
+              For m As Integer = 1 To Math.Min(values.Length - 1, values.Length - i)
                 values(i + m - 1) = String.Empty
 
                 If Settings.SystemSetting.GatewayCount >= m Then
@@ -251,7 +251,7 @@ Namespace Manager
             ElseIf value.StartsWith("ioipaddress", StringComparison.InvariantCultureIgnoreCase) Then
               Dim pp As System.Reflection.PropertyInfo = GetType(Midarel.Entity.SystemSetting).GetProperty("IOKitCount")
               If pp Is Nothing = False Then
-                values(i) = CType(pp.GetValue(Settings.SystemSetting, Nothing), String()).ToString
+                values(i) = Convert.ToString(pp.GetValue(Settings.SystemSetting, Nothing))
                 Dim count As Integer
                 If Integer.TryParse(values(i), count) AndAlso count > 0 Then
                   Dim ioKitInterface As Midarel.Entity.IOKitInterface = Settings.IOKitSettings(0)
