@@ -120,6 +120,7 @@ Namespace Manager
 
             Try
 
+                If _excel IsNot Nothing Then _excel.Dispose()
                 _excel = New Midarel.SFC.Controller.ExcelController()
 
                 ' 中国機種マスター読込
@@ -133,6 +134,7 @@ Namespace Manager
                 _multiRowIndoor = SetTopRow
                 _customRow = SetTopRow
                 _otherRow = SetTopRow
+                _passProcess = 0
 
                 '   ◇機種リスト出力  実機 BacnetIP Build 3
                 '	　■集合モード
@@ -211,6 +213,7 @@ Namespace Manager
         ''' </summary>
         Public Sub MakeModelList(ByVal savePath As String)
 
+            If _excel IsNot Nothing Then _excel.Dispose()
             _excel = New Midarel.SFC.Controller.ExcelController()
 
             ' 中国機種マスター読込
