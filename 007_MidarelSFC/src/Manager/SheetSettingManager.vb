@@ -65,12 +65,12 @@ Namespace Manager
                         Dim index As Integer = sheetSetting.SheetSizeCollection.BinarySearch(ss)
 
                         ' A match takes its minimum sizes from the override. A negative index
-                        ' means the size is not in the base yet, so it is appended.
+                        ' means the size is not in the base yet, so it is inserted in sorted order.
                         If index > -1 Then
                             sheetSetting.SheetSizeCollection(index).MinimumHeight = ss.MinimumHeight
                             sheetSetting.SheetSizeCollection(index).MinimumWidth = ss.MinimumWidth
                         Else
-                            sheetSetting.SheetSizeCollection.Add(ss)
+                            sheetSetting.SheetSizeCollection.Insert(Not index, ss)
                         End If
                     Next
 
@@ -80,7 +80,7 @@ Namespace Manager
                         If index > -1 Then
                             sheetSetting.SheetInputCollection(index).LimitInputByte = si.LimitInputByte
                         Else
-                            sheetSetting.SheetInputCollection.Add(si)
+                            sheetSetting.SheetInputCollection.Insert(Not index, si)
                         End If
                     Next
 
@@ -88,7 +88,7 @@ Namespace Manager
                 End If
             Next
 
-            ' Sort again so the appended entries are in order before the server merge searches.
+            ' Sort again so the merged entries are in order before the server merge searches.
             sheetSetting.SheetInputCollection.Sort()
             sheetSetting.SheetSizeCollection.Sort()
 
@@ -111,7 +111,7 @@ Namespace Manager
                                 sheetSetting.SheetSizeCollection(index).MinimumHeight = ss.MinimumHeight
                                 sheetSetting.SheetSizeCollection(index).MinimumWidth = ss.MinimumWidth
                             Else
-                                sheetSetting.SheetSizeCollection.Add(ss)
+                                sheetSetting.SheetSizeCollection.Insert(Not index, ss)
                             End If
                         Next
 
@@ -121,7 +121,7 @@ Namespace Manager
                             If index > -1 Then
                                 sheetSetting.SheetInputCollection(index).LimitInputByte = si.LimitInputByte
                             Else
-                                sheetSetting.SheetInputCollection.Add(si)
+                                sheetSetting.SheetInputCollection.Insert(Not index, si)
                             End If
                         Next
 
