@@ -1114,7 +1114,7 @@ Namespace Manager
                             If Not newOutdoors.Contains(oUnsetOutdoor) AndAlso oUnsetOutdoor.No >= setOutdoor.No Then
                                 oUnsetOutdoor.No += 1
                             End If
-                            If Not newOutdoors.Contains(oUnsetOutdoor) AndAlso oUnsetOutdoor.ParentID >= setOutdoor.No Then
+                            If Not newOutdoors.Contains(oUnsetOutdoor) AndAlso oUnsetOutdoor.ParentID <> 0 AndAlso oUnsetOutdoor.ParentID >= setOutdoor.No Then
                                 oUnsetOutdoor.ParentID += 1
                             End If
                         End If
