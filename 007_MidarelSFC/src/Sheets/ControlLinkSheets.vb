@@ -279,7 +279,8 @@ Namespace Sheets
                                                            row2)
                     End If
                     ' Two links on the same server may not use the same IO function.
-                    If setting1.ServerNo = setting2.ServerNo AndAlso setting1.IOFunction = setting2.IOFunction Then
+                    If setting1.ServerNo = setting2.ServerNo AndAlso setting1.IOFunction = setting2.IOFunction AndAlso
+                       setting1.IOFunction <> IOFunctions.None Then
                         Throw New InadequateInputException(GetMessage(MessageID.M207, Sheets.ColumnHeaders(1).Caption,
                                                                       Sheets.ColumnHeaders(7).Caption), Sheets, 1,
                                                            row2)
