@@ -244,12 +244,12 @@ Public Class ControlObjectSheets
             Return
         End If
         For Each obj As Global.Midarel.Entity.ControlObjectEntity In defaultSettings.ControlCommunicationSetting.Objects
-            ' BinarySearch only finds items in a list sorted by the entity comparison. The Sort
-            ' below restores that order after the additions.
+            ' BinarySearch only finds items in a list sorted by the entity comparison. Each
+            ' addition is inserted at its sorted position so that order holds for the next search.
             If Me.Settings.ControlCommunicationSetting.Objects.BinarySearch(obj) > -1 Then
                 Continue For
             End If
-            Me.Settings.ControlCommunicationSetting.Objects.Add(obj)
+            Me.Settings.ControlCommunicationSetting.Objects.Insert(Not Me.Settings.ControlCommunicationSetting.Objects.BinarySearch(obj), obj)
         Next
         Me.Settings.ControlCommunicationSetting.Objects.Sort()
     End Sub
