@@ -136,7 +136,7 @@ Namespace Sheets
                     unitList.Add(intCnt, Convert.ToInt32(lastStr(intCnt)))
                 Next
             Else
-                For intCnt = 0 To lastStr.Length - 1
+                For intCnt = 0 To subUnitCount - 1
                     unitList.Add(intCnt, 0)
                 Next
             End If
@@ -175,6 +175,7 @@ Namespace Sheets
                     ' room.Server is looked up as an index key in unitList, so it must lie between
                     ' 0 and the number of stored entries minus one.
                     Dim num As Integer = unitList(room.Server)
+                    Dim tries As Integer = 0
 
                     ' Walks forward from the server's last number and wraps from outdoorMax back
                     ' to 1, stopping after one full cycle so the unit stays at 0 when every number
@@ -185,7 +186,8 @@ Namespace Sheets
                         If num > outdoorMax Then
                             num = 1
                         End If
-                        If num = unitList(room.Server) Then
+                        tries += 1
+                        If num = unitList(room.Server) OrElse tries > outdoorMax Then
                             Exit Do
                         ElseIf recentList(room.Server).Contains(num) Then
                             Continue Do
