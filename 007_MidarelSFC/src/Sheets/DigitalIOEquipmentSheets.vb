@@ -82,6 +82,7 @@ Namespace Sheets
 				Dim sourceSetting As Midarel.Entity.DigitalIOEquipmentSetting = _
 					DirectCast(Me.Sheets.Rows(Me.Sheets.ActivePosition.Row).Tag, Midarel.Entity.DigitalIOEquipmentSetting)
 				Dim targetSetting As Midarel.Entity.DigitalIOEquipmentSetting = sourceSetting.Clone
+				targetSetting.EquipmentNumber = 0
 				Settings.DigitalIOEquipmentSettings.Add(targetSetting)
 
 				Me.Sheets.Rows(Me.Sheets.MaxRows - 1).Tag = targetSetting
