@@ -1532,10 +1532,10 @@ Namespace Sheets
         ''' <param name="newFunction">IO機能</param>
         ''' <remarks></remarks>
         Public Sub ChangeEnableColumns(ByVal row As Integer, ByVal newFunction As IOFunctions)
+            ' Only BACnet shows column 2 (see ChangeInterfaceHiddenBACnet), so other system
+            ' types change nothing here.
+            If Settings.SystemType <> SystemTypes.BacNet Then Return
             Try
-                ' Only BACnet shows column 2 (see ChangeInterfaceHiddenBACnet), so other system
-                ' types change nothing here.
-                If Settings.SystemType <> SystemTypes.BacNet Then Return
                 Dim channel As Channel = Sheets.Rows(row).Tag
                 Sheets.BeginOperation()
                 Sheets.Reentrant = False
