@@ -576,6 +576,7 @@ endSub:
                     NumberingSerialNo()
                 End If
             Finally
+                _isRun = False
                 EndOperation()
             End Try
         End Sub
@@ -747,10 +748,10 @@ endSub:
         End Sub
 
         Public Sub NumberingSerialNoMissing()
+            If _isRun Then Return
             Try
                 ' The flag is held for the whole pass, so any numbering method reached while cells
                 ' are written here returns at once.
-                If _isRun Then Return
                 _isRun = True
                 Dim existMaxServer As Integer = 0
                 Dim maxSerialNo As Integer = Me.MaxSerialNo()
@@ -882,8 +883,8 @@ endSub:
         End Sub
 
         Public Sub NumberingSerialNoMissingTsc()
+            If _isRun Then Return
             Try
-                If _isRun Then Return
                 _isRun = True
                 Dim existMaxServer As Integer = 0
                 Dim maxSerialNo As Integer = Me.MaxSerialNo()
