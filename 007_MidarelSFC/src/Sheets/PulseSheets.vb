@@ -459,10 +459,10 @@ Namespace Sheets
                     Dim [interface] = Settings.ServerSettings(serverIndex).PulseInterface(interfaceIndex)
                     For channelIndex As Integer = 0 To [interface].Channels.Length - 1
                         ' The name pattern is WHE-server-interfaceNo_channel, with a 1-based
-                        ' channel. For example, serverIndex 2, InterfaceNo 3 and channelIndex 0
-                        ' give "WHE-2-3_1".
+                        ' server and channel. For example, serverIndex 1, InterfaceNo 3 and
+                        ' channelIndex 0 give "WHE-2-3_1".
                         [interface].Channels(channelIndex).Name = String.Format("WHE-{0}-{1}_{2}", _
-                                                                              IIf(serverIndex = 0, 1, serverIndex), _
+                                                                              serverIndex + 1, _
                                                                               [interface].InterfaceNo, _
                                                                               channelIndex + 1)
                     Next
