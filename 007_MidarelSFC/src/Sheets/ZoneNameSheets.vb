@@ -562,8 +562,25 @@ Namespace Sheets
                 BeginOperation()
 
                 Dim s As New SortItem(11, False, SortOrder.Asc)
-                ' Only the sheet rows are reordered here; the collection is not touched.
+                ' The sheet rows are reordered, then the collection is put in the same order.
                 Me.Sheets.Sort(New SortItem() {s})
+
+                Dim zoneNames As Midarel.Entity.ZoneNameCollection = Nothing
+                Select Case _zoneNameItem
+                    Case ZoneNameItems.Floor
+                        zoneNames = Me.Settings.ZoneNameSetting.FloorNames
+                    Case ZoneNameItems.Area
+                        zoneNames = Me.Settings.ZoneNameSetting.AreaNames
+                    Case ZoneNameItems.MonthlyReportTenant
+                        zoneNames = Me.Settings.ZoneNameSetting.MonthlyReportTenants
+                    Case ZoneNameItems.Tenant
+                        zoneNames = Me.Settings.ZoneNameSetting.TenantNames
+                End Select
+                For row As Integer = 0 To Me.Sheets.MaxRows - 1
+                    Dim zn As ZoneNameEntity = CType(Me.Sheets.Rows(row).Tag, ZoneNameEntity)
+                    zoneNames.Remove(zn)
+                    zoneNames.Add(zn)
+                Next
 
             Finally
                 EndOperation()
@@ -861,24 +878,38 @@ Namespace Sheets
 
         Public Sub SetAutoTenantName()
             Me.Settings.OptionSetting.LastTenantNameNo = 0
-            ' One room is created per monthly-report tenant, with the same No and name and linked
-            ' to it. The rooms are appended to the existing ones.
+            ' One room is created per monthly-report tenant, with the same No (or the smallest
+            ' free No when it is taken) and name and linked to it. The rooms are appended to the
+            ' existing ones.
             For Each zn As ZoneNameEntity In Me.Settings.ZoneNameSetting.MonthlyReportTenants
                 Dim newtenant As New ZoneNameEntity
                 newtenant.No = zn.No
+                If IsTenantNoUsed(newtenant.No) Then
+                    newtenant.No = 1
+                    Do While IsTenantNoUsed(newtenant.No)
+                        newtenant.No += 1
+                    Loop
+                End If
                 newtenant.Name = zn.Name
                 newtenant.MonthlyReportTenantNo = zn.No
                 Me.Settings.ZoneNameSetting.TenantNames.Add(newtenant)
-                ' The last room number becomes the highest No copied, or 0 when there are no
+                ' The last room number becomes the highest No given, or 0 when there are no
                 ' monthly-report tenants.
-                If Me.Settings.OptionSetting.LastTenantNameNo < zn.No Then
-                    Me.Settings.OptionSetting.LastTenantNameNo = zn.No
+                If Me.Settings.OptionSetting.LastTenantNameNo < newtenant.No Then
+                    Me.Settings.OptionSetting.LastTenantNameNo = newtenant.No
                 End If
             Next
             ' The sheet is rebuilt so the new rooms are shown.
             Me.SetValue()
 
         End Sub
+
+        Private Function IsTenantNoUsed(ByVal no As Integer) As Boolean
+            For Each t As ZoneNameEntity In Me.Settings.ZoneNameSetting.TenantNames
+                If t.No = no Then Return True
+            Next
+            Return False
+        End Function
 
     End Class
 
