@@ -145,7 +145,7 @@ Namespace Entity
                 Dim directory As DirectoryInfo = New DirectoryInfo(path)
 
                 _attributes = directory.Attributes
-                _creationTime = directory.CreationTimeUtc
+                _creationTime = directory.CreationTime
                 ' The trailing separator makes IsDirectory true and lets GetEntryName append the
                 ' folder name.
                 If (path.EndsWith(System.IO.Path.DirectorySeparatorChar) = False) Then
@@ -159,7 +159,7 @@ Namespace Entity
                 Dim file As FileInfo = New FileInfo(path)
 
                 _attributes = file.Attributes
-                _creationTime = file.CreationTimeUtc
+                _creationTime = file.CreationTime
                 _fullName = path
                 _lastAccessTime = file.LastAccessTime
                 _lastWriteTime = file.LastWriteTime
