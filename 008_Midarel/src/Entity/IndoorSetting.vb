@@ -147,7 +147,7 @@ Namespace Entity
         ''' <summary>
         ''' 22.返送選択
         ''' </summary>
-        Dim _returnSetting As Integer = 0
+        Dim _returnSetting As Integer = 1
 
         ''' <summary>
         ''' 備考
@@ -192,7 +192,7 @@ Namespace Entity
         ''' <summary>
         ''' 分岐No
         ''' </summary>
-        Dim _branch As Integer = 0
+        Dim _branch As Integer = 1
 
         ''' <summary>
         ''' 室
