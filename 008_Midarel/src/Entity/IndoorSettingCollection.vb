@@ -116,6 +116,7 @@ Namespace Entity
         ''' <param name="item">追加する対象オブジェクト</param>
         ''' <remarks></remarks>
         Public Sub Add(ByVal item As IndoorSetting) Implements System.Collections.Generic.ICollection(Of Entity.IndoorSetting).Add
+            Me._baseCollection.Add(item)
             Me._indoorCollection.Add(item)
         End Sub
 
@@ -162,8 +163,10 @@ Namespace Entity
         ''' </summary>
         ''' <remarks></remarks>
         Public Sub Clear() Implements System.Collections.Generic.ICollection(Of Entity.IndoorSetting).Clear
-            ' The parent list is cleared as a whole, not only its indoor entries.
-            Me._baseCollection.Clear()
+            ' Only the indoor entries are removed from the parent list; other components stay.
+            For Each bRow As IndoorSetting In Me._indoorCollection
+                Me._baseCollection.Remove(bRow)
+            Next
             Me._indoorCollection.Clear()
         End Sub
 
@@ -363,11 +366,24 @@ Namespace Entity
         ''' <param name="item">挿入する対象オブジェクト。</param>
         ''' <remarks></remarks>
         Public Sub Insert(ByVal index As Integer, ByVal item As IndoorSetting)
-            ' The same index is used for both lists. The parent insert runs first, so an index the
-            ' parent rejects throws before the child list changes.
-            Me._baseCollection.Insert(index, item)
+            ' The child index is mapped to a parent position. The parent insert runs first, so an
+            ' index that cannot be mapped throws before the child list changes.
+            Me._baseCollection.Insert(Me.ToBaseIndex(index), item)
             Me._indoorCollection.Insert(index, item)
         End Sub
+
+        ''' <summary>
+        ''' 子インデックスに対応する親コレクションの位置を取得します。
+        ''' </summary>
+        ''' <param name="index">子コレクションのインデックス。</param>
+        ''' <returns>親コレクションの位置。</returns>
+        ''' <remarks></remarks>
+        Private Function ToBaseIndex(ByVal index As Integer) As Integer
+            If index = Me._indoorCollection.Count Then
+                Return Me._baseCollection.Count
+            End If
+            Return Me._baseCollection.IndexOf(Me._indoorCollection(index))
+        End Function
 
         ''' <summary>
         ''' 既存の列内の指定したインデックスの要素の範囲を挿入します。
@@ -376,9 +392,9 @@ Namespace Entity
         ''' <param name="collection">挿入する要素を含むコレクション。</param>
         ''' <remarks></remarks>
         Public Sub InsertRange(ByVal index As Integer, ByVal collection As System.Collections.Generic.IEnumerable(Of IndoorSetting))
-            ' Parent positions are consecutive from index. For example, index 2 with three items
-            ' fills parent positions 2, 3 and 4 in order.
-            Dim tmpIndex As Integer = index
+            ' Parent positions are consecutive from the parent position mapped from index. For
+            ' example, a mapped position 2 with three items fills parent positions 2, 3 and 4.
+            Dim tmpIndex As Integer = Me.ToBaseIndex(index)
             For Each bRow As IndoorSetting In collection
                 Me._baseCollection.Insert(tmpIndex, bRow)
                 tmpIndex += 1
