@@ -58,7 +58,7 @@ Public Class OutdoorSetting
     '描画室外機番号
     Private _drawOutdoorUnitNo As Integer = 0
     '配管系統No
-    Private _branch As Integer = 0
+    Private _branch As Integer = 1
     '冷媒種類
     Private _refrigerantNo As String = String.Empty
     'パイピングウィザード：吸込指定率
@@ -1136,6 +1136,9 @@ Public Class OutdoorSetting
         '液管寸法
         Me._liquidPipe.Clear()
         Me._liquidPipe.AddRange(source.LiquidPipe.Clone)
+        '主ガス管寸法
+        Me._dischargePipe.Clear()
+        Me._dischargePipe.AddRange(source.DischargePipe.Clone)
         '電流情報
         Me.ElectricCurrent.CopyFrom(source.ElectricCurrent)
         '冷媒配管APIデフォルト値用
