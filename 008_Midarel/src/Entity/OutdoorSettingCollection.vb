@@ -221,6 +221,7 @@ Namespace Entity
                     member.No = setting.No + modelNo
                     member.ParentID = setting.No
                     member.ModelNo = modelNo + 1
+                    member.ModelName = equipment.GetOutdoorCapacity(setting.UnitType, setting.CapacityNo).CombinedModel(modelNo)
                     outdoorList.Add(member)
                 Next
             Next
