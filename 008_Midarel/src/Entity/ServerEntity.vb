@@ -506,11 +506,14 @@ Namespace Entity
 						' earlier on the previous day. A target a full day or more past earlier is
 						' shifted back into that window. Example: slot "00:00" with "10-10" gives
 						' 23:50 yesterday to 00:10 today, so "23:55" becomes yesterday 23:55 and
-						' is blocked.
+						' is blocked. A target before earlier moves on a day, so slot "23:55" with
+						' "10-10" also blocks "00:02".
 						Dim later As DateTime = DateTime.Parse(Me._prohibitedTime(num)).AddMinutes(after)
 
 						If (target.Subtract(earlier).Days > 0) Then
 							target = target.AddDays(-1)
+						ElseIf (DateTime.Compare(target, earlier) < 0) Then
+							target = target.AddDays(1)
 						End If
 
 						' Both window ends are inclusive.
