@@ -219,7 +219,7 @@ Namespace Entity
         ''' </summary>
         Private _equivalentFactor As Decimal = Decimal.One
 
-        <System.ComponentModel.DefaultValue(1)> _
+        <System.ComponentModel.DefaultValue(GetType(Decimal), "1")> _
         Public Property EquivalentFactor() As Decimal
 
             Get
