@@ -110,7 +110,7 @@ Public Class SystemModel
             .DeviceType = Me.DeviceType,
             .GroupNo = Me.GroupNo,
             .Name = Me.Name,
-            .ModelName = Me.Name,
+            .ModelName = Me.ModelName,
             .Image = Me.Image,
             .Metafile = Me.Metafile,
             .MaxConnection = Me.MaxConnection,
@@ -167,7 +167,7 @@ Public Class SystemModel
            And Me.DeviceType.Equals(other.DeviceType) _
            And Me.GroupNo.Equals(other.GroupNo) _
            And Me.Name.Equals(other.Name) _
-           And Me.Name.Equals(other.Name) _
+           And Me.ModelName.Equals(other.ModelName) _
            And Me.Image.Equals(other.Image) _
            And Me.Metafile.Equals(other.Metafile) _
            And Me.MaxConnection.Equals(other.MaxConnection) _
