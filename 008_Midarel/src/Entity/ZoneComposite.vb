@@ -342,7 +342,7 @@ Namespace Entity
                             Continue For
                         End If
                     Else
-                        If indoor.UnitType = item.UnitType Then
+                        If indoor.UnitType <> item.UnitType Then
                             Continue For
                         End If
                     End If
@@ -635,7 +635,7 @@ Namespace Entity
                 End If
                 If indoor.IsMulti Then
                     Dim outdoor As OutdoorSetting = outdoorCollection.GetConnectedOutdoorSetting(indoor)
-                    indoor.OutdoorLocalSerialNo = outdoor.No + nonMtInterfaceCount_beforeServer
+                    indoor.OutdoorLocalSerialNo = outdoor.LocalSerialNo + nonMtInterfaceCount_beforeServer
                 ElseIf indoor.IsCustom OrElse indoor.IsGeneric Then
                     indoor.OutdoorLocalSerialNo = tempCount + maxMtNo + nonMtInterfaceCount_beforeServer + nonMtInterfaceCount_thisServer
                     tempCount += 1
