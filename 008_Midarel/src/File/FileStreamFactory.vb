@@ -82,7 +82,10 @@ Namespace File
                                          ByVal options As IO.FileOptions) As AbstractFileStream
             ' The path is passed on beside the opened stream because its extension, not the file
             ' content, picks the reader type.
-            Return CreateFileStream(reportType, path, New IO.FileStream(path, mode, access, share, bufferSize, options))
+            Dim stream As New IO.FileStream(path, mode, access, share, bufferSize, options)
+            Dim result As AbstractFileStream = CreateFileStream(reportType, path, stream)
+            If result Is Nothing Then stream.Close()
+            Return result
         End Function
 
         ''' <summary>
