@@ -143,6 +143,8 @@ Namespace File
                         End If
                     End If
                 Next
+                writer.Flush()
+                _baseStream.SetLength(_baseStream.Position)
             End Using
         End Sub
 
