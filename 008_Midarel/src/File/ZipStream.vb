@@ -62,13 +62,17 @@ Namespace File
             End If
 
             ' The entry goes through a temporary file because Extract writes to a path. That file
-            ' is deleted once its bytes are in memory.
+            ' is deleted whether or not its bytes reach memory.
             Dim tempPath As String = Path.GetTempFileName()
-            Me.Extract(name, tempPath)
-            Dim bytes As Byte() = System.IO.File.ReadAllBytes(tempPath)
-            _baseStream = New MemoryStream(bytes)
-            _baseStream.Seek(0, SeekOrigin.Begin)
-            System.IO.File.Delete(tempPath)
+            Dim bytes As Byte()
+            Try
+                Me.Extract(name, tempPath)
+                bytes = System.IO.File.ReadAllBytes(tempPath)
+                _baseStream = New MemoryStream(bytes)
+                _baseStream.Seek(0, SeekOrigin.Begin)
+            Finally
+                System.IO.File.Delete(tempPath)
+            End Try
 
             Return bytes.Length
         End Function
