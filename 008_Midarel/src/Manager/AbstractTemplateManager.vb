@@ -180,10 +180,11 @@ Namespace Manager
                     ' 解析用文字が存在しなければ中断
                     Dim i As Int32
                     ' source is an index into subValue, so "1" with {"off","on"} gives "on".
-                    ' Empty, non-numeric or too-large indexes return source.
+                    ' Empty, non-numeric, negative or too-large indexes return source.
                     If (reverse OrElse _
                         String.IsNullOrEmpty(source) OrElse _
                         (Not Int32.TryParse(source, i)) OrElse _
+                        (i < 0) OrElse _
                         (i >= subValue.Count)) Then
                         GoTo RESPONSE
                     End If
