@@ -337,6 +337,10 @@ Namespace SFC.Manager
 								buf = String.Empty
 								Try
 									If param(0).ToLower = "login" Then
+										Try
+											If login IsNot Nothing AndAlso login.Connected Then login.Close()
+										Catch closeEx As Exception
+										End Try
 										login = RemoteLoginFactory.Create(server)
 										login.ConnectTimeout = 30000
 										login.ReceiveTimeout = 180000
