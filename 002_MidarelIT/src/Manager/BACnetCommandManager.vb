@@ -300,6 +300,10 @@ Namespace Manager
 
                                     If values(0).ToLowerInvariant() = "login" Then
 
+                                        Try
+                                            If ftpClient IsNot Nothing AndAlso ftpClient.Connected Then ftpClient.Close()
+                                        Catch
+                                        End Try
                                         ftpClient = Midarel.SFC.Connects.FtpClientFactory.Create(server)
 
                                         ' 60-second default timeout, replaced by an optional
@@ -454,6 +458,10 @@ Namespace Manager
 
                                     If values(0).ToLowerInvariant() = "login" Then
 
+                                        Try
+                                            If ts IsNot Nothing AndAlso ts.Connected Then ts.Close()
+                                        Catch
+                                        End Try
                                         ts = Midarel.SFC.Connects.RemoteLoginFactory.Create(server)
 
                                         ' 30-second connect timeout and 3-minute receive timeout.

@@ -159,8 +159,12 @@ Namespace SFC.Manager
                                     ' login uses the client created by an earlier login in the
                                     ' same run.
                                     If requestParams(0).ToLowerInvariant = "login" Then
-                                        ' Each login attempt creates a new client. It replaces any
-                                        ' earlier one without closing it.
+                                        ' Each login attempt creates a new client. Any earlier one
+                                        ' is closed first.
+                                        Try
+                                            If ftpClient IsNot Nothing AndAlso ftpClient.Connected Then ftpClient.Close()
+                                        Catch
+                                        End Try
                                         ftpClient = Connects.FtpClientFactory.Create(server)
                                         ftpClient.Timeout = 60000
                                         ftpClient.Server = server.Address
@@ -317,6 +321,10 @@ Namespace SFC.Manager
                                 newCommandLine = String.Empty
                                 Try
                                     If requestParams(0).ToLowerInvariant = "login" Then
+                                        Try
+                                            If remoteLoginClient IsNot Nothing AndAlso remoteLoginClient.Connected Then remoteLoginClient.Close()
+                                        Catch
+                                        End Try
                                         remoteLoginClient = RemoteLoginFactory.Create(server)
                                         remoteLoginClient.ConnectTimeout = 30000
                                         remoteLoginClient.ReceiveTimeout = 180000
