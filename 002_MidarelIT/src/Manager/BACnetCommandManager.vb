@@ -170,7 +170,7 @@ Namespace Manager
                 Dim serializer As New XmlFileSerializer(Of Midarel.Entity.Command)
                 _command = serializer.Deserialize(_path)
             Else
-                Using fs As FileStream = New FileStream(_path, FileMode.Open)
+                Using fs As FileStream = New FileStream(_path, FileMode.Open, FileAccess.Read)
                     Using ms As New System.IO.MemoryStream
 
                         ' VB array bounds are inclusive, so Length - 1 sizes the buffer to exactly

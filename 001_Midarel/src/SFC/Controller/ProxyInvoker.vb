@@ -1968,7 +1968,7 @@ Namespace SFC.Controller
                     Me._organizeCollection = serializer.Deserialize(path)
                 Else
                     ' Read the file content.
-                    Using reader As New FileStream(path, FileMode.Open)
+                    Using reader As New FileStream(path, FileMode.Open, FileAccess.Read)
                         Using decrypted As New MemoryStream()
                             Dim sourceData(CInt(reader.Length - 1)) As Byte
                             reader.Read(sourceData, 0, sourceData.Length)

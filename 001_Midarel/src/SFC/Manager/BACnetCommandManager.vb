@@ -43,7 +43,7 @@ Namespace SFC.Manager
                 Dim xmlSerializer As XmlFileSerializer(Of Command) = New XmlFileSerializer(Of Command)
                 _command = xmlSerializer.Deserialize(_path)
             Else
-                Using fsRead As System.IO.FileStream = New System.IO.FileStream(_path, System.IO.FileMode.Open)
+                Using fsRead As System.IO.FileStream = New System.IO.FileStream(_path, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                     Using msPlain As System.IO.MemoryStream = New System.IO.MemoryStream
                         Dim fsLen As Long = fsRead.Length
                         ' The upper bound is fsLen - 1, so the array holds exactly fsLen bytes.
