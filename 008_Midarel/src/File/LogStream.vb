@@ -179,6 +179,8 @@ Namespace File
 					' VB strings have no escape sequences. No other line break is added.
 					writer.Write(line.Replace("\t", vbCrLf))
 				Next
+				writer.Flush()
+				_baseStream.SetLength(_baseStream.Position)
 			End Using
 		End Sub
 
