@@ -183,6 +183,19 @@ Public Class MidarelFileTests
     End Sub
 
     <Fact>
+    Public Sub VersionStreamWriteLeavesNoTailOfALongerExistingFile()
+        Dim server As New ServerEntity("ts") With {.Version = "2.10", .Release = New Date(2016, 1, 2), .Language = "ja"}
+        Dim path As String = _data.WorkPath("version.txt")
+        IO.File.WriteAllText(path, "[VERSION] 2.10" & vbCrLf & "[RELEASE] 2016/01/02" & vbCrLf & "[UIVERSION] 1.5" & vbCrLf & "[LANGUAGE] ja" & vbCrLf)
+
+        Using writer As New VersionStream(path, MidarelTestData.DataPath("Templates.xml"))
+            writer.Write(server)
+        End Using
+
+        Assert.Equal("[VERSION] 2.10" & vbCrLf & "[RELEASE] 2016/01/02" & vbCrLf & "[LANGUAGE] ja" & vbCrLf, IO.File.ReadAllText(path))
+    End Sub
+
+    <Fact>
     Public Sub ActualFileStreamSkipsTheHeaderAndLinesWithoutSeparator()
         Dim actual As New ActualFileCollection()
         Using stream As New ActualFileStream(MidarelTestData.DataPath("actual.txt"), MidarelTestData.DataPath("Templates.xml"))
