@@ -139,6 +139,19 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub PulseDownloadSkipsBlankLinesOfTheChannelDefinitions()
+            _device.Seed("def/WHM_CH.DEF", ";No,Device,Channel,Constant,Start" & vbLf & "1,1,1,1.0,100" & vbLf & vbLf & "2,1,2,0.5,200" & vbLf & vbLf)
+            _device.Seed("daily/DAILY.whm", "1,150" & vbLf & "2,260" & vbLf)
+
+            Dim result As JobResult = _device.Jobs.Run("PulseDownload", New JobRequest() With {
+                .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer,
+                .WorkDirectory = _data.WorkPath("work"), .State = {"pulse", _data.WorkPath("pulse")}})
+
+            Assert.Equal({StatusValue.BeginPulseDownload, StatusValue.EndPulseDownload}, result.Statuses.ToArray())
+            Assert.Equal("1:1:150:150;2:2:260:260", result.Values("State0"))
+        End Sub
+
+        <Fact>
         Public Sub SettingDownloadKeepsTheNewestSettingsFileAndMovesTheOthersIntoAStampedFolder()
             _device.Seed("setting/20240101000000.xml", "<Settings>old</Settings>")
             _device.Seed("setting/20240301000000.xml", "<Settings>new</Settings>")
