@@ -844,10 +844,11 @@ endSub:
                         End Select
                         ' Get last serial
                         Dim lastSerialNo As Integer = serverLastUnitNo(server)
+                        Dim tries As Integer = 0
 
                         ' Circular search for the next free number after the last one handed out.
-                        ' It counts up, wraps past maxSerialNo to 1, and gives up when it returns
-                        ' to the start, leaving the cell at 0. Example: maxSerialNo 48, last 47,
+                        ' It counts up, wraps past maxSerialNo to 1, and gives up after one full
+                        ' cycle, leaving the cell at 0. Example: maxSerialNo 48, last 47,
                         ' and 48 and 1 taken. It tries 48, then 1, then assigns 2. The start
                         ' number itself is never offered again.
                         Do
@@ -856,7 +857,8 @@ endSub:
                                 lastSerialNo = 1
                             End If
 
-                            If lastSerialNo = serverLastUnitNo(server) Then
+                            tries += 1
+                            If lastSerialNo = serverLastUnitNo(server) OrElse tries > maxSerialNo Then
                                 Exit Do
                             End If
 
@@ -974,6 +976,7 @@ endSub:
                     If serialNo = 0 Then
                         ' Get last serial
                         Dim lastSerialNo As Integer = serverLastUnitNo(server)
+                        Dim tries As Integer = 0
 
                         ' Same circular search as in NumberingSerialNoMissing. Each number handed
                         ' out is added to the used list, so no two rows on one server get the same
@@ -984,7 +987,8 @@ endSub:
                                 lastSerialNo = 1
                             End If
 
-                            If lastSerialNo = serverLastUnitNo(server) Then
+                            tries += 1
+                            If lastSerialNo = serverLastUnitNo(server) OrElse tries > maxSerialNo Then
                                 Exit Do
                             End If
 
