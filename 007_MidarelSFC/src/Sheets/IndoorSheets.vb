@@ -2425,15 +2425,17 @@ Namespace Sheets
     Private Function GetFreeSerialNo(ByVal setSerialNo As Integer, ByVal maxSerialNo As Integer, ByVal localSerialNo As List(Of Integer)) As Integer
       ' Searches upward from setSerialNo + 1, wrapping from maxSerialNo to 1, and returns the
       ' first number not in the list. The start value itself is never returned, and 0 comes back
-      ' when the search returns to the start. Example: start 63, max 64, used {64, 1}: 64 and 1
+      ' after one full cycle. Example: start 63, max 64, used {64, 1}: 64 and 1
       ' are taken, so 2 is returned.
       Dim firstSerial As Integer = setSerialNo
+      Dim tries As Integer = 0
       Do
         setSerialNo += 1
         If setSerialNo > maxSerialNo Then
           setSerialNo = 1
         End If
-        If setSerialNo = firstSerial Then
+        tries += 1
+        If setSerialNo = firstSerial OrElse tries > maxSerialNo Then
           'すべてのシリアルNoを検索した
           '空がない
           Return 0
