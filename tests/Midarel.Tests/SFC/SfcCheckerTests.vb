@@ -74,6 +74,60 @@ Namespace SFC
             End Using
         End Sub
 
+        <Fact>
+        Public Sub CustomSheetsNumbersAUnitOnAServerAddedAfterTheLastNumbersWereStored()
+            ' The stored last numbers cover one server; the unit sits on the second.
+            Dim settings As New Settings(SystemTypes.WebBased)
+            settings.ServerSettings.Clear()
+            settings.ServerSettings.Add(New ServerSetting(0))
+            settings.ServerSettings.Add(New ServerSetting(1))
+            settings.OptionSetting.LastOutdoorUnitNo = "3"
+            Dim room As IndoorSetting = AddCustomRoom(settings, 1)
+            Using sheet As SettingSheet = CustomSheet(room)
+                Call New CustomSheets(sheet, settings, Nothing).NumberingSerialNoMissing()
+            End Using
+
+            Assert.Equal(1, room.OutdoorUnitNo)
+            Assert.Equal("0,1", settings.OptionSetting.LastOutdoorUnitNo)
+        End Sub
+
+        <Fact>
+        Public Sub CustomSheetsLeavesAUnitUnnumberedWhenEveryNumberIsTaken()
+            ' The last stored number is 0 and the outdoor units hold 1 to 48 on the one server.
+            Dim settings As New Settings(SystemTypes.WebBased)
+            settings.ServerSettings.Clear()
+            settings.ServerSettings.Add(New ServerSetting(0))
+            settings.OptionSetting.LastOutdoorUnitNo = "0"
+            For no As Integer = 1 To 48
+                settings.OutdoorSettings.Add(New OutdoorSetting() With {.Server = 0, .LocalSerialNo = no})
+            Next
+            Dim room As IndoorSetting = AddCustomRoom(settings, 0)
+            Using sheet As SettingSheet = CustomSheet(room)
+                Dim numbering As New Threading.Thread(Sub() Call New CustomSheets(sheet, settings, Nothing).NumberingSerialNoMissing()) With {.IsBackground = True}
+                numbering.Start()
+                Assert.True(numbering.Join(TimeSpan.FromSeconds(10)), "the numbering did not end")
+            End Using
+
+            Assert.Equal(0, room.OutdoorUnitNo)
+        End Sub
+
+        Private Shared Function AddCustomRoom(ByVal settings As Settings, ByVal server As Integer) As IndoorSetting
+            Dim room As New IndoorSetting() With {.UnitType = UnitTypes.DI_SDI, .Server = server, .OutdoorUnitNo = 0}
+            Dim floor As New ZoneComposite("1F")
+            floor.Add(room)
+            settings.ZoneSetting.Add(floor)
+            Return room
+        End Function
+
+        ''' <summary>A sheet with one row that holds the unit, as CustomSheets.SetValue leaves it.</summary>
+        Private Shared Function CustomSheet(ByVal room As IndoorSetting) As SettingSheet
+            Dim sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+            sheet.MaxColumns = 6
+            sheet.MaxRows = 1
+            sheet.Rows(0).Tag = room
+            Return sheet
+        End Function
+
         ''' <summary>Types a text into a cell as the user does and gives back the value the cell keeps.</summary>
         Private Shared Function TypeIn(ByVal sheet As SettingSheet, ByVal row As Integer, ByVal text As String) As Integer
             sheet.ActivePosition = New GrapeCity.Win.ElTabelleSheet.Position(0, row)
