@@ -111,6 +111,20 @@ Namespace SFC
             Assert.Equal(0, room.OutdoorUnitNo)
         End Sub
 
+        <Fact>
+        Public Sub PulseSheetsNamesTheChannelsOfEachWebBasedServerByItsOwnNumber()
+            Dim settings As New Settings(SystemTypes.WebBased)
+            settings.ServerSettings.Clear()
+            settings.ServerSettings.Add(New ServerSetting(0) With {.PulseCount = 1})
+            settings.ServerSettings.Add(New ServerSetting(1) With {.PulseCount = 1})
+            Call New PulseSheets(Nothing, settings).SetName()
+
+            Dim first As RelayInterface = settings.ServerSettings(0).PulseInterface(0)
+            Dim second As RelayInterface = settings.ServerSettings(1).PulseInterface(0)
+            Assert.Equal(String.Format("WHE-1-{0}_1", first.InterfaceNo), first.Channels(0).Name)
+            Assert.Equal(String.Format("WHE-2-{0}_1", second.InterfaceNo), second.Channels(0).Name)
+        End Sub
+
         Private Shared Function AddCustomRoom(ByVal settings As Settings, ByVal server As Integer) As IndoorSetting
             Dim room As New IndoorSetting() With {.UnitType = UnitTypes.DI_SDI, .Server = server, .OutdoorUnitNo = 0}
             Dim floor As New ZoneComposite("1F")
