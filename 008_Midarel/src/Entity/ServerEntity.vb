@@ -636,6 +636,8 @@ Namespace Entity
 
 						If (target.Subtract(earlier).Days > 0) Then
 							target = target.AddDays(-1)
+						ElseIf (DateTime.Compare(target, earlier) < 0) Then
+							target = target.AddDays(1)
 						End If
 
 						If (DateTime.Compare(earlier, target) <= 0 AndAlso DateTime.Compare(target, later) <= 0) Then
