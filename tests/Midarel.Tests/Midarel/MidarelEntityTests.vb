@@ -149,4 +149,17 @@ Public Class MidarelEntityTests
         Assert.False(server.IsDownloadRunnable(New Date(2016, 4, 29, 0, 11, 0)))
     End Sub
 
+    <Fact>
+    Public Sub ProhibitedWindowThatCrossesMidnightBlocksTimesShortlyAfterIt()
+        Dim server As New ServerEntity("ts")
+        ' Slot 0 ("23:55") with "10-10" blocks 23:45 to 00:05 of the next day.
+        server.ProhibitedTime(0) = "23:55"
+        Assert.True(server.IsProhibitedTime("10-10", "00:02"))
+        Assert.False(server.IsProhibitedTime("10-10", "00:06"))
+
+        ' The default 00:00 schedules move out of that window to 00:06.
+        server.SetDefaultSchedule("10-10")
+        Assert.Equal("00:06", server.BackupSchedule(0).ToString())
+    End Sub
+
 End Class
