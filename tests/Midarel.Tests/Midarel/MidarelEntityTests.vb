@@ -162,4 +162,36 @@ Public Class MidarelEntityTests
         Assert.Equal("00:06", server.BackupSchedule(0).ToString())
     End Sub
 
+    <Fact>
+    Public Sub UnitBranchAndReturnSettingOfOneAreReadBackFromTheSettingsFile()
+        Dim settings As Settings = NewSettings()
+        Dim indoor As IndoorSetting = settings.ZoneSetting.GetIndoorList().Single()
+        indoor.Branch = 1
+        indoor.ReturnSetting = 1
+        settings.OutdoorSettings.Add(New OutdoorSetting() With {.No = 1, .Branch = 1})
+        Dim path As String = _data.WorkPath("settings.xml")
+        Dim serializer As New XmlFileSerializer(Of Settings)()
+
+        serializer.Serialize(path, settings)
+        Dim actual As Settings = serializer.Deserialize(path)
+        Assert.Equal(1, actual.ZoneSetting.GetIndoorList().Single().Branch)
+        Assert.Equal(1, actual.ZoneSetting.GetIndoorList().Single().ReturnSetting)
+        Assert.Equal(1, actual.OutdoorSettings.Single().Branch)
+    End Sub
+
+    <Fact>
+    Public Sub IndoorSettingsAddToTheZoneAndClearOnlyTheirOwnEntries()
+        Dim settings As New Settings(SystemTypes.TouchScreen0Series)
+        Dim floor As New ZoneComposite("1F")
+        settings.ZoneSetting.Add(floor)
+        Dim indoor As New IndoorSetting() With {.UnitName = "Room 101"}
+
+        settings.IndoorSettings.Add(indoor)
+        Assert.Equal(New ZoneComponent() {floor, indoor}, settings.ZoneSetting.Children)
+
+        settings.IndoorSettings.Clear()
+        Assert.Equal(New ZoneComponent() {floor}, settings.ZoneSetting.Children)
+        Assert.Empty(settings.IndoorSettings)
+    End Sub
+
 End Class
