@@ -357,11 +357,11 @@ Namespace Manager
                             Dim controllerInfo As ServerSetting = Me.Settings.ControllerSetting
                             outputValue(i) = controllerInfo.IPAddress.ToString()
                         ElseIf inputValue.StartsWith("localserver", StringComparison.InvariantCultureIgnoreCase) Then
-                            ' This key fills consecutive slots starting at i, one "n,address" line
-                            ' per gateway with n counted from 1, and empties slots past
-                            ' GatewayCount. A Body entry at a later index is visited afterwards
-                            ' and overwrites its slot.
-                            For iServer As Integer = 0 To (outputValue.Length - 2)
+                            ' This key fills consecutive slots starting at i, up to the last slot,
+                            ' one "n,address" line per gateway with n counted from 1, and empties
+                            ' slots past GatewayCount. A Body entry at a later index is visited
+                            ' afterwards and overwrites its slot.
+                            For iServer As Integer = 0 To Math.Min(outputValue.Length - 2, outputValue.Length - 1 - i)
                                 outputValue(i + iServer) = String.Empty
                                 If Me.Settings.SystemSetting.GatewayCount >= iServer + 1 Then
                                     Dim gateway As ServerSetting = Me.Settings.IntelligentServerSettings(iServer)
