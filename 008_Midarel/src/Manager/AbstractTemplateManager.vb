@@ -167,9 +167,10 @@ Namespace Manager
                     If (reverse) Then GoTo RESPONSE
 
                     Dim timeValue As DateTime
-                    ' A date-like source is formatted with subValue(0) as a date pattern. Any
-                    ' other source is inserted as {0} into subValue(0) as a composite format.
-                    If (DateTime.TryParse(source, timeValue)) Then
+                    ' A date-like source that is not a number is formatted with subValue(0) as a
+                    ' date pattern. Any other source is inserted as {0} into subValue(0) as a
+                    ' composite format.
+                    If (Not Double.TryParse(source, Nothing) AndAlso DateTime.TryParse(source, timeValue)) Then
                         timeValue = DateTime.Parse(source)
                         renewalValue = timeValue.ToString(subValue(0))
                     Else

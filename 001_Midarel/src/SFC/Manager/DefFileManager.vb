@@ -184,7 +184,7 @@ Public Class DefFileManager
                 value = CType(Double.Parse(value) / Double.Parse(subValue(0)), String)
             Case "format"
                 '当字段为日期类型时，可以按日期格式化，如为其他数据类型，按字符串格式化处理。
-                If Date.TryParse(value, Nothing) Then
+                If Not Double.TryParse(value, Nothing) AndAlso Date.TryParse(value, Nothing) Then
                     value = Date.Parse(value).ToString(subValue(0))
                 Else
                     value = String.Format(subValue(0), value)
