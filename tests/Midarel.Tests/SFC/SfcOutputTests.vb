@@ -87,6 +87,48 @@ Namespace SFC
                          IO.File.ReadAllText(IO.Path.Combine(folder, "SETTING.DEF")))
         End Sub
 
+        ''' <summary>A template of one file whose line items are the given values, keyed 0, 1, 2...</summary>
+        Private Shared Function OneTemplate(ByVal fileName As String, ByVal sourceType As String, ByVal line As String, ByVal ParamArray items As FormatEntity()) As TemplateCollection
+            Dim template As New TemplateEntity() With {.FileName = fileName, .Extension = IO.Path.GetExtension(fileName), .SourceType = sourceType}
+            template.Items.Add(New FormatEntity(FormatAreas.Line, "-1") With {.Value = line})
+            template.Items.Add(New FormatEntity(FormatAreas.Body, "-1") With {.Value = line})
+            For i As Integer = 0 To items.Length - 1
+                items(i).Area = FormatAreas.LineItem
+                items(i).Column = i.ToString()
+                template.Items.Add(items(i))
+            Next
+            Dim templates As New TemplateCollection()
+            templates.Items.Add(template)
+            Return templates
+        End Function
+
+        <Fact>
+        Public Sub CompliantSettingFileTakesTheLocalServersAndTheIOKitAddressAfterOtherEntries()
+            Dim settings As New Settings(SystemTypes.Compliant) With {.SystemModelNo = 1}
+            SettingUtility.InitializeServerSetting(settings)
+            settings.SystemSetting.GatewayCount = 1
+            settings.CompliantSetting.IPAddress = "10.0.0.5"
+            settings.SystemSetting.IOKitCount = 1
+            settings.IOKitSettings.Add(New IOKitInterface() With {.IPAddress = "10.0.0.7"})
+            Dim templates As TemplateCollection = OneTemplate("LOCAL.DEF", "setting", "{0};{1};{2}",
+                New FormatEntity() With {.Value = "const1"}, New FormatEntity() With {.Value = "ioipaddress"}, New FormatEntity() With {.Value = "localserver"})
+
+            Call New CompliantFileManager(settings, Nothing, templates).OutputFiles(_data.WorkDirectory)
+
+            Assert.Equal("1;10.0.0.7;1,10.0.0.5", IO.File.ReadAllText(_data.WorkPath("LOCAL.DEF")))
+        End Sub
+
+        <Fact>
+        Public Sub FormatStepWritesANumberWithADecimalPointAsANumber()
+            Dim settings As New Settings(SystemTypes.Compliant) With {.SystemModelNo = 1}
+            Dim rate As New FormatEntity() With {.Value = "const5.12,format"}
+            rate.SubValue.Add("[{0}]")
+
+            Call New CompliantFileManager(settings, Nothing, OneTemplate("RATE.DEF", "setting", "{0}", rate)).OutputFiles(_data.WorkDirectory)
+
+            Assert.Equal("[5.12]", IO.File.ReadAllText(_data.WorkPath("RATE.DEF")))
+        End Sub
+
         <Fact>
         Public Sub WebBasedSettingFileIsACsvOfSystemAndServerValues()
             Dim settings As New Settings(SystemTypes.WebBased) With {.SystemModelNo = 1}
@@ -115,6 +157,37 @@ Namespace SFC
             settings.SystemSetting.TemperatureUnit = TemperatureUnits.Celsius
             settings.SystemSetting.BuildingName = "North"
             Output(settings)
+        End Sub
+
+        <Fact>
+        Public Sub BACnetSubtractionIsRoundedToTheGivenDigits()
+            _data.RunWithSystemFile(AddressOf WriteBACnetSubtraction)
+
+            Assert.Equal("13.4", IO.File.ReadAllText(_data.WorkPath("BACnet", "offset.txt")))
+        End Sub
+
+        Private Shared Sub WriteBACnetSubtraction()
+            Dim settings As New Settings(SystemTypes.BACnet) With {.SystemModelNo = 1, .ServerType = ServerTypes.Stbn10}
+            Dim offset As New FormatEntity() With {.Value = "CONST,23.44", .Behavior = "SUB"}
+            offset.SubValue.AddRange({"10", "1"})
+            Dim folder As String = IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData("folder")), "BACnet")
+            Directory.CreateDirectory(folder)
+            Call New BACnetFileManager(settings, Nothing, OneTemplate("offset.txt", "TemperatureSetting", "{0}", offset)).OutputFiles(folder)
+        End Sub
+
+        <Fact>
+        Public Sub ChillerRemoteSystemFileFromAUtf8TemplateHasNoByteOrderMark()
+            _data.RunWithSystemFile(AddressOf WriteChillerRemoteSystemFile)
+
+            Assert.Equal(Text.Encoding.ASCII.GetBytes("building=North"), IO.File.ReadAllBytes(_data.WorkPath("ChillerRemote", "system")))
+        End Sub
+
+        Private Shared Sub WriteChillerRemoteSystemFile()
+            Dim settings As Settings = RemoteSettings(SystemTypes.ChillerRemote)
+            settings.SystemSetting.BuildingName = "North"
+            Dim folder As String = IO.Path.Combine(CStr(AppDomain.CurrentDomain.GetData("folder")), "ChillerRemote")
+            Directory.CreateDirectory(folder)
+            Call New ChillerRemoteFileManager(settings, Nothing, OneTemplate("system", "system", "building={0}", New FormatEntity() With {.Value = "BuildingName"})).OutputFiles(folder)
         End Sub
 
         <Fact>
