@@ -51,8 +51,7 @@ Namespace Manager
                     ' A date value that is not a number takes subValue(0) as a date format string.
                     ' Any other value goes through String.Format as a string, so "[{0}]" turns "5"
                     ' into "[5]".
-                    Dim numberValue As Double
-                    If Not Double.TryParse(value, numberValue) AndAlso DateTime.TryParse(value, Nothing) Then
+                    If Not Double.TryParse(value, Nothing) AndAlso DateTime.TryParse(value, Nothing) Then
                         value = DateTime.Parse(value).ToString(subValue(0))
                     Else
                         value = String.Format(subValue(0), value)
