@@ -202,7 +202,7 @@ Namespace SFC.Manager
 									If param(0).ToLower = "login" Then
 										Try
 											If ftp IsNot Nothing AndAlso ftp.Connected Then ftp.Close()
-										Catch closeEx As Exception
+										Catch
 										End Try
 										ftp = FtpClientFactory.Create(server)
 										ftp.Timeout = 60000
@@ -339,7 +339,7 @@ Namespace SFC.Manager
 									If param(0).ToLower = "login" Then
 										Try
 											If login IsNot Nothing AndAlso login.Connected Then login.Close()
-										Catch closeEx As Exception
+										Catch
 										End Try
 										login = RemoteLoginFactory.Create(server)
 										login.ConnectTimeout = 30000
