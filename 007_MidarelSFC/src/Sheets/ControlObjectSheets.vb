@@ -246,10 +246,11 @@ Public Class ControlObjectSheets
         For Each obj As Global.Midarel.Entity.ControlObjectEntity In defaultSettings.ControlCommunicationSetting.Objects
             ' BinarySearch only finds items in a list sorted by the entity comparison. Each
             ' addition is inserted at its sorted position so that order holds for the next search.
-            If Me.Settings.ControlCommunicationSetting.Objects.BinarySearch(obj) > -1 Then
+            Dim index As Integer = Me.Settings.ControlCommunicationSetting.Objects.BinarySearch(obj)
+            If index > -1 Then
                 Continue For
             End If
-            Me.Settings.ControlCommunicationSetting.Objects.Insert(Not Me.Settings.ControlCommunicationSetting.Objects.BinarySearch(obj), obj)
+            Me.Settings.ControlCommunicationSetting.Objects.Insert(Not index, obj)
         Next
         Me.Settings.ControlCommunicationSetting.Objects.Sort()
     End Sub
