@@ -884,9 +884,9 @@ Namespace Sheets
             For Each zn As ZoneNameEntity In Me.Settings.ZoneNameSetting.MonthlyReportTenants
                 Dim newtenant As New ZoneNameEntity
                 newtenant.No = zn.No
-                If IsTenantNoUsed(newtenant.No) Then
+                If Me.Settings.ZoneNameSetting.TenantNames.GetEntity(newtenant.No) IsNot Nothing Then
                     newtenant.No = 1
-                    Do While IsTenantNoUsed(newtenant.No)
+                    Do While Me.Settings.ZoneNameSetting.TenantNames.GetEntity(newtenant.No) IsNot Nothing
                         newtenant.No += 1
                     Loop
                 End If
@@ -903,13 +903,6 @@ Namespace Sheets
             Me.SetValue()
 
         End Sub
-
-        Private Function IsTenantNoUsed(ByVal no As Integer) As Boolean
-            For Each t As ZoneNameEntity In Me.Settings.ZoneNameSetting.TenantNames
-                If t.No = no Then Return True
-            Next
-            Return False
-        End Function
 
     End Class
 
