@@ -771,6 +771,7 @@ Namespace Entity
         Me.MinTemperature.Equals(other.MinTemperature) And _
         Me.CustomType.Equals(other.CustomType) And _
         Me.CustomCombination.Equals(other.CustomCombination) And _
+        String.Equals(Me.Manufacturer, other.Manufacturer) And _
         Me.MinimumCircuit.Equals(other.MinimumCircuit) And _
         Me.RunningCurrent.Equals(other.RunningCurrent) And _
         Me.OvercurrentProtection.Equals(other.OvercurrentProtection) And _

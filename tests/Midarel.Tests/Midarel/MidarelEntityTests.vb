@@ -194,4 +194,16 @@ Public Class MidarelEntityTests
         Assert.Empty(settings.IndoorSettings)
     End Sub
 
+    <Fact>
+    Public Sub IndoorCapacityEqualsItsCloneButNotOneOfAnotherManufacturer()
+        Dim capacity As New IndoorCapacity() With {.No = 11, .Name = "MMU-AP0071", .CapacityRank = "071", .Manufacturer = "T"}
+        capacity.CombinedModel.Add("MMU-AP0071")
+        capacity.OperationMode.Add("Cool")
+        Dim copy As IndoorCapacity = capacity.Clone()
+
+        Assert.True(copy = capacity)
+        copy.Manufacturer = "U"
+        Assert.True(copy <> capacity)
+    End Sub
+
 End Class
