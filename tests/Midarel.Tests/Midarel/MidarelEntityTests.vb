@@ -195,6 +195,17 @@ Public Class MidarelEntityTests
     End Sub
 
     <Fact>
+    Public Sub HumidifierEqualsItsCloneByTheCapacityRanksItHolds()
+        Dim humidifier As New HumidifierEntity() With {.No = 1, .Name = "HUM-1"}
+        humidifier.CapacityRank.Add("071")
+        Dim copy As HumidifierEntity = humidifier.Clone()
+
+        Assert.True(copy = humidifier)
+        copy.CapacityRank.Add("090")
+        Assert.True(copy <> humidifier)
+    End Sub
+
+    <Fact>
     Public Sub IndoorCapacityEqualsItsCloneButNotOneOfAnotherManufacturer()
         Dim capacity As New IndoorCapacity() With {.No = 11, .Name = "MMU-AP0071", .CapacityRank = "071", .Manufacturer = "T"}
         capacity.CombinedModel.Add("MMU-AP0071")
@@ -204,6 +215,51 @@ Public Class MidarelEntityTests
         Assert.True(copy = capacity)
         copy.Manufacturer = "U"
         Assert.True(copy <> capacity)
+    End Sub
+
+    <Fact>
+    Public Sub RemoteControllerEqualsItsCloneByTheImagesItHolds()
+        Dim remote As New RemoteController() With {.No = 1, .Name = "RBC-1"}
+        remote.Images.Add("rbc.png")
+        remote.Metafiles.Add("rbc.emf")
+        Dim copy As RemoteController = remote.Clone()
+
+        Assert.True(copy = remote)
+        copy.Images.Add("rbc2.png")
+        Assert.True(copy <> remote)
+    End Sub
+
+    <Fact>
+    Public Sub OutdoorCapacityCloneKeepsItsRefrigerantAmounts()
+        Dim capacity As New OutdoorCapacity() With {.No = 1, .Name = "MMY-080", .ShippedRefrigerant = 11.5, .ApplicableRefrigerant = 30}
+        capacity.CombinedModel.Add("MMY-080")
+        capacity.CombinedModel.Add("MMY-080")
+        Dim copy As OutdoorCapacity = capacity.Clone()
+
+        Assert.Equal(11.5, copy.ShippedRefrigerant)
+        Assert.Equal(30.0, copy.ApplicableRefrigerant)
+        Assert.Equal(7.0, copy.MaximumAdditionalRefrigerant)
+    End Sub
+
+    <Fact>
+    Public Sub TemplateCloneKeepsItsDirectories()
+        Dim template As New TemplateEntity() With {.FileName = "Log"}
+        template.Directory.Add("log")
+        template.Directory.Add("archive")
+        Dim copy As TemplateEntity = template.Clone()
+
+        Assert.Equal({"log", "archive"}, copy.Directory)
+        copy.Directory.Clear()
+        Assert.Equal(2, template.Directory.Count)
+    End Sub
+
+    <Fact>
+    Public Sub VersionCloneKeepsItsSystemTypeAndEqualsTheSource()
+        Dim version As New VersionEntity() With {.SystemType = SystemTypes.TouchScreen, .Pattern = "*.ver", .Path = "/opt/ts"}
+        Dim copy As VersionEntity = version.Clone()
+
+        Assert.Equal(SystemTypes.TouchScreen, copy.SystemType)
+        Assert.Equal(version, copy)
     End Sub
 
 End Class
