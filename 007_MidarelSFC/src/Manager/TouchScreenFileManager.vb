@@ -1743,12 +1743,12 @@ Namespace Manager
 
                         ' データ群バイト数	0x24, 0x00 - Calc
                         Dim datasMax As Integer
-                        ' The row count covers indoor units on this server except
-                        ' IULogicProcessor3, then multi outdoor units, then one row per digital IO
-                        ' interface and one per pulse interface.
+                        ' The row count covers indoor units on this server whose FileWrite is
+                        ' not Deny, except IULogicProcessor3, then such multi outdoor units, then
+                        ' one row per digital IO interface and one per pulse interface.
                         Dim indoors As List(Of IndoorSetting) = Me.Settings.ZoneSetting.GetIndoorListToServer(serverInfo.No)
                         For Each indoor As IndoorSetting In indoors
-                            If indoor.ModelType = ModelTypes.DxIF0to10 Then
+                            If indoor.FileWrite = Permissions.NotAllowed OrElse indoor.ModelType = ModelTypes.DxIF0to10 Then
                                 Continue For
                             End If
                             datasMax += 1
@@ -1759,7 +1759,7 @@ Namespace Manager
                                 serverInfo.No, Me.EquipmentEntity, Me.Settings.ZoneSetting)
 
                         For Each outdoor As OutdoorSetting In outdoors
-                            If outdoor.IsMulti Then
+                            If outdoor.FileWrite <> Permissions.NotAllowed AndAlso outdoor.IsMulti Then
                                 datasMax += 1
                             End If
                         Next

@@ -75,6 +75,28 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub TouchScreenApparatusFileCountsNoUnitThatIsNotWritten()
+            Dim settings As New Settings(SystemTypes.TouchScreen0Series) With {.SystemModelNo = 1}
+            For n As Integer = 0 To 4
+                settings.ServerSettings.Add(New ServerSetting(n, SystemTypes.TouchScreen0Series))
+            Next
+            settings.SystemSetting.GatewayCount = 1
+            settings.ServerSettings(1).IPAddress = "10.0.0.5"
+            settings.ZoneSetting.Add(New IndoorSetting() With {.Server = 1, .FileWrite = Permissions.NotAllowed})
+            Dim template As New TemplateEntity() With {.FileName = "APPARATUS(localServerNo).TXT", .Extension = ".TXT", .SourceType = "apparatus"}
+            template.Items.Add(New FormatEntity(FormatAreas.Line, "-1") With {.Value = "{0}"})
+            template.Items.Add(New FormatEntity(FormatAreas.Body, "0") With {.Value = "apparatus"})
+            Dim templates As New TemplateCollection()
+            templates.Items.Add(template)
+
+            Call New TouchScreenFileManager(settings, Nothing, templates).OutputFiles(_data.WorkDirectory)
+
+            ' The unit set to Deny writes no row, so the byte count is 0 * 9 + 4 and the data count 0.
+            Dim lines As String() = IO.File.ReadAllText(_data.WorkPath("APPARATUS1.TXT")).Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal({"0x0004", "0x0000", ""}, lines.Skip(1).ToArray())
+        End Sub
+
+        <Fact>
         Public Sub CompliantSettingFileTakesTheGraphRangeOfTheTemperatureUnit()
             Dim settings As New Settings(SystemTypes.Compliant) With {.SystemModelNo = 1}
             settings.SystemSetting.TemperatureUnit = TemperatureUnits.Fahrenheit
