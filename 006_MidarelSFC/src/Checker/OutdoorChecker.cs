@@ -281,9 +281,10 @@ namespace Midarel.SFC.Checker
                             {
                                 throw new InadequateInputGridException(GetMessage(MessageID.I00234), Grid, ColumnAddress.AddressKey, r.Index);
                             }
-                            // Local numbers are compared across all servers, not only within one
-                            // server.
-                            if (x.LocalSerialNo == outdoorSetting.LocalSerialNo)
+                            // Local numbers run per server, so they are compared within one
+                            // server only.
+                            if (x.Server == outdoorSetting.Server
+                                && x.LocalSerialNo == outdoorSetting.LocalSerialNo)
                             {
                                 throw new InadequateInputGridException(GetMessage(MessageID.E00292), Grid, "LocalSerialNo", r.Index);
                             }

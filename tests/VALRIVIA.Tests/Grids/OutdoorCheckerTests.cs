@@ -92,5 +92,22 @@ namespace VALRIVIA.Tests.Grids
 
 			Assert.Equal("Address", Key(Check(With(Outdoor(1), Outdoor(1)))));
 		}
+
+		[Fact]
+		public void UnitsOnDifferentServersMayHoldTheSameLocalNumber()
+		{
+			var other = Outdoor(1);
+			other.Server = 0;
+			var settings = With(Outdoor(1), other);
+			settings.ZoneSetting.Add(new IndoorSetting { Server = 0, InterfaceNo = 1, LineAddress = 1, ModelNo = 1 });
+			foreach (var outdoor in settings.OutdoorSettings) outdoor.LocalSerialNo = 1;
+
+			Assert.Null(Check(settings));
+
+			settings.OutdoorSettings[1].Server = 1;
+			settings.OutdoorSettings[1].LineAddress = 2;
+			settings.ZoneSetting.Add(new IndoorSetting { Server = 1, InterfaceNo = 1, LineAddress = 2, ModelNo = 1 });
+			Assert.Equal("LocalSerialNo", Key(Check(settings)));
+		}
 	}
 }
