@@ -34,6 +34,19 @@ namespace VALRIVIA.Tests.Grids
 		}
 
 		[Fact]
+		public void AConsoleCountRaisedInTheServerGridNumbersTheNewConsoles()
+		{
+			var settings = GridsData.NewSettings(SystemTypes.TouchScreen, ServerTypes.WebServer);
+			settings.TargetServer().TcsNetCount = 1;
+			settings.NumberingInterfaceAddress();
+			var view = GridsData.Show(new ServerGridView(), settings);
+
+			view.Grid.Rows[0].Cells["TcsNetCount"].Value = 3;
+
+			Assert.Equal(new[] { 1, 2, 3 }, settings.TargetServer().TcsNetInterface.Take(3).Select(r => r.InterfaceNo));
+		}
+
+		[Fact]
 		public void EachCopyOfARowTakesTheNextNumberedName()
 		{
 			var settings = GridsData.NewSettings(SystemTypes.TouchScreen128, ServerTypes.TouchScreenTypeCT128);

@@ -133,10 +133,6 @@ namespace Midarel.SFC.UI.Forms.Control
                         e.Cancel = true;
                         return;
                     }
-
-                    // This runs before the grid stores the new count, so it sees the settings as
-                    // they were before the edit.
-                    base.Settings.NumberingInterfaceAddress();
                 }
             }
             catch (Exception ex)
@@ -151,6 +147,12 @@ namespace Midarel.SFC.UI.Forms.Control
             {
                 this.Grid.BeginUpdate();
                 string key = e.Cell.Column.Key;
+                if (key.IsKeyword("TcsNetCount", "DigitalIOCount", "PulseCount"))
+                {
+                    // This runs after the grid has stored the new count, so the addresses follow
+                    // the count as edited.
+                    base.Settings.NumberingInterfaceAddress();
+                }
                 if (key.IsKeyword("AddressSettingType"))
                 {
                     // Switching between manual and automatic addressing re-evaluates which address
