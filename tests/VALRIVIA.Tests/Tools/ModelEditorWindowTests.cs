@@ -1,6 +1,8 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Text;
 using System.Windows.Forms;
 using GrapeCity.Win.ElTabelleSheet;
 using Midarel.Entity;
@@ -204,6 +206,30 @@ namespace VALRIVIA.Tests.Tools
 				sheet.UIReSelection(new Range(1, 3, 1, 3));
 				Assert.Null(ToolWindows.Answer(sheet.UIPaste, box => box.DialogResult = DialogResult.OK));
 				Assert.Equal(new[] { "", "MMY-180" }, new[] { 2, 3 }.Select(r => ((OutdoorCapacity)sheet.Rows[r].Tag).Name));
+			}
+		}
+
+		[Fact]
+		public void ASheetRowCopiedWithBlankCellsAtItsEndIsPasted()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+				// From a sheet, a blank cell has no Cell element: the row holds one Cell of two.
+				const string xml = "<?xml version=\"1.0\"?><Workbook xmlns=\"urn:schemas-microsoft-com:office:spreadsheet\" xmlns:ss=\"urn:schemas-microsoft-com:office:spreadsheet\">"
+					+ "<Styles><Style ss:ID=\"Default\"/></Styles><Worksheet ss:Name=\"Sheet1\"><Table ss:ExpandedColumnCount=\"2\" ss:ExpandedRowCount=\"1\">"
+					+ "<Row><Cell><Data ss:Type=\"String\">MMY-080</Data></Cell></Row></Table></Worksheet></Workbook>";
+				var data = new DataObject();
+				data.SetData(DataFormats.UnicodeText, "MMY-080\t\r\n");
+				data.SetData("XML Spreadsheet", new MemoryStream(Encoding.UTF8.GetBytes(xml)));
+				Clipboard.SetDataObject(data, true);
+
+				sheet.UIReSelection(new Range(3, 3, 3, 3));
+				sheet.UIPaste();
+
+				Assert.Equal(new[] { "MMY-080", "" }, new[] { sheet.GetText(3, 3), sheet.GetText(4, 3) });
 			}
 		}
 

@@ -1124,14 +1124,14 @@ namespace Midarel.SFC.UI.Forms.Control
                         indexCount = int.Parse(cellIndex);
                     }
 
-                    // The last expected cell is bounded by the Row end tag, and earlier cells by
-                    // the next Cell tag.
+                    // The last expected cell, and a cell that no other Cell tag follows, is
+                    // bounded by the Row end tag; earlier cells by the next Cell tag.
                     if (indexCount < pasteData[rc].Count)
                     {
                         // 行内に次のセル情報がある場合
                         cellEndNumber = rowSplitTarget.IndexOf(CellStartTag, indexNumber + CellStartTag.Length, StringComparison.Ordinal);
                     }
-                    else
+                    if (cellEndNumber <= 0)
                     {
                         // 行内に次のセル情報がない場合
                         cellEndNumber = rowSplitTarget.IndexOf(RowEndTag, indexNumber + CellStartTag.Length, StringComparison.Ordinal);
