@@ -47,6 +47,26 @@ namespace VALRIVIA.Tests.Grids
 		}
 
 		[Fact]
+		public void LinksOfOneServerNeedTheirOwnSignalAndFunction()
+		{
+			var settings = GridsData.NewSettings(SystemTypes.TouchScreen, ServerTypes.WebServer);
+			var fire = new ControlLinkEntity { No = 1, ServerNo = 1, SignalNo = 1, SignalName = "Fire", IOFunction = IOFunctions.FireAlarm, IPAddress = "192.168.0.10" };
+			var demand = new ControlLinkEntity { No = 2, ServerNo = 1, SignalNo = 2, SignalName = "Demand", IOFunction = IOFunctions.Demand, IPAddress = "192.168.0.10" };
+			settings.ControlCommunicationSetting.Links.Add(fire);
+			settings.ControlCommunicationSetting.Links.Add(demand);
+			var view = GridsData.Show(new ControlLinkGridView(), settings);
+
+			view.ValidateGrid();
+
+			demand.SignalNo = 1;
+			var error = Assert.Throws<InadequateInputGridException>(() => view.ValidateGrid());
+			Assert.Equal(1, error.Row);
+			demand.SignalNo = 2;
+			demand.IOFunction = IOFunctions.FireAlarm;
+			Assert.Throws<InadequateInputGridException>(() => view.ValidateGrid());
+		}
+
+		[Fact]
 		public void EachCopyOfARowTakesTheNextNumberedName()
 		{
 			var settings = GridsData.NewSettings(SystemTypes.TouchScreen128, ServerTypes.TouchScreenTypeCT128);

@@ -158,10 +158,10 @@ namespace Midarel.SFC.UI.Forms.Control
 		}
 
 		/// <summary>
-		/// Links sharing a ServerNo must also share SignalNo and IOFunction; the error points at
-		/// the second row of the first bad group. Then every row needs a non-blank signal name and
-		/// a parsable IP address. The first failure throws, so only one problem is reported at a
-		/// time.
+		/// Links sharing a ServerNo must differ in SignalNo and in IOFunction (None excepted); the
+		/// error points at the second row of the first pair that does not. Then every row needs a
+		/// non-blank signal name and a parsable IP address. The first failure throws, so only one
+		/// problem is reported at a time.
 		/// </summary>
 		public void ValidateGrid()
 		{
@@ -169,13 +169,15 @@ namespace Midarel.SFC.UI.Forms.Control
 				select (Row: r, Source: SourceItems[r.Index])).GroupBy(x => x.Source.ServerNo).Where(x => x.Skip(1).Any())
 				.Iterate(delegate(IGrouping<int, (UltraGridRow Row, ControlLinkViewModel Source)> x)
 				{
-					if (x.GroupBy(y => y.Source.SignalNo).Skip(1).Any())
+					var sameSignal = x.GroupBy(y => y.Source.SignalNo).FirstOrDefault(y => y.Skip(1).Any());
+					if (sameSignal != null)
 					{
-						throw new InadequateInputGridException(GetMessage(MessageID.ES207, Grid.GetColumn("ServerNo").Header.Caption, Grid.GetColumn("SignalNo").Header.Caption), Grid, "ServerNo", x.Skip(1).First().Row.Index);
+						throw new InadequateInputGridException(GetMessage(MessageID.ES207, Grid.GetColumn("ServerNo").Header.Caption, Grid.GetColumn("SignalNo").Header.Caption), Grid, "ServerNo", sameSignal.Skip(1).First().Row.Index);
 					}
-					if (x.GroupBy(y => y.Source.IOFunction).Skip(1).Any())
+					var sameFunction = x.Where(y => y.Source.IOFunction != IOFunctions.None).GroupBy(y => y.Source.IOFunction).FirstOrDefault(y => y.Skip(1).Any());
+					if (sameFunction != null)
 					{
-						throw new InadequateInputGridException(GetMessage(MessageID.ES207, Grid.GetColumn("ServerNo").Header.Caption, Grid.GetColumn("IOFunction").Header.Caption), Grid, "ServerNo", x.Skip(1).First().Row.Index);
+						throw new InadequateInputGridException(GetMessage(MessageID.ES207, Grid.GetColumn("ServerNo").Header.Caption, Grid.GetColumn("IOFunction").Header.Caption), Grid, "ServerNo", sameFunction.Skip(1).First().Row.Index);
 					}
 				});
 			Grid.GetDataRows().Iterate(delegate(UltraGridRow r)
