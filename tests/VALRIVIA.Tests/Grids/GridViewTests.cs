@@ -47,6 +47,23 @@ namespace VALRIVIA.Tests.Grids
 		}
 
 		[Fact]
+		public void ThePulseFunctionListOpensWithTheListOfTheTimeSynchronization()
+		{
+			var settings = GridsData.NewSettings(SystemTypes.TouchScreen, ServerTypes.WebServer);
+			settings.ServerSettings[0].PulseCount = 1;
+			settings.ServerSettings[0].PulseInterface[0].Channels[0].IOFunction = IOFunctions.PowerMeter;
+			var grid = GridsData.Show(new DemandControlInterfacePulseGridView(), settings).Grid;
+			var closed = 0;
+			grid.AfterCellListCloseUp += (s, e) => closed++;
+			grid.ActiveCell = grid.Rows[0].Cells["IOFunction"];
+
+			Assert.True(grid.PerformAction(UltraGridAction.ToggleDropdown));
+
+			Assert.Equal(0, closed);
+			Assert.NotNull(grid.ActiveCell.ValueList);
+		}
+
+		[Fact]
 		public void LinksOfOneServerNeedTheirOwnSignalAndFunction()
 		{
 			var settings = GridsData.NewSettings(SystemTypes.TouchScreen, ServerTypes.WebServer);

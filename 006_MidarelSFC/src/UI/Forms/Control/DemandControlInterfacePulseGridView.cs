@@ -241,10 +241,6 @@ namespace Midarel.SFC.UI.Forms.Control
                 column.ValueList = this.Settings.DemandControlSetting.TimeSynchronization != TimeSynchronizationMethod.InternalClock
                     ? internalClockValueList
                     : this.Grid.GetColumn(Key_Seemas2IOFunction).ValueList;
-
-                // Toggling here opens the list that was just assigned; the cell had no list before
-                // this handler, so the grid would not show the new one otherwise.
-                this.Grid.PerformAction(UltraGridAction.ToggleDropdown);
             };
 
             // ドロップダウン終了直後にリストを空にする（リストを固めるとクリックで反応しなくなるため）
