@@ -279,13 +279,16 @@ namespace VALRIVIA.Framework.Net.Telnet
       while(_receiveIndex==0)
       {
         // Appends after any partial IAC sequence kept from the previous pass.
-        _receiveLength+=this.CoreStream.Read(_receiveBuffer,_receiveLength,_receiveBuffer.Length-_receiveLength);
+        int read=this.CoreStream.Read(_receiveBuffer,_receiveLength,_receiveBuffer.Length-_receiveLength);
 
-        // Zero here means the core stream ended and nothing was left over.
-        if(_receiveLength==0)
+        // Zero here means the core stream ended; a partial IAC sequence kept over can never be
+        // finished then.
+        if(read==0)
         {
           return 0;
         }
+
+        _receiveLength+=read;
 
         int offsetBack=-1;
 

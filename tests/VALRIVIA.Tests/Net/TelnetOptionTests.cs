@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Net;
 using System.Net.Sockets;
+using System.Text;
 using System.Threading;
 using VALRIVIA.Framework.Net;
 using VALRIVIA.Framework.Net.Telnet;
@@ -57,6 +58,48 @@ namespace VALRIVIA.Tests.Net
 			finally
 			{
 				telnet.Close();
+				listener.Stop();
+			}
+		}
+
+		[Fact]
+		public void ReadEndsWhenTheServerClosesInsideACommand()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			try
+			{
+				using (TcpClient client = new TcpClient("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port))
+				using (Socket server = listener.AcceptSocket())
+				{
+					TelnetStream telnet = new TelnetStream(client.GetStream(), Encoding.ASCII);
+					// data, then an IAC DO whose option byte never comes before the close
+					server.Send(new byte[] { (byte)'a', IAC, DO });
+					server.Shutdown(SocketShutdown.Send);
+					List<byte> data = new List<byte>();
+					Exception thrown = null;
+					Thread reader = new Thread(() =>
+					{
+						try
+						{
+							byte[] buffer = new byte[16];
+							for (int count; (count = telnet.Read(buffer, 0, buffer.Length)) > 0;)
+								data.AddRange(new ArraySegment<byte>(buffer, 0, count));
+						}
+						catch (Exception ex)
+						{
+							thrown = ex;
+						}
+					}) { IsBackground = true };
+					reader.Start();
+
+					Assert.True(reader.Join(5000), "the read goes on after the close");
+					Assert.Null(thrown);
+					Assert.Equal(new byte[] { (byte)'a' }, data.ToArray());
+				}
+			}
+			finally
+			{
 				listener.Stop();
 			}
 		}
