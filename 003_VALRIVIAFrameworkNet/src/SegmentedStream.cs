@@ -92,8 +92,6 @@ namespace VALRIVIA.Framework.Net
 		/// </summary>
 		public override void Flush()
 		{
-			_memory = new MemoryStream();
-
 			// flush pending data from the buffer first
 			if (_buffer.Length > 0)
 			{

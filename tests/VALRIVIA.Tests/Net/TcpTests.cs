@@ -51,6 +51,33 @@ namespace VALRIVIA.Tests.Net
 		}
 
 		[Fact]
+		public void FlushKeepsReceivedLinesThatAreNotReadYet()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Tcp tcp = new Tcp { ReceiveTimeout = 2000 };
+			try
+			{
+				tcp.Connect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+				using (Socket server = listener.AcceptSocket())
+				{
+					server.Send(tcp.Stream.Encoding.GetBytes("first\r\nsecond\r\n"));
+					Thread.Sleep(200);
+
+					Assert.Equal("first\r\n", tcp.Stream.Read("\r\n"));
+					tcp.Stream.Write("ok\r\n");
+					tcp.Stream.Flush();
+					Assert.Equal("second\r\n", tcp.Stream.Read("\r\n"));
+				}
+			}
+			finally
+			{
+				tcp.Close();
+				listener.Stop();
+			}
+		}
+
+		[Fact]
 		public void ConnectedIsFalseAfterClose()
 		{
 			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
