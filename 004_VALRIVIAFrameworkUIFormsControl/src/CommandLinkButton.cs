@@ -167,6 +167,16 @@ namespace VALRIVIA.Framework.UI.Forms.Control {
             }
         }
 
+        protected override void OnClick(EventArgs e) {
+            // As a standard button, the click hands a dialog result other than None to the form,
+            // which closes a modal dialog.
+            Form form = FindForm();
+            if (form != null && DialogResult != DialogResult.None) {
+                form.DialogResult = DialogResult;
+            }
+            base.OnClick(e);
+        }
+
         protected override void OnKeyPress(KeyPressEventArgs e) {
             // Only Return triggers a click here; other keys just pass through to the base handler.
             if ((e.KeyChar == Convert.ToChar(Keys.Return))) {

@@ -120,5 +120,23 @@ namespace VALRIVIA.Tests.Controls
 				Assert.Equal("Saved.", form.Message(701));
 			}
 		}
+
+		[Fact]
+		public void ACommandLinkButtonClosesTheDialogWithItsResult()
+		{
+			using (var form = new Form { ShowInTaskbar = false })
+			using (var timer = new Timer { Interval = 5000 })
+			{
+				var ok = new CommandLinkButton { Name = "OkButton", HeaderText = "OK", DialogResult = DialogResult.OK };
+				form.Controls.Add(ok);
+				form.AcceptButton = ok;
+				// The form presses its accept button as it does on the Enter key; the timer only ends
+				// a dialog that stays open.
+				timer.Tick += (sender, e) => { timer.Stop(); form.Close(); };
+				form.Shown += (sender, e) => { timer.Start(); ok.PerformClick(); };
+
+				Assert.Equal(DialogResult.OK, form.ShowDialog());
+			}
+		}
 	}
 }
