@@ -42,6 +42,31 @@ namespace VALRIVIA.Tests.Controls
 		}
 
 		[Fact]
+		public void AValidatorChecksANumericUpDown()
+		{
+			using (var form = new BasicForm { ShowInTaskbar = false })
+			{
+				var count = new BasicNumericUpDown { Name = "CountUpDown", Value = 20 };
+				var range = new RangeValidator
+				{
+					ControlToValidate = "CountUpDown",
+					Type = ValidationDataType.Integer,
+					MinimumValue = "1",
+					MaximumValue = "10"
+				};
+				form.Controls.AddRange(new Control[] { count, range });
+				form.Show();
+
+				form.Validate();
+				Assert.False(range.IsValid);
+
+				count.Value = 5;
+				form.Validate();
+				Assert.True(range.IsValid);
+			}
+		}
+
+		[Fact]
 		public void ARemovedValidatorLeavesTheFormsList()
 		{
 			using (var form = new BasicForm { ShowInTaskbar = false })

@@ -23,17 +23,17 @@ namespace VALRIVIA.Framework.Util
 		{
 			Control ctrl = null;
 
-			// Depth-first: a control with children is searched only through its children, so a
-			// container whose own name matches is never returned.
+			// Depth-first: each control's own name is compared before its children are searched,
+			// so a container whose name matches is returned itself.
 			foreach(Control c in parent.Controls)
 			{
-				if (c.Controls.Count > 0)
-				{
-					ctrl = Util.FormsUtils.FindControl(c, name);
-				}
-				else if (c.Name == name)
+				if (c.Name == name)
 				{
 					ctrl = c;
+				}
+				else if (c.Controls.Count > 0)
+				{
+					ctrl = Util.FormsUtils.FindControl(c, name);
 				}
 
 				// Stops at the first match, so with duplicate names the earliest in Controls order
