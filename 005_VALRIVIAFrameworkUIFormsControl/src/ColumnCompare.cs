@@ -104,6 +104,10 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 					// Double.CompareTo orders NaN below every other value.
 					result = ((Double)x).CompareTo((Double)y);
 				}
+				else if (tc == typeof(Decimal))
+				{
+					result = ((Decimal)x).CompareTo((Decimal)y);
+				}
 				else if (tc == typeof(DateTime))
 				{
 					result = ((DateTime)x).CompareTo((DateTime)y);
@@ -116,8 +120,7 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 				}
 				else
 				{
-					// Unlisted types such as Decimal compare by ToString text, so 10m sorts before
-					// 9m.
+					// Unlisted types compare by ToString text.
 					result = String.Compare(x.ToString(), y.ToString(), _ignoreCase);
 				}
 			}

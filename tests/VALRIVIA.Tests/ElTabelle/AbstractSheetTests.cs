@@ -140,6 +140,21 @@ namespace VALRIVIA.Tests.ElTabelle
 		}
 
 		[Fact]
+		public void SortOrdersDecimalValuesByNumber()
+		{
+			var sheet = new BasicSheet { MaxColumns = 1, MaxRows = 3 };
+			object[] values = { 10m, 9m, 2.5m };
+			for (int r = 0; r < values.Length; r++)
+				sheet.SetValue(0, r, values[r]);
+			sheet.SortKey = 0;
+			sheet.SortKeyOrder = SortOrder.Ascending;
+
+			sheet.Sort();
+
+			Assert.Equal(new object[] { 2.5m, 9m, 10m }, Enumerable.Range(0, 3).Select(r => sheet.GetValue(0, r)).ToArray());
+		}
+
+		[Fact]
 		public void CloneCarriesTheSheetDesignAndValues()
 		{
 			var sheet = new BasicSheet { MaxColumns = 2, MaxRows = 3 };
