@@ -30,6 +30,40 @@ Namespace Device
             End Try
         End Sub
 
+        <Fact>
+        Public Sub ListTakesAStarPatternAsAWildcardOverTheWholeName()
+            _device.Seed("data/a.txt")
+            _device.Seed("data/b.txt.bak")
+            _device.Seed("data/ctxt")
+            _device.Seed("d.txt")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                Assert.Equal({"a.txt"}, Names(client.List("data/*.txt", True)))
+                ' Without a slash, the folder the session started in.
+                Assert.Equal({"d.txt"}, Names(client.List("*.txt", True)))
+            Finally
+                client.Close()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub DeleteWithAStarPatternRemovesOnlyTheNamesItMatches()
+            _device.Seed("data/a.txt")
+            _device.Seed("data/b.txt.bak")
+            _device.Seed("data/ctxt")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                client.Delete("data", "*.txt", False, False)
+            Finally
+                client.Close()
+            End Try
+            Assert.Equal({"b.txt.bak", "ctxt"}, Directory.GetFiles(_device.DevicePath("data")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
+        End Sub
+
+        Private Shared Function Names(ByVal listing As Listing) As String()
+            Return listing.Cast(Of ListEntry)().Select(Function(e) e.Name.Substring(e.Name.LastIndexOf("/"c) + 1)).OrderBy(Function(n) n).ToArray()
+        End Function
+
     End Class
 
 End Namespace

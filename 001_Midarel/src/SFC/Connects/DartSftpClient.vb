@@ -339,12 +339,10 @@ Public Class DartSftpClient
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function List(ByVal searchPattern As String, ByVal full As Boolean) As Listing Implements IFtpClient.List
-        ' The pattern must contain a slash. The part after the last slash becomes an anchored
-        ' regex and the part before it the path; for "/data/log.txt" that is "^log.txt$" in
-        ' "/data". Without a slash, pos is -1 and Substring(0, -1) throws
-        ' ArgumentOutOfRangeException.
+        ' The part after the last slash is the name pattern and the part before it the path; for
+        ' "/data/*.txt" that is "*.txt" in "/data". Without a slash, the working directory is listed.
         Dim pos As Integer = searchPattern.LastIndexOf("/")
-        Return List("^" & searchPattern.Substring(pos + 1) & "$", searchPattern.Substring(0, pos), full)
+        Return List(searchPattern.Substring(pos + 1), searchPattern.Substring(0, Math.Max(pos, 0)), full)
     End Function
 
     ''' <summary>
@@ -362,17 +360,16 @@ Public Class DartSftpClient
         End If
 
         '検索パターンごにょごにょ
-        If searchPattern.Equals("*", StringComparison.OrdinalIgnoreCase) OrElse searchPattern.Equals("**", StringComparison.OrdinalIgnoreCase) Then
-            ' "*" and "**" become an empty regex, which matches every name.
+        If searchPattern.Equals("*", StringComparison.OrdinalIgnoreCase) OrElse searchPattern.Equals("**", StringComparison.OrdinalIgnoreCase) OrElse searchPattern.Equals("*.*", StringComparison.OrdinalIgnoreCase) Then
+            ' "*", "**" and "*.*" become an empty regex, which matches every name.
             searchPattern = String.Empty
-        ElseIf searchPattern.StartsWith("*", StringComparison.OrdinalIgnoreCase) Then
-            ' A leading "*" is dropped and the rest is used as an unanchored regex, so "*.txt"
-            ' becomes ".txt" and matches any name that contains a match for it.
-            searchPattern = searchPattern.Substring(1, searchPattern.Length - 1)
+        ElseIf searchPattern.Length > 0 Then
+            ' "*" and "?" are wildcards and the rest is literal text that must match the whole
+            ' name, so "*.txt" matches "a.txt" but not "a.txt.bak".
+            searchPattern = "^" & Regex.Escape(searchPattern).Replace("\*", ".*").Replace("\?", ".") & "$"
         End If
 
-        ' Any other pattern is taken as a case-insensitive .NET regex; an invalid one throws
-        ' ArgumentException here.
+        ' The pattern is matched without regard to case.
         Dim rex As New Regex(searchPattern, RegexOptions.IgnoreCase Or RegexOptions.Compiled)
         Dim builder As New StringBuilder
         For Each entry As Dart.Ssh.ListEntry In _baseClient.List(path)
