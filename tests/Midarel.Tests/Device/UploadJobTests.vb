@@ -183,6 +183,30 @@ Namespace Device
             Assert.Empty(Directory.GetFiles(_data.WorkDirectory))
         End Sub
 
+        <Fact>
+        Public Sub ALoginActionWithNoResponseToWaitForGoesOnOnceTheDeviceAnswers()
+            Dim script As String = _data.WorkPath("script.xml")
+            IO.File.WriteAllText(script, "<?xml version=""1.0"" encoding=""utf-8""?>" &
+                "<Command><DeviceCollection><DeviceEntity><SystemType>TouchScreen</SystemType><ServerType>WebServer</ServerType><ScriptCollection><ScriptEntity><Identifier>upload</Identifier><ActionCollection>" &
+                "<ActionEntity><Service>Login</Service><Request>login valdev valdev-pass $</Request></ActionEntity>" &
+                "<ActionEntity><Service>Custom</Service><Request>telnet timeout 10000</Request></ActionEntity>" &
+                "<ActionEntity><Service>Login</Service><Request>echo answered</Request></ActionEntity>" &
+                "<ActionEntity><Service>Login</Service><Request>logoff</Request></ActionEntity>" &
+                "</ActionCollection></ScriptEntity></ScriptCollection></DeviceEntity></DeviceCollection></Command>")
+            Dim manager As New Midarel.SFC.Manager.CommandManager(New Midarel.SFC.Controller.ProxyInvoker()) With {.Messages = New Dictionary(Of String, String)()}
+            ' The script above in place of the shipped one.
+            GetType(Midarel.SFC.Manager.CommandManager).GetField("_path", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(manager, script)
+            manager.Load()
+            Dim failures As New List(Of String)
+            AddHandler manager.ActionExecution, Sub(sender, e)
+                                                    If e.Exception IsNot Nothing Then failures.Add(e.Action.Request & " ! " & e.Exception.Message)
+                                                End Sub
+
+            manager.Execute(0, New Midarel.Entity.ServerEntity("device") With {.Address = "127.0.0.1", .SystemType = SystemTypes.TouchScreen, .ServerType = ServerTypes.WebServer})
+
+            Assert.Empty(failures)
+        End Sub
+
     End Class
 
 End Namespace

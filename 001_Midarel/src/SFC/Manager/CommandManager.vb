@@ -363,7 +363,7 @@ Namespace SFC.Manager
 										Else
 											Do
 												buf &= login.Stream.Read()
-											Loop
+											Loop While String.IsNullOrEmpty(buf)
 										End If
 									End If
 									isSuccess = True
