@@ -263,11 +263,11 @@ Namespace Manager
           ret = String.Compare(s, d, StringComparison.OrdinalIgnoreCase)
         Else
           ' Mixed segments compare their digits as a number first, then their letters: "10a" beats
-          ' "9b", "3a" is below "3b".
+          ' "9b", "3a" is below "3b". A segment without digits counts as 0: "beta" is below "rc".
           Dim rgNumOnly As New Regex("[^0-9]")
           Dim rgStrOnly As New Regex("[0-9]")
 
-          ret = Convert.ToInt64(rgNumOnly.Replace(s, String.Empty)).CompareTo(Convert.ToInt64(rgNumOnly.Replace(d, String.Empty)))
+          ret = Convert.ToInt64("0" & rgNumOnly.Replace(s, String.Empty)).CompareTo(Convert.ToInt64("0" & rgNumOnly.Replace(d, String.Empty)))
           If ret = 0 Then
             ret = String.Compare(rgStrOnly.Replace(s, String.Empty), rgStrOnly.Replace(d, String.Empty))
           End If

@@ -70,4 +70,12 @@ Public Class UploadManagerTests
         Assert.Equal("[aac]" & vbCrLf & "device=ctl:new-XY7:9" & vbCrLf, IO.File.ReadAllText(_data.WorkPath("aac.ini")))
     End Sub
 
+    <Fact>
+    Public Sub VersionSegmentsOfLettersOnlyCompareByTheirLetters()
+        Dim manager As New Midarel.Manager.UpgradeManager()
+
+        Assert.True(manager.CompareTargetVersion("ROM", New Dictionary(Of String, String) From {{"ROM", "1.2.beta"}}, New Dictionary(Of String, String) From {{"ROM", "1.2.rc"}}) < 0)
+        Assert.True(manager.CompareTargetVersion("ROM", New Dictionary(Of String, String) From {{"ROM", "1.2.rc"}}, New Dictionary(Of String, String) From {{"ROM", "1.2.beta"}}) > 0)
+    End Sub
+
 End Class
