@@ -60,6 +60,19 @@ Namespace Device
             Assert.Equal({"b.txt.bak", "ctxt"}, Directory.GetFiles(_device.DevicePath("data")).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
         End Sub
 
+        <Fact>
+        Public Sub SshLoginWaitsLongerForTheFirstPromptThanForLaterReads()
+            ' The login shell reads its profile before the first prompt, as a slow login message.
+            _device.Seed(".profile", "sleep 3" & vbLf)
+            Dim client As New DartSshClient() With {.ConnectTimeout = 5000}
+            Try
+                client.Login("127.0.0.1", DeviceFixture.User, DeviceFixture.Password, "$")
+                Assert.True(client.Connected)
+            Finally
+                client.Close()
+            End Try
+        End Sub
+
         Private Shared Function Names(ByVal listing As Listing) As String()
             Return listing.Cast(Of ListEntry)().Select(Function(e) e.Name.Substring(e.Name.LastIndexOf("/"c) + 1)).OrderBy(Function(n) n).ToArray()
         End Function

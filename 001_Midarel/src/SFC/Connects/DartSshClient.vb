@@ -167,9 +167,9 @@ Public Class DartSshClient
 
         '初回はログインメッセージの影響で遅いのでタイムアウト時間を増やす。
         'Enabled 時と Disabled 時でコマンドプロンプトに差異(結果出力前のスペースの有無)あり、しかも不安定。
-        _sessionStream.ReadTimeout = CInt(ConnectTimeout / 5)
-        ' The first prompt read uses ConnectTimeout / 5, e.g. 10000 gives 2000 ms; later reads use
-        ' the full ConnectTimeout.
+        _sessionStream.ReadTimeout = CInt(ConnectTimeout * 5)
+        ' The first prompt read uses ConnectTimeout × 5, e.g. 10000 gives 50000 ms; later reads use
+        ' the plain ConnectTimeout.
         _sessionStream.Read(commandPrompt, "")
         _sessionStream.ReadTimeout = ConnectTimeout
 
