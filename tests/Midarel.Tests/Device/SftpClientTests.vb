@@ -61,6 +61,20 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub DeleteWithoutRemoveEmptyDirectoriesKeepsAMatchingDirectory()
+            _device.Seed("data/a.txt")
+            _device.Seed("data/sub/")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                client.Delete("data", "*", False, False)
+            Finally
+                client.Close()
+            End Try
+            Assert.True(Directory.Exists(_device.DevicePath("data/sub")))
+            Assert.False(IO.File.Exists(_device.DevicePath("data/a.txt")))
+        End Sub
+
+        <Fact>
         Public Sub SshLoginWaitsLongerForTheFirstPromptThanForLaterReads()
             ' The login shell reads its profile before the first prompt, as a slow login message.
             _device.Seed(".profile", "sleep 3" & vbLf)

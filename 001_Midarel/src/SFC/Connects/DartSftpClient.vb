@@ -761,6 +761,8 @@ Public Class DartSftpClient
             Dim result As FtpFileStatus = FtpFileStatus.DeleteComplete
             Select Case listEntry.Type
                 Case VALRIVIA.Framework.Net.Ftp.EntryType.Dir
+                    ' Directories are left alone, and not reported, unless removeEmptyDirectories.
+                    If Not removeEmptyDirectories Then Continue For
                     Dim message As String = _baseClient.RemoveDirectory(remoteFileName)
                     ' An empty reply from RemoveDirectory is reported as DeleteCompleteNotEmpty;
                     ' any other reply as DeleteComplete.
