@@ -75,6 +75,18 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub PutOfFilesTakesTheirNamesBelowTheRemoteRoot()
+            _device.Seed("data/")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                client.Put({New FtpFile(New MemoryStream(New Byte() {1, 2}), "a.txt")}, "data", False)
+            Finally
+                client.Close()
+            End Try
+            Assert.True(IO.File.Exists(_device.DevicePath("data/a.txt")))
+        End Sub
+
+        <Fact>
         Public Sub SshLoginWaitsLongerForTheFirstPromptThanForLaterReads()
             ' The login shell reads its profile before the first prompt, as a slow login message.
             _device.Seed(".profile", "sleep 3" & vbLf)

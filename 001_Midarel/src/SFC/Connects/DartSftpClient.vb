@@ -578,13 +578,16 @@ Public Class DartSftpClient
         ' Entries without a local file name are sent from LocalStream, rewound first. Streams that
         ' cannot seek or read are skipped and get no entry in the result.
         For Each file As FtpFile In localFiles
+            ' A relative remote name is taken below remoteRoot; an absolute one stays as it is.
+            Dim remoteFileName As String = file.RemoteFileName
+            If Not remoteFileName.StartsWith("/") Then remoteFileName = remoteRoot & remoteFileName
             If String.IsNullOrEmpty(file.LocalFileName) AndAlso file.LocalStream IsNot Nothing Then
                 If file.LocalStream.CanSeek AndAlso file.LocalStream.CanRead Then
                     file.LocalStream.Seek(0, SeekOrigin.Begin)
-                    results.Add(Put(file.LocalStream, file.RemoteFileName))
+                    results.Add(Put(file.LocalStream, remoteFileName))
                 End If
             Else
-                results.Add(Put(file.LocalFileName, file.RemoteFileName))
+                results.Add(Put(file.LocalFileName, remoteFileName))
             End If
         Next
 
