@@ -87,6 +87,22 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub PutOfAFolderWithSubDirectoriesPutsItsFilesInTheFolderOfItsName()
+            _device.Seed("data/pkg/")
+            Dim local As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "pkg")
+            Directory.CreateDirectory(local)
+            IO.File.WriteAllText(Path.Combine(local, "a.txt"), "a")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                client.Put(local, "*.txt", "data", True, False)
+            Finally
+                client.Close()
+                Directory.Delete(Path.GetDirectoryName(local), True)
+            End Try
+            Assert.True(IO.File.Exists(_device.DevicePath("data/pkg/a.txt")))
+        End Sub
+
+        <Fact>
         Public Sub SshLoginWaitsLongerForTheFirstPromptThanForLaterReads()
             ' The login shell reads its profile before the first prompt, as a slow login message.
             _device.Seed(".profile", "sleep 3" & vbLf)

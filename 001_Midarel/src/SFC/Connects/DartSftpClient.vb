@@ -643,7 +643,7 @@ Public Class DartSftpClient
             If subDirectories Then
                 ' With subDirectories, the local folder's own name is put in front of each file
                 ' name.
-                remoteFileName = localDirInfo.Name & "\" & remoteFileName
+                remoteFileName = localDirInfo.Name & "/" & remoteFileName
             End If
             remoteFileName = remoteRoot & remoteFileName
             results.Add(Put(localFileName, remoteFileName))
