@@ -103,6 +103,19 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub ACallAfterAFailedAuthenticationAuthenticatesAgain()
+            _device.Seed("d.txt")
+            Dim client As New DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = "wrong", .Timeout = 30000}
+            Try
+                Assert.ThrowsAny(Of Exception)(Function() client.List("*.txt", True))
+                client.Password = DeviceFixture.Password
+                Assert.Equal({"d.txt"}, Names(client.List("*.txt", True)))
+            Finally
+                client.Close()
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub SshLoginWaitsLongerForTheFirstPromptThanForLaterReads()
             ' The login shell reads its profile before the first prompt, as a slow login message.
             _device.Seed(".profile", "sleep 3" & vbLf)

@@ -261,7 +261,13 @@ Public Class DartSftpClient
         End If
 
         '認証する。
-        _baseClient.Authenticate(Me.Username, Me.Password)
+        ' A failed authentication closes the session, so the next call connects again.
+        Try
+            _baseClient.Authenticate(Me.Username, Me.Password)
+        Catch
+            _baseClient.Close()
+            Throw
+        End Try
 
     End Sub
 
