@@ -128,6 +128,14 @@ Namespace Device
             End Try
         End Sub
 
+        <Fact>
+        Public Sub SshCloseAfterAFailedLoginClosesTheConnection()
+            Dim client As New DartSshClient() With {.ConnectTimeout = 5000}
+            Assert.ThrowsAny(Of Exception)(Sub() client.Login("127.0.0.1", DeviceFixture.User, "wrong", "$"))
+            client.Close()
+            Assert.False(client.Connected)
+        End Sub
+
         Private Shared Function Names(ByVal listing As Listing) As String()
             Return listing.Cast(Of ListEntry)().Select(Function(e) e.Name.Substring(e.Name.LastIndexOf("/"c) + 1)).OrderBy(Function(n) n).ToArray()
         End Function

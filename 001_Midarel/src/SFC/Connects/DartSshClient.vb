@@ -196,8 +196,9 @@ Public Class DartSshClient
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Close() Implements IRemoteLoginClient.Close
-        ' Requires Login first. The wrapper in _segmentedStream is not reset.
-        _sessionStream.Dispose()
+        ' Before a shell is started (a failed Login) only the client is closed. The wrapper in
+        ' _segmentedStream is not reset.
+        If _sessionStream IsNot Nothing Then _sessionStream.Dispose()
         _baseClient.Close()
     End Sub
 
