@@ -136,6 +136,21 @@ Namespace Device
             Assert.False(client.Connected)
         End Sub
 
+        <Fact>
+        Public Sub SshStreamReadsTheShellOfTheLatestLogin()
+            Dim client As New DartSshClient() With {.ConnectTimeout = 5000}
+            Try
+                client.Login("127.0.0.1", DeviceFixture.User, DeviceFixture.Password, "$")
+                Assert.NotNull(client.Stream)
+                client.Close()
+                client.Login("127.0.0.1", DeviceFixture.User, DeviceFixture.Password, "$")
+                client.Send("echo ok" & vbCr)
+                Assert.Contains("ok", client.Stream.Read("ok"))
+            Finally
+                client.Close()
+            End Try
+        End Sub
+
         Private Shared Function Names(ByVal listing As Listing) As String()
             Return listing.Cast(Of ListEntry)().Select(Function(e) e.Name.Substring(e.Name.LastIndexOf("/"c) + 1)).OrderBy(Function(n) n).ToArray()
         End Function

@@ -109,8 +109,8 @@ Public Class DartSshClient
     ''' <remarks></remarks>
     Public ReadOnly Property Stream As SegmentedStream Implements IRemoteLoginClient.Stream
         Get
-            ' Created once and kept. It wraps whatever _sessionStream is at first access, and a
-            ' later Login does not replace it.
+            ' Created at first access and kept until a Login starts a new shell stream and drops
+            ' it.
             If _segmentedStream Is Nothing Then
                 _segmentedStream = New SegmentedStream(_sessionStream)
             End If
@@ -164,6 +164,7 @@ Public Class DartSshClient
 
         'シェルを開始する。
         _sessionStream = _baseClient.StartShell()
+        _segmentedStream = Nothing
 
         '初回はログインメッセージの影響で遅いのでタイムアウト時間を増やす。
         'Enabled 時と Disabled 時でコマンドプロンプトに差異(結果出力前のスペースの有無)あり、しかも不安定。
