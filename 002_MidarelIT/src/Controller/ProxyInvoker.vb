@@ -2021,7 +2021,7 @@ Namespace Controller
                         writer.WriteLine(String.Format("{0}:{1}", manager.GetBACnetLibKey, versionString))
                         writer.Flush()
                     ElseIf array(2).StartsWith(targetKey3, StringComparison.InvariantCultureIgnoreCase) Then
-                        Dim versionString As String = array(3).Replace("VER ", String.Empty)
+                        Dim versionString As String = System.Text.RegularExpressions.Regex.Replace(array(3), "VER ", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         Dim spaceIndex As Integer = versionString.IndexOf(" ", StringComparison.InvariantCultureIgnoreCase)
                         If spaceIndex > -1 Then
                             versionString = versionString.Substring(0, spaceIndex)
@@ -2029,7 +2029,7 @@ Namespace Controller
                         writer.WriteLine(String.Format("{0}:{1}", specificKey, versionString))
                         writer.Flush()
                     ElseIf array(1).StartsWith(targetKey3, StringComparison.InvariantCultureIgnoreCase) Then
-                        Dim versionString As String = array(2).Replace("VER ", String.Empty)
+                        Dim versionString As String = System.Text.RegularExpressions.Regex.Replace(array(2), "VER ", String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         Dim spaceIndex As Integer = versionString.IndexOf(" ", StringComparison.InvariantCultureIgnoreCase)
                         If spaceIndex > -1 Then
                             versionString = versionString.Substring(0, spaceIndex)

@@ -146,6 +146,17 @@ Namespace Device
             Assert.Equal("aac", IO.File.ReadAllText(_device.DevicePath("bin/aac.bin")))
         End Sub
 
+        <Fact>
+        Public Sub UpdateReadsTheSoftwareVersionAfterAMixedCaseVerPrefix()
+            _device.Seed("log/aac.log", "2016/05/20 10:00:02,MACS,Software start,Ver 2.0.3  12 Nov 2014 18:36:10" & vbLf)
+            WriteVersionUpPackage(_data.WorkPath("restore", "versionup.zip"), "MACS:2.0.1" & vbLf)
+
+            Dim result As JobResult = Run("Update", Operation.Update, New JobRequest() With {
+                .SystemType = SystemTypes.BACnet, .ServerType = ServerTypes.BacnetWebview, .ModelNo = 2, .Parameters = {"MACS"}})
+
+            Assert.Equal("2.0.3", result.Values("MACS"))
+        End Sub
+
         ''' <summary>An upgrade package as the program's own zip, log and template classes write it.</summary>
         Private Sub WriteVersionUpPackage(ByVal file As String, ByVal upgrade As String)
             Directory.CreateDirectory(Path.GetDirectoryName(file))

@@ -96,6 +96,22 @@ Namespace Device
         End Sub
 
         <Fact>
+        Public Sub LatestLogVersionDropsAMixedCaseVerPrefix()
+            _device.Seed("log/macs.log", "2016/05/20 10:00:02,MACS,Software start,Ver 2.0.3  12 Nov 2014 18:36:10" & vbLf)
+            Dim server As New Midarel.Entity.ServerEntity("device") With {.SystemType = SystemTypes.BACnet, .ServerType = ServerTypes.BacnetWebview}
+            Dim invoker As New Midarel.SFC.Controller.ProxyInvoker()
+            Dim client As New Midarel.SFC.Connects.DartSftpClient() With {.Server = "127.0.0.1", .Username = DeviceFixture.User, .Password = DeviceFixture.Password, .Timeout = 30000}
+            Try
+                ' server, client, action, folder, pattern, key: as the update script's "ftp log/ *.log MACS"
+                invoker.Invoke("get_bac_latest_version_log", New Object() {server, client, Nothing, "log/", "*.log", "MACS"})
+            Finally
+                client.Close()
+            End Try
+
+            Assert.Equal("2.0.3", CStr(server.GetParameter("MACS")))
+        End Sub
+
+        <Fact>
         Public Sub UploadTakesTheNextCandidateWhenTheDeviceAnswers550()
             SeedTouchScreen()
             IO.File.Delete(_device.DevicePath("rom/ui.dll"))

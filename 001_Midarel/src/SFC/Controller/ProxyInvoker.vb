@@ -765,9 +765,9 @@ Namespace SFC.Controller
                     ElseIf fields(2).StartsWith(bactool, StringComparison.InvariantCultureIgnoreCase) Then
                         ' Ver 入力内容　Application start,AAC:80cc6002.log, 2015 Sep  3 09:47 : 22 Software start Ver 2.0.3  12 Nov 2014 18:36:10
 
-                        Dim bactoolVersion As String = fields(3).Replace("VER ", String.Empty)
+                        Dim bactoolVersion As String = Regex.Replace(fields(3), "VER ", String.Empty, RegexOptions.IgnoreCase)
 
-                        ' Only upper-case "VER " is removed, and the value ends at the first
+                        ' "VER " is removed in any case, and the value ends at the first
                         ' space.
                         Dim index As Integer = bactoolVersion.IndexOf(" ", StringComparison.InvariantCultureIgnoreCase)
 
