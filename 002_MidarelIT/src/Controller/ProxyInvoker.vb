@@ -1154,7 +1154,7 @@ Namespace Controller
             Next
             Select Case server.SystemType
                 Case SystemTypes.TSC128_AFC, SystemTypes.TSC128_RTI
-                    ftp.SetDirectory(IO.Path.GetDirectoryName(targetPath) & "/")
+                    ftp.SetDirectory(targetPath.Substring(0, targetPath.LastIndexOf("/"c)) & "/")
             End Select
             ' Runs only after every child has been removed, since RMD needs the folder empty.
             ftp.Invoke(FtpCommand.RemoveDir, targetPathWithSeparator)
