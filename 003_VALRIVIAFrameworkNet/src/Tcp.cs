@@ -488,9 +488,18 @@ namespace VALRIVIA.Framework.Net
         }
         private void OnConnect(IAsyncResult ar)
         {
-            // The event arguments are always new and empty; they never carry an exception, and
-            // EndInvoke is never called, so a failed connect still raises the same event.
-            ExceptionEventArgs e = new ExceptionEventArgs();
+            // EndInvoke rethrows any exception from Connect here on the callback thread; it is
+            // passed on to the connect event with the caller's state.
+            Exception exception = null;
+            try
+            {
+                ((Tcp.ConnectDelegate)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+            }
+            catch (Exception ex)
+            {
+                exception = ex;
+            }
+            ExceptionEventArgs e = new ExceptionEventArgs(ar.AsyncState, exception);
             if (this._connect != null)
             {
                 if (this._synchronizingObject != null)

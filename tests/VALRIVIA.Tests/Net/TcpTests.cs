@@ -89,5 +89,23 @@ namespace VALRIVIA.Tests.Net
 
 			Assert.False(tcp.Connected);
 		}
+
+		[Fact]
+		public void BeginConnectToAPortWithNoListenerEndsWithTheError()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+			listener.Stop();
+			Tcp tcp = new Tcp();
+			ExceptionEventArgs ended = null;
+			ManualResetEvent done = new ManualResetEvent(false);
+			tcp.EndConnect += (sender, e) => { ended = e; done.Set(); };
+			tcp.BeginConnect("127.0.0.1", port, null, 0, "state");
+
+			Assert.True(done.WaitOne(5000));
+			Assert.IsType<SocketException>(ended.Exception);
+			Assert.Equal("state", ended.State);
+		}
 	}
 }
