@@ -770,7 +770,18 @@ namespace VALRIVIA.Framework.Net
         }
         private void OnReceive(IAsyncResult ar)
         {
-            Segment endpoint = ((Tcp.ReceiveDelegate)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+            // EndInvoke rethrows any exception from Receive (a reset connection, a timeout) here on
+            // the callback thread; it is passed on to the receive event instead of a segment.
+            Segment endpoint = null;
+            Exception exception = null;
+            try
+            {
+                endpoint = ((Tcp.ReceiveDelegate)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+            }
+            catch (Exception ex)
+            {
+                exception = ex;
+            }
             object asyncState = ar.AsyncState;
             if (this._receive != null)
             {
@@ -779,12 +790,12 @@ namespace VALRIVIA.Framework.Net
                     this._synchronizingObject.BeginInvoke(this._receive, new object[]
 						{
 							this,
-							new SegmentEventArgs(endpoint, asyncState)
+							new SegmentEventArgs(endpoint, exception, asyncState)
 						});
                 }
                 else
                 {
-                    this._receive(this, new SegmentEventArgs(endpoint, asyncState));
+                    this._receive(this, new SegmentEventArgs(endpoint, exception, asyncState));
                 }
             }
             // The next receive is posted only after the handlers have been called, so there is

@@ -107,5 +107,25 @@ namespace VALRIVIA.Tests.Net
 			Assert.IsType<SocketException>(ended.Exception);
 			Assert.Equal("state", ended.State);
 		}
+
+		[Fact]
+		public void AutoReceiveEndsWithTheErrorWhenThePeerResets()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Tcp tcp = new Tcp { AutoReceive = true };
+			SegmentEventArgs ended = null;
+			ManualResetEvent done = new ManualResetEvent(false);
+			tcp.EndReceive += (sender, e) => { ended = e; done.Set(); };
+			tcp.Connect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+			Socket server = listener.AcceptSocket();
+			server.LingerState = new LingerOption(true, 0);
+			server.Close();
+			listener.Stop();
+
+			Assert.True(done.WaitOne(5000));
+			Assert.IsType<SocketException>(ended.Exception);
+			Assert.False(tcp.Connected);
+		}
 	}
 }
