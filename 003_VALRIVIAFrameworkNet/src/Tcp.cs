@@ -695,8 +695,18 @@ namespace VALRIVIA.Framework.Net
         private void OnSend(IAsyncResult ar)
         {
             // This only works for IAsyncResult values produced by delegate BeginInvoke, which is
-            // what BeginSend returns.
-            Segment endpoint = ((Tcp.SendDelegate)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+            // what BeginSend returns. EndInvoke rethrows any exception from Send here on the
+            // callback thread; it is passed on to the send event instead of a segment.
+            Segment endpoint = null;
+            Exception exception = null;
+            try
+            {
+                endpoint = ((Tcp.SendDelegate)((System.Runtime.Remoting.Messaging.AsyncResult)ar).AsyncDelegate).EndInvoke(ar);
+            }
+            catch (Exception ex)
+            {
+                exception = ex;
+            }
             object asyncState = ar.AsyncState;
             if (this._send != null)
             {
@@ -705,11 +715,11 @@ namespace VALRIVIA.Framework.Net
                     this._synchronizingObject.BeginInvoke(this._send, new object[]
 						{
 							this,
-							new SegmentEventArgs(endpoint, asyncState)
+							new SegmentEventArgs(endpoint, exception, asyncState)
 						});
                     return;
                 }
-                this._send(this, new SegmentEventArgs(endpoint, asyncState));
+                this._send(this, new SegmentEventArgs(endpoint, exception, asyncState));
             }
         }
         /// <summary>

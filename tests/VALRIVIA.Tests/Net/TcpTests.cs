@@ -127,5 +127,26 @@ namespace VALRIVIA.Tests.Net
 			Assert.IsType<SocketException>(ended.Exception);
 			Assert.False(tcp.Connected);
 		}
+
+		[Fact]
+		public void BeginSendEndsWithTheErrorWhenThePeerHasReset()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Tcp tcp = new Tcp();
+			SegmentEventArgs ended = null;
+			ManualResetEvent done = new ManualResetEvent(false);
+			tcp.EndSend += (sender, e) => { ended = e; done.Set(); };
+			tcp.Connect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+			Socket server = listener.AcceptSocket();
+			server.LingerState = new LingerOption(true, 0);
+			server.Close();
+			listener.Stop();
+			Thread.Sleep(200);
+			tcp.BeginSend(new byte[] { 1 });
+
+			Assert.True(done.WaitOne(5000));
+			Assert.IsType<InvalidOperationException>(ended.Exception);
+		}
 	}
 }
