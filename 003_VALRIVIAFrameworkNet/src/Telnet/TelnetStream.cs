@@ -706,7 +706,7 @@ namespace VALRIVIA.Framework.Net.Telnet
           {
             option.SetState(OptionState.On);
 
-            if(command==Command.Do)
+            if(command==Command.Will)
             {
               this.OnServerOptionChanged(new OptionEventArgs(option));
             }
@@ -740,7 +740,7 @@ namespace VALRIVIA.Framework.Net.Telnet
               /* empty */
             }
 
-            if(command==Command.Do)
+            if(command==Command.Will)
             {
               this.OnServerOptionChanged(new OptionEventArgs(option));
             }
@@ -792,11 +792,11 @@ namespace VALRIVIA.Framework.Net.Telnet
           {
             option.SetState(OptionState.Off);
 
-            if(command==Command.Wont)
+            if(command==Command.Dont)
             {
               this.OnClientOptionChanged(new OptionEventArgs(option));
             }
-            else if(command==Command.Dont)
+            else if(command==Command.Wont)
             {
               this.OnServerOptionChanged(new OptionEventArgs(option));
             }

@@ -63,6 +63,34 @@ namespace VALRIVIA.Tests.Net
 		}
 
 		[Fact]
+		public void AnswersToThisSidesRequestsRaiseTheEventOfTheirSide()
+		{
+			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+			listener.Start();
+			Telnet telnet = new Telnet { ReceiveTimeout = 5000 };
+			List<string> events = new List<string>();
+			telnet.ServerOptionChanged += (sender, e) => events.Add("server " + e.Option.Code);
+			telnet.ClientOptionChanged += (sender, e) => events.Add("client " + e.Option.Code);
+			try
+			{
+				telnet.Connect("127.0.0.1", ((IPEndPoint)listener.LocalEndpoint).Port);
+				using (Socket server = listener.AcceptSocket())
+				{
+					// agrees to the client's DO ECHO and WILL NAWS, then turns echo off again
+					server.Send(new byte[] { IAC, WILL, 1, IAC, DO, 31, IAC, WONT, 1, (byte)'a' });
+					telnet.Receive();
+
+					Assert.Equal(new[] { "server Echo", "client WindowSize", "server Echo" }, events.ToArray());
+				}
+			}
+			finally
+			{
+				telnet.Close();
+				listener.Stop();
+			}
+		}
+
+		[Fact]
 		public void ReadEndsWhenTheServerClosesInsideACommand()
 		{
 			TcpListener listener = new TcpListener(IPAddress.Loopback, 0);

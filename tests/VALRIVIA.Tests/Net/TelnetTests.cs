@@ -23,7 +23,7 @@ namespace VALRIVIA.Tests.Net
 				Assert.Contains("42", telnet.WaitFor("$ "));
 				Assert.Equal(OptionState.On, telnet.Echo);
 				Assert.Contains("Do TerminalType", events);
-				Assert.Contains("client Echo", events);
+				Assert.Contains("server Echo", events);
 			}
 			finally
 			{
