@@ -58,16 +58,29 @@ namespace VALRIVIA.Framework.Net.Mail
 			set { }
 		}
 
+		private Stream _decodedStream;
+
 		/// <summary>
-		/// The passed stream and encoding are not kept.
+		/// The passed stream is kept only to be closed with this one; the encoding is not kept.
 		/// </summary>
 		public CodingStream(Stream decodedStream)
 		{
+			_decodedStream = decodedStream;
 		}
 
 		public CodingStream(Stream decodedStream, ContentEncoding encoding)
 		{
+			_decodedStream = decodedStream;
 		}	
+
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && _decodedStream != null)
+			{
+				_decodedStream.Close();
+			}
+			base.Dispose(disposing);
+		}
 
 		public override int Read(byte[] buffer, int offset, int count)
 		{

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using VALRIVIA.Framework.Net.Mail;
 using Xunit;
 
@@ -37,6 +38,23 @@ namespace VALRIVIA.Tests.Net
 
 			MailAddress bracketed = new MailAddress("\"Service\" <service@example.com>");
 			Assert.Equal(new[] { "Service", "service", "example.com" }, new[] { bracketed.Friendly, bracketed.User, bracketed.Domain });
+		}
+
+		[Fact]
+		public void AnAttachmentFromAFileReleasesTheFileWhenClosed()
+		{
+			string path = Path.GetTempFileName();
+			try
+			{
+				new AttachmentStream(path).Close();
+				new MimeAttachmentStream(path).Close();
+
+				new FileStream(path, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close();
+			}
+			finally
+			{
+				File.Delete(path);
+			}
 		}
 	}
 }
