@@ -165,8 +165,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 
 	    private void _Remove(object value)
 		{
-			// IndexOf uses reference equality for ListItem, so Remove(string) wraps the text in a
-			// new item that never matches anything.
+			// IndexOf uses reference equality for ListItem, so Remove(string) passes the stored
+			// item whose text matches.
 			if (_list.IndexOf(value) >= 0)
 			{
 				int index = _list.IndexOf(value);          
@@ -183,7 +183,8 @@ namespace VALRIVIA.Framework.UI.Forms.Control
 
 		public void Remove(string item)
 		{
-			Remove(new ListItem(item));
+			foreach (ListItem listItem in _list)
+				if (listItem.Text == item) { Remove(listItem); return; }
 		}
 
         public void Remove(ListItem item)

@@ -55,5 +55,21 @@ namespace VALRIVIA.Tests.Controls
 				Assert.True(list.Controls[1].Top < list.Controls[2].Top);
 			}
 		}
+
+		[Fact]
+		public void AnItemIsRemovedByItsText()
+		{
+			using (var list = new CheckBoxList())
+			{
+				list.Items.Add("FTP");
+				list.Items.Add("SFTP");
+
+				list.Items.Remove("FTP");
+
+				Assert.Equal(1, list.Items.Count);
+				Assert.Equal("SFTP", ((ListItem)list.Items[0]).Text);
+				Assert.Equal(1, list.Controls.Count);
+			}
+		}
 	}
 }
