@@ -234,6 +234,23 @@ namespace VALRIVIA.Tests.Tools
 		}
 
 		[Fact]
+		public void PlainTextFromAnotherApplicationIsPasted()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+				Clipboard.SetDataObject(new DataObject(DataFormats.UnicodeText, "MMY-080\tMMY-100\r\n"), true);
+
+				sheet.UIReSelection(new Range(3, 3, 3, 3));
+				sheet.UIPaste();
+
+				Assert.Equal(new[] { "MMY-080", "MMY-100" }, new[] { sheet.GetText(3, 3), sheet.GetText(4, 3) });
+			}
+		}
+
+		[Fact]
 		public void ClosingWithChangesAsksFirstAndNoKeepsTheWindow()
 		{
 			using (var window = Start())

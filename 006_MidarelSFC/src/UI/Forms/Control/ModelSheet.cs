@@ -139,7 +139,7 @@ namespace Midarel.SFC.UI.Forms.Control
                     // 貼付
                     //----
 
-                    if (e.Data == null)
+                    if (e.Data == null || !e.Data.GetDataPresent("XML Spreadsheet"))
                     {
                         if (EditState)
                         {
