@@ -449,8 +449,9 @@ Namespace Sheets
 		''' <summary>
 		''' コピー数におけるDigitalIO設備数のチェック
 		''' </summary>
+		''' <param name="count">コピー数</param>
 		''' <remarks></remarks>
-		Public Sub CheckCopy()
+		Public Sub CheckCopy(Optional ByVal count As Integer = 1)
 			Dim selectTop As Integer = Me.Sheets.GetSelectedTopRow()
 			Dim selectBottom As Integer = Me.Sheets.GetSelectedBottomRow()
 			Dim coppyCount As Integer = 0
@@ -458,9 +459,9 @@ Namespace Sheets
 				If Not TypeOf Me.Sheets.Rows(index).Tag Is Midarel.Entity.DigitalIOEquipmentSetting Then
 					Continue For
 				End If
-				' Only rows with a setting are counted. With 58 settings and 3 selected rows, 58 +
-				' 3 = 61 exceeds 60 and throws.
-				coppyCount += 1
+				' Only rows with a setting are counted, each once per copy. With 58 settings and 3
+				' selected rows, 58 + 3 = 61 exceeds 60 and throws; so does 1 row copied 3 times.
+				coppyCount += count
 
 				'コピーしたことにより最大設定数を超えるか？
 				If MaxDigitalIOEquipment < Settings.DigitalIOEquipmentSettings.Count + coppyCount Then

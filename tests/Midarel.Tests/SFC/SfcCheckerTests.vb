@@ -56,6 +56,25 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub DigitalIOEquipmentSheetsRefusesRepeatedCopiesBeyondTheCap()
+            ' 58 equipments; one selected row copied three times would make 61 of at most 60.
+            Dim settings As New Settings(SystemTypes.TouchScreen128)
+            For i As Integer = 1 To 58
+                settings.DigitalIOEquipmentSettings.Add(New DigitalIOEquipmentSetting())
+            Next
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                sheet.MaxColumns = 17
+                sheet.MaxRows = 1
+                sheet.Rows(0).Tag = settings.DigitalIOEquipmentSettings(0)
+                sheet.UIReSelection(New GrapeCity.Win.ElTabelleSheet.Range("1:1"))
+                Dim equipment As New DigitalIOEquipmentSheets(sheet, settings)
+
+                equipment.CheckCopy(2)
+                Assert.Throws(Of ApplicationException)(Sub() equipment.CheckCopy(3))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub SystemSheetsMovesATypedBACnetPortIntoItsRanges()
             Dim settings As New Settings(SystemTypes.BACnet)
             Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
