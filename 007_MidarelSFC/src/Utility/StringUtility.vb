@@ -220,9 +220,9 @@ Public Class StringUtility
     Public Shared Function CheckValidIpAddress(address As String) As Boolean
         Dim value As String = address
 
-        ' TryParse only checks that the text is an address; the range rule below is applied
-        ' separately.
-        If System.Net.IPAddress.TryParse(value, Nothing) = False Then
+        ' TryParse only checks that the text is an address, and takes short forms such as
+        ' "10.1" too, so four parts are required; the range rule below is applied separately.
+        If System.Net.IPAddress.TryParse(value, Nothing) = False OrElse value.Split(AddressSplitChar).Length <> 4 Then
             Return False
         End If
         '1.0.0.1 ～ 223.255.255.254
@@ -251,7 +251,7 @@ Public Class StringUtility
     Public Shared Function CheckValidSubnetMask(subnetMask As String) As Boolean
         Dim value As String = subnetMask
 
-        If System.Net.IPAddress.TryParse(value, Nothing) = False Then
+        If System.Net.IPAddress.TryParse(value, Nothing) = False OrElse value.Split(AddressSplitChar).Length <> 4 Then
             Return False
         End If
         Dim subnetMaskValue As String() = FixAddressString(subnetMask).Split(AddressSplitChar)
@@ -278,7 +278,7 @@ Public Class StringUtility
 
         ' The address and mask are checked too, so an invalid address or mask makes any gateway
         ' fail.
-        If System.Net.IPAddress.TryParse(value, Nothing) = False OrElse
+        If System.Net.IPAddress.TryParse(value, Nothing) = False OrElse value.Split(AddressSplitChar).Length <> 4 OrElse
             CheckValidIpAddress(address) = False OrElse
             CheckValidSubnetMask(subnetMask) = False Then
 

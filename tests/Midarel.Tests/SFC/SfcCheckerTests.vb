@@ -75,6 +75,14 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub StringUtilityRefusesAddressesInShortForm()
+            ' "10.1" parses as 10.0.0.1, but the checks read the parts as four octets.
+            Assert.False(Midarel.SFC.Utility.StringUtility.CheckValidIpAddress("10.1"))
+            Assert.False(Midarel.SFC.Utility.StringUtility.CheckValidDefaultGateway("10.0.0.1", "255.255.255.0", "10.254"))
+            Assert.True(Midarel.SFC.Utility.StringUtility.CheckValidDefaultGateway("10.0.0.1", "255.255.255.0", "10.0.0.254"))
+        End Sub
+
+        <Fact>
         Public Sub SystemSheetsMovesATypedBACnetPortIntoItsRanges()
             Dim settings As New Settings(SystemTypes.BACnet)
             Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
