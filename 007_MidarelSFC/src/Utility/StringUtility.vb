@@ -257,8 +257,10 @@ Public Class StringUtility
         Dim subnetMaskValue As String() = FixAddressString(subnetMask).Split(AddressSplitChar)
         For i As Integer = 0 To subnetMaskValue.Length - 1
             ' Each octet must read as ones then zeros in 8 bits. 192 (11000000) and 0 pass; 160
-            ' (10100000) leaves "1" after the trims and fails.
-            If Not [String].IsNullOrEmpty(VALRIVIA.Framework.Util.NumberUtils.IntegerToBinString(Convert.ToInt32(subnetMaskValue(i))).PadLeft(8, "0"c).TrimStart("1"c).TrimStart("0"c)) Then
+            ' (10100000) leaves "1" after the trims and fails. After an octet other than 255 only
+            ' 0 may follow, so 255.0.255.0 fails.
+            If Not [String].IsNullOrEmpty(VALRIVIA.Framework.Util.NumberUtils.IntegerToBinString(Convert.ToInt32(subnetMaskValue(i))).PadLeft(8, "0"c).TrimStart("1"c).TrimStart("0"c)) OrElse
+                (i > 0 AndAlso subnetMaskValue(i - 1) <> "255" AndAlso subnetMaskValue(i) <> "0") Then
                 Return False
             End If
         Next

@@ -83,6 +83,12 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub StringUtilityRefusesAMaskWhoseOnesDoNotRunOn()
+            Assert.True(Midarel.SFC.Utility.StringUtility.CheckValidSubnetMask("255.255.192.0"))
+            Assert.False(Midarel.SFC.Utility.StringUtility.CheckValidSubnetMask("255.0.255.0"))
+        End Sub
+
+        <Fact>
         Public Sub SystemSheetsMovesATypedBACnetPortIntoItsRanges()
             Dim settings As New Settings(SystemTypes.BACnet)
             Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
