@@ -379,6 +379,8 @@ Public Class StringUtility
         ' 0. For DemandIndoorTypes that is DemandStop, not None.
         If Not throwException AndAlso retval Is Nothing Then
             Return Nothing
+        ElseIf retval Is Nothing Then
+            Throw New ArgumentException(String.Format("{0} is not a member of {1}.", targetName, GetType(T).Name), "targetName")
         Else
             Return CType(GetMatchEnum(targetName, GetType(T)), T)
         End If

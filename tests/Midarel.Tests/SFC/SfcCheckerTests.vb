@@ -89,6 +89,12 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub StringUtilityThrowsForAnUnknownEnumNameWhenAskedTo()
+            Assert.Equal(IOFunctions.DoorLock, Midarel.SFC.Utility.StringUtility.GetMatchEnum(Of IOFunctions)("doorlock"))
+            Assert.Throws(Of ArgumentException)(Sub() Midarel.SFC.Utility.StringUtility.GetMatchEnum(Of IOFunctions)("NoSuchFunction"))
+        End Sub
+
+        <Fact>
         Public Sub SystemSheetsMovesATypedBACnetPortIntoItsRanges()
             Dim settings As New Settings(SystemTypes.BACnet)
             Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
