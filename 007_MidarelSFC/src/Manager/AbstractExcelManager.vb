@@ -145,8 +145,8 @@ Namespace Manager
         ''' <param name="savePath">生成するテンプレート</param>
         Public Sub BeginExportTemplate(ByVal savePath As String)
             ' ExportTemplate runs on a thread-pool thread and this call returns at once. No
-            ' callback is passed and EndInvoke is never called, so nothing comes back to the
-            ' caller through this call.
+            ' callback is passed and EndInvoke is never called, so success or failure reaches the
+            ' caller only through ProcessStateChanged.
             Dim exportMethod As _
                 New ExportTemplateDelegate( _
                     AddressOf ExportTemplate)
@@ -181,25 +181,35 @@ Namespace Manager
         ''' </summary>
         ''' <param name="savePath">生成するテンプレート</param>
         Public Sub ExportTemplate(ByVal savePath As String)
-            Using excel As ExcelController = New ExcelController()
-                excel.Load(_systemDefault.GetAddressFullPath())
-                Dim sheets As List(Of String) = New List(Of String)
-                Dim maxSheet As Integer = excel.MaxSheets - 1
-                ' Sheet names are collected first and deleted in a second loop. Deleting inside
-                ' this index loop would shift the remaining sheets and skip some of them.
-                For i As Integer = 0 To maxSheet
-                    excel.Sheet = i
-                    If excel.Sheet.ToString() <> _systemDefault.AddressSheetName Then
-                        sheets.Add(excel.Sheet.ToString())
-                    End If
-                Next
-                For Each sheet As String In sheets
-                    excel.DeleteSheet(sheet)
-                Next
-                excel.AddSheet(SettingSheet, True)
-                excel.SetValue(SystemTypeColumn, SystemTypeRow, _systemDefault.SystemType.ToString())
-                excel.Save(savePath)
-            End Using
+            Try
+                Using excel As ExcelController = New ExcelController()
+                    excel.Load(_systemDefault.GetAddressFullPath())
+                    Dim sheets As List(Of String) = New List(Of String)
+                    Dim maxSheet As Integer = excel.MaxSheets - 1
+                    ' Sheet names are collected first and deleted in a second loop. Deleting inside
+                    ' this index loop would shift the remaining sheets and skip some of them.
+                    For i As Integer = 0 To maxSheet
+                        excel.Sheet = i
+                        If excel.Sheet.ToString() <> _systemDefault.AddressSheetName Then
+                            sheets.Add(excel.Sheet.ToString())
+                        End If
+                    Next
+                    For Each sheet As String In sheets
+                        excel.DeleteSheet(sheet)
+                    Next
+                    excel.AddSheet(SettingSheet, True)
+                    excel.SetValue(SystemTypeColumn, SystemTypeRow, _systemDefault.SystemType.ToString())
+                    excel.Save(savePath)
+                End Using
+
+                Me.OnProcessStateChange(VALRIVIA.Framework.UI.Forms.Control.ProcessState.Finished)
+
+            Catch ex As Exception
+                ' A failure on the pool thread, such as a save path that cannot be written, is
+                ' passed on as an exception object, as the imports do.
+                Me.OnProcessStateChange(VALRIVIA.Framework.UI.Forms.Control.ProcessState.Cancelled, ex)
+
+            End Try
         End Sub
         ''' <summary>
         ''' Excelアドレスを設定するテンプレートを読み込む

@@ -38,6 +38,24 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub AddressTemplateExportedInTheBackgroundReportsAFailedSave()
+            Dim done As New Threading.ManualResetEventSlim()
+            Dim result As ProcessStateChangedEventArgs = Nothing
+            Dim manager As AbstractExcelManager = CompliantExcel()
+            AddHandler manager.ProcessStateChanged, Sub(sender, e)
+                                                        result = e
+                                                        done.Set()
+                                                    End Sub
+
+            ' The folder of the save path does not exist.
+            manager.BeginExportTemplate(_data.WorkPath("missing", "address.xlsx"))
+
+            Assert.True(done.Wait(TimeSpan.FromSeconds(60)), "no state was reported")
+            Assert.Equal(ProcessState.Cancelled, result.State)
+            Assert.NotNull(result.Exception)
+        End Sub
+
+        <Fact>
         Public Sub FilledAddressTemplateIsImportedIntoNewSettingsOrRefused()
             Dim path As String = _data.WorkPath("filled.xlsx")
             Using excel As New ExcelController()
