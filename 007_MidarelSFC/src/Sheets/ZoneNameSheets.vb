@@ -806,13 +806,14 @@ Namespace Sheets
             End Try
         End Function
 
-        Public Sub CheckCopy(ByVal zoneName As String)
+        Public Sub CheckCopy(ByVal zoneName As String, Optional ByVal count As Integer = 1)
             Me.CheckMaxZoneName(zoneName)
             Dim topRow As Integer = Me.Sheets.GetSelectedTopRow
             Dim bottomRow As Integer = Me.Sheets.GetSelectedBottomRow
-            ' Free slots (limit minus rows) must cover the whole selection. Example: limit 32, 30
-            ' rows, 3 rows selected: 2 < 3, so M276 is raised.
-            If ((Me.GetMaxZoneName - Me.Sheets.MaxRows) < ((bottomRow - topRow) + 1)) Then
+            ' Free slots (limit minus rows) must cover the whole selection, once per copy.
+            ' Example: limit 32, 30 rows, 3 rows selected (or 1 row copied 3 times): 2 < 3, so
+            ' M276 is raised.
+            If ((Me.GetMaxZoneName - Me.Sheets.MaxRows) < ((bottomRow - topRow) + 1) * count) Then
                 Throw New System.ApplicationException(Me.GetMessage(MessageID.M276, New Object() {zoneName}))
             End If
 

@@ -75,6 +75,23 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub ZoneNameSheetsRefusesRepeatedCopiesBeyondTheLimit()
+            ' 30 of at most 32 floor names; one selected row copied three times would make 33.
+            Dim settings As New Settings(SystemTypes.WebBased)
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                sheet.MaxColumns = 5
+                sheet.MaxRows = 30
+                sheet(1, 0).Editor = New GrapeCity.Win.ElTabelleSheet.Editors.TextEditor() With {.MaxLength = 20}
+                sheet.SetValue(1, 0, "1F")
+                sheet.UIReSelection(New GrapeCity.Win.ElTabelleSheet.Range("1:1"))
+                Dim names As New ZoneNameSheets(sheet, settings, Midarel.SFC.ZoneNameItems.Floor)
+
+                names.CheckCopy("Floor", 2)
+                Assert.Throws(Of ApplicationException)(Sub() names.CheckCopy("Floor", 3))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub StringUtilityRefusesAddressesInShortForm()
             ' "10.1" parses as 10.0.0.1, but the checks read the parts as four octets.
             Assert.False(Midarel.SFC.Utility.StringUtility.CheckValidIpAddress("10.1"))
