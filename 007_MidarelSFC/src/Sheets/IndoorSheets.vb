@@ -737,8 +737,9 @@ Namespace Sheets
     ''' <summary>
     ''' コピーを追加するためのチェック
     ''' </summary>
+    ''' <param name="count">コピー数</param>
     ''' <remarks></remarks>
-    Public Sub CheckCopy()
+    Public Sub CheckCopy(Optional ByVal count As Integer = 1)
 
       ' Throws ApplicationException with a message when copying the selected rows would exceed a
       ' limit; returns normally otherwise.
@@ -781,7 +782,7 @@ Namespace Sheets
 
       Dim startIndex As Integer = Me.Sheets.GetSelectedTopRow()
       Dim endIndex As Integer = Me.Sheets.GetSelectedBottomRow()
-      Dim addCount As Integer = endIndex - startIndex + 1
+      Dim addCount As Integer = (endIndex - startIndex + 1) * count
 
       ' Under BACnet trunk counting, the total is checked per row below, and only parent rows
       ' being copied add to it.
@@ -798,7 +799,7 @@ Namespace Sheets
       For row As Integer = startIndex To endIndex
         Dim indoor As IndoorSetting = DirectCast(Me.Sheets.Rows(row).Tag, IndoorSetting)
 
-        If indoor.IsParent Then parentCount += 1
+        If indoor.IsParent Then parentCount += count
 
         If Me.Settings.SystemType = SystemTypes.BACnet AndAlso Me.Settings.BACnetSetting.IndoorCountType = IndoorCountTypes.ParentOnly Then
           ' Example: limit 10 and current 9; the second selected parent makes 11 and fails.
@@ -816,9 +817,9 @@ Namespace Sheets
         Dim interface_No As String = String.Format("{0},{1}", indoor.Server, indoor.InterfaceNo)
 
         If interFaceCount.ContainsKey(interface_No) Then
-          interFaceCount(interface_No) += 1
+          interFaceCount(interface_No) += count
         Else
-          interFaceCount.Add(interface_No, 1)
+          interFaceCount.Add(interface_No, count)
         End If
       Next
 

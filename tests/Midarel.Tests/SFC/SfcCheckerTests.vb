@@ -75,6 +75,22 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub IndoorSheetsRefusesRepeatedCopiesBeyondTheLimit()
+            ' 126 of at most 128 units; one selected unit copied three times would make 129.
+            Dim settings As New Settings(SystemTypes.MultiRemote)
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                sheet.MaxColumns = 9
+                sheet.MaxRows = 126
+                sheet.Rows(0).Tag = New IndoorSetting()
+                sheet.UIReSelection(New GrapeCity.Win.ElTabelleSheet.Range("1:1"))
+                Dim indoors As New IndoorSheets(sheet, settings, New ZoneComposite("1F"))
+
+                indoors.CheckCopy(2)
+                Assert.Throws(Of ApplicationException)(Sub() indoors.CheckCopy(3))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ZoneNameSheetsRefusesRepeatedCopiesBeyondTheLimit()
             ' 30 of at most 32 floor names; one selected row copied three times would make 33.
             Dim settings As New Settings(SystemTypes.WebBased)
