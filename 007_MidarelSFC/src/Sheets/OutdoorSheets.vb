@@ -365,7 +365,7 @@ Namespace Sheets
         '''     室外機数を超える場合のメッセージを取得します。
         ''' </summary>
         '''-------------------------------------------------------------------------------
-        Public Function CheckCopy(ByVal serverIndex As Integer) As String
+        Public Function CheckCopy(ByVal serverIndex As Integer, Optional ByVal copyCount As Integer = 1) As String
             ' Any selected child row must have its parent selected too; otherwise this throws
             ' before any count is checked.
             CheckRangeInFamily()
@@ -398,10 +398,10 @@ endSub:
             ' Create dictionary for 16impacts check
             For row As Integer = sr To er
                 If TypeOf Me.Sheets.Rows(row).Tag Is OutdoorSetting Then
-                    count += 1
-                    ' Each selected parent row counts once against the limit. Example: limit 48,
-                    ' 46 units present and 3 rows selected; the third row fails because 46 + 3 =
-                    ' 49.
+                    count += copyCount
+                    ' Each selected parent row counts once per copy against the limit. Example:
+                    ' limit 48, 46 units present and 3 rows selected; the third row fails because
+                    ' 46 + 3 = 49.
                     If maxOutdoor < Settings.OutdoorSettings.Count + count Then
                         Throw New ApplicationException(GetMessage(MessageID.M288, maxOutdoor))
                     End If
@@ -412,9 +412,9 @@ endSub:
                     ' The key is "server,interface" and is split back apart below.
                     Dim ifKey = String.Format("{0},{1}", outdoor.Server, outdoor.InterfaceNo)
                     If ifCount.ContainsKey(ifKey) Then
-                        ifCount(ifKey) += 1
+                        ifCount(ifKey) += copyCount
                     Else
-                        ifCount.Add(ifKey, 1)
+                        ifCount.Add(ifKey, copyCount)
                     End If
                 End If
             Next

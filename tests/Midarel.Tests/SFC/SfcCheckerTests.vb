@@ -91,6 +91,26 @@ Namespace SFC
         End Sub
 
         <Fact>
+        Public Sub OutdoorSheetsRefusesRepeatedCopiesBeyondTheLimit()
+            ' 46 of at most 48 outdoor units, on another server; one selected unit copied three
+            ' times would make 49.
+            Dim settings As New Settings(SystemTypes.Compliant)
+            For i As Integer = 1 To 46
+                settings.OutdoorSettings.Add(New OutdoorSetting() With {.Server = 1})
+            Next
+            Using sheet As New SettingSheet() With {.MessageManager = New VALRIVIA.Framework.UI.Forms.Control.MessageManager()}
+                sheet.MaxColumns = 11
+                sheet.MaxRows = 1
+                sheet.Rows(0).Tag = New OutdoorSetting() With {.Server = 0}
+                sheet.UIReSelection(New GrapeCity.Win.ElTabelleSheet.Range("1:1"))
+                Dim outdoors As New OutdoorSheets(sheet, settings)
+
+                outdoors.CheckCopy(0, 2)
+                Assert.Throws(Of ApplicationException)(Sub() outdoors.CheckCopy(0, 3))
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ZoneNameSheetsRefusesRepeatedCopiesBeyondTheLimit()
             ' 30 of at most 32 floor names; one selected row copied three times would make 33.
             Dim settings As New Settings(SystemTypes.WebBased)
