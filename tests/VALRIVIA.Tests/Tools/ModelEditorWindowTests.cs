@@ -234,6 +234,29 @@ namespace VALRIVIA.Tests.Tools
 		}
 
 		[Fact]
+		public void ACellAfterAnOmittedBlankCellIsPastedInTheColumnOfItsIndex()
+		{
+			using (var window = Start())
+			{
+				var sheet = Sheet(Open(window, "Outdoor50STDModelNo2"));
+				Click(sheet, 1, 2);
+				ToolWindows.Item(window, "EditAddtoolStripMenuItem").PerformClick();
+				const string xml = "<?xml version=\"1.0\"?><Workbook xmlns=\"urn:schemas-microsoft-com:office:spreadsheet\" xmlns:ss=\"urn:schemas-microsoft-com:office:spreadsheet\">"
+					+ "<Styles><Style ss:ID=\"Default\"/></Styles><Worksheet ss:Name=\"Sheet1\"><Table ss:ExpandedColumnCount=\"3\" ss:ExpandedRowCount=\"1\">"
+					+ "<Row><Cell><Data ss:Type=\"String\">MMY-080</Data></Cell><Cell ss:Index=\"3\"><Data ss:Type=\"String\">MMY-100</Data></Cell></Row></Table></Worksheet></Workbook>";
+				var data = new DataObject();
+				data.SetData(DataFormats.UnicodeText, "MMY-080\t\tMMY-100\r\n");
+				data.SetData("XML Spreadsheet", new MemoryStream(Encoding.UTF8.GetBytes(xml)));
+				Clipboard.SetDataObject(data, true);
+
+				sheet.UIReSelection(new Range(3, 3, 3, 3));
+				sheet.UIPaste();
+
+				Assert.Equal(new[] { "MMY-080", "", "MMY-100" }, new[] { sheet.GetText(3, 3), sheet.GetText(4, 3), sheet.GetText(5, 3) });
+			}
+		}
+
+		[Fact]
 		public void PlainTextFromAnotherApplicationIsPasted()
 		{
 			using (var window = Start())
