@@ -123,6 +123,10 @@ Public Enum OperatorType
     [Or] = 1
 End Enum
 
+Public Enum OrderTypes
+    Asc = 0
+End Enum
+
 ''' <summary>
 ''' All is Piping Or Wiring (1 + 2 = 3), so testing a bit against All matches either kind.
 ''' </summary>

@@ -422,6 +422,10 @@ Public Enum EquationTypes
 End Enum
 
 ''' <summary>各種変換処理の定義します。</summary>
+Public Enum ExOperators
+    Equal = 0
+End Enum
+
 <Flags()> Public Enum FileOperation
     ''' <summary>無処理を表します。</summary>
     None = 0

@@ -1,7 +1,7 @@
 Imports VALRIVIA.Framework
 
 
-Namespace Entity
+Namespace Entity.Query
 
 	Public Class OrderEntity
 		Inherits AbstractEntity
